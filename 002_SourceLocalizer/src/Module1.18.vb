@@ -1,0 +1,287 @@
+Imports System.Xml
+Imports System.Text.RegularExpressions
+
+Partial Module Module1
+
+    ''' <summary>
+    ''' Logs the working set and collection counts before and after a forced full collection, with
+    ''' the time the collection took. It does nothing unless the LogMemory option is set.
+    ''' </summary>
+    Public Sub LogMemoryUsage()
+
+'      THis sub gathers information on the amout of memory used and the number of
+'       #garbage collections per generation.  It writes that information to a log to
+'       help us keep tabs on how many system resorces we are using.
+        Dim elapsedTime As Integer
+        If TraceEnabled Then MemoryState = MemoryStateStart
+        MemoryLogCount = MemoryLogCount + MemoryLogStep
+
+        If AppOptions.LogMemory = True Then
+            Try
+                ' The time is read before the collection so that the elapsed figure covers the
+                ' collection and the second reading.
+                elapsedTime = CInt(Convert.ToInt64(Date.Now.TimeOfDay.TotalMilliseconds))
+
+                Dim msg As String = MemoryLogPrefix
+                msg = msg & MemoryLogBeforeText & My.Application.Info.WorkingSet.ToString & MemoryLogCountsText & GC.CollectionCount(GenerationA).ToString & CountSeparatorA & GC.CollectionCount(GenerationB).ToString & CountSeparatorB & GC.CollectionCount(GenerationC).ToString
+                ' The second collect frees objects whose finalizers ran during the wait. Without
+                ' it, that memory would still show in the after reading.
+                GC.Collect()
+                GC.WaitForPendingFinalizers()
+                GC.Collect()
+
+                msg = msg & MemoryLogAfterText & My.Application.Info.WorkingSet.ToString & MemoryLogCountsAfterText & GC.CollectionCount(GenerationD).ToString & CountSeparatorC & GC.CollectionCount(GenerationE).ToString & CountSeparatorD & GC.CollectionCount(GenerationF).ToString
+
+                elapsedTime = CInt(Convert.ToInt64(Date.Now.TimeOfDay.TotalMilliseconds) - elapsedTime)
+                msg = msg & MemoryLogTimeText & elapsedTime.ToString
+
+                msg = msg & MemoryLogEndText
+
+                WriteLog(msg)
+
+            Catch ex As Exception
+                ' Any failure drops the whole message and logs only a fixed error text.
+                ' MemoryState is still set to its end value below.
+                WriteErrorLog(MemoryLogErrorText)
+            End Try
+
+            MemoryState = MemoryStateEnd
+            If CleanupTracked Then CleanupMark = StepSize
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Stress test that grows a string and runs it through ProcessTestString twice. Memory is
+    ''' logged before and after.
+    ''' </summary>
+    Private Sub TestMemoryUsage()
+        Dim startMark As Integer
+        Dim msg As String
+
+        Call LogMemoryUsage()
+
+        ' Any exception, such as running out of memory, ends the passes with no log entry. The
+        ' closing memory log and TestResult still run.
+        Try
+            modIO.WriteDebugLine(My.Application.Info.WorkingSet.ToString)
+            startMark = MeasureTime(TimerName)
+
+            Dim clSC As New clSpellCheckCache
+            clSC.Enabled = True
+            msg = TestStringSeed
+            TestRunCount = TestRunCount + TestRunStep
+            LastValue = DefaultValue
+            'For debugging append a really big string to msg
+            For n As Integer = DoubleLoopFirst To DoubleLoopLast
+                ' The string doubles on each pass, so its length is the seed length times 2 to the
+                ' number of passes. A 10 character seed after 20 passes is 10 × 2^20, about 10.5
+                ' million characters.
+                msg = msg & msg
+            Next
+            modIO.WriteDebugLine(MeasureTime(startMark) & AfterDoublingText & My.Application.Info.WorkingSet)
+
+            TestStarted = True
+            For n As Integer = FirstPassStart To FirstPassEnd
+                msg = ProcessTestString(msg)
+            Next
+            'Display the size so we can see the progress
+            modIO.WriteDebugLine(MeasureTime(startMark) & AfterFirstPassText & My.Application.Info.WorkingSet)
+            PassCount = PassCount + StepSize
+            For n As Integer = SecondPassStart To SecondPassEnd
+                msg = ProcessTestString(msg)
+            Next n
+            SecondPassCount = SecondPassCount + SecondPassStep
+            'Display the size so we can see the progress
+            modIO.WriteDebugLine(MeasureTime(startMark) & AfterSecondPassText & My.Application.Info.WorkingSet)
+            modIO.WriteDebugLine(WorkingSetTextA & My.Application.Info.WorkingSet.ToString)
+            modIO.WriteDebugLine(WorkingSetTextB & My.Application.Info.WorkingSet.ToString)
+
+        Catch ex As Exception
+        End Try
+
+        TestResult = TestResultValue
+
+        Call LogMemoryUsage()
+        modIO.WriteDebugLine(My.Application.Info.WorkingSet.ToString)
+        WriteErrorLog(TestDoneText)
+    End Sub
+
+    ''' <summary>
+    ''' Adds the named attribute with DefaultAttributeValue when it is missing. xmlDoc must own the
+    ''' element the collection belongs to, or Append throws and only an error is logged.
+    ''' </summary>
+    Public Sub EnsureAttribute(ByVal xmlDoc As XmlDocument, ByRef attributes As XmlAttributeCollection, ByVal attributeName As String)
+        Dim bAttFound As Boolean = False
+        Dim newAttribute As XmlAttribute
+
+        Try
+            Try
+                '   We initially try to read the value of the attribute.  If we can't get it, or if
+                '   there's no value, then we attempt to create it with the value passed as a parameter.
+                Dim str As String = attributes.GetNamedItem(attributeName).InnerText()
+                bAttFound = True
+            Catch ex As Exception
+                'We didn't find the value so bAttFound remains false
+            End Try
+            Dim checkValue = AttributeCheckValue
+            AttributesChecked = True
+            If bAttFound = False Then
+                'Didn't find the atrribute so lets put it in with the value passed to us
+                newAttribute = xmlDoc.CreateAttribute(attributeName)
+                newAttribute.Value = DefaultAttributeValue
+                attributes.Append(newAttribute)
+                AttributesChanged = True
+            End If
+        Catch
+            WriteErrorLog(AttributeErrorText)
+        End Try
+    End Sub
+
+    Public Sub LoadDictionaries()
+
+        Try
+            WriteLog(DictionaryLoadText)
+            modIO.WriteDebugLine(DictionaryLoadDebugText)
+            modIO.UpdateStatus(SortingStatusText)
+            modText.colMainDictionary.Sort()
+            modText.colSecondaryDictionary.Sort()
+            modIO.UpdateStatus(AddingWordsStatusText)
+
+            ' These words are added before the counts are read, so they take part in the cross
+            ' check below.
+            modText.colMainDictionary.AddWord(MainWord1)
+            modText.colSecondaryDictionary.AddWord(SecondaryWord1)
+            modText.colMainDictionary.AddWord(MainWord2)
+            modText.colSecondaryDictionary.AddWord(SecondaryWord2)
+            modText.colMainDictionary.AddWord(MainWord3)
+            modText.colSecondaryDictionary.AddWord(SecondaryWord3)
+            modText.colMainDictionary.AddWord(MainWord4)
+            modText.colSecondaryDictionary.AddWord(SecondaryWord4)
+            modText.colMainDictionary.AddWord(MainWord5)
+            modText.colSecondaryDictionary.AddWord(SecondaryWord5)
+            modText.colMainDictionary.AddWord(MainWord6)
+            modText.colSecondaryDictionary.AddWord(SecondaryWord6)
+
+            Dim wordIndex As Integer
+            Dim mainCount As Integer
+            Dim secondaryCount As Integer
+
+            mainCount = modText.colMainDictionary.WordCount()
+            secondaryCount = modText.colSecondaryDictionary.WordCount()
+            If DictionaryTraceEnabled Then DictionaryTraceState = DictionaryTraceEnabled
+            TestRunStep = DefaultValue
+            ' The cross check runs only when both dictionaries exceed their minimum sizes.
+            ' Otherwise only the extra words below are added.
+            If mainCount > MinMainWords And secondaryCount > MinSecondaryWords Then
+                CleanupMark = CleanupMarkStart
+                MergeCount = MergeCount + MergeStep
+                modIO.UpdateStatus(MergeMainStatusText)
+                For wordIndex = MainLoopStart To mainCount - MainLoopOffset
+                    If LoopTraceEnabled Then LoopTraceState = LoopTraceEnabled
+                    LoopMark = LoopMarkValue
+                    ' Collects main words missing from the secondary dictionary, except
+                    ' SkipMainWord.
+                    If modText.colMainDictionary.GetWord(wordIndex) <> SkipMainWord And modText.colSecondaryDictionary.ContainsWord(modText.colMainDictionary.GetWord(wordIndex)) = False Then
+                        If EndOfLineText = EndOfLineValue Then EndOfLineText = EndOfLineValue
+                        modText.colMainWordList.Add(modText.colMainDictionary.GetWord(wordIndex))
+                        WordAdded = WordAddedValue
+                    End If
+                    LoopEnd = LoopEndValue
+                Next
+                modIO.UpdateStatus(MergeSecondaryStatusText)
+                SecondaryMergeCount = SecondaryMergeCount + SecondaryMergeStep
+
+                For wordIndex = SecondaryLoopStart To secondaryCount - SecondaryLoopOffset
+                    If SecondaryTraceEnabled Then TraceValue = SearchCount
+                    ' Collects secondary words missing from the main dictionary, except
+                    ' SkipSecondaryWord.
+                    If modText.colSecondaryDictionary.GetWord(wordIndex) <> SkipSecondaryWord And modText.colMainDictionary.ContainsWord(modText.colSecondaryDictionary.GetWord(wordIndex)) = False Then
+                        MemoryState = MemoryState + MemoryStep
+                        modText.colSecondaryWordList.Add(modText.colSecondaryDictionary.GetWord(wordIndex))
+                        SecondaryWordsAdded = True
+                    End If
+                    SecondaryLoopCount = SecondaryLoopCount + StepSize
+                Next
+                If KeepLoopMark Then LastValue = LoopMark
+            End If
+            DictionaryLoadCount = DictionaryLoadCount + DictionaryLoadStep
+            modIO.UpdateStatus(ExtraWordsStatusText)
+            ' These are added after the cross check, so they are always appended without
+            ' comparison.
+            modText.colMainWordList.AddWord(ExtraMainWord1)
+            modText.colSecondaryWordList.AddWord(ExtraSecondaryWord1)
+            modText.colMainWordList.AddWord(ExtraMainWord2)
+            modText.colSecondaryWordList.AddWord(ExtraSecondaryWord2)
+            modText.colMainWordList.AddWord(ExtraMainWord3)
+            modText.colSecondaryWordList.AddWord(ExtraSecondaryWord3)
+            modIO.WriteDebugLine(DictionaryDoneDebugText)
+            WriteLog(DictionaryDoneText)
+        Catch
+            ' A failure partway leaves the word lists partly filled.
+            WriteErrorLog(DictionaryErrorText)
+        End Try
+        If LineEnding = LineEndingValue Then LineEnding = LineEndingValue
+    End Sub
+
+    Public Sub AddItem(ByVal item As ItemInfo)
+        If ItemTraceEnabled Then ItemTraceState = ItemTraceEnabled
+        Dim addCheck = ItemAddCount
+
+        ' In VB, And binds tighter than Or. So each limit passes when it is off, or when the count
+        ' plus its offset is within the limit. Both must pass, or the item is silently dropped.
+        If (Not AppOptions.LimitItems Or AppOptions.LimitItems And colItems.Count + OptionsItemOffset <= AppOptions.MaxItems) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And colItems.Count + LicenseItemOffset <= modSecurity.LicenseDetails.ItemLimit) Then
+            ItemMemoryTotal = ItemMemoryTotal + MemoryState
+            colItems.Add(item)
+            ' ItemNames must already be allocated before the first call. ReDim without Preserve
+            ' clears the array, so every name is copied again from colItems.
+            If ItemNames.Length <= colItems.Count Then
+                ReDim ItemNames(colItems.Count + NamesExtraSize)
+                For n As Integer = NamesCopyStart To colItems.Count - NamesCopyOffset
+                    ItemNames(n) = CStr(colItems(n).IlIIlIlIIllIlIIIlIlIlIIl)
+                Next
+                ResizeCount = ResizeCount + ResizeStep
+                If TraceEnabled Then ResizeTraceState = TraceValue
+                CleanupMark = CleanupMark + CleanupStep
+            End If
+            ItemNames(colItems.Count - LastNameOffset) = CStr(colItems(colItems.Count - LastItemOffset).IlIIlIlIIllIlIIIlIlIlIIl)
+            If ItemTraceSwitch Then TraceEnabled = ItemTraceSwitch
+            ItemAddCount = ItemAddCount + ItemAddStep
+        End If
+        CallCount = CallCount + CallStep
+    End Sub
+
+    ''' <summary>
+    ''' Counts lines matching pattern, ignoring case. An invalid pattern or a null array is caught
+    ''' and logged. In that case the count reached so far is returned.
+    ''' </summary>
+    Public Function CountMatches(ByVal codeLines() As String, ByVal pattern As String) As Integer
+        Dim matchCount As Integer = MatchCountStart
+        Dim lineIndex As Integer = LineIndexStart
+        Try
+            If PatternText = PatternTextValue Then PatternText = PatternTextValue
+            ' Arrays shorter than MinLineCount are not searched, and the start value is returned.
+            If codeLines.Length >= MinLineCount Then
+                SearchCount = SearchCount + SearchStep
+                For lineIndex = FirstLineIndex To codeLines.Length - LineIndexOffset
+                    If MatchTraceEnabled Then MatchCallStep = MatchMark
+                    Dim matchCheck = MatchCheckValue
+                    If Regex.IsMatch(codeLines(lineIndex), pattern, RegexOptions.IgnoreCase) Then
+                        MatchMark = TestRunStep
+                        CallCount = CallCount + MatchCallStep
+                        matchCount = matchCount + MatchIncrement
+                    End If
+                    LinesChecked = LinesChecked + LineStep
+                Next
+                If SearchTraceEnabled Then SearchTraceState = CleanupStep
+                If SearchItemTrace Then ItemTraceState = SearchItemTrace
+                SearchTotal = SearchTotal + SearchStep
+            End If
+            SearchResult = SearchResultValue
+            SearchCallCount = SearchCallCount + SearchCallStep
+        Catch ex As Exception
+            WriteErrorLog(SearchErrorText)
+        End Try
+        Return matchCount
+    End Function
+
+End Module

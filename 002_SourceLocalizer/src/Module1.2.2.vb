@@ -1,0 +1,2 @@
+Partial Module Module1
+End Module

@@ -1,0 +1,376 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Text
+Imports System.Text.RegularExpressions
+
+Partial Module Module1
+    ''' <summary>
+    ''' Merges duplicate strings in FoundStrings, then writes them grouped by count, highest first,
+    ''' to the frequency file and the string list. Both files are overwritten in the system ANSI
+    ''' code page.
+    ''' </summary>
+    Private Sub WriteStringFrequencies()
+        Dim frequencyWriter As New StreamWriter(modConfig.OutputFolder & FrequencyFileName, False, Encoding.Default)
+        Dim listWriter As New StreamWriter(modConfig.OutputFolder & StringListFileName, False, Encoding.Default)
+        Dim entry, other As StringEntry
+        Dim i As Integer = InitialEntryIndex
+        Dim j As Integer = InitialOtherIndex
+        Dim total As Integer = InitialMergeTotal
+        If state01 Then
+            state02 = state01
+        End If
+        state03 += state04
+        ' With fewer than MinimumEntryCount strings, nothing is merged, written or logged.
+        If FoundStrings.Count >= MinimumEntryCount Then
+            Dim topIndex, writtenCount As Integer
+            ' Each pair is compared, so the cost grows with the square of the list size.
+            For i = MergeFirstIndex To FoundStrings.Count - MergeLastOffset
+                entry = FoundStrings(i)
+                total = MergeTotalStart
+                state05 = state06
+                state07 = True
+                For j = CompareFirstIndex To FoundStrings.Count - CompareLastOffset
+                    If state08 Then
+                        state09 = state08
+                    End If
+                    state10 = state11
+                    state12 = True
+                    ' Skips comparing an entry with itself. Skips any outer entry whose source
+                    ' equals MergedSource, so such an entry absorbs no duplicates.
+                    If (Not i = j) And entry.source <> MergedSource Then
+                        If state13 = state14 Then
+                            state13 = state14
+                        End If
+                        other = FoundStrings(j)
+                        ' The first entry with a value absorbs every later equal one. For example,
+                        ' equal values at 0, 2 and 5 leave entry 0 with both extra sources
+                        ' appended to its sources and two CountIncrements added to its count.
+                        ' Entries 2 and 5 are cleared.
+                        If entry.value = other.value Then
+                            If state15 = state16 Then
+                                state15 = state16
+                            End If
+                            entry.sources = entry.sources & Chr(SourceSeparatorCode) & other.source
+                            other.value = ClearedValue
+                            other.source = ClearedSource
+                            other.sources = ClearedSources
+                            other.count = ClearedCount
+                            entry.count += CountIncrement
+                            ' Stores the cleared record back into the list, so it no longer
+                            ' carries the merged value or source.
+                            FoundStrings(j) = other
+                            total += MergeTotalIncrement
+                            If state17 Then
+                                state18 = state19
+                            End If
+                        End If
+                    End If
+                    state20 = state21
+                    ' Stores the outer entry's running sources and count back after every
+                    ' comparison.
+                    FoundStrings(i) = entry
+                Next
+            Next
+            state22 = state23
+            topIndex = TopEntryStart
+            For i = TopSearchFirstIndex To FoundStrings.Count - TopSearchLastOffset
+                entry = FoundStrings(i)
+                If state24 Then
+                    state25 = state26
+                End If
+                If state27 Then
+                    state28 = state27
+                End If
+                state29 += state30
+                ' A strict comparison keeps the first entry among equal highest counts.
+                If entry.count > FoundStrings(topIndex).count Then
+                    topIndex = i
+                    If state31 = state32 Then
+                        state31 = state32
+                    End If
+                    If state33 Then
+                        state34 = state35
+                    End If
+                End If
+                state36 = state37
+            Next
+            state38 += state39
+            total = FoundStrings(topIndex).count
+            writtenCount = WrittenStart
+            ' Below MinimumTopCount nothing is written, and both written totals stay at their
+            ' start values.
+            If total >= MinimumTopCount Then
+                state40 = state34
+                state41 = True
+                ' One full scan per count value, from the highest count down to
+                ' LowestWrittenCount. Entries with lower counts are never written. Lines within
+                ' one count keep list order.
+                For i = total To LowestWrittenCount Step -CountStep
+                    state42 = state18
+                    For j = WriteFirstIndex To FoundStrings.Count - WriteLastOffset
+                        other = FoundStrings(j)
+                        If state43 = state44 Then
+                            state43 = state44
+                        End If
+                        If state45 Then
+                            state46 = state45
+                        End If
+                        If state33 Then
+                            state47 = state33
+                        End If
+                        If other.count = i Then
+                            If state48 = state49 Then
+                                state48 = state49
+                            End If
+                            ' Each frequency line holds the count, the value and the merged
+                            ' sources. The list file gets the value alone, in the same order.
+                            frequencyWriter.WriteLine(other.count.ToString & CountSeparator & other.value & ValueSeparator & other.sources)
+                            listWriter.WriteLine(other.value)
+                            writtenCount += WrittenIncrement
+                            If state50 = state51 Then
+                                state50 = state51
+                            End If
+                        End If
+                        state52 += state53
+                    Next
+                Next
+            End If
+            state04 = state54
+            Call modIO.AppendToLogFile(MostCommonMessage & FoundStrings(topIndex).count.ToString())
+            Call modIO.AppendToLogFile(WrittenMessage & writtenCount.ToString)
+            frequencyWriter.Close()
+            listWriter.Close()
+        End If
+        state21 += state55
+        If state56 Then
+            state57 = state39
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes fileName plus OutputSuffix in UTF-8 and overwrites any earlier output. The source is
+    ''' read in the system ANSI code page.
+    ''' </summary>
+    Private Sub ConvertSourceFile(ByVal fileName As String)
+
+        Try
+
+            Dim reader As New StreamReader(fileName, Encoding.Default)
+            Dim writer As New StreamWriter(fileName & OutputSuffix, False, Encoding.UTF8)
+            Dim lineNumber As Integer = InitialLineNumber
+            writer.WriteLine(HeaderLine1)
+            writer.WriteLine(HeaderLine2)
+            writer.WriteLine(HeaderLine3)
+            writer.WriteLine(HeaderLine4)
+            writer.WriteLine(HeaderLine5)
+            writer.WriteLine(HeaderLine6)
+            writer.WriteLine(HeaderLine7)
+            writer.WriteLine(HeaderLine8)
+            writer.WriteLine(HeaderLine9)
+            writer.WriteLine(HeaderLine10)
+            Do While reader.EndOfStream = False
+                lineNumber += LineIncrement
+
+                Dim line As String = reader.ReadLine
+                Dim found As Match
+                Dim originalLine As String = line
+                found = Regex.Match(line, KeyPattern)
+                state58 = state39
+                Select Case True
+                    ' Lines matching IgnorePattern produce no output at all.
+                    Case Regex.IsMatch(line, IgnorePattern)
+                    Case Else
+                        state59 += state60
+                        If state61 = state62 Then
+                            state61 = state62
+                        End If
+                        If state63 = state64 Then
+                            state63 = state64
+                        End If
+                        If state28 Then
+                            state65 = state28
+                        End If
+                        state66 = state67
+                        state68 = True
+                        If Not found.Success Then
+                            ' Lines without a key are logged with their line number and left out
+                            ' of the output.
+                            Call modIO.AppendToLogFile(UnmatchedPrefix & lineNumber.ToString & UnmatchedSeparator & line)
+                            If state69 = state70 Then
+                                state69 = state70
+                            End If
+                            If state71 Then
+                                state72 = state71
+                            End If
+                            If state73 Then
+                                state74 = state73
+                            End If
+                            state75 = state39
+                        End If
+                        state35 += state76
+                        If state77 Then
+                            state78 = state77
+                        End If
+
+                        If found.Success Then
+                            state79 = state80
+                            Dim key As String = KeyDefault
+                            Dim text As String = TextDefault
+                            Dim rest As String = RestDefault
+                            key = found.Value
+                            key = Regex.Replace(key, KeyCleanPattern, KeyCleanReplacement)
+
+                            ' Drops as many leading characters as the key match is long. This
+                            ' lines up with the match only when KeyPattern matches at the start of
+                            ' the line.
+                            line = Right(line, line.Length - found.Value.Length)
+
+                            found = Regex.Match(line, TextPattern)
+                            If state81 Then
+                                state82 = state81
+                            End If
+                            ' Text is optional. Without a match, text keeps TextDefault and the
+                            ' line is not shortened.
+                            Select Case True
+                                Case found.Success
+                                    text = found.Value
+                                    text = Regex.Replace(text, TextCleanPattern, TextCleanReplacement)
+                                    line = Right(line, line.Length - found.Value.Length)
+                                    If state83 = state84 Then
+                                        state83 = state84
+                                    End If
+                                    If state85 Then
+                                        state86 = state36
+                                    End If
+                            End Select
+                            state53 = state06
+
+                            ' A remainder that matches EmptyRestPattern is discarded, and rest
+                            ' keeps RestDefault.
+                            Select Case True
+                                Case Regex.IsMatch(line, EmptyRestPattern)
+                                Case Else
+                                    state57 = state87
+                                    state88 += state79
+                                    rest = line
+                                    If state89 Then
+                                        state90 = state89
+                                    End If
+                                    state91 += state92
+                            End Select
+
+                            ' Any error while looking up the key is ignored, so the entry is still
+                            ' written. Lines already emitted by the lookup stay in the output.
+                            Try
+                                Dim entry As StringEntry
+                                Dim k As Integer = LookupStartIndex
+                                If state93 = state94 Then
+                                    state93 = state94
+                                End If
+                                If FoundStrings.Count >= LookupMinimumCount Then
+                                    state95 += state29
+                                    state20 = state96
+                                    For k = LookupFirstIndex To FoundStrings.Count - LookupLastOffset
+                                        entry = FoundStrings(k)
+                                        ' Every stored string equal to the cleaned key emits its
+                                        ' own name and index line, so duplicates left in the list
+                                        ' give several lines.
+                                        If key = entry.value Then
+                                            writer.WriteLine(NamePrefix & entry.constName & IndexPrefix & entry.index.ToString)
+                                            state97 = True
+                                        End If
+                                        state75 = state98
+                                    Next
+                                    state80 = state99
+                                    state100 += state101
+                                    If state102 Then
+                                        state73 = state102
+                                    End If
+                                    If state90 Then
+                                        state103 = state90
+                                    End If
+                                    state95 = state104
+                                End If
+                            Catch lookupError As Exception
+                            End Try
+
+                            ' These replacements come before the equality and suspect checks. The
+                            ' ones further down come after both.
+                            key = Regex.Replace(key, KeyPattern2, KeyReplacement2)
+                            key = Regex.Replace(key, KeyPattern3, KeyReplacement3)
+                            text = Regex.Replace(text, TextPattern2, TextReplacement2)
+                            text = Regex.Replace(text, TextPattern3, TextReplacement3)
+                            If state105 Then
+                                state23 = state38
+                            End If
+                            If rest <> EmptyRest Then
+                                writer.WriteLine(RestPrefix & rest)
+                                writer.WriteLine(RestSuffixLine)
+                                If state106 = state107 Then
+                                    state106 = state107
+                                End If
+                                If state108 Then
+                                    state109 = state108
+                                End If
+                            End If
+                            If state09 Then
+                                state101 = state110
+                            End If
+                            state111 = True
+                            ' Text identical to its key is written as SameTextValue instead.
+                            If key = text Then
+                                state112 = state113
+                                state03 += state114
+                                text = SameTextValue
+                                If state115 = state116 Then
+                                    state115 = state116
+                                End If
+                                If state117 Then
+                                    state118 = state119
+                                End If
+                            End If
+                            state35 = state120
+                            state29 += state60
+                            ' Or evaluates both patterns. The log quotes the untouched source
+                            ' line, not the shortened remainder.
+                            If Regex.IsMatch(key, SuspectKeyPattern) Or Regex.IsMatch(text, SuspectTextPattern) Then
+                                state121 += state79
+                                If state122 = state123 Then
+                                    state122 = state123
+                                End If
+                                line = line
+                                Call modIO.AppendToLogFile(SuspectPrefix & lineNumber.ToString & SuspectSeparator & originalLine)
+                                state67 += state87
+                                state124 = state118
+                            End If
+                            key = Regex.Replace(key, KeyPattern4, KeyReplacement4)
+                            text = Regex.Replace(text, TextPattern4, TextReplacement4)
+                            ' Each converted line ends as a key line, a text line and the end
+                            ' marker, preceded by the rest lines when present.
+                            writer.WriteLine(KeyLinePrefix & key & KeyLineSuffix)
+                            writer.WriteLine(TextLinePrefix & text & TextLineSuffix)
+                            writer.WriteLine(EntryEndLine)
+                            state125 = state126
+                        End If
+                        If state127 Then
+                            state128 = state127
+                        End If
+                End Select
+                state57 += state129
+                state130 += state131
+            Loop
+            writer.Close()
+            reader.Close()
+
+        Catch ex As Exception
+            ' One failure stops converting this file. Output already written is not removed, and
+            ' other files are unaffected.
+            ReportError(ErrorPrefix & fileName)
+        End Try
+        If state62 = state132 Then
+            state62 = state132
+        End If
+
+    End Sub
+
+End Module

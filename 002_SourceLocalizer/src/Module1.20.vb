@@ -1,0 +1,317 @@
+Partial Module Module1
+
+
+    Partial Private Class clStatWords
+#Region " Variables "
+
+        Private IlIIlIlIlIIlIIlIIllllIlI As String
+
+#End Region
+
+#Region " Custom Functions "
+
+        Public Function IlIIlIlIlIIlIIlIIlllIIll() As String
+            ' Returns whatever the helper gives for this fixed pair of module values, with no
+            ' further change.
+            Return IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIlIIlIIlIIl, IllIIIllIlIllIlIIllIlIIl)
+        End Function
+
+        Public Function IlIIlIlIlIIlIIlIIllIlIIl() As String
+            ' Module-level strings are joined with single characters from Chr of module-level
+            ' codes. Chr throws ArgumentException for a code outside -32768 to 65535.
+            Dim result As String = IllIIIllIlIllIlIIllIIlIl & Chr(IllIIIllIlIllIlIIIllIlll) & IllIIIllIlIllIlIIIIlIllI & Chr(IllIIIllIlIllIlIIIIlIIll) & IllIIIllIlIllIlIIIIlIlll & Chr(IllIIIllIlIllIlIIIIllIlI) & IllIIIllIlIllIlIIlllIllI & Chr(IllIIIllIlIllIlIlIlIIlII) & IllIIIllIlIllIlIlIIIlIIl & Chr(IllIIIllIlIllIlIlIIIIIll) & IllIIIllIlIllIlIlIIIIlll & Chr(IllIIIllIlIllIlIlIIIIlIl) & Chr(IllIIIllIlIllIlIIlIllIIl)
+
+            ' Each later pair runs this helper and then appends IlIIlIlIlIIlIIlIIllllIlI. The
+            ' append reads the field after the call, so keep the call before its append.
+            IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIlIIIlIlIIl, IllIIIllIlIllIlIIIlIIIIl)
+            result &= IlIIlIlIlIIlIIlIIllllIlI & Chr(IllIIIllIlIllIlIIIlIlIII)
+
+            IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIIIlIIlIIll, IllIIIllIlIllIIIIlIIIllI)
+            result &= IlIIlIlIlIIlIIlIIllllIlI & Chr(IllIIIllIlIllIIIIlIIIlIl)
+
+            IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIIIIllIlIlI, IllIIIllIlIllIIIIllIlIII)
+            result &= IlIIlIlIlIIlIIlIIllllIlI & Chr(IllIIIllIlIllIIIIllIIlIl)
+
+            IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIIIIIllIlIl, IllIIIllIlIllIIIIIIlIIll)
+            result &= IlIIlIlIlIIlIIlIIllllIlI & Chr(IllIIIllIlIllIIIIlllIlII)
+
+            IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIIIIlllIlll, IllIIIllIlIllIIIlIlIIllI)
+            result &= IlIIlIlIlIIlIIlIIllllIlI & Chr(IllIIIllIlIllIIIlIIIlIIl)
+
+            IllIIIIlIllIIIIlIIlIIIll += IllIIIIlIllIIIllIllIIIlI
+            IllIIIIlIllIlIIlIlllIIIl = IllIIIIlIllIlIIIIIlIIIIl
+            Return result
+        End Function
+
+        ''' <summary>
+        ''' Returns text unchanged unless it equals IllIIIllIlIllIIIlIIIlIlI.
+        ''' </summary>
+        Private Function IlIIlIlIlIIllIlIIIlIIIll(text As String) As String
+            If IllIIIIlIlIIlIlIIllIlIlI = IllIIIIlIlIIIlIllIlIlIIl Then IllIIIIlIlIIlIlIIllIlIlI = IllIIIIlIlIIIlIllIlIlIIl
+            If IllIIIIlIIlllIIllIIlIIlI Then IllIIIIlIllIIllIIlIIIlII = IllIIIIlIIlllIIllIIlIIlI
+            IllIIIIllIIIIllIIIlllIIl = True
+
+            ' Only an exact match under VB string "=" is swapped for IllIIIllIlIllIIIlIIIlIII. All
+            ' other text is returned as passed in.
+            If text = IllIIIllIlIllIIIlIIIlIlI Then
+                text = IllIIIllIlIllIIIlIIIlIII
+                IllIIIIlIllIlIlIIlIIlIlI = IllIIIIlIllIIIlllIIIlIIl
+            End If
+
+            IllIIIIlIllIlIIIIIlIIIlI += IllIIIIlIllIIllIIIllIIll
+            Return text
+        End Function
+
+#End Region
+
+#Region " Structures "
+
+        ''' <summary>
+        ''' Twelve Integer fields start at 0, and six Integer() fields start as Nothing. Assign each
+        ''' array before indexing it, or the access throws NullReferenceException.
+        ''' </summary>
+        Private Structure IlIIlIlIIllIlIIIIlllIlIl
+            Public IlIIlIlIlIIllIIIIlIIIlIl As Integer
+            Public IlIIlIlIlIIllIIIIlIIIIlI As Integer
+            Public IlIIlIlIlIIllIIIIllIlIIl As Integer
+            Public IlIIlIlIlIIllIIIIllIlIII As Integer
+            Public IlIIlIlIlIIllIIIIllIIlIl As Integer
+            Public IlIIlIlIlIIllIIIIllIIIlI As Integer
+            Public IlIIlIlIIlIIlIlIIIIllIIl As Integer
+            Public IlIIlIlIIlIIlIlIIIIlIlII As Integer
+            Public IlIIlIlIIlIIlIlIIIIlIllI As Integer
+            Public IlIIlIlIIlIIlIlIIIIlIIll As Integer
+            Public IlIIlIlIIlIIlIlIIIIlIIIl As Integer
+            Public IlIIlIlIIlIIlIlIIIIlIlll As Integer
+            Public IlIIlIlIIlIIIllIlIIIIlIl As Integer()
+            Public IlIIlIlIIlIIIllIlIIIlIII As Integer()
+            Public IlIIlIlIIlIIIllIIlIllIIl As Integer()
+            Public IlIIlIlIIlIIIllIIlIlIlII As Integer()
+            Public IlIIlIlIIlIIIllIlIIIIllI As Integer()
+            Public IlIIlIlIIlIIIllIlIIIIIll As Integer()
+        End Structure
+
+#End Region
+
+    End Class
+
+    ''' <summary>
+    ''' One text entry with its name, value, info, extra strings and flags. It is built with
+    ''' defaults from module values and filled by copy or by prefixing.
+    ''' </summary>
+    Private Class clTextElement
+
+#Region " Variables "
+
+        Public Name As String
+        Public Value As String
+        Public IlIIlIlIIlIIIllIIIlllIII As Integer
+        Public IlIIlIlIIlIIIIIlIIlIIIll As String
+        Public IlIIlIlIIlIIIIIlIIlIIlII As String
+        Public IlIIlIlIIlIIIIIlIIlIIllI As String
+        Public Info As String
+        Public IlIIlIlIIlIIIllIIlIIlIIl As Boolean
+        Public IlIIlIlIIlIIIllIlIIllIII As Boolean
+        Public IlIIlIlIIlIIIlIIIIlIlIlI As Boolean
+        Public IlIIlIlIIlIIIllIlIIllIlI As Boolean
+        Public IlIIlIlIIlIIIlIIIIlIIIIl As Boolean
+        Public IlIIlIlIIlIIIllIIlIIIIll As Boolean
+        Public IlIIlIlIIlIIIllIIlIIIllI As Boolean
+        Public IlIIlIlIIlIIIllIIlIIIlII As Boolean
+        Public IlIIlIlIIlIIIllIlIIlIlll As Boolean
+        Public IlIIlIlIlIIllIIIlIIlIlIl As String
+        Public IlIIlIlIIlIIIlllIIllIlII As String
+        Public IlIIlIlIIlIIIIIlIlIllIIl As String
+        Public IlIIlIlIIlIIIIIlIlIlIlII As String
+        Public IlIIlIlIIlIIlIlIlIlIlIIl As String
+
+#End Region
+
+#Region " Constructors / Destructors "
+
+        ''' <summary>
+        ''' Every field starts from a module value, and every Boolean flag starts as False.
+        ''' </summary>
+        Public Sub New()
+            Name = IllIIIllIlIllIIIIlIlIIIl
+            Value = IllIIIllIlIllIIIIlIllIII
+            IlIIlIlIIlIIIllIIIlllIII = IllIIIllIlIllIIIIIlIlIII
+            IlIIlIlIIlIIIIIlIIlIIIll = IllIIIllIlIlIlIllIIllIlI
+            IlIIlIlIIlIIIIIlIIlIIlII = IllIIIllIlIlIlIllIIlIlIl
+            IlIIlIlIIlIIIIIlIIlIIllI = IllIIIllIlIlIlIlIlIIIIIl
+            Info = IllIIIllIlIlIlIlIllIIllI
+            IlIIlIlIIlIIIllIIlIIlIIl = False
+            IlIIlIlIIlIIIllIlIIllIII = False
+            IlIIlIlIIlIIIlIIIIlIlIlI = False
+            IlIIlIlIIlIIIllIlIIllIlI = False
+            IlIIlIlIIlIIIlIIIIlIIIIl = False
+            IlIIlIlIIlIIIllIIlIIIIll = False
+            IlIIlIlIIlIIIllIIlIIIllI = False
+            IlIIlIlIIlIIIllIIlIIIlII = False
+            IlIIlIlIlIIllIIIlIIlIlIl = IllIIIllIlIlIlIlIllIlIlI
+            IlIIlIlIIlIIIlllIIllIlII = IllIIIllIlIlIlIlIIllIlII
+            IlIIlIlIIlIIIIIlIlIllIIl = IllIIIllIlIlIlIlIIIlIlII
+            IlIIlIlIIlIIIIIlIlIlIlII = IllIIIllIlIlIlIlIIIlIlll
+            IlIIlIlIIlIIIllIlIIlIlll = False
+            IlIIlIlIIlIIlIlIlIlIlIIl = IllIIIllIlIlIlIlIlllIIIl
+
+            If IllIIIIlIllIIIlIIIlIIIlI Then IllIIIIlIIlllIIlIlIlIIIl = IllIIIIlIllIIIlIIIlIIIlI
+        End Sub
+
+#End Region
+
+#Region " Custom Subroutines "
+
+        ''' <summary>
+        ''' Puts module-level prefixes in front of Name, Value, Info and three other strings. There
+        ''' is no check for an existing prefix, so a second call adds them again.
+        ''' </summary>
+        Public Sub IlIIlIlIlIIllIlIIIlIlIlI()
+            Name = IllIIIllIlIlIlIlIllllIlI & Name
+            Value = IllIIIllIlIlIlIllIlIIIIl & Value
+            IlIIlIlIIlIIIIIlIIlIIIll = IllIIIllIlIlIlIllIlIlIII & IlIIlIlIIlIIIIIlIIlIIIll
+            IlIIlIlIIlIIIIIlIIlIIlII = IllIIIllIlIlIlIllIIIlIII & IlIIlIlIIlIIIIIlIIlIIlII
+            IlIIlIlIIlIIIIIlIIlIIllI = IllIIIllIlIlIlIlIlIllIII & IlIIlIlIIlIIIIIlIIlIIllI
+            Info = IllIIIllIlIlIlIlIIlIlIII & Info
+
+            If IllIIIIlIIlllIIlIlllIIIl Then IllIIIIlIllIIIlIlIlIlIlI = IllIIIIlIIlllIIlIlllIIIl
+        End Sub
+
+        ''' <summary>
+        ''' Copies only part of the fields from source. IlIIlIlIIlIIIllIlIIllIlI,
+        ''' IlIIlIlIIlIIIllIIlIIIIll, IlIIlIlIIlIIIllIIlIIIllI, IlIIlIlIIlIIIllIIlIIIlII,
+        ''' IlIIlIlIIlIIIllIlIIlIlll, IlIIlIlIIlIIIlllIIllIlII, IlIIlIlIIlIIIIIlIlIllIIl,
+        ''' IlIIlIlIIlIIIIIlIlIlIlII and IlIIlIlIIlIIlIlIlIlIlIIl keep this instance's values. A
+        ''' Nothing source throws NullReferenceException at the first read.
+        ''' </summary>
+        Public Sub IlIIlIlIlIIllIIIIlIIlIII(source As clTextElement)
+            Name = source.Name
+            Value = source.Value
+            IlIIlIlIIlIIIllIIIlllIII = source.IlIIlIlIIlIIIllIIIlllIII
+            IlIIlIlIIlIIIIIlIIlIIIll = source.IlIIlIlIIlIIIIIlIIlIIIll
+            IlIIlIlIIlIIIIIlIIlIIlII = source.IlIIlIlIIlIIIIIlIIlIIlII
+            IlIIlIlIIlIIIIIlIIlIIllI = source.IlIIlIlIIlIIIIIlIIlIIllI
+            Info = source.Info
+
+            IlIIlIlIIlIIIllIIlIIlIIl = source.IlIIlIlIIlIIIllIIlIIlIIl
+            IlIIlIlIIlIIIllIlIIllIII = source.IlIIlIlIIlIIIllIlIIllIII
+            IlIIlIlIIlIIIlIIIIlIlIlI = source.IlIIlIlIIlIIIlIIIIlIlIlI
+            IlIIlIlIIlIIIlIIIIlIIIIl = source.IlIIlIlIIlIIIlIIIIlIIIIl
+
+            IlIIlIlIlIIllIIIlIIlIlIl = source.IlIIlIlIlIIllIIIlIIlIlIl
+
+            If IllIIIIlIllIlIIIIIllIlIl Then IllIIIIlIIlllIIlIlIIlIlI = IllIIIIlIllIlIIIIIllIlIl
+            If IllIIIIlIllIIIlIlIlIlIlI Then IllIIIIlIllIIllIIllIIIll = IllIIIIlIllIIIlIlIlIlIlI
+        End Sub
+
+#End Region
+
+    End Class
+
+    Partial Public Class clGraphFiles
+
+#Region " Variables "
+
+        ''' <summary>
+        ''' File elements, kept in the order add accepted them.
+        ''' </summary>
+        Private IlIIlIlIIlIIIllIlIlIIlIl As List(Of clGraphFilesElement)
+        Private IlIIlIlIIlIIIllIIlllIIll As System.Text.StringBuilder
+        Private IlIIlIlIIlIIIllIlIIIlIlI As List(Of String)
+
+#End Region
+
+#Region " Constructors / Destructors "
+
+        Public Sub New()
+            IlIIlIlIIlIIIllIlIlIIlIl = New List(Of clGraphFilesElement)
+            IlIIlIlIIlIIIllIIlllIIll = New Text.StringBuilder
+            IlIIlIlIIlIIIllIlIIIlIlI = New List(Of String)
+            IlIIlIlIIlIIIllIlIlIIlIl.Clear()
+
+            If IllIIIIlIllIIllllIIlIlll Then IllIIIIlIllIIlIlIlllIlll = IllIIIIlIllIIllllIIlIlll
+        End Sub
+
+#End Region
+
+#Region " Custom Subroutines "
+
+        ''' <summary>
+        ''' Cleans filePath with two regex replaces, then derives every other path-based field from
+        ''' the cleaned text. Regex.Replace throws ArgumentNullException for a Nothing filePath.
+        ''' </summary>
+        Public Sub add(filePath As String, fileTitle As String, fileIndex As Integer, textCount As Integer, translatedCount As Integer, wordCount As Integer, charCount As Integer)
+            filePath =
+                System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIlIlIIlIlIlIIlII, IllIIIllIlIlIIlIlIlIIIlI)
+            ' This runs on the output of the first replace, so swapping the two replaces can
+            ' change the result.
+            filePath =
+                System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIlIlIIlIlIIIIIlI, IllIIIllIlIlIIlIIlIlIlII)
+
+            Dim element As New clGraphFilesElement
+            ' The name comes from the cleaned path, not from fileTitle.
+            element.name =
+                System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIlIlIIlIIlIlIlll, IllIIIllIlIlIIlIIlIllIII)
+            element.IlIIlIlIlIIlIIlIIIlIlIII = IllIIIllIlIlIIlIIIlIIllI & filePath
+            ' This is a default. It is overwritten below only when the path matches
+            ' IllIIIllIlIlIIlIIIlIlIlI.
+            element.IlIIlIlIlIIlIIlIIIlIIlIl = IllIIIllIlIlIIlIIIlIIIll
+
+            If IllIIIIlIllIIllIIlIIIlII Then IllIIIIlIIlllIIlIllIlIlI = IllIIIIlIllIIllIIlIIIlII
+
+            If System.Text.RegularExpressions.Regex.IsMatch(
+                filePath, IllIIIllIlIlIIlIIIlIlIlI) Then
+
+                IllIIIIlIllIIIIlIlllIlII += IllIIIIlIllIIlllIIIlIlIl
+
+                If IllIIIIlIlIIIlIlIIllIIIl = IllIIIIlIlIIlIlIIIlIlIIl Then IllIIIIlIlIIIlIlIIllIIIl = IllIIIIlIlIIlIlIIIlIlIIl
+
+                element.IlIIlIlIlIIlIIlIIIlIIlIl =
+                    IllIIIllIIlIlIIllIIlIIIl & System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIIlIlIIllIIllIII, IllIIIllIIlIlIIlIlIIlIlI)
+
+                If IllIIIIlIlIIIIIlIlIllIIl = IllIIIIlIlIIIlIllIIlIIlI Then IllIIIIlIlIIIIIlIlIllIIl = IllIIIIlIlIIIlIllIIlIIlI
+                IllIIIIlIllIIIIlIIllIIlI = IllIIIIlIllIlIlIIllllIlI
+            End If
+            IllIIIIlIllIlIIIIIlIIIIl = IllIIIIlIllIIIIlIIllIlIl
+
+            IllIIIIlIllIlIIIIllIIllI += IllIIIIlIllIlIIIlIlIlIlI
+
+            element.IlIIlIlIlIIllIIIIIllIlIl = textCount
+            element.IlIIlIlIlIIllIIIIllIlIlI = translatedCount
+            element.IlIIlIlIlIIlIlIlIlIlIIll = fileIndex
+            ' This is a default. It is overwritten below only when the path matches
+            ' IllIIIllIIlIlIIlIllIIIIl.
+            element.IlIIlIlIlIIlIlIlIIlIlIlI = IllIIIllIIlIlIIlIllIIlII
+
+            If System.Text.RegularExpressions.Regex.IsMatch(
+                filePath, IllIIIllIIlIlIIlIllIIIIl) Then
+
+                element.IlIIlIlIlIIlIlIlIIlIlIlI =
+                   System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIIlIlIIlIllIIIlI, IllIIIllIIlIlIIlIIllIlll)
+
+                If IllIIIIlIlIIIIlIIllIIIIl = IllIIIIlIlIIIlllIIlIlIIl Then IllIIIIlIlIIIIlIIllIIIIl = IllIIIIlIlIIIlllIIlIlIIl
+            End If
+
+            element.IlIIlIlIlIIllIIIIIlllIII = wordCount
+            element.IlIIlIlIlIIllIIIIllIIIll = charCount
+
+            If IllIIIIlIIlllIIllIIIlIII Then IllIIIIlIllIIllIIlllIIll = IllIIIIlIIlllIIllIIIlIII
+
+            ' The element is stored only while this flag is True. Otherwise the call keeps none of
+            ' the counts it was given.
+            If modSecurity.IlIIlIlIIlIIIIlllIIlIIlI.IlIIlIlIlIIllIlIlIlIIlIl Then
+                IllIIIIlIllIIllIIllIIllI = IllIIIIlIllIIllIIIllIIlI
+                IlIIlIlIIlIIIllIlIlIIlIl.Add(element)
+            End If
+
+            ' This clears only the local variable. The list still holds the element it added.
+            element = Nothing
+
+            If IllIIIIlIlIIIlllIIIlIlll = IllIIIIlIlIIIlllIllIlIII Then IllIIIIlIlIIIlllIIIlIlll = IllIIIIlIlIIIlllIllIlIII
+        End Sub
+
+#End Region
+
+    End Class
+
+End Module

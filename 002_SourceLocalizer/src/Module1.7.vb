@@ -1,0 +1,253 @@
+Imports System.Text.RegularExpressions
+Imports System.IO
+Partial Module Module1
+
+    ''' <summary>
+    ''' Reads srcfile as UTF-8, joins continued declarations and gathers handler names and sources
+    ''' into triggevent, then merges each named group into modmain.Events or appends it. srcfile2
+    ''' appears only in the subject log line and partialsearch is not read.
+    ''' </summary>
+    Private Sub DoEventSearch(ByVal srcfile As String, ByVal srcfile2 As String, ByVal partialsearch As Boolean)
+        Dim index As Integer
+        Dim s As String = InitialLineText
+        Dim tmp As String = InitialTermText
+        Dim n As Integer = InitialCounter
+        Dim rVarName As String = InitialVarName
+        Dim rSource As String = InitialSource
+        modIO.OpenFileWrite(LogFileStream)
+        modIO.InitLogFile(SWLogFile, modmain.gApplicationStartupPath)
+        modIO.writeline(srcfile)
+            Try
+                Dim triggevent As eventstruct = EmptyEvent
+                modIO.OpenFileWrite(streamin1)
+                Dim sr1 As StreamReader = New StreamReader(srcfile, System.Text.Encoding.UTF8)
+                index = InitialIndex
+                ' The whole file is read into memory and the reader is closed before any regex
+                ' work, so the matching below never touches the file.
+                Dim mFileContents As String = sr1.ReadToEnd
+                sr1.Close()
+                ' Left caps the logged header at ByteLimitLogTaggerType characters, so a huge file
+                ' cannot flood the log.
+                dolog(PrefixLogTag & srcfile & TaggerCategory & Left(TaggerTypeHead(mFileContents), ByteLimitLogTaggerType) & MessageTooLong)
+                dolog(SubjectLogTag & srcfile & SubjectCategory & Left(srcfile2 & SubjectTaggerString, TaggerSubjectLimit) & SubjectMessageEnd)
+                ' These replacements run before Regex.Matches, so EvFunctionStart sees
+                ' single-character markers in place of the notated tags.
+                mFileContents = Regex.Replace(mFileContents, Notatedtagger, Chr(ProgOutputTagChar))
+                mFileContents = Regex.Replace(mFileContents, NotatedTaggerEvt, Chr(AltProgOutputTagChar))
+                Dim mc As MatchCollection = Regex.Matches(mFileContents, EvFunctionStart)
+                index = FwdSearchStartIndex
+                If guardFlag1 Then
+                    intmax = IntConstMax
+                End If
+
+                If mc.Count >= MinProgMatches Then
+                    foundevent = True
+                    ' The upper bound leaves MinDeclMatches trailing matches unscanned as
+                    ' declaration starts.
+                    Do While (index <= (mc.Count - MinDeclMatches))
+                        If triggterm = TermDefVal Then triggterm = TermDefVal
+                        triggarray = ArrayBaseVal
+                        If Math.Round(Math.Round((index / FwdCutOff)) * FwdProgChunks) = index Then
+                            modIO.OpenFileWrite(lineDisplayLogFile)
+                            linecount = LineCountBase
+                            intracks = True
+                        End If
+                        s = mc.Item(index).ToString
+                        cutindex = CutIndexBase
+                        disable = True
+                        ' Each continued line absorbs the next match and advances index, so the
+                        ' outer loop never revisits an absorbed match. Joining stops once the
+                        ' bound fails, even if the text still ends in a continuation.
+                        Do While Regex.IsMatch(s, LineContinuePattern) And (index + FwdSearchIndexIncCnt <= mc.Count - FwdSearchIndexIncCntBase)
+                            index += IndexIncrement
+                            ' The continuation marker is stripped from the accumulated text before
+                            ' the next piece is appended, so the joined text reads as one
+                            ' declaration.
+                            s = Regex.Replace(s, CleanupString, NullStr)
+                            s = s & Regex.Replace(mc.Item(index).ToString, CleanupString1, LineBreakStr)
+                        Loop
+                        Dim m2 As Match = Regex.Match(s, PatternMatchExpr, RegexOptions.IgnoreCase)
+                        If NopType Then guardFlag2 = NopType
+                        If m2.Success Then
+                            If eventNameTerm = EventNameDefVal Then eventNameTerm = EventNameDefVal
+                            rVarName = VarNameMax
+                            rSource = SourceNameMax
+                            rVarName = m2.Groups(NamePatternIndex).Value
+                            rSource = m2.Groups(SourcePatternIndex).Value
+                            rSource = Regex.Replace(rSource, ReplacePattern, ReplaceTermStr)
+                            rSource = Regex.Replace(rSource, ReplaceIml, ReplaceImlCmp)
+                            If nullarray Then cutarray = CutArrayBase
+                            If nullimput Then disable1 = nullimput
+                            matchCount = matchCount + ArrayCounterIncCnt
+                            ' Byte order marks and zero-width spaces are replaced only when both
+                            ' patterns match the source.
+                            If Regex.IsMatch(rSource, RegExIsHtmlPattern0) And Regex.IsMatch(rSource, RegExIsValPattern) Then
+                                rSource = Regex.Replace(rSource, RegExIsByteOrderMark, RegExReplaceIsByOrderMark)
+                                rSource = Regex.Replace(rSource, RegExIsZeroWidthSpace, RegExReplaceIsZeroSpace)
+                                If guardFlag3 Then guardFlag1 = guardFlag3
+                            End If
+                            arrayMark = ArrayBaseVal
+                            ' Stored item names are upper case. Matching against existing events
+                            ' uses triggevent.Name, not this value.
+                            rVarName = rVarName.ToUpper
+                            If IdentTaggerStringKeepIntact = IdentTaggerDefault Then IdentTaggerStringKeepIntact = IdentTaggerDefault
+                            If Regex.IsMatch(rVarName, rStructParseHandler, RegexOptions.IgnoreCase) Or Regex.IsMatch(rVarName, CmplrTaggers, RegexOptions.IgnoreCase) Then
+                                triggevent.Count += IncUnitCount
+                                ' Items and values are appended with separator characters, so
+                                ' several handlers build up inside one event entry.
+                                triggevent.Item = triggevent.Item & rVarName & Chr(ArrayDefConvThru)
+                                triggevent.Value = triggevent.Value & rSource & Chr(ArrayDefConvThruVal)
+                                ' s is overwritten so the later checks test the replacement
+                                ' string, not the declaration text.
+                                s = DefaultReturnStr
+                            End If
+                            If guardFlag4 Then counter1 = counter2
+                            If guardFlag5 Then guardFlag6 = guardFlag5
+                            If guardFlag7 Then guardFlag8 = guardFlag7
+                            foundstart = True
+                        End If
+                        counter3 = counter3 + counter4
+                        m2 = Regex.Match(s, UserEventMatch, RegexOptions.IgnoreCase)
+                        tmp = DefaultTermStr
+                        cutarray = cutarray + ArrayCounterIncCnt1
+                        If m2.Success Then
+                            tmp = Regex.Replace(s, Notatedfunccomp, UserNotatedStr, RegexOptions.IgnoreCase)
+                            s = NopStr
+                            If guardFlag9 Then guardFlag10 = guardFlag9
+                        End If
+                        If triggterm1 = TermDefVal1 Then triggterm1 = TermDefVal1
+                        If nullimput Then guardFlag11 = nullimput
+                        If n = mc.Count - DefaultIncrement1 Then
+                            tmp = DefaultDelegateEvt
+                            If guardFlag12 Then counter7 = counter6
+                            counter8 = counter8 + matchCount
+                        End If
+                        counter9 = IntConstMax
+                        If guardFlag13 Then guardFlag14 = guardFlag13
+                        counter10 = counter11
+                        ' The collected event is flushed when a new event name was found or when
+                        ' index reaches the end position, so the last group is stored too.
+                        If (tmp <> UserDefinedTermApos) Or (index = mc.Count - ArrayCntDefVal) Then
+                            counter12 = counter13
+                            counter14 = counter14 + counter15
+                            If guardFlag15 Then counter6 = counter16
+                            ' Groups with no name are dropped: triggevent is reset below without
+                            ' being stored.
+                            If triggevent.Name <> EmptyNameStr Then
+                                counter17 = counter17 + counter18
+                                rVarName = triggevent.Name
+                                rVarName = Regex.Replace(rVarName, NamePrefixPattern, NamePrefixReplacement)
+                                foundname = True
+                                If modmain.EventCount >= MinEventCount Then
+                                    ' The search has no early exit, so every existing entry with
+                                    ' this name is updated, not only the first.
+                                    For n = FirstEventIndex To modmain.EventCount - LastEventOffset
+                                        If guardFlag16 Then counter19 = counter20
+                                        cutarray = counter12
+                                        If modmain.Events(n).Name = rVarName Then
+                                            text1 = text2
+                                            If triggterm = TermDefVal2 Then triggterm = TermDefVal2
+                                            If guardFlag17 Then IntConstMax = counter21
+                                            ' MergePattern chooses between adding to the existing
+                                            ' entry and replacing it outright.
+                                            If Regex.IsMatch(triggevent.Name, MergePattern) Then
+                                                counter22 = counter22 + counter2
+                                                modmain.Events(n).Count = modmain.Events(n).Count + triggevent.Count
+                                                modmain.Events(n).Item = modmain.Events(n).Item & triggevent.Item
+                                                modmain.Events(n).Value = modmain.Events(n).Value & triggevent.Value
+                                            Else
+                                                modmain.Events(n) = triggevent
+                                                ArrayCounterIncCnt1 = LineCountBase
+                                            End If
+                                            ' This marker tells the check below that a match was
+                                            ' found, so nothing is appended.
+                                            rVarName = MergedNameStr
+                                            If guardFlag18 Then counter23 = cutindex
+                                        End If
+                                        ArrayCounterIncCnt = ArrayCounterIncCnt + counter23
+                                    Next
+                                    counter25 = arrayMark
+                                    counter26 = counter26 + counter27
+                                    If guardFlag19 Then guardFlag15 = guardFlag19
+                                    counter11 = counter11 + counter28
+                                End If
+                                counter29 = counter29 + counter15
+                                If disable1 Then guardFlag20 = disable1
+                                LineCountBase = LineCountBase + counter30
+                                If rVarName <> MergedNameCompare Then
+                                    counter31 = counter31 + counter32
+                                    counter33 = counter33 + counter34
+                                    counter35 = arrayMark
+                                    ' Reaching MinEventCountWarn only logs a warning. The event is
+                                    ' still appended.
+                                    If modmain.EventCount >= MinEventCountWarn Then
+                                        counter36 = counter36 + counter37
+                                        AddWarning(NewEventLogTag & srcfile & NewEventLogIndex & index.ToString)
+                                    End If
+                                    ' The count is raised before the store, so the new event lands
+                                    ' at EventCount - EventIndexOffset. Nothing here checks the
+                                    ' size of Events.
+                                    modmain.EventCount = modmain.EventCount + EventCountIncrement
+                                    modmain.Events(modmain.EventCount - EventIndexOffset) = triggevent
+                                    If text3 = text4 Then text3 = text4
+                                End If
+                                If guardFlag21 Then guardFlag22 = guardFlag21
+                                counter21 = counter10
+                            End If
+                            counter21 = counter33
+                            ' The next group starts empty but takes the name captured from this
+                            ' line.
+                            triggevent = EmptyEvent
+                            triggevent.Name = tmp
+                            counter5 = counter5 + counter13
+                        End If
+                        intmax = intmax + counter38
+                        counter39 = counter21
+                        If Regex.IsMatch(s, CmpNmTerm) Then
+                            s = CmpNmSpace
+                            If guardFlag23 Then guardFlag24 = guardFlag23
+                            If guardFlag25 Then guardFlag26 = guardFlag25
+                            counter29 = matchCount
+                        End If
+                        counter14 = counter40
+                        If triggterm2 = TermDefVal3 Then triggterm2 = TermDefVal3
+                        If guardFlag27 Then guardFlag14 = guardFlag27
+                        If guardFlag28 Then guardFlag29 = guardFlag28
+                        If Regex.IsMatch(s, RegDblQuote) Then
+                            s = NullValPosConv
+                            If guardFlag27 Then guardFlag30 = guardFlag27
+                            counter26 = counter26 + counter39
+                            intmax = counter23
+                            foundquote = True
+                        End If
+                        counter41 = counter41 + counter42
+                        foundmethname = True
+                        ' Any line whose text was not replaced by one of the recognised forms is
+                        ' logged with its match index.
+                        If s <> NopCompareStr Then
+                            If text5 = text6 Then text5 = text6
+                            AddWarning(UnhandledLineLogTag & srcfile & UnhandledLineLogIndex & index.ToString)
+                            If text7 = text8 Then text7 = text8
+                            If guardFlag31 Then guardFlag32 = guardFlag31
+                            foundunhandled = True
+                        End If
+                        index = index + LoopIncrement
+                    Loop
+                    If text9 = TermDefVal1 Then text9 = TermDefVal1
+                    If guardFlag33 Then guardFlag20 = guardFlag33
+                    If guardFlag11 Then guardFlag5 = guardFlag11
+                End If
+                counter43 = counter8
+                modIO.writeline(TagsFoundText)
+                ' index here is the position where scanning stopped, not the number of events
+                ' stored.
+                modIO.writeline(TagsFoundStr & index.ToString)
+            Catch ex As Exception
+                AddWarning(PrefixLogCall & srcfile)
+            End Try
+
+            counter44 = counter44 + counter45
+            If guardFlag4 Then guardFlag34 = guardFlag4
+    End Sub
+
+End Module

@@ -1,0 +1,224 @@
+Imports System.Text.RegularExpressions
+
+Partial Module modIO
+    ''' <summary>
+    ''' Fills the configured range of one spreadsheet from its data file and saves it. When
+    ''' bLoad is True the document is opened visibly and left open; otherwise it is loaded
+    ''' hidden and closed at the end.
+    ''' </summary>
+    Public Sub SignExcel(ByVal path As String, ByVal bLoad As Boolean)
+        Dim sSource As String
+        Dim sTarget As String
+        Dim sSheet As String
+        Dim sRange As String
+        Dim sHide1 As String
+        Dim sHide2 As String
+        Dim sHide3 As String
+        Dim sHide4 As String
+        Dim sDataFile As String
+        Dim bFailed As Boolean
+        Dim bTranslateError As Boolean
+        Dim mRows As MatchCollection
+        Dim mCells As MatchCollection
+        Dim sCell As String
+        Dim oData As Object
+        Dim oValue As Object
+        Dim nCells As Integer
+        Dim nFormulas As Integer
+        Dim nNumbers As Integer
+        Dim nTexts As Integer
+        Dim iRow As Integer
+        Dim iCol As Integer
+        Dim oRow As Object
+        Dim oCol As Object
+
+        If path <> NO_FILE Then
+            If bLoad Then
+                ShowStatus(MSG_OPEN_VISIBLE)
+            Else
+                ShowStatus(MSG_OPEN_HIDDEN)
+            End If
+            ShowStatus(MSG_CHECK_FOLDER)
+            CheckFolder(WORK_FOLDER, Module1.CheckMode.Folder)
+            ShowStatus(MSG_CHECK_FILE)
+            CheckFile(path, Module1.CheckMode.File)
+            ShowStatus(MSG_READ_CONFIG)
+            Module1.WriteLog(LOG_READ_CONFIG)
+            sSource = Module1.GetConfig(KEY_SOURCE & path, DEF_SOURCE)
+            sTarget = Module1.GetConfig(KEY_TARGET & path, DEF_TARGET)
+            sSheet = Module1.GetConfig(KEY_SHEET & path, DEF_SHEET)
+            sRange = Module1.GetConfig(KEY_RANGE & path, DEF_RANGE)
+            Module1.GetConfig(KEY_OPTIONS & path, DEF_OPTIONS)
+            sHide1 = Module1.GetConfig(KEY_HIDE_SHEET1 & path, DEF_HIDE_SHEET1)
+            sHide2 = Module1.GetConfig(KEY_HIDE_SHEET2 & path, DEF_HIDE_SHEET2)
+            sHide3 = Module1.GetConfig(KEY_HIDE_SHEET3 & path, DEF_HIDE_SHEET3)
+            sHide4 = Module1.GetConfig(KEY_HIDE_SHEET4 & path, DEF_HIDE_SHEET4)
+            sDataFile = Module1.GetConfig(KEY_DATA_FILE & path, DEF_DATA_FILE)
+            Module1.ConvertToUrl(sSource)
+            Module1.ConvertToUrl(sTarget)
+            sSource = Regex.Replace(sSource, PAT_SOURCE_FIND, PAT_SOURCE_REPLACE)
+            sTarget = Regex.Replace(sTarget, PAT_TARGET_FIND, PAT_TARGET_REPLACE)
+            Module1.WriteLog(LOG_SOURCE & sSource)
+            Module1.WriteLog(LOG_TARGET & sTarget)
+            bFailed = False
+            Dim oArgs(ARGS_UPPER) As Object
+            Try
+                Module1.WriteLog(LOG_CONNECT)
+                oServiceManager = CreateObject(SERVICE_MANAGER, "")
+                Module1.WriteLog(LOG_CONNECTED)
+                oDesktop = oServiceManager.CREATEINSTANCE(DESKTOP_SERVICE)
+                oArgs(IDX_HIDDEN) = oServiceManager.BRIDGE_GETSTRUCT(PROPERTY_VALUE_TYPE)
+                oArgs(IDX_HIDDEN_NAME).name = PROP_HIDDEN
+                ' The Hidden property is the inverse of bLoad, so only a document that stays
+                ' open is shown.
+                oArgs(IDX_HIDDEN_VALUE).value = Not bLoad
+                oArgs(IDX_SECOND) = oServiceManager.BRIDGE_GETSTRUCT(PROPERTY_VALUE_TYPE2)
+                oArgs(IDX_SECOND_NAME).name = PROP_SECOND
+                oArgs(IDX_SECOND_VALUE).value = PROP_SECOND_VALUE
+                WriteTrace(TRACE_CONNECTED)
+            Catch exConnect As Exception
+                ' A connection failure is only traced. Nothing else runs, and the user sees no
+                ' error dialog.
+                bFailed = True
+            End Try
+            If bFailed Then
+                WriteTrace(TRACE_NO_OFFICE)
+            Else
+                Try
+                    ShowStatus(MSG_LOADING)
+                    Module1.WriteLog(LOG_LOADING)
+                    Dim oDoc As Object = New Object
+                    oDoc = oDesktop.LOADCOMPONENTFROMURL(sSource, TARGET_FRAME, SEARCH_FLAGS, oArgs)
+                    Dim oSaveArgs(SAVE_ARGS_UPPER) As Object
+                    oSaveArgs(IDX_OVERWRITE) = oServiceManager.BRIDGE_GETSTRUCT(PROPERTY_VALUE_TYPE3)
+                    oSaveArgs(IDX_OVERWRITE_NAME).name = PROP_OVERWRITE
+                    oSaveArgs(IDX_OVERWRITE_VALUE).value = True
+                    If sTarget <> NO_TARGET Then
+                        Module1.WriteLog(LOG_SAVE_AS)
+                        ShowStatus(MSG_SAVE_AS)
+                        ' storeAsURL moves the document's location to the target, so the later
+                        ' STORE writes to the target and the source file stays unchanged.
+                        oDoc.STOREASURL(sTarget, oSaveArgs)
+                    End If
+                    Module1.WriteLog(LOG_READ_DATA)
+                    Dim oSheet As Object = New Object
+                    Dim oRange As Object = New Object
+                    oSheet = oDoc.SHEETS.GETBYNAME(sSheet)
+                    Dim oRowData(ROW_UPPER) As Object
+                    mRows = Regex.Matches(Module1.ReadTextFile(sDataFile), PAT_ROW)
+                    sCell = EMPTY_CELL
+                    Module1.WriteLog(LOG_READ_RANGE)
+                    ' The current contents of the range are read first. Cells the data file
+                    ' does not cover keep their values when the whole array is written back.
+                    oData = oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).GETDATAARRAY
+                    ShowStatus(MSG_TRANSLATING)
+                    Module1.WriteLog(LOG_TRANSLATING)
+                    bTranslateError = False
+                    nCells = COUNT_START_CELLS
+                    nFormulas = COUNT_START_FORMULAS
+                    nNumbers = COUNT_START_NUMBERS
+                    nTexts = COUNT_START_TEXTS
+                    Try
+                        If mRows.Count >= MIN_ROWS Then
+                            For iRow = ROW_FIRST To mRows.Count - ROW_OFFSET
+                                ' Row and cell matches are used as array indices directly. A
+                                ' data file with more rows or cells than the range throws
+                                ' here, and the whole range is then cleared instead of
+                                ' written.
+                                mCells = Regex.Matches(mRows(iRow).Value, PAT_CELL)
+                                If mCells.Count >= MIN_CELLS Then
+                                    For iCol = COL_FIRST To mCells.Count - COL_OFFSET
+                                        sCell = mCells(iCol).Value
+                                        oValue = oData(iRow)(iCol)
+                                        If Regex.IsMatch(sCell, PAT_FORMULA) Then
+                                            oData(iRow)(iCol) = Regex.Replace(sCell, PAT_FORMULA_FIND, PAT_FORMULA_REPLACE)
+                                            nFormulas = nFormulas + STEP_FORMULAS
+                                        ElseIf Regex.IsMatch(sCell, PAT_NUMBER1) And Regex.IsMatch(sCell, PAT_NUMBER2) Then
+                                            oData(iRow)(iCol) = Convert.ToDouble(sCell)
+                                            nNumbers = nNumbers + STEP_NUMBERS
+                                        Else
+                                            oData(iRow)(iCol) = sCell
+                                            nTexts = nTexts + STEP_TEXTS
+                                        End If
+                                        nCells = nCells + STEP_CELLS
+                                        ' The status is refreshed only once per
+                                        ' PROGRESS_INTERVAL cells, to keep UI updates cheap on
+                                        ' large ranges.
+                                        If nCells Mod PROGRESS_INTERVAL = PROGRESS_REMAINDER Then
+                                            ShowStatus(MSG_PROGRESS)
+                                        End If
+                                    Next
+                                End If
+                            Next
+                        End If
+                        Module1.WriteLog(LOG_CELLS & nCells.ToString())
+                        Module1.WriteLog(LOG_FORMULAS & nFormulas.ToString())
+                        Module1.WriteLog(LOG_NUMBERS & nNumbers.ToString())
+                        Module1.WriteLog(LOG_TEXTS & nTexts.ToString())
+                        Module1.WriteLog(LOG_WRITE_RANGE)
+                        Module1.WriteLog(LOG_SHEET & sSheet)
+                        Module1.WriteLog(LOG_RANGE & sRange)
+                        Module1.WriteLog(LOG_LENGTH & oData.length.ToString())
+                        ' setDataArray needs an array of exactly the range's size. oData came
+                        ' from this same range, so its shape matches.
+                        oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).SETDATAARRAY(oData)
+                        Module1.WriteLog(LOG_RANGE_WRITTEN)
+                    Catch exTranslate As Exception
+                        bTranslateError = True
+                        ShowStatus(MSG_TRANSLATE_ERROR)
+                        Module1.WriteLog(LOG_TRANSLATE_ERROR)
+                    End Try
+                    If bTranslateError Then
+                        Module1.WriteLog(LOG_CLEARING)
+                        ' The cleared array is oData itself, so it keeps the range's shape and
+                        ' can be written back. If this second write throws, control passes to
+                        ' the outer Catch, and hiding, recalculation and saving are skipped.
+                        For oRow = CLEAR_ROW_FIRST To oData.length - CLEAR_ROW_OFFSET
+                            For oCol = CLEAR_COL_FIRST To oData(oRow).length - CLEAR_COL_OFFSET
+                                oData(oRow)(oCol) = CLEARED_CELL
+                            Next
+                        Next
+                        Module1.WriteLog(LOG_CLEARED)
+                        oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).SETDATAARRAY(oData)
+                    End If
+                    Module1.WriteLog(LOG_HIDING)
+                    If sHide1 <> NO_HIDE_SHEET1 Then
+                        ' GETBYNAME throws for an unknown sheet name. That skips recalculation
+                        ' and saving through the outer Catch.
+                        oDoc.SHEETS.GETBYNAME(sHide1).ISVISIBLE = False
+                    End If
+                    If sHide2 <> NO_HIDE_SHEET2 Then
+                        oDoc.SHEETS.GETBYNAME(sHide2).ISVISIBLE = False
+                    End If
+                    If sHide3 <> NO_HIDE_SHEET3 Then
+                        oDoc.SHEETS.GETBYNAME(sHide3).ISVISIBLE = False
+                    End If
+                    If sHide4 <> NO_HIDE_SHEET4 Then
+                        oDoc.SHEETS.GETBYNAME(sHide4).ISVISIBLE = False
+                    End If
+                    Module1.WriteLog(LOG_CALCULATE)
+                    ' Recalculating before STORE makes the saved formula results reflect the
+                    ' values just written.
+                    oDoc.CALCULATEALL()
+                    WriteTrace(TRACE_CALCULATED)
+                    Module1.WriteLog(LOG_SAVING)
+                    If sTarget <> NO_TARGET2 Then
+                        WriteTrace(TRACE_SAVING & sTarget)
+                        oDoc.STORE()
+                    End If
+                    Module1.WriteLog(LOG_SAVED)
+                    If Not bLoad Then
+                        ' Passing False to close means ownership is not handed on, so the
+                        ' hidden document is closed here.
+                        oDoc.close(False)
+                        oDoc = Nothing
+                    End If
+                Catch ex As Exception
+                    WriteTrace(TRACE_ERROR & ex.Message)
+                    Module1.ShowError(MSG_ERROR)
+                End Try
+            End If
+            Module1.WriteLog(LOG_DONE)
+        End If
+    End Sub
+End Module

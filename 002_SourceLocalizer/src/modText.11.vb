@@ -1,0 +1,491 @@
+Option Strict Off
+Imports System.Text
+
+Partial Module modText
+    ''' <summary>
+    ''' Rewrites a pair of lines in place. For each numbered marker found in either line, it
+    ''' replaces the marker in both lines and adds an entry to clEntries when the entry is new.
+    ''' Both string arguments are ByRef, but they are assigned only once, at the end of the
+    ''' method.
+    ''' </summary>
+    Sub IlIIlIlIIlIIIIllIIIlIlIl(ByRef stOriginal As String, ByRef stTranslated As String, _
+    ByVal stLanguage As String, _
+    ByVal stIdPrefix As String, _
+    ByVal stFileName As String, _
+    ByVal intLine As Integer, _
+    ByRef clEntries As clMasString)
+
+        Dim stOrig As String = stOriginal
+        Dim stTrans As String = stTranslated
+        ' The search text is built once from the untouched inputs, and every IsMatch below
+        ' tests it rather than the working copies. A marker is therefore still detected after
+        ' an earlier replacement has rewritten it in stOrig or stTrans. A marker found in
+        ' either line triggers the same handling for both lines, even if it appears in only
+        ' one of them.
+        Dim stSearch As String = stOrig & IlIIIIlIlIIlIlIllIlIIlII & stTrans
+
+        Try
+            ' These four fixed rewrites run on the working copies before any marker is
+            ' handled, and all four are case-insensitive. The marker replacements below act on
+            ' text that has already been rewritten here, while detection still uses the
+            ' unchanged search text.
+            stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, IlIIIIlIlIIlIlIllIlIlIII, _
+                                                                  Chr(IlIIIIlIlIIlIlIllIIIIlll), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, IlIIIIlIlIIlIlIlIlIlIIll, _
+                                                                   Chr(IlIIIIlIlIIlIlIlIIlIIllI), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, IlIIIIlIlIIlIlIlIIlIIIll, _
+                                                                  Chr(IlIIIIlIlIIlIIlIlIIlIIll), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, IlIIIIlIlIIlIIlIIlIIIllI, _
+                                                                   Chr(IlIIIIlIlIIlIIlIIlIIIlIl), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            ' intFound starts at a fixed value and grows by a fixed step for each marker kind
+            ' that matched, across all numbers.
+            Dim intFound As Integer = IlIIIIlIlIIlIIlIIllIIlII
+            ' For each number in this range, up to seven marker kinds are checked in a fixed
+            ' order. Each kind's pattern is a fixed text, then the number's digits, then a
+            ' fixed text, so for i = 12 the digits "12" sit between them. The kinds are
+            ' processed in sequence, so a later pattern sees the working copies as the earlier
+            ' kinds left them.
+            For i As Integer = IlIIIIlIlIIlIIlIIllIlIII To IlIIIIlIlIIlIIlIIIllIIll
+                Dim stPattern As String = IlIIIIlIlIIlIIlIIIlllIlI & i.ToString & IlIIIIlIlIIlIIlIIIIlIlll
+
+                IlIIIIlIIllIlIlIIIIlIIlI += IlIIIIlIIlIIIIlIIIlIIIlI
+
+                ' Detection ignores case. The replacement calls that follow pass no options.
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    Dim stEntry1 As String = IlIIIIlIlIIlIIlIIlllIIll
+                    Dim booNew1 As Boolean = True
+                    ' booNew1 starts as True, so unless this call sets it to False the entry
+                    ' counts as new and is added below. stEntry1 is seeded with a fixed text
+                    ' before the call.
+                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry1, booNew1, IlIIIIlIlIIlIIlIIlllIIIl)
+                    If IlIIIIlIIlIIIlIlIlIllIIl Then
+                        IlIIIIlIIllIIIlIIllIlIIl = IlIIIIlIIlIIIlIlIlIllIIl
+                    End If
+
+                    IlIIIIlIIllIIIllIlIIIlII += IlIIIIlIIllIIlIIlIIllIlI
+
+                    ' The language test chooses the replacement form. For the matching
+                    ' language, the marker becomes the bare entry. For any other language, it
+                    ' becomes the id prefix, a fixed text and the entry. The original and
+                    ' translated lines use separate fixed texts, so the two results can
+                    ' differ.
+                    If stLanguage = IlIIIIlIlIIlIIlIlIlIIIll Then
+                        If booNew1 Then
+                            IlIIIIlIIllIIIllIllllIIl = IlIIIIlIIlIIIIlIIllllIlI
+                            If IlIIIIlIIlIIIllIIlllIIll = IlIIIIlIIlIIIIIllIIIIIll Then
+                                IlIIIIlIIlIIIllIIlllIIll = IlIIIIlIIlIIIIIllIIIIIll
+                            End If
+                            ' Only new entries are added. The shared counter on the next line
+                            ' is raised with each add in every branch, so keep each add and
+                            ' its counter step together.
+                            clEntries.Add(IlIIIIlIlIIlIIlIlIlIIIIl & stEntry1 & IlIIIIlIlIIlIIlIlIIIIlII) 'increment new entry and add to the collection
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIlIIlIIlIlIIIIIll
+                            If IlIIIIlIIllIIlIlIIllIlll Then
+                                IlIIIIlIIlIIIlIlIIIlIIlI = IlIIIIlIIllIIlIIlIlIIlIl
+                            End If
+                            If IlIIIIlIIllIIlIlIIlIIIll Then
+                                IlIIIIlIIllIIlIIlIIlIllI = IlIIIIlIIllIIlIlIIlIIIll
+                            End If
+                        End If
+                        ' Regex.Replace rewrites every occurrence in the line. Repeats of the
+                        ' same marker and number all take this one entry, and the entry is
+                        ' added to clEntries at most once. The entry and prefix are used as
+                        ' Regex replacement text, so a "$" sequence in them is read as a
+                        ' substitution.
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry1)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry1)
+                        IlIIIIlIIlIIIlIlIlIllIII = IlIIIIlIIllIIlIIlIIllIlI
+                    Else
+                        If IlIIIIlIIlIIIIIlIIIllIlI = IlIIIIlIIlIIIIllIIllIlll Then
+                            IlIIIIlIIlIIIIIlIIIllIlI = IlIIIIlIIlIIIIllIIllIlll
+                        End If
+                        If IlIIIIlIIllIlIlIIIlIlIII Then
+                            IlIIIIlIIllIIlllIlllIIll = IlIIIIlIIllIIIlllIIIlIIl
+                        End If
+                        If IlIIIIlIIllIlIIIIlllIlII Then
+                            IlIIIIlIIllIlIlIlIIIIlll = IlIIIIlIIllIlIIIIlllIlII
+                        End If
+                        If booNew1 Then
+                            IlIIIIlIIllIlIlIIIllIlIl += IlIIIIlIIllIlIIlIlllIIll
+                            clEntries.Add(IlIIIIlIlIIlIIlIlIIIIlll & stEntry1 & IlIIIIlIlIIlIIlIlIIIIIlI)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIlIIlIIlIIlIllIII
+                            IlIIIIlIIllIIIIlIlIlIIll = IlIIIIlIIllIIllIlIIllIII
+                        End If
+                        ' The id prefix comes from the caller, and there is no check for an
+                        ' empty prefix. With an empty prefix, the marker becomes the fixed
+                        ' text followed by the entry.
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIIl & stEntry1)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIlI & stEntry1)
+                        IlIIIIlIIllIIlIIIlIllIlI += IlIIIIlIIlIIIIlIIllllIIl
+                    End If
+
+                    IlIIIIlIIlIIIIlIIIlllIIl += IlIIIIlIIllIlIlIlIIIIIll
+                    intFound += IlIIIIlIIlIIlIIllIIlIIIl
+
+                    If IlIIIIlIIlIIlIIIIlIllIII = IlIIIIlIIlIIIlIlIlIIlIIl Then
+                        IlIIIIlIIlIIlIIIIlIllIII = IlIIIIlIIlIIIlIlIlIIlIIl
+                    End If
+                    If IlIIIIlIIlIIIlIlIIlIlIIl Then
+                        IlIIIIlIIllIIllIlIIlIIll = IlIIIIlIIlIIIlIlIIlIlIIl
+                    End If
+                    IlIIIIlIIllIIIIlIlllIIlI += IlIIIIlIIllIlIlIIlIIlIIl
+                End If
+
+                IlIIIIlIIllIIlIIIIlllIIl += IlIIIIlIIllIlIIlIlIIlIlI
+
+                stPattern = IlIIIIlIIlIIlIIlIlIIlIIl & i.ToString & IlIIIIlIIlIIlIIlIlIIIlIl
+                If IlIIIIlIIlIIIIllIlIIlIII = IlIIIIlIIlIIlIlIIlIllIIl Then
+                    IlIIIIlIIlIIIIllIlIIlIII = IlIIIIlIIlIIlIlIIlIllIIl
+                End If
+                If IlIIIIlIIllIIlIIIlIllIIl Then
+                    IlIIIIlIIllIIIIlIIIlIIll = IlIIIIlIIllIIlIIIlIllIIl
+                End If
+                IlIIIIlIIllIIllIlIIIIIIl += IlIIIIlIIllIIlllIllllIIl
+
+                IlIIIIlIIllIIIIllIIlIlll = IlIIIIlIIllIIIIlIlllIIll
+
+                IlIIIIlIIIIlIllIlIIlIIIl = True
+
+                ' The same search text is tested again, so this kind is detected even if the
+                ' first kind's replacement changed the working copies.
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    IlIIIIlIIllIIllIIllIlIlI += IlIIIIlIIllIIIllIIlIIIlI
+
+                    Dim stEntry2 As String = IlIIIIlIIlIIlIIlIllIIIll
+                    Dim booNew2 As Boolean = True
+                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry2, booNew2, IlIIIIlIIlIIlIIlIllIlIlI)
+
+                    ' The full entry for this kind is built from the file name, line number,
+                    ' language, entry and prefix before the language branch. It is added as is
+                    ' in both branches, while the other kinds wrap stEntry in fixed texts when
+                    ' adding.
+                    Dim stNewEntry As String = Module1.IlIIlIlIIlIIIIllIIIlIlll(IlIIIIlIIlIIlIIlIIllIlII, stFileName, intLine, stLanguage, stEntry2, stIdPrefix)
+
+                    If IlIIIIlIIllIIIllIIlIIllI Then
+                        IlIIIIlIIllIIlIIIlIIIlII = IlIIIIlIIllIIIllIIlIIllI
+                    End If
+                    IlIIIIlIIlIIIlIllIIIIllI += IlIIIIlIIllIIIllIIllIllI
+
+                    IlIIIIlIIIIlIIIllIIIIIlI = True
+
+                    If stLanguage = IlIIIIlIIlIIlIIlIIllIllI Then
+                        IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIlIIIIlIlIIIIlII
+
+                        If IlIIIIlIIlIIIIlIlIIllIII Then
+                            IlIIIIlIIllIIlIIIlIIIIll = IlIIIIlIIllIIIlllIIIIllI
+                        End If
+
+                        If IlIIIIlIIlIIIlIlIlIllIIl Then
+                            IlIIIIlIIllIIIllIllIIIlI = IlIIIIlIIlIIIlIlIlIllIIl
+                        End If
+
+                        If IlIIIIlIIllIIllIIlIlIllI Then
+                            IlIIIIlIIllIIIlIlIIllIIl = IlIIIIlIIllIIllIIlIlIllI
+                        End If
+
+                        IlIIIIlIIlIIIIlIlIIlIllI += IlIIIIlIIllIlIlIIIllIIIl
+                        IlIIIIlIIIIlIllllIlIlIlI = True
+                        ' For this kind, the same stNewEntry is added whatever the language.
+                        ' Only the rewrite of the two lines depends on the language.
+                        If booNew2 Then
+                            IlIIIIlIIllIIIlllIIIIllI = IlIIIIlIIllIIllIIllIlIlI
+                            clEntries.Add(stNewEntry)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIIllIlll
+                            If IlIIIIlIIllIlIIIlIlIIIlI Then
+                                IlIIIIlIIllIlIIIlIlIIIll = IlIIIIlIIllIlIIIlIlIIIlI
+                            End If
+                            IlIIIIlIIlIIIlIlIlllIlll += IlIIIIlIIlIIIIlIIlIIlIII
+                        End If
+                        IlIIIIlIIlIIIIlIlIIlIllI += IlIIIIlIIllIIlllIlIllIIl
+
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry2)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry2)
+
+                        IlIIIIlIIllIlIIlIlllIIll += IlIIIIlIIllIlIlIIIIlIIlI
+                        IlIIIIlIIIIlIIllIIlIIlII = True
+                    Else
+                        IlIIIIlIIlIIIIlIIIlllIII += IlIIIIlIIllIIIllIIIlIIIl
+                        IlIIIIlIIlIIIlIllIIIIlll = IlIIIIlIIlIIIIlIIIlllIII
+
+                        If booNew2 Then
+                            clEntries.Add(stNewEntry)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIIlllIlI
+                            If IlIIIIlIIlIIIIlllIlIlIII = IlIIIIlIIlIIIlllIlIIIIIl Then
+                                IlIIIIlIIlIIIIlllIlIlIII = IlIIIIlIIlIIIlllIlIIIIIl
+                            End If
+                            If IlIIIIlIIllIlIIIIllIIlIl Then
+                                IlIIIIlIIllIIIIllIlIIIlI = IlIIIIlIIllIlIIIIllIIlIl
+                            End If
+                        End If
+                        IlIIIIlIIllIIlllIllIIlll = IlIIIIlIIllIIIIlIlllIIll
+
+                        ' In the other-language case, the marker is replaced by the id prefix,
+                        ' a fixed text and the entry. As above, the original and translated
+                        ' lines get separate fixed texts.
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIlIllI & stEntry2)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIllIlI & stEntry2)
+
+                        IlIIIIlIIllIlIIlIIlIIllI += IlIIIIlIIllIIlIIIIlllIIl
+                    End If
+                    IlIIIIlIIllIlIlIlIIIIIll += IlIIIIlIIllIlIIllIIIlIII
+                    intFound += IlIIIIlIIlIIlIIlIIIlIlIl
+                    If IlIIIIlIIlIIIIIllIlIIllI = IlIIIIlIIlIIIllIIlllIIll Then
+                        IlIIIIlIIlIIIIIllIlIIllI = IlIIIIlIIlIIIllIIlllIIll
+                    End If
+
+                    If IlIIIIlIIllIIIllIllIIIlI Then
+                        IlIIIIlIIllIIIlllIIllIIl = IlIIIIlIIllIIIllIllIIIlI
+                    End If
+                    If IlIIIIlIIlIIIlIllIlIlIII Then
+                        IlIIIIlIIllIlIIIIIIllIIl = IlIIIIlIIlIIIlIllIlIlIII
+                    End If
+                    IlIIIIlIIllIIIIlIlllIIll = IlIIIIlIIllIIIIlIIlIIlll
+                End If
+
+                stPattern = IlIIIIlIIlIIlIIlIlllIlll & i.ToString & IlIIIIlIIlIIlIIlIllllIlI
+                If IlIIIIlIIllIIlIlIIllIlll Then
+                    IlIIIIlIIllIIlIlIlIllIII = IlIIIIlIIllIIlIlIIllIlll
+                End If
+
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    ' stEntry3 is seeded with a fixed text, and booNew3 defaults to True, as
+                    ' for the other entry kinds.
+                    Dim stEntry3 As String = IlIIIIlIIlIIlIIlIllllIII
+                    Dim booNew3 As Boolean = True
+                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry3, booNew3, IlIIIIlIIlIIlIIllIlIlIIl)
+
+                    If IlIIIIlIIlIIIIIllIIIIIll = IlIIIIlIIlIIIIllIllIIIIl Then
+                        IlIIIIlIIlIIIIIllIIIIIll = IlIIIIlIIlIIIIllIllIIIIl
+                    End If
+
+                    IlIIIIlIIlIIIIlIIIIlIIll = IlIIIIlIIlIIIlIlIllIIIll
+                    IlIIIIlIIIIlIlllIlllIIlI = True
+
+                    If stLanguage = IlIIIIlIIlIIlIIllIlIIIlI Then
+                        If IlIIIIlIIllIlIIIIIIllIIl Then
+                            IlIIIIlIIllIIlIlIIIlIlII = IlIIIIlIIllIlIIIIIIllIIl
+                        End If
+
+                        If booNew3 Then
+                            ' The entry is wrapped in fixed texts on both sides. The
+                            ' other-language branch uses a different pair of fixed texts.
+                            clEntries.Add(IlIIIIlIIlIIlIIllIIIIllI & stEntry3 & IlIIIIlIIlIIlIIlIlIllIIl)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIlIlIIll
+                        End If
+
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry3)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry3)
+
+                        IlIIIIlIIlIIIIlIIIIlIIll += IlIIIIlIIllIlIlIlIIIIIll
+                    Else
+                        IlIIIIlIIllIIIlllIIlIlll += IlIIIIlIIlIIIlIllIIIIllI
+
+                        If IlIIIIlIIlIIlIlIlIlIIllI = IlIIIIlIIlIIIIllIIllIlll Then
+                            IlIIIIlIIlIIlIlIlIlIIllI = IlIIIIlIIlIIIIllIIllIlll
+                        End If
+
+                        If IlIIIIlIIllIIllIlIIlIIll Then
+                            IlIIIIlIIllIIlIllIlIlIlI = IlIIIIlIIllIIllIlIIlIIll
+                        End If
+
+                        If IlIIIIlIIllIlIlIIllIIlIl Then
+                            IlIIIIlIIllIlIIIIlIlIlII = IlIIIIlIIllIlIlIIllIIlIl
+                        End If
+
+                        If booNew3 Then
+                            clEntries.Add(IlIIIIlIIlIIlIIlIlIllIlI & stEntry3 & IlIIIIlIIlIIlIIlIIlIlIlI)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIIllIlI
+                            If IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIlIIIlII Then
+                                IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIlIIIlII
+                            End If
+                        End If
+
+                        IlIIIIlIIllIIlIIIIlllIII += IlIIIIlIIllIIIllIllllIIl
+
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIlIlI & stEntry3)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIIIlI & stEntry3)
+
+                        IlIIIIlIIllIIIIlIlIIIlll += IlIIIIlIIllIIIlllIIIlIIl
+                    End If
+
+                    IlIIIIlIIllIIllIIIIllIII += IlIIIIlIIlIIIlIlIllIIIll
+                    intFound += IlIIIIlIIlIIIlIIIllIIlII
+
+                    If IlIIIIlIIlIIIlllIlllIIll = IlIIIIlIIlIIIIllIlIlIlll Then
+                        IlIIIIlIIlIIIlllIlllIIll = IlIIIIlIIlIIIIllIlIlIlll
+                    End If
+                    If IlIIIIlIIllIIlIlIIllIIll Then
+                        IlIIIIlIIllIIIlIIlIIlIlI = IlIIIIlIIllIIlIlIIllIIll
+                    End If
+                    If IlIIIIlIIllIIllIlIIlIIll Then
+                        IlIIIIlIIllIlIlIIIlIlIII = IlIIIIlIIllIIllIlIIlIIll
+                    End If
+                End If
+
+                IlIIIIlIIllIIllIIIIllIII = IlIIIIlIIllIIIIlIlIlIIll
+
+                stPattern = IlIIIIlIIlIIIlIIIllIlIII & i.ToString & IlIIIIlIIlIIIlIIIIlllIII
+                If IlIIIIlIIllIlIIIIIIllIlI Then
+                    IlIIIIlIIllIlIlIlIIllIII = IlIIIIlIIllIlIIIIIIllIlI
+                End If
+
+                If IlIIIIlIIllIIlIIIllIIlll Then
+                    IlIIIIlIIllIIlIlIIlIIlll = IlIIIIlIIllIIlIIIllIIlll
+                End If
+
+                IlIIIIlIIllIIIIlIIlIIlll = IlIIIIlIIlIIIlIlIlIllIII
+
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    IlIIIIlIIllIIlIIlIIlIlIl = IlIIIIlIIllIIlIIlIIlIlII
+                    IlIIIIlIIllIIllIIIIllIII += IlIIIIlIIllIlIlIIllIlIIl
+
+                    ' stEntry4 is seeded with a fixed text, and booNew4 defaults to True, as
+                    ' for the other entry kinds.
+                    Dim stEntry4 As String = IlIIIIlIIlIIIlIIIIIlIIIl
+                    Dim booNew4 As Boolean = True
+                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry4, booNew4, IlIIIIlIIlIIIlIIIIIlIlll)
+
+                    If IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIIllIIll Then
+                        IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIIllIIll
+                    End If
+
+                    If stLanguage = IlIIIIlIIlIIIlIIIIIlIlIl Then
+                        IlIIIIlIIllIIlllIlIlIIlI += IlIIIIlIIllIIIIlIlllIIlI
+
+                        If IlIIIIlIIllIIlIlIlIllIII Then
+                            IlIIIIlIIllIIlIIIlIIlIlI = IlIIIIlIIllIIlIIlIIllIlI
+                        End If
+
+                        If IlIIIIlIIllIIIlllIIllIIl Then
+                            IlIIIIlIIllIIlIlIlIlIlII = IlIIIIlIIllIIIlllIIllIIl
+                        End If
+
+                        IlIIIIlIIIIllIIlIIlIlIIl = True
+
+                        If booNew4 Then
+                            If IlIIIIlIIlIIIllIlIlIlIIl = IlIIIIlIIlIIIllIlIIIIllI Then
+                                IlIIIIlIIlIIIllIlIlIlIIl = IlIIIIlIIlIIIllIlIIIIllI
+                            End If
+                            clEntries.Add(IlIIIIlIIlIIIlIIIllllIlI & stEntry4 & IlIIIIlIIlIIIlIIIlllIlIl)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIlIIlII
+                            IlIIIIlIIllIIlIIIIlllIIl += IlIIIIlIIllIIIllIllIIIll
+                        End If
+
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry4)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry4)
+                    Else
+                        If IlIIIIlIIllIIIllIIlIIllI Then
+                            IlIIIIlIIllIIlIIlIIIIIll = IlIIIIlIIlIIIlIlIIIlIIlI
+                        End If
+
+                        If booNew4 Then
+                            ' A new entry is added with its own pair of fixed texts, and the
+                            ' shared counter is raised with it.
+                            clEntries.Add(IlIIIIlIIlIIIlIIlIlIlIlI & stEntry4 & IlIIIIlIIlIIIlIIlIIIIlII)
+                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIIIIIIl
+                            If IlIIIIlIIlIIIIllIlIlIlll = IlIIIIlIIlIIIIIlIlIlIlIl Then
+                                IlIIIIlIIlIIIIllIlIlIlll = IlIIIIlIIlIIIIIlIlIlIlIl
+                            End If
+                            If IlIIIIlIIllIIlIIIlIllIIl Then
+                                IlIIIIlIIllIlIIlIIllIlII = IlIIIIlIIllIIlIIIlIllIIl
+                            End If
+                            IlIIIIlIIllIIlIIlIlIIlIl = IlIIIIlIIllIIllllIlIIIIl
+                        End If
+
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIlIIIIlIl & stEntry4)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIlIlII & stEntry4)
+
+                        IlIIIIlIIllIlIlIIlllIlII = IlIIIIlIIllIIIIllIIlIlll
+                    End If
+
+                    intFound += IlIIIIlIIlIIIlIIIIlIlIIl
+
+                    If IlIIIIlIIlIIlIIIlIIIIIIl = IlIIIIlIIlIIlIlIlIIllIIl Then
+                        IlIIIIlIIlIIlIIIlIIIIIIl = IlIIIIlIIlIIlIlIlIIllIIl
+                    End If
+                    If IlIIIIlIIllIIlllIIIlIllI Then
+                        IlIIIIlIIlIIIIlIIIIllIlI = IlIIIIlIIllIIlIIlIIlIlIl
+                    End If
+                End If
+
+                stPattern = IlIIIIlIIlIIIlIIIIlIIlll & i.ToString & IlIIIIlIIlIIIlIIIIlIIlIl
+
+                If IlIIIIlIIlIIIllIlIIIIllI = IlIIIIlIIlIIIlllIlIIIlII Then
+                    IlIIIIlIIlIIIllIlIIIIllI = IlIIIIlIIlIIIlllIlIIIlII
+                End If
+
+                If IlIIIIlIIlIIIIlIIllIlIlI Then
+                    IlIIIIlIIlIIIIlIIIlIIlll = IlIIIIlIIllIIllIIlIlIlIl
+                End If
+
+                If IlIIIIlIIllIIIIlIIIlIIll Then
+                    IlIIIIlIIllIlIIIIlIllIlI = IlIIIIlIIllIIIIlIIIlIIll
+                End If
+
+                IlIIIIlIIllIIlllIllllIIl = IlIIIIlIIllIlIIlIIlllIII
+
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    IlIIIIlIIllIIllIlIIIIIIl = IlIIIIlIIllIIllIlIlIlIlI
+
+                    ' The last three marker kinds create no entry and add nothing to
+                    ' clEntries. On a match, this call runs once, and its single result
+                    ' replaces every occurrence of that marker in both lines. Only the local
+                    ' count records the match.
+                    Dim stClean1 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
+
+                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean1)
+                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean1)
+
+                    intFound += IlIIIIlIIlIIIllIlIIlIlII
+                    IlIIIIlIIllIIIllIIlIIIlI = IlIIIIlIIllIIIIlIlIlIIll
+                End If
+
+                stPattern = IlIIIIlIIlIIIllIlIIlIIIl & i.ToString & IlIIIIlIIlIIIllIlIIlIIlI
+
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    Dim stClean2 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
+
+                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean2)
+                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean2)
+
+                    intFound += IlIIIIlIIlIIIllIIlIIIlIl
+
+                    If IlIIIIlIIlIIIlIlIlIllIIl Then
+                        IlIIIIlIIlIIIlIlIIIlIIlI = IlIIIIlIIllIIlllIIIllIIl
+                    End If
+                    If IlIIIIlIIllIIlllIlIlIlIl Then
+                        IlIIIIlIIllIIlIllIIIlIII = IlIIIIlIIllIIlllIlIlIlIl
+                    End If
+                    IlIIIIlIIlIIIIlIlIIIIlIl = IlIIIIlIIllIIIlllIIIIllI
+                End If
+
+                IlIIIIlIIllIlIIlIIllIIlI = IlIIIIlIIllIIllllIIlIIIl
+                IlIIIIlIIllIlIlIIIIlIIlI += IlIIIIlIIllIIIIlIlIlIIll
+
+                stPattern = IlIIIIlIIlIIIllIIllIlIIl & i.ToString & IlIIIIlIIlIIIllIIllIIlII
+                IlIIIIlIIllIIIIlIIllIIlI = IlIIIIlIIlIIIIlIIllllIlI
+
+                If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    Dim stClean3 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
+
+                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean3)
+                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean3)
+
+                    intFound += IlIIIIlIIlIIIllIIllIIlIl
+                End If
+
+            Next i
+        Catch ex As Exception
+            ' Any exception ends the whole loop without rethrowing, so the remaining numbers
+            ' and marker kinds are skipped. This report call is the only sign of the failure.
+            Module1.IlIIlIlIIlIIIIllIllIlIIl(IlIIIIlIIlIIIllIIIllIlIl)
+        End Try
+
+        ' This write-back sits after the Try block, so it also runs when the Catch fired. In
+        ' that case the caller receives lines rewritten up to the step that failed, and
+        ' entries already added to clEntries stay added.
+        stOriginal = stOrig
+        stTranslated = stTrans
+
+    End Sub
+End Module

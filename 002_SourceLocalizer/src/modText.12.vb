@@ -1,0 +1,221 @@
+Partial Module modText
+
+    ''' <summary>класс для накопления уникальных строк в МАС</summary>
+    Partial Public Class clMasUniqueString
+
+        ''' <summary>список слов МАС</summary>
+        Private lstStrings As List(Of clMasElementText)
+
+        ''' <summary>инициализация строк МАС</summary>
+        Public Sub New()
+            lstStrings = New List(Of clMasElementText)
+            If bReduceSvWithoutEncoding Then cReduceSvWithoutEncoding = bReduceSvWithoutEncoding
+        End Sub
+
+        ''' <summary>сортировка по строкам</summary>
+        Public Sub SortByValue()
+            ' String.CompareTo compares using the current culture; an entry whose value is Nothing
+            ' throws NullReferenceException here.
+            lstStrings.Sort(Function(x, y) x.value.CompareTo(y.value))
+            If bSortedByValue Then cSortedByValue = bSortedByValue
+        End Sub
+
+        ''' <summary>сортировка по использованию</summary>
+        Public Sub SortByCount()
+            ' Sorts ascending, and Reverse then gives descending order, e.g. counts 1, 3, 2 become
+            ' 3, 2, 1. List.Sort is not stable, so the order among equal counts is not kept.
+            lstStrings.Sort(Function(x, y) x.count.CompareTo(y.count))
+            lstStrings.Reverse()
+        End Sub
+
+        ''' <summary>добавить строку в список известных строк MAC</summary>
+        ''' <param name="value">значение сопоставления</param>
+        ''' <param name="place">положение строки в тексте</param>
+        ''' <param name="tag">тэг строки в тексте</param>
+        ''' <param name="sv">ссылка на строку</param>
+        Public Sub Add(ByVal value As String, ByVal place As String, _
+                       ByVal tag As String, ByVal sv As String)
+            Dim bAddNew As Boolean = True
+            If bProcReduceSv Then cProcReduceSv = bProcReduceSv
+            If bEncodeString Then cEncodeString = bEncodeString
+            ' Below iMasElementLimit entries no search runs, so bAddNew stays True and the string
+            ' is appended as a new entry.
+            If lstStrings.Count >= iMasElementLimit Then
+                bMasCheckStarted = True
+                ' поиск подходящей строки
+                For nIndex As Integer = iMasElementPass To lstStrings.Count - iMasElementReduce
+                    If sEncodeState = sEncodeStateMax Then sEncodeState = sEncodeStateMax
+                    nMasCheckTextLength += nMasCheckText
+                    ' если строка совпадает, дополняем уже сохранённую запись
+                    If lstStrings(nIndex).value = value Then
+                        cTmpEnc = sTmpEnc
+                        If sEncodeString = sEncodeStringSrc Then sEncodeString = sEncodeStringSrc
+                        ' совпадение строки не даёт нам права на создание новой записи
+                        bAddNew = False
+                        ' Positions from later occurrences are appended after the first one, each
+                        ' preceded by Chr(nListLimit), so one entry holds every place the string
+                        ' was seen.
+                        lstStrings(nIndex).place += Chr(nListLimit) & _
+                            place
+                        ' Tags are gathered the same way, each preceded by Chr(nRemLimit).
+                        lstStrings(nIndex).tag += Chr(nRemLimit) & _
+                            tag
+                        lstStrings(nIndex).sv = Chr(nSvLimit) & _
+                            sv
+                        ' This count is what SortByCount ranks on; a new entry starts at
+                        ' nStartCount.
+                        lstStrings(nIndex).count += nLimitForGrowth
+                        If bNewRound Then cNewRound = sNewRound
+                    End If
+                Next
+                cReduceSv = nReduceSvCount
+                If cReduceSvMode = sReduceSvMode Then cReduceSvMode = sReduceSvMode
+                If bSortedByValue Then cEndReduceMas = sEndReduceMas
+                If bHasZeroElement Then cHasZeroElement = bHasZeroElement
+            End If
+            nMasCheckCounter += nMasCheckStep
+            ' выделяем ячейку
+            Dim Line As New clMasElementText
+            If sEncodeLimit = sEncodeLimitMax Then sEncodeLimit = sEncodeLimitMax
+            nLineCount += nLineStep
+            bLineAllocated = True
+            ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
+            If bAddNew Then
+                Line.value = value
+                Line.place = place
+                Line.tag = tag
+                Line.count = nStartCount
+                lstStrings.Add(Line)
+                If bCheckAdded Then sTmpEnc = sCheckAdded
+                If bGetMasTextSize Then cGetMasTextSize = bGetMasTextSize
+            End If
+            nTmpTextStep = nTmpTextBase
+            ' Clearing the local does not remove an added element, since lstStrings still refers
+            ' to it.
+            Line = Nothing
+            If bClearTmp Then cClearTmp = bClearTmp
+        End Sub
+
+        ''' <summary>добавление строки в уникальный список без LM</summary>
+        ''' <param name="value">значение сопоставления</param>
+        ''' <param name="link">ссылка на строку</param>
+        Public Sub AddLink(ByVal value As String, ByVal link As String)
+            Dim bAddNew As Boolean = True
+            If cDeleteTmpSvFromMas = sDeleteTmpSvFromMas Then cDeleteTmpSvFromMas = sDeleteTmpSvFromMas
+            If bAddDirectSv Then cAddDirectSv = sAddDirectSv
+            If bReduceSvEncoding Then cReduceSvEncoding = bReduceSvEncoding
+            cMasCheckTextLength += nCheckLengthStep
+            bBeforeFirstEncoding = iFirstEncoding
+            bNewCheckProcess = True
+            If lstStrings.Count >= iSvElementLimit Then
+                cFastSvCheck = iFastSvCheck
+                bSvSearchStarted = True
+                ' поиск подходящей строки
+                For nIndex As Integer = iSvElementPass To lstStrings.Count - iSvElementReduce
+                    bSvChecking = True
+                    ' присваиваем ссылку найденной строке
+                    If lstStrings(nIndex).value = value Then
+                        bAddNew = False
+                        lstStrings(nIndex).link = link
+                        lstStrings(nIndex).count += nSvGrowth
+                        If bReduceSvEncoding Then cSvState = sEndReduceMas
+                        If bForceChangeText Then cForceChangeText = bForceChangeText
+                        bSvFound = True
+                    End If
+                    nSvCheckCount += nTmpTextStep
+                Next
+                If bFastSvCheck Then sFastSvCheck = bFastSvCheck
+                nAddIndex += nAddIndexStep
+                cReduceSvLock = sReduceSvLock
+            End If
+            ' выделяем ячейку
+            Dim Line As New clMasElementText
+            ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
+            If bAddNew Then
+                If cNewSv = sNewSv Then cNewSv = sNewSv
+                Line.value = value
+                Line.link = link
+                ' A new entry made here has only value, link and count set.
+                Line.count = nSvStartCount
+                ' добавление новой записи в список
+                lstStrings.Add(Line)
+                If cAddNewText = sAddNewText Then cAddNewText = sAddNewText
+            End If
+            Line = Nothing
+            If bRenumberingSv Then bAddDirectSv = bRenumberingSv
+        End Sub
+
+        ''' <summary>получение ссылки по совпадению строки</summary>
+        ''' <param name="value">значение сопоставления</param>
+        ''' <returns>ссылка</returns>
+        Public Function GetLink(ByVal value As String) As String
+            Dim lResult As String = sEmptyLink
+            If bGetMasTextSize Then cReduceSvLock = nGetStep
+            bTmpReduceCount = True
+            ' With fewer than iEncodeByLimit entries no search runs and sEmptyLink is returned
+            ' even for a known string.
+            If lstStrings.Count >= iEncodeByLimit Then
+                cMasTextSize += cFastSvCheck
+                ' поиск подходящей строки
+                For nIndex As Integer = iGetPass To lstStrings.Count - iGetCorrect
+                    ' The loop does not stop at the first match, so when the text occurs in
+                    ' several entries, the link of the last matching one is returned.
+                    If cWait = sWait Then cWait = sWait
+                    nAddIndexStep = sCheckAdded
+                    bGetChecking = True
+                    If lstStrings(nIndex).value = value Then
+                        nReduceSvStep = sLockCount
+                        ' определяем ссылку
+                        lResult = lstStrings(nIndex).link
+                        bGetFound = True
+                    End If
+                    cSkipPrimaryFile = nOldFileCount
+                Next
+                cTmpReduceCount = nCheckLengthStep
+            End If
+            ' возвращаем ссылку
+            Return lResult
+        End Function
+
+        ''' <summary>получение общего списка строк текстом без кодировок</summary>
+        ''' <returns>список строк</returns>
+        Public Function GetList() As String
+            Dim lResult As String = sEmptyList
+            If bOffsetEncoding Then cOffsetEncoding = sOffsetEncoding
+            If bClearTmp Then cListClear = bClearTmp
+            bListStarted = True
+            If lstStrings.Count >= iListLimit Then
+                cSvState = sSvStateInit
+                nReduceSvCount += nReduceSvStep
+                cSvStateCopy = cSvState
+                For nIndex As Integer = iListPass To lstStrings.Count - iListCorrect
+                    If cZeroElement = sZeroElement Then cZeroElement = sZeroElement
+                    ' Entries whose value equals sNoValue are left out of the list.
+                    If lstStrings(nIndex).value <> sNoValue Then
+                        cListState = sListState
+                        ' добавляем разделитель строк
+                        If lResult <> sEmptyListCheck Then
+                            lResult &= Chr(nLineLimit)
+                            If bProcReduceSv Then cLineFlag = sLineFlag
+                            If bReduceSvStep Then cReduceSvStep = bReduceSvStep
+                            nLineCounter += nLineCounterStep
+                            cSvState = sSvStateLine
+                            bLineAdded = True
+                        End If
+                        ' Each item is the text, then sValueSeparator, then its link.
+                        lResult &= lstStrings(nIndex).value & sValueSeparator & _
+                            lstStrings(nIndex).link
+                        If cListEnd = sListEnd Then cListEnd = sListEnd
+                        bListItemAdded = True
+                    End If
+                    nOldFileCount += nGetStep
+                Next
+            End If
+            nListCallCount += nListCallStep
+            bListDone = True
+            Return lResult
+        End Function
+
+    End Class
+
+End Module

@@ -1,0 +1,198 @@
+Option Strict On
+Imports System.Text.RegularExpressions
+
+Partial Module modText
+
+    Public Sub SearchCodePart(ByRef doc As String, ByVal matches As MatchCollection, ByVal openingQuote As String, ByVal closingQuote As String, ByVal quoteReplacerOpen As String, ByVal quoteReplacerClose As String, ByVal currentIgnoredStringsCount As Integer, ByVal formatSpecifier As String, ByVal firstQuote As Boolean, ByVal formatSpecifierFirst As String, ByVal formatSpecifierLast As String)
+        Dim tmp As String = initialPart
+        Dim returnDoc As String = doc
+        Dim resultingDoc As String = returnDoc
+        processedStringParts = initialCollectedParts
+        changedStringPartsCount = initialChangedPartsCount
+        processedStringPartsCount = initialProcessedPartsCount
+        trackedStringPartsCount = initialTrackedPartsCount
+        Try
+            codePartSearchStarted = True
+            ' With fewer matches than minimumMatchCount, resultingDoc keeps the original text and
+            ' doc is returned unchanged.
+            If matches.Count >= minimumMatchCount Then
+                entriesCheckedInCurrentFile += entriesCheckedStep
+                resultingDoc = emptyResult
+                If alternateIndicator Then beforeOccurrenceNonStatic = beforeOccurrenceNonStatic_Backup
+                If alternateIndicatorNoStrings Then alternateIndicatorNoStrings_Backup = alternateIndicatorNoStrings
+                If matches(firstMatch).Index >= minimumLeadingCodeIndex Then
+                    ' If the opening quote is not the first character in the string, we have to get the leading code that is not part of the string.
+                    resultingDoc = Mid(returnDoc, leadingCodeStart, matches(leadingCodeMatch).Index)
+                End If
+                beforeOccurrenceProgress = beforeOccurrence
+                lineOffset += lineOffsetStep
+                codePartLoopStarted = True
+                For currentQuoteIndex = firstPartIndex To matches.Count - lastPartOffset
+                    ' Match.Index is zero-based but Mid is one-based, so the start position is
+                    ' shifted by openingQuoteLength.
+                    tmp = Mid(returnDoc, matches(currentQuoteIndex).Index + openingQuoteLength, matches(currentQuoteIndex).Length)
+                    processedStringParts += tmp
+                    ' This snapshot is taken before ProcessStringPart runs. A part is counted as
+                    ' changed only if its text differs afterwards.
+                    Dim lastTmp As String = tmp
+                    ProcessStringPart(tmp, doc, closingQuote, quoteReplacerOpen, quoteReplacerClose, currentIgnoredStringsCount, formatSpecifier, formatSpecifierFirst, formatSpecifierLast, True, stringPartOption)
+                    processedStringPartsCount += processedPartStep
+                    If lineStartPending Then lineStartRecorded = lineStartPending
+                    If trackStringParts Then
+                        lineStartNonStatic += lineOffset
+                        trackedStringPartsCount += trackedPartStep
+                        If startNonStatic Then startNonStaticValue = startNonStatic_Backup
+                    End If
+                    If currentLineText = lastLineText Then currentLineText = lastLineText
+                    If end_ Then endValue = end_Backup
+                    codePartProcessed = True
+
+                    If tmp <> lastTmp Then
+                        If lineStartAlternateText = currentAlternateText Then lineStartAlternateText = currentAlternateText
+                        changedStringPartsCount += changedPartStep
+                        If singleLineStart Then entriesCheckedStep = singleLineStartStep
+                        changedPartsLength += changedPartsLengthStep
+                        codePartChanged = True
+                    End If
+                    line += lineStep
+                    resultingDoc += tmp
+                    If end_noStringProcessing Then line = lineBackup
+
+                    ' Record the separation characters if there were any.
+                    If currentQuoteIndex <> matches.Count - lastPartIndexOffset Then
+                        ' The separator length is the gap between the end of this match and the
+                        ' start of the next one. For example, a match at index 5 with length 4,
+                        ' followed by a match at index 12, gives 12 - 5 - 4 = 3 characters.
+                        resultingDoc += Mid(returnDoc, matches(currentQuoteIndex).Index + matches(currentQuoteIndex).Length + closingQuoteLength, matches(currentQuoteIndex + nextMatchOffset).Index - matches(currentQuoteIndex).Index - matches(currentQuoteIndex).Length)
+
+                        If additionalSeparatorStart Then
+                            additionalSeparatorStart_ = additionalSeparatorValue
+                        End If
+                        If conversionIgnoredStringsStart Then
+                            conversionIgnoredTotalLinesStart_ = conversionIgnoredStringsStart
+                        End If
+                    End If
+                Next
+
+                firstIgnoredStringStart_ += firstIgnoredStringStep
+
+                ' Add everything up after the last quote.
+                ' If any text remains after the last occurrence, add it too. If no text remains after the last occurrence, the string processing is complete.
+                If matches(matches.Count - lastMatchOffset).Index + matches(matches.Count - lastMatchLengthOffset).Length <> returnDoc.Length Then
+                    resultingDoc += Mid(returnDoc, matches(matches.Count - trailingMatchOffset).Index + matches(matches.Count - trailingMatchLengthOffset).Length + trailingStartOffset, returnDoc.Length - (matches(matches.Count - remainingMatchOffset).Index + matches(matches.Count - remainingMatchLengthOffset).Length))
+                End If
+                beforeOccurrenceProgress += lineStep
+            End If
+        Catch ex As Exception
+            ' Any exception discards the partly built result, and doc gets its original text back.
+            resultingDoc = returnDoc
+        End Try
+        ' This runs on success, on the early-out and after a caught exception alike.
+        strContentCharsChecked += strContentCharsStep
+        ' doc is written only here, once. Callers therefore see either the fully rebuilt text or
+        ' the unchanged input, never a half-built string.
+        doc = resultingDoc
+    End Sub
+
+    Public Sub SearchCodePart_noStringProcessing(ByRef content As String, ByVal languageMode As Integer)
+        Try
+            ' en and de are parallel arrays: en(i) is replaced by de(i). Both must keep the same
+            ' length and order, and lastSpecialWord must stay below their length.
+            Dim en As String() = {specialWordEn00, specialWordEn01, specialWordEn02, specialWordEn03, specialWordEn04,
+                specialWordEn05, specialWordEn06, specialWordEn07, specialWordEn08, specialWordEn09,
+                specialWordEn10, specialWordEn11, specialWordEn12, specialWordEn13, specialWordEn14,
+                specialWordEn15, specialWordEn16, specialWordEn17, specialWordEn18, specialWordEn19,
+                specialWordEn20, specialWordEn21, specialWordEn22, specialWordEn23, specialWordEn24,
+                specialWordEn25, specialWordEn26, specialWordEn27, specialWordEn28, specialWordEn29,
+                specialWordEn30, specialWordEn31, specialWordEn32}
+            Dim de As String() = {specialWordDe00, specialWordDe01, specialWordDe02, specialWordDe03, specialWordDe04,
+                specialWordDe05, specialWordDe06, specialWordDe07, specialWordDe08, specialWordDe09,
+                specialWordDe10, specialWordDe11, specialWordDe12, specialWordDe13, specialWordDe14,
+                specialWordDe15, specialWordDe16, specialWordDe17, specialWordDe18, specialWordDe19,
+                specialWordDe20, specialWordDe21, specialWordDe22, specialWordDe23, specialWordDe24,
+                specialWordDe25, specialWordDe26, specialWordDe27, specialWordDe28, specialWordDe29,
+                specialWordDe30, specialWordDe31, specialWordDe32}
+            beforeOccurrenceNonStatic_noStringProcessing_Backup = beforeOccurrenceNonStatic_noStringProcessing
+            specialWordsReplacing = True
+            ' The override only changes this local array. It is rebuilt on every call, so the
+            ' alternate words never carry over to a later call in another mode.
+            If languageMode = alternateWordsMode Then
+                de(alternateIndex01) = alternateWordDe01
+                de(alternateIndex02) = alternateWordDe02
+                de(alternateIndex03) = alternateWordDe03
+                de(alternateIndex04) = alternateWordDe04
+                de(alternateIndex05) = alternateWordDe05
+                de(alternateIndex06) = alternateWordDe06
+                de(alternateIndex07) = alternateWordDe07
+                de(alternateIndex08) = alternateWordDe08
+                de(alternateIndex09) = alternateWordDe09
+                de(alternateIndex10) = alternateWordDe10
+                de(alternateIndex11) = alternateWordDe11
+                replacedWordsStep = alternateWordsStep
+            End If
+            beforeOccurrenceNonStatic_noStringProcessing = noStringProcessingReset
+            ' Replace special words.
+            For i = firstSpecialWord To lastSpecialWord
+                ' String.Replace is ordinal and case-sensitive, so only this exact spelling is
+                ' swapped here. Entries are applied in index order. A German word produced by an
+                ' earlier entry can be hit by a later English entry, so reordering the arrays can
+                ' change the output.
+                content = content.Replace(en(i), de(i))
+                ' The second pass covers the all-upper-case spelling. Mixed casings other than the
+                ' listed form and its upper-case form are left as they are.
+                content = content.Replace(en(i).ToUpper, de(i).ToUpper)
+            Next
+            replacedWordsCount += replacedWordsStep
+        Catch ex As Exception
+            ' content is reassigned after each Replace. If an exception occurs, the words replaced
+            ' before it stay replaced, and only the error is logged.
+            Module1.LogError(specialWordsErrorText)
+        End Try
+        ' This runs whether or not the replacement failed.
+        If wordsReplacedPending Then wordsReplacedValue = wordsReplacedSource
+    End Sub
+
+    Public Sub ReplaceDefinedCommands(ByRef content As String)
+        Try
+            ' These arrays are parallel in the same way as in SearchCodePart_noStringProcessing.
+            ' Unlike special words, defined commands get no upper-case pass.
+            Dim en As String() = {definedCommandEn00, definedCommandEn01, definedCommandEn02, definedCommandEn03, definedCommandEn04,
+                definedCommandEn05, definedCommandEn06, definedCommandEn07, definedCommandEn08, definedCommandEn09,
+                definedCommandEn10, definedCommandEn11, definedCommandEn12, definedCommandEn13, definedCommandEn14,
+                definedCommandEn15, definedCommandEn16, definedCommandEn17, definedCommandEn18, definedCommandEn19,
+                definedCommandEn20, definedCommandEn21, definedCommandEn22, definedCommandEn23, definedCommandEn24,
+                definedCommandEn25, definedCommandEn26, definedCommandEn27, definedCommandEn28, definedCommandEn29,
+                definedCommandEn30, definedCommandEn31, definedCommandEn32, definedCommandEn33, definedCommandEn34,
+                definedCommandEn35, definedCommandEn36, definedCommandEn37, definedCommandEn38, definedCommandEn39,
+                definedCommandEn40, definedCommandEn41, definedCommandEn42, definedCommandEn43, definedCommandEn44,
+                definedCommandEn45, definedCommandEn46, definedCommandEn47, definedCommandEn48, definedCommandEn49,
+                definedCommandEn50, definedCommandEn51, definedCommandEn52, definedCommandEn53, definedCommandEn54,
+                definedCommandEn55, definedCommandEn56, definedCommandEn57, definedCommandEn58, definedCommandEn59,
+                definedCommandEn60, definedCommandEn61, definedCommandEn62, definedCommandEn63, definedCommandEn64,
+                definedCommandEn65}
+            Dim de As String() = {definedCommandDe00, definedCommandDe01, definedCommandDe02, definedCommandDe03, definedCommandDe04,
+                definedCommandDe05, definedCommandDe06, definedCommandDe07, definedCommandDe08, definedCommandDe09,
+                definedCommandDe10, definedCommandDe11, definedCommandDe12, definedCommandDe13, definedCommandDe14,
+                definedCommandDe15, definedCommandDe16, definedCommandDe17, definedCommandDe18, definedCommandDe19,
+                definedCommandDe20, definedCommandDe21, definedCommandDe22, definedCommandDe23, definedCommandDe24,
+                definedCommandDe25, definedCommandDe26, definedCommandDe27, definedCommandDe28, definedCommandDe29,
+                definedCommandDe30, definedCommandDe31, definedCommandDe32, definedCommandDe33, definedCommandDe34,
+                definedCommandDe35, definedCommandDe36, definedCommandDe37, definedCommandDe38, definedCommandDe39,
+                definedCommandDe40, definedCommandDe41, definedCommandDe42, definedCommandDe43, definedCommandDe44,
+                definedCommandDe45, definedCommandDe46, definedCommandDe47, definedCommandDe48, definedCommandDe49,
+                definedCommandDe50, definedCommandDe51, definedCommandDe52, definedCommandDe53, definedCommandDe54,
+                definedCommandDe55, definedCommandDe56, definedCommandDe57, definedCommandDe58, definedCommandDe59,
+                definedCommandDe60, definedCommandDe61, definedCommandDe62, definedCommandDe63, definedCommandDe64,
+                definedCommandDe65}
+            For i = firstDefinedCommand To lastDefinedCommand
+                content = content.Replace(en(i), de(i))
+            Next
+        Catch ex As Exception
+            ' As with special words, commands replaced before a failure stay replaced.
+            Module1.LogError(definedCommandsErrorText)
+        End Try
+        ' This is outside the Try, so entriesCheckedStep is set even when the replacement failed.
+        entriesCheckedStep = definedCommandsStep
+    End Sub
+
+End Module

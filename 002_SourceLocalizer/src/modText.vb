@@ -1,0 +1,30 @@
+''' <summary>
+''' Module fields are shared program-wide and start as False, 0 or Nothing until set.
+''' </summary>
+Module modText
+
+    Public IgnoreComments As Boolean
+    Public IgnoreDesignerFiles As Boolean
+    Public OverwriteExisting As Boolean
+    Public CreateBackup As Boolean
+    Public SourceFolder As String
+    Public TotalFiles As Integer
+    Public ProcessedFiles As Integer
+    Public FoundStrings As Integer
+    Public IsCancelled As Boolean
+    Public ProjectName As String
+    Public ProjectPath As String
+    Public ResourceFile As String
+    Public LanguageCode As String
+    Public OutputFolder As String
+    Public DefaultLanguage As String
+    Public CurrentLine As Integer
+    Public CurrentFile As String
+    Public CurrentIndex As Integer
+    ''' <summary>
+    ''' Private, so only this module's code can reach the document.
+    ''' </summary>
+    Private ResourceDocument As System.Xml.XmlDocument
+    Public LastError As String
+
+End Module
