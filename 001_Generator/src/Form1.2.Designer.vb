@@ -186,12 +186,12 @@ Partial Class Form1
         Me.tbProgram = New System.Windows.Forms.TextBox()
         Me.Label18 = New System.Windows.Forms.Label()
         Me.Label19 = New System.Windows.Forms.Label()
-        Me.rtbResultCmdLine = New System.Windows.Forms.RichTextBox()
+        Me.rtbResultCmdLine = New Generator.ColorRichTextBox()
         Me.tcResult = New System.Windows.Forms.TabControl()
         Me.tpCmdLine = New System.Windows.Forms.TabPage()
         Me.tpANT = New System.Windows.Forms.TabPage()
         Me.Label23 = New System.Windows.Forms.Label()
-        Me.rtbResultANT = New System.Windows.Forms.RichTextBox()
+        Me.rtbResultANT = New Generator.ColorRichTextBox()
         Me.GroupBoxSpellCheck.SuspendLayout()
         Me.GroupBoxSpellCheckSetup.SuspendLayout()
         Me.Panel2.SuspendLayout()
@@ -1293,7 +1293,7 @@ Partial Class Form1
         '
         Me.ParamscbOPENREPORTHTML.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ParamscbOPENREPORTHTML.FormattingEnabled = True
-        Me.ParamscbOPENREPORTHTML.Items.AddRange(New Object() {"", "Developer", "DeveloperSimple", "Tran", "TextElements", "SpellChecker", "RemarkTranslit", "Debug", "RemarkTranslitFilterGoodNoGood"})
+        Me.ParamscbOPENREPORTHTML.Items.AddRange(New Object() {"", "Developer", "DeveloperSimple", "Tran", "TextElements", "SpellChecker", "RemarkTranslit", "Debug", "RemarkTranslitFilterGoodNoGood", "Update"})
         Me.ParamscbOPENREPORTHTML.Location = New System.Drawing.Point(15, 80)
         Me.ParamscbOPENREPORTHTML.Name = "ParamscbOPENREPORTHTML"
         Me.ParamscbOPENREPORTHTML.Size = New System.Drawing.Size(898, 21)

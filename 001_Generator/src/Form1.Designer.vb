@@ -168,11 +168,11 @@ Partial Class Form1
     Friend WithEvents Label18 As System.Windows.Forms.Label
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
-    Friend WithEvents rtbResultCmdLine As System.Windows.Forms.RichTextBox
+    Friend WithEvents rtbResultCmdLine As Generator.ColorRichTextBox
     Friend WithEvents tcResult As System.Windows.Forms.TabControl
     Friend WithEvents tpCmdLine As System.Windows.Forms.TabPage
     Friend WithEvents tpANT As System.Windows.Forms.TabPage
-    Friend WithEvents rtbResultANT As System.Windows.Forms.RichTextBox
+    Friend WithEvents rtbResultANT As Generator.ColorRichTextBox
     Friend WithEvents Label23 As System.Windows.Forms.Label
     Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
     Friend WithEvents Label25 As System.Windows.Forms.Label
