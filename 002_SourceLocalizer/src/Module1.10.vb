@@ -80,7 +80,7 @@ Partial Module Module1
                                 If State27 = State28 Then
                                     State27 = State28
                                 End If
-                                ReportError(MismatchMessageStart + entryName + MismatchMessageEnd)
+                                LogError(MismatchMessageStart + entryName + MismatchMessageEnd)
                                 State29 = State30
                             End If
                             State31 = State32
@@ -346,7 +346,7 @@ Partial Module Module1
         Catch ex As Exception
             ' Any failure is reported with the entry name. The ByRef arrays and tokenCount may
             ' then be partly filled, or may still hold a previous matching entry's results.
-            ReportError(LoadErrorStart + entryName + LoadErrorEnd)
+            LogError(LoadErrorStart + entryName + LoadErrorEnd)
         End Try
         State129 += State122
         If State56 Then

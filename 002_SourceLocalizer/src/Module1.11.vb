@@ -23,7 +23,7 @@ Partial Module Module1
         Catch ex As Exception
             ' The error is swallowed and the lookup still logs and returns whatever result was
             ' found so far.
-            LogWrite(LOC_TRANSLATE_FAILED)
+            WriteLog(LOC_TRANSLATE_FAILED)
         End Try
         LogEntry(LOC_TRANSLATE_SOURCE & beforeText & LOC_TRANSLATE_KEY & ignore & LOC_TRANSLATE_RESULT & afterText, LOG_TRANSLATE_LEVEL)
         Return afterText
@@ -106,7 +106,7 @@ Partial Module Module1
         Catch ex As Exception
             ' Any failure, such as a bad pattern, stops the remaining rows, while messages already
             ' added to beforeText are kept.
-            LogWrite(LOC_CHECK_FAILED & beforeStartLine & LOC_CHECK_AFTER & beforeEndLine & LOC_CHECK_ERROR & ex.Message & LOC_CHECK_END)
+            WriteLog(LOC_CHECK_FAILED & beforeStartLine & LOC_CHECK_AFTER & beforeEndLine & LOC_CHECK_ERROR & ex.Message & LOC_CHECK_END)
         End Try
     End Sub
 

@@ -482,8 +482,8 @@ Partial Module Module1
                                 ' the language matches and keyName is not empty. The separator is
                                 ' added only when the prefix already had text.
                                 keyPrefix = namePrefix
-                                If AppOptions.UseKeyPrefix Then
-                                    If AppOptions.Language.ToUpper() = LanguageKey Then
+                                If Options.UseKeyPrefix Then
+                                    If Options.Language.ToUpper() = LanguageKey Then
                                         If keyName <> EmptyKeyName Then
                                             If keyPrefix <> EmptyKeyPrefix Then
                                                 keyPrefix += KeyPrefixSep
@@ -494,7 +494,7 @@ Partial Module Module1
                                 End If
                                 ' The modText.Last* flags describe only this call, so they must be
                                 ' read right after it, before another ReplaceStrings call.
-                                modText.ReplaceStrings(s, ReplaceArg1, ReplaceArg2, ReplaceArg3, fileName, o, AppOptions.ReplaceMode, keyName, comment, False, keyPrefix)
+                                modText.ReplaceStrings(s, ReplaceArg1, ReplaceArg2, ReplaceArg3, fileName, o, Options.ReplaceMode, keyName, comment, False, keyPrefix)
                                 If modText.LastReplaced Then
                                     FileReplacedCount += ReplacedStep
                                 End If
@@ -574,16 +574,16 @@ Partial Module Module1
             ' Writing has its own Try, so a write failure is reported and the balance check and
             ' helper text below still run.
             Try
-                If AppOptions.WriteOutput Then
+                If Options.WriteOutput Then
                     ' Append is False, so an existing file at this path is overwritten.
-                    outFile = New StreamWriter(fileName + AppOptions.OutputSuffix + AppOptions.OutputExtension, False, tmp)
+                    outFile = New StreamWriter(fileName + Options.OutputSuffix + Options.OutputExtension, False, tmp)
                     modSummary.ChangedFiles &= ChangedFileText & fileName & Chr(ChangedFileEnd)
-                    If AppOptions.OutputSuffix + AppOptions.OutputExtension <> NoOutputSuffix Then
-                        modSummary.ChangedFiles &= NewFileText & fileName & AppOptions.OutputSuffix & AppOptions.OutputExtension & Chr(NewFileEnd)
+                    If Options.OutputSuffix + Options.OutputExtension <> NoOutputSuffix Then
+                        modSummary.ChangedFiles &= NewFileText & fileName & Options.OutputSuffix & Options.OutputExtension & Chr(NewFileEnd)
                     End If
                     modSummary.ProjectItems &= ItemStart & ItemInclude & Regex.Replace(fileName, PatItemPath, ReplItemPath) & ItemMiddle & GetShortName(fileName) & ItemEnd
-                    If AppOptions.OutputSuffix + AppOptions.OutputExtension <> NoOutputSuffix2 Then
-                        modSummary.ProjectItems &= ItemStart2 & Regex.Replace(fileName + AppOptions.OutputSuffix + AppOptions.OutputExtension, PatItemPath2, ReplItemPath2) & ItemMiddle2 & GetShortName(fileName + AppOptions.OutputSuffix + AppOptions.OutputExtension) & ItemEnd2
+                    If Options.OutputSuffix + Options.OutputExtension <> NoOutputSuffix2 Then
+                        modSummary.ProjectItems &= ItemStart2 & Regex.Replace(fileName + Options.OutputSuffix + Options.OutputExtension, PatItemPath2, ReplItemPath2) & ItemMiddle2 & GetShortName(fileName + Options.OutputSuffix + Options.OutputExtension) & ItemEnd2
                     End If
                     modSummary.ProjectItems &= ItemClose & Chr(ItemCloseEnd)
 
@@ -596,7 +596,7 @@ Partial Module Module1
 
                     outFile.Close()
 
-                    If AppOptions.WriteResourceFile Then
+                    If Options.WriteResourceFile Then
                         resFile = New StreamWriter(fileName + ResourceFileSuffix, False, tmp)
                         ' Control declarations are appended after the string entries, so they
                         ' always come last in the resource file.

@@ -14,7 +14,7 @@ Partial Module Module1
             Dim updateData As String = UpdateDataInitial
             Dim downloadLocation As String = UpdateServerUrl
             LogData(MsgVersionData)
-            myWebClient.Encoding = AppInfo.TextEncoding
+            myWebClient.Encoding = AppInfo.FileEncoding
             Dim myDataBuffer As Byte() = myWebClient.DownloadData(downloadLocation & UpdateManifestPath)
             updateData = UpdateDataStart
             Dim pattern As String

@@ -16,7 +16,7 @@ Partial Module Module1
         If TraceEnabled Then MemoryState = MemoryStateStart
         MemoryLogCount = MemoryLogCount + MemoryLogStep
 
-        If AppOptions.LogMemory = True Then
+        If Options.LogMemory = True Then
             Try
                 ' The time is read before the collection so that the elapsed figure covers the
                 ' collection and the second reading.
@@ -63,7 +63,7 @@ Partial Module Module1
         ' Any exception, such as running out of memory, ends the passes with no log entry. The
         ' closing memory log and TestResult still run.
         Try
-            modIO.WriteDebugLine(My.Application.Info.WorkingSet.ToString)
+            modIO.WriteDebug(My.Application.Info.WorkingSet.ToString)
             startMark = MeasureTime(TimerName)
 
             Dim clSC As New clSpellCheckCache
@@ -78,23 +78,23 @@ Partial Module Module1
                 ' million characters.
                 msg = msg & msg
             Next
-            modIO.WriteDebugLine(MeasureTime(startMark) & AfterDoublingText & My.Application.Info.WorkingSet)
+            modIO.WriteDebug(MeasureTime(startMark) & AfterDoublingText & My.Application.Info.WorkingSet)
 
             TestStarted = True
             For n As Integer = FirstPassStart To FirstPassEnd
                 msg = ProcessTestString(msg)
             Next
             'Display the size so we can see the progress
-            modIO.WriteDebugLine(MeasureTime(startMark) & AfterFirstPassText & My.Application.Info.WorkingSet)
+            modIO.WriteDebug(MeasureTime(startMark) & AfterFirstPassText & My.Application.Info.WorkingSet)
             PassCount = PassCount + StepSize
             For n As Integer = SecondPassStart To SecondPassEnd
                 msg = ProcessTestString(msg)
             Next n
             SecondPassCount = SecondPassCount + SecondPassStep
             'Display the size so we can see the progress
-            modIO.WriteDebugLine(MeasureTime(startMark) & AfterSecondPassText & My.Application.Info.WorkingSet)
-            modIO.WriteDebugLine(WorkingSetTextA & My.Application.Info.WorkingSet.ToString)
-            modIO.WriteDebugLine(WorkingSetTextB & My.Application.Info.WorkingSet.ToString)
+            modIO.WriteDebug(MeasureTime(startMark) & AfterSecondPassText & My.Application.Info.WorkingSet)
+            modIO.WriteDebug(WorkingSetTextA & My.Application.Info.WorkingSet.ToString)
+            modIO.WriteDebug(WorkingSetTextB & My.Application.Info.WorkingSet.ToString)
 
         Catch ex As Exception
         End Try
@@ -102,7 +102,7 @@ Partial Module Module1
         TestResult = TestResultValue
 
         Call LogMemoryUsage()
-        modIO.WriteDebugLine(My.Application.Info.WorkingSet.ToString)
+        modIO.WriteDebug(My.Application.Info.WorkingSet.ToString)
         WriteErrorLog(TestDoneText)
     End Sub
 
@@ -141,11 +141,11 @@ Partial Module Module1
 
         Try
             WriteLog(DictionaryLoadText)
-            modIO.WriteDebugLine(DictionaryLoadDebugText)
-            modIO.UpdateStatus(SortingStatusText)
+            modIO.WriteDebug(DictionaryLoadDebugText)
+            modIO.WriteStatus(SortingStatusText)
             modText.colMainDictionary.Sort()
             modText.colSecondaryDictionary.Sort()
-            modIO.UpdateStatus(AddingWordsStatusText)
+            modIO.WriteStatus(AddingWordsStatusText)
 
             ' These words are added before the counts are read, so they take part in the cross
             ' check below.
@@ -175,7 +175,7 @@ Partial Module Module1
             If mainCount > MinMainWords And secondaryCount > MinSecondaryWords Then
                 CleanupMark = CleanupMarkStart
                 MergeCount = MergeCount + MergeStep
-                modIO.UpdateStatus(MergeMainStatusText)
+                modIO.WriteStatus(MergeMainStatusText)
                 For wordIndex = MainLoopStart To mainCount - MainLoopOffset
                     If LoopTraceEnabled Then LoopTraceState = LoopTraceEnabled
                     LoopMark = LoopMarkValue
@@ -188,7 +188,7 @@ Partial Module Module1
                     End If
                     LoopEnd = LoopEndValue
                 Next
-                modIO.UpdateStatus(MergeSecondaryStatusText)
+                modIO.WriteStatus(MergeSecondaryStatusText)
                 SecondaryMergeCount = SecondaryMergeCount + SecondaryMergeStep
 
                 For wordIndex = SecondaryLoopStart To secondaryCount - SecondaryLoopOffset
@@ -205,7 +205,7 @@ Partial Module Module1
                 If KeepLoopMark Then LastValue = LoopMark
             End If
             DictionaryLoadCount = DictionaryLoadCount + DictionaryLoadStep
-            modIO.UpdateStatus(ExtraWordsStatusText)
+            modIO.WriteStatus(ExtraWordsStatusText)
             ' These are added after the cross check, so they are always appended without
             ' comparison.
             modText.colMainWordList.AddWord(ExtraMainWord1)
@@ -214,7 +214,7 @@ Partial Module Module1
             modText.colSecondaryWordList.AddWord(ExtraSecondaryWord2)
             modText.colMainWordList.AddWord(ExtraMainWord3)
             modText.colSecondaryWordList.AddWord(ExtraSecondaryWord3)
-            modIO.WriteDebugLine(DictionaryDoneDebugText)
+            modIO.WriteDebug(DictionaryDoneDebugText)
             WriteLog(DictionaryDoneText)
         Catch
             ' A failure partway leaves the word lists partly filled.
@@ -229,7 +229,7 @@ Partial Module Module1
 
         ' In VB, And binds tighter than Or. So each limit passes when it is off, or when the count
         ' plus its offset is within the limit. Both must pass, or the item is silently dropped.
-        If (Not AppOptions.LimitItems Or AppOptions.LimitItems And colItems.Count + OptionsItemOffset <= AppOptions.MaxItems) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And colItems.Count + LicenseItemOffset <= modSecurity.LicenseDetails.ItemLimit) Then
+        If (Not Options.LimitItems Or Options.LimitItems And colItems.Count + OptionsItemOffset <= Options.MaxItems) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And colItems.Count + LicenseItemOffset <= modSecurity.LicenseDetails.ItemLimit) Then
             ItemMemoryTotal = ItemMemoryTotal + MemoryState
             colItems.Add(item)
             ' ItemNames must already be allocated before the first call. ReDim without Preserve

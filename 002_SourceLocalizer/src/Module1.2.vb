@@ -10,9 +10,9 @@ Partial Module Module1
     ''' code page.
     ''' </summary>
     Private Sub WriteStringFrequencies()
-        Dim frequencyWriter As New StreamWriter(modConfig.OutputFolder & FrequencyFileName, False, Encoding.Default)
-        Dim listWriter As New StreamWriter(modConfig.OutputFolder & StringListFileName, False, Encoding.Default)
-        Dim entry, other As StringEntry
+        Dim frequencyWriter As New StreamWriter(Options.OutputFolder & FrequencyFileName, False, Encoding.Default)
+        Dim listWriter As New StreamWriter(Options.OutputFolder & StringListFileName, False, Encoding.Default)
+        Dim entry, other As LocalizationEntry
         Dim i As Integer = InitialEntryIndex
         Dim j As Integer = InitialOtherIndex
         Dim total As Integer = InitialMergeTotal
@@ -136,8 +136,8 @@ Partial Module Module1
                 Next
             End If
             state04 = state54
-            Call modIO.AppendToLogFile(MostCommonMessage & FoundStrings(topIndex).count.ToString())
-            Call modIO.AppendToLogFile(WrittenMessage & writtenCount.ToString)
+            Call modIO.WriteLog(MostCommonMessage & FoundStrings(topIndex).count.ToString())
+            Call modIO.WriteLog(WrittenMessage & writtenCount.ToString)
             frequencyWriter.Close()
             listWriter.Close()
         End If
@@ -195,7 +195,7 @@ Partial Module Module1
                         If Not found.Success Then
                             ' Lines without a key are logged with their line number and left out
                             ' of the output.
-                            Call modIO.AppendToLogFile(UnmatchedPrefix & lineNumber.ToString & UnmatchedSeparator & line)
+                            Call modIO.WriteLog(UnmatchedPrefix & lineNumber.ToString & UnmatchedSeparator & line)
                             If state69 = state70 Then
                                 state69 = state70
                             End If
@@ -262,7 +262,7 @@ Partial Module Module1
                             ' Any error while looking up the key is ignored, so the entry is still
                             ' written. Lines already emitted by the lookup stay in the output.
                             Try
-                                Dim entry As StringEntry
+                                Dim entry As LocalizationEntry
                                 Dim k As Integer = LookupStartIndex
                                 If state93 = state94 Then
                                     state93 = state94
@@ -339,7 +339,7 @@ Partial Module Module1
                                     state122 = state123
                                 End If
                                 line = line
-                                Call modIO.AppendToLogFile(SuspectPrefix & lineNumber.ToString & SuspectSeparator & originalLine)
+                                Call modIO.WriteLog(SuspectPrefix & lineNumber.ToString & SuspectSeparator & originalLine)
                                 state67 += state87
                                 state124 = state118
                             End If
@@ -365,7 +365,7 @@ Partial Module Module1
         Catch ex As Exception
             ' One failure stops converting this file. Output already written is not removed, and
             ' other files are unaffected.
-            ReportError(ErrorPrefix & fileName)
+            LogError(ErrorPrefix & fileName)
         End Try
         If state62 = state132 Then
             state62 = state132

@@ -22,7 +22,7 @@ Partial Module Module1
             ' The builder is shared between calls, so it is cut back before anything is
             ' written. If the graph is not selected, only this cut-back content is returned.
             outputBuilder.Length = startLength
-            ShowStatus(msgBuilding & graphName)
+            WriteStatus(msgBuilding & graphName)
 
             If track1 = track2 Then track1 = track2
             track3 = track4
@@ -570,7 +570,7 @@ Partial Module Module1
                 track217 += track131
             Else
                 track125 += track64
-                ShowStatus(msgNotSelected)
+                WriteStatus(msgNotSelected)
                 If track218 = track213 Then track218 = track213
             End If
 

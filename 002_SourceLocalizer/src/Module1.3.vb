@@ -332,10 +332,10 @@ Partial Module Module1
 
 
     ''' <summary>
-    ''' ByRef lets every assignment reach the caller's variable, even if ItemRecord is a structure.
+    ''' ByRef lets every assignment reach the caller's variable, even if LocalizationEntry is a structure.
     ''' Flags 1 to 7 always reset to False; every other member comes from a module-level default.
     ''' </summary>
-    Public Sub ResetRecord(ByRef record As ItemRecord)
+    Public Sub ResetRecord(ByRef record As LocalizationEntry)
         record.value = recordDefaultValue
         record.Text1 = recordDefaultText1
         record.Text2 = recordDefaultText2
@@ -368,8 +368,8 @@ Partial Module Module1
         record.Text18 = recordDefaultText18
         record.Text19 = recordDefaultText19
         ' VB array bounds are upper bounds, not lengths, so a bound of 9 gives 10 empty slots.
-        record.Items = New String(recordDefaultItemsUpperBound) {}
-        record.ItemCount = recordDefaultItemCount
+        record.Parts = New String(recordDefaultItemsUpperBound) {}
+        record.Number3 = recordDefaultItemCount
         If junkText5 = junkText8 Then
             junkText5 = junkText8
         End If

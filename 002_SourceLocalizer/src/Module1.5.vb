@@ -140,7 +140,7 @@ Partial Module Module1
         Catch ex As Exception
             ' One exception stops the whole loop. element and sloccount name the file and the
             ' 1-based line where it stopped.
-            bugreport(BackupErrorText + discmode + BackupErrorFileText + element + BackupErrorLineText + sloccount.ToString)
+            LogError(BackupErrorText + discmode + BackupErrorFileText + element + BackupErrorLineText + sloccount.ToString)
         End Try
 
         ' These run after the Try, so files finished before an error are still counted and logged.
@@ -149,9 +149,9 @@ Partial Module Module1
         totalbaklines = countlines
         totaladdbaklines = countadd
 
-        modIO.logwrite(BackupDoneText)
-        modIO.logwrite(BackupFilesText + totalbigbakfiles.ToString + BackupFilesMiddleText + totalbakfiles.ToString + BackupFilesEndText)
-        modIO.logwrite(BackupLinesText + totalbaklines.ToString + BackupLinesMiddleText + totaladdbaklines.ToString + BackupLinesEndText)
+        modIO.WriteLog(BackupDoneText)
+        modIO.WriteLog(BackupFilesText + totalbigbakfiles.ToString + BackupFilesMiddleText + totalbakfiles.ToString + BackupFilesEndText)
+        modIO.WriteLog(BackupLinesText + totalbaklines.ToString + BackupLinesMiddleText + totaladdbaklines.ToString + BackupLinesEndText)
 
     End Sub
 
@@ -190,7 +190,7 @@ Partial Module Module1
                 ' still processed, and blockcount in the report is 1-based.
                 If System.Text.RegularExpressions.Regex.IsMatch(System.Text.RegularExpressions.Regex.Replace(block, blockpattern, BlockItemReplacement), BlockErrorPattern) Then
 
-                    bugreport(BlockErrorText + blockcount.ToString)
+                    LogError(BlockErrorText + blockcount.ToString)
 
                 End If
 
@@ -214,7 +214,7 @@ Partial Module Module1
         Catch ex As Exception
 
             ' Any exception drops the remaining blocks of this line.
-            bugreport(BlockExceptionText)
+            LogError(BlockExceptionText)
 
         End Try
 

@@ -3,7 +3,6 @@ Imports System.IO.Compression
 Imports Microsoft.Win32
 
 Partial Module Module1
-    Public Settings As SettingsData
     Public MsgSortSetting, MsgSortDone, MsgSortingKeys, SortFieldSecond, MsgProgress, MsgSortError, SortFieldFirst, MsgKeyNotFound, MsgUnknownFieldSecond, MsgReadingKeys, MsgReordering, MsgItemCount, MsgUnknownFieldFirst, EmptyKey, UsedKeyMarker As String
     Public ScratchInt01, ScratchInt02, ScratchInt03, SecondLoopEndOffset As Integer
     Public ScratchInt04, ScratchInt05 As Integer
@@ -51,7 +50,7 @@ Partial Module Module1
     ''' </summary>
     Private Sub SortEntries(ByVal sortField As String)
         Try
-            modIO.WriteLogValue(MsgSortSetting, Settings.SortMode)
+            modIO.WriteLog(MsgSortSetting & Options.SortMode)
             Dim ab As String = MsgItemCount
             Dim o, s As Integer
             Dim t As Integer = Entries.Count
@@ -61,7 +60,7 @@ Partial Module Module1
                 ' VB declares the upper bound here, so the array has Entries.Count -
                 ' KeyArrayOffset + 1 slots, indexed by the same o and s values the loops use.
                 Dim v(Entries.Count - KeyArrayOffset) As String
-                modIO.SetStatus(MsgReadingKeys)
+                modIO.WriteStatus(MsgReadingKeys)
                 ' u starts as the entries in their original order, giving it a slot for every
                 ' position for the second pass to overwrite by sorted index.
                 For o = FirstLoopStart To Entries.Count - FirstLoopEndOffset
@@ -76,17 +75,17 @@ Partial Module Module1
                         ScratchInt07 = ScratchInt05
                     Else
                         ScratchInt43 = ScratchInt20
-                        ShowWarning(MsgUnknownFieldFirst)
+                        AddWarning(MsgUnknownFieldFirst)
                         ScratchInt17 = ScratchInt17 + ScratchInt33
                     End If
                     u.Add(Entries(o))
                 Next
                 ScratchInt39 = ScratchInt39 + ScratchInt23
-                modIO.SetStatus(MsgSortingKeys)
+                modIO.WriteStatus(MsgSortingKeys)
                 ' The default comparer orders strings by the current culture, and Nothing sorts
                 ' before any string.
                 Array.Sort(v)
-                modIO.SetStatus(MsgReordering)
+                modIO.WriteStatus(MsgReordering)
                 ScratchInt10 = ScratchInt10 + ScratchInt13
                 For o = SecondLoopStart To Entries.Count - SecondLoopEndOffset
                     ' If the field name isn't recognised, this stays EmptyKey and the entry is
@@ -100,7 +99,7 @@ Partial Module Module1
                     If sortField.ToUpper() = SortFieldSecond.ToUpper() Then
                         x = CStr(Entries(o).IlIIlIlIIllIlIIIlIlIlIIl)
                     Else
-                        ShowWarning(MsgUnknownFieldSecond)
+                        AddWarning(MsgUnknownFieldSecond)
                         If ScratchFlag06 Then
                             ScratchInt41 = ScratchInt07
                         End If
@@ -140,7 +139,7 @@ Partial Module Module1
                     ScratchInt38 = ScratchInt08
                     If y = 0 - NotFoundOffset Then
                         ScratchInt40 = ScratchInt40 + ScratchInt22
-                        ShowWarning(MsgKeyNotFound)
+                        AddWarning(MsgKeyNotFound)
                         If ScratchFlag07 Then
                             ScratchInt27 = ScratchInt28
                         End If
@@ -155,7 +154,7 @@ Partial Module Module1
                     ' rounding, so 200 <> 250 and nothing is shown.
                     If Math.Round(Math.Round(o / ProgressInterval) * ProgressMultiplier) = o Then
                         ScratchInt29 = ScratchInt32
-                        modIO.SetStatus(MsgProgress)
+                        modIO.WriteStatus(MsgProgress)
                         If ScratchFlag16 Then
                             ScratchFlag02 = ScratchFlag16
                         End If
@@ -175,7 +174,7 @@ Partial Module Module1
                 ScratchFlag10 = True
             End If
         Catch ex As Exception
-            ShowWarning(MsgSortError)
+            AddWarning(MsgSortError)
         End Try
         If ScratchFlag05 Then
             ScratchInt34 = ScratchInt04

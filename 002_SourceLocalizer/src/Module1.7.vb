@@ -16,7 +16,7 @@ Partial Module Module1
         Dim rSource As String = InitialSource
         modIO.OpenFileWrite(LogFileStream)
         modIO.InitLogFile(SWLogFile, modmain.gApplicationStartupPath)
-        modIO.writeline(srcfile)
+        modIO.WriteStatus(srcfile)
             Try
                 Dim triggevent As eventstruct = EmptyEvent
                 modIO.OpenFileWrite(streamin1)
@@ -28,8 +28,8 @@ Partial Module Module1
                 sr1.Close()
                 ' Left caps the logged header at ByteLimitLogTaggerType characters, so a huge file
                 ' cannot flood the log.
-                dolog(PrefixLogTag & srcfile & TaggerCategory & Left(TaggerTypeHead(mFileContents), ByteLimitLogTaggerType) & MessageTooLong)
-                dolog(SubjectLogTag & srcfile & SubjectCategory & Left(srcfile2 & SubjectTaggerString, TaggerSubjectLimit) & SubjectMessageEnd)
+                WriteLog(PrefixLogTag & srcfile & TaggerCategory & Left(TaggerTypeHead(mFileContents), ByteLimitLogTaggerType) & MessageTooLong)
+                WriteLog(SubjectLogTag & srcfile & SubjectCategory & Left(srcfile2 & SubjectTaggerString, TaggerSubjectLimit) & SubjectMessageEnd)
                 ' These replacements run before Regex.Matches, so EvFunctionStart sees
                 ' single-character markers in place of the notated tags.
                 mFileContents = Regex.Replace(mFileContents, Notatedtagger, Chr(ProgOutputTagChar))
@@ -238,10 +238,10 @@ Partial Module Module1
                     If guardFlag11 Then guardFlag5 = guardFlag11
                 End If
                 counter43 = counter8
-                modIO.writeline(TagsFoundText)
+                modIO.WriteStatus(TagsFoundText)
                 ' index here is the position where scanning stopped, not the number of events
                 ' stored.
-                modIO.writeline(TagsFoundStr & index.ToString)
+                modIO.WriteStatus(TagsFoundStr & index.ToString)
             Catch ex As Exception
                 AddWarning(PrefixLogCall & srcfile)
             End Try

@@ -1,4 +1,6 @@
 Partial Module Module1
+    ' The line of the section list being read: not the line counters of modIO and modText.
+    Private CurrentLine As String
     ''' <summary>
     ''' Processes one section of the project. It finds the section in the project's section list,
     ''' pairs the section's keys with their values, and selects files by the include and exclude
@@ -9,7 +11,7 @@ Partial Module Module1
     Private Sub ProcessSection(ByVal projectName As String, ByVal sectionName As String, ByVal sectionTitle As String, ByVal settingsFile As String, ByVal keyList As String, ByVal valueList As String, ByVal fileNames() As String, ByVal secureMode As Boolean)
         Dim buffer As String = LitC6AE
         Try
-            ShowStatus(LitC6D9 & sectionName & LitC6DA & sectionTitle & LitCB66)
+            WriteStatus(LitC6D9 & sectionName & LitC6DA & sectionTitle & LitCB66)
             buffer = CurrentProject.SectionList
             Dim index, valueIndex, fileIndex As Integer
             Dim found As Boolean = False
@@ -75,9 +77,9 @@ Partial Module Module1
             Else
                 Junk9E6E = Junk9EDC
                 If JunkB76A = JunkBDB5 Then : JunkB76A = JunkBDB5 : End If
-                modIO.WriteOutput(LitCB77 & sectionName & LitCB7A & sectionTitle & LitCB7D)
+                modIO.WriteLog(LitCB77 & sectionName & LitCB7A & sectionTitle & LitCB7D)
                 modIO.WriteLog(LitCBAA)
-                modIO.WriteOutput(LitCBDB)
+                modIO.WriteLog(LitCBDB)
 
                 Dim fileCount As Integer = LitCBDA
                 Dim fileSize As Long = LitC96C
@@ -148,7 +150,7 @@ Partial Module Module1
                     If Junk9A55 Then : Junk97DE = Junk96AD : End If
                 End If
                 Junk97DD += Junk9C9D
-                modIO.WriteOutput(LitC9D7)
+                modIO.WriteLog(LitC9D7)
                 ' The count must be saved here because index is reused as the loop variable of
                 ' both key loops below, which overwrite it.
                 Dim keyCount As Integer = index
@@ -295,9 +297,9 @@ Partial Module Module1
                                     ' This tests the key's value, not the file path, against the
                                     ' allowed path pattern. A value outside it excludes the file
                                     ' even when an include pattern matched.
-                                    If Not System.Text.RegularExpressions.Regex.IsMatch(values(index), modSecurity.Policy.AllowedPathPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                                    If Not System.Text.RegularExpressions.Regex.IsMatch(values(index), modSecurity.LicenseDetails.AllowedPathPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                                         isExcluded = True
-                                        ShowStatus(LitCE9D & buffer)
+                                        WriteStatus(LitCE9D & buffer)
                                         If Junk95CA Then : Junk9CBC = Junk95CA : End If
                                         Junk9999 = Junk9C66
                                     End If
@@ -469,8 +471,8 @@ Partial Module Module1
                                 LogError(LitC5D5 & entry.Processor)
                                 If Junk97AA Then : Junk9D97 = Junk97AA : End If
                             End If
-                            modIO.WriteOutput(LitC5DD)
-                            modIO.WriteOutput(progress.FormatRow(LitC769, LitC76C, LitC767, LitC7B6))
+                            modIO.WriteLog(LitC5DD)
+                            modIO.WriteLog(progress.FormatRow(LitC769, LitC76C, LitC767, LitC7B6))
                             ' Current advances after the row is written, so each row is formatted
                             ' before its own file is counted.
                             progress.Current += LitC796

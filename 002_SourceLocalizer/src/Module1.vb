@@ -276,7 +276,7 @@ Partial Module Module1
                             IllIIIIlIllIlIIIIlIlIlII = IllIIIIlIllIlIIIlIIllIIl
                             IllIIIIlIllIIllIIIIlIlIl += IllIIIIlIllIIIllIlllIIlI
                             ' The report text puts the number between two fixed strings.
-                            IlIIlIlIIlIIIIllIlIIIlll(IllIlIIllIIlIlIlIllIIlll & number.ToString() & IllIlIIllIIlIlIlIllIlIII)
+                            LogError(IllIlIIllIIlIlIlIllIIlll & number.ToString() & IllIlIIllIIlIlIlIllIlIII)
                             hadError = True
                             IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIlIlIllIIIlI & number.ToString()
                         End If
@@ -294,7 +294,7 @@ Partial Module Module1
                             decoded &= ChrW(charCode)
                         End If
                     Catch ex As Exception
-                        IlIIlIlIIlIIIIllIlIIIlll(IllIlIIllIIlIlIlIIIlIIll & code & IllIlIIllIIlIlIlIIIlIlIl)
+                        LogError(IllIlIIllIIlIlIlIIIlIIll & code & IllIlIIllIIlIlIlIIIlIlIl)
                         hadError = True
                         IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIlIlIlllIlIl & code
                     End Try
@@ -345,7 +345,7 @@ Partial Module Module1
                             character = ChrW(value16)
                             decoded &= character
                         Catch ex As Exception
-                            IlIIlIlIIlIIIIllIlIIIlll(IllIlIIllIIlIlIlIlIlIlll & code & IllIlIIllIIlIlIlIIlIIlll)
+                            LogError(IllIlIIllIIlIlIlIlIlIlll & code & IllIlIIllIIlIlIlIIlIIlll)
                             hadError = True
                             IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIIlIlIIllIIl & code
                         End Try
@@ -440,7 +440,7 @@ Partial Module Module1
                 ' None of the three patterns matched. The whole remaining text is reported,
                 ' noted and replaced by a fixed value, and the call is marked as failed.
                 If (Not handled) Then
-                    IlIIlIlIIlIIIIllIlIIIlll(IllIlIIllIIlIIlIIllIlIIl & remaining & IllIlIIllIIlIIlIIllIlIlI)
+                    LogError(IllIlIIllIIlIIlIIllIlIIl & remaining & IllIlIIllIIlIIlIIllIlIlI)
                     rest = IllIlIIllIIlIIlIIIllIlII
                     hadError = True
                     ' The note is appended to rather than replaced, so several failures in one
@@ -473,7 +473,7 @@ Partial Module Module1
             End If
         Catch ex As Exception
             result = source
-            IlIIlIlIIlIIIIllIlIIIlll(IllIlIIllIIlIIlIIlllIlII & result & IllIlIIllIIlIIlIlIlIIlII)
+            LogError(IllIlIIllIIlIIlIIlllIlII & result & IllIlIIllIIlIIlIlIlIIlII)
             IlIIlIlIIlIIIlllIIIlIllI = IllIlIIllIIlIIlIlIIIIlII
         End Try
 

@@ -1,4 +1,16 @@
 Partial Friend Module Module1
+' GetProgressText's constants: percent of a full scale of 100, counted from the first step.
+Private Const PERCENT_FACTOR As Integer = 100
+Private Const ALERT_INTERVAL As Integer = 1
+Private Const ACTIVE_COUNT As Integer = 0
+Private Const ACCUMULATE_STEP As Integer = 1
+Private Const ROUND_TO_DIGITS As Integer = 2
+Private Const RETURN_VALUE_NOT_SET As String = ""
+Private LINE_COUNT, LINE_COUNT_STEP, COMPLETED_LINE_COUNT, RECORDS_PER_LINE, RECORDS_PER_ALERT, DEFAULT_RECORDS_PER_ALERT, TOTAL_RECORD_COUNT As Integer
+Private IS_COLOR_OVERIDE, IS_START_RESET_FORMAT, IS_RESET_FORMAT, IS_BACKGROUND_COLOR As Integer
+Private IT_FORMATED_TOTAL_RECORD_COUNT, FORMATTED_TOTAL_RECORD_COUNT, INCR_FORMATED_TOTAL_RECORD_COUNT, FORMATED_RECORD_STEP, INCR_TOTAL_RECORD_COUNT, INCR_STEP As Integer
+Private IT_CALLED_FROM_THE_PROCESS_EVENT, GENERATE_PERCENT_COMPLETE_MESSAGES, PERCENT_COMPLETE_MESSAGE, IT_IS_TIME_TO_DISPLAY_THE_PROGRESS, IT_IS_TIME_TO_LOG_THE_LINE As Boolean
+Private IS_CHANGE_BACKGROUND_COLOR, IS_CHANGE_FORGROUND_COLOR, IS_FORGROUND_COLOR, IS_CHANGE_FORMAT, IS_FORMAT, IS_INCR_FORMATED_TOTAL_RECORD_COUNT As Boolean
 Partial Public Class clProcess
     ''' <summary>
     ''' In the percentage formula, CurrentStep acts as the number of finished steps. So CurrentStep
@@ -266,6 +278,74 @@ Public Structure AppOptions
    Public Text67 As String
    Public VERSION As String
    Public REVISION As Integer
+   ' The run's parameters, as Sub Main reads them from the command line.
+   Public Interactive As Boolean
+   Public PauseOnError As Boolean
+   Public Verbose As Boolean
+   Public ExitCode As Integer
+   Public LogTailLength As Integer
+   Public Update As Boolean
+   Public WriteTimingLog As Boolean
+   Public WriteResourceFile As Boolean
+   Public WriteOutput As Boolean
+   Public OutputSuffix As String
+   Public OutputExtension As String
+   Public RemarkToTranslit As Boolean
+   Public LiteralMode As String
+   Public LiteralReplacement As String
+   Public JUnitFile As String
+   Public JUnitTranFile As String
+   Public LangMainRead As String
+   Public LangTranRead As String
+   Public LangMainWrite As String
+   Public LangTranWrite As String
+   Public LangCsvRead As String
+   Public LangCsvWrite As String
+   Public Author As String
+   Public Build As String
+   Public LangName As String
+   Public Language As String
+   Public OutputFolder As String
+   Public OpenReport As String
+   Public PathFind As String
+   Public PathReplace As String
+   Public SourceDir As String
+   Public FileIgnorePattern As String
+   Public Level As ProcessingLevel
+   Public SpellChecker As String
+   Public DefaultLanguage As String
+   Public SpellCheckLangEn As String
+   Public DisableSlowReports As Boolean
+   Public SearchPatternSet As Boolean
+   Public SearchPattern As String
+   Public ExcludePatternSet As Boolean
+   Public ExcludePattern As String
+   Public Context As String
+   Public FileTypes As String
+   ' Read by the steps; no parameter sets them.
+   Public SkipFirstRule As Boolean
+   Public SkipSecondRule As Boolean
+   Public UseKeyPrefix As Boolean
+   Public ReplaceMode As Integer
+   Public LogMemory As Boolean
+   Public LimitItems As Boolean
+   Public MaxItems As Integer
+   Public SortMode As String
+   Public KeyIncludesFile As Boolean
+   Public CountDuplicates As Boolean
+   Public LimitStrings As Boolean
+   Public MaxStrings As Integer
+   Public bGroupLists As Boolean
+   Public bPrefixKind As Boolean
+   Public Language1 As String
+   Public Language2 As String
+   Public Language3 As String
+   Public Language4 As String
+   Public MinTextLength As Integer
+   Public CheckMode As String
+   Public IgnoreListMode As String
+   Public DictionaryDisabled As Boolean
+   Public ReportAlternatesOnly As Boolean
    Public Flag23 As Boolean
    Public Text68 As String
    Public Text69 As String
@@ -424,6 +504,8 @@ Public Structure RunState
    Public Number32 As Integer
    Public Text38 As String
    Public FileEncoding As System.Text.Encoding
+   Public BuildInfo As String
+   Public UpdateMessage As String
    Public Text39 As String
    Public Text40 As String
    Public Text41 As String
@@ -473,4 +555,12 @@ Public Enum ProcessingLevel
    MAXIMUM = 4
    ALL = 9
 End Enum
+''' <summary>
+''' The program's one options object, filled by Sub Main from the command line.
+''' </summary>
+Public Options As AppOptions
+''' <summary>
+''' The program's own state: its version, build and the encoding it writes.
+''' </summary>
+Public AppInfo As RunState
 End Module

@@ -25,10 +25,10 @@ Partial Module modIO
 
         ' bQuiet silences only status and log output. Warnings are still added.
         If bQuiet = False Then
-            SetStatus(strPrefix & MSG_LOADING)
+            WriteStatus(strPrefix & MSG_LOADING)
             SetLoadMode(strFileType, Module1.Stats.Mode)
-            SetStatus(MSG_PLEASE_WAIT)
-            LogIt(strFilePath)
+            WriteStatus(MSG_PLEASE_WAIT)
+            WriteLog(strFilePath)
         End If
 
         Dim bMissingLines As Boolean = False
@@ -53,7 +53,7 @@ Partial Module modIO
                     ' through still drives the merge and the final count check with the lines read
                     ' so far.
                     bHasReference = True
-                    LogIt(strPrefix & MSG_LOADING_REFERENCE & strReferenceFile)
+                    WriteLog(strPrefix & MSG_LOADING_REFERENCE & strReferenceFile)
                     lngLine = REF_LINE_START
                     xRead = New IO.StreamReader(strReferenceFile, System.Text.Encoding.UTF8)
                     lngLine = REF_LINE_FIRST
@@ -94,7 +94,7 @@ Partial Module modIO
                                     End If
                                     ' Ignorable lines still count as missing but are not logged.
                                     If Not Regex.IsMatch(strRawLine, PAT_REF_IGNORABLE) Then
-                                        LogIt(MSG_REF_LINE_SKIPPED & strRawLine)
+                                        WriteLog(MSG_REF_LINE_SKIPPED & strRawLine)
                                     End If
                                 End If
                             End If
@@ -122,16 +122,16 @@ Partial Module modIO
                         bytHash = System.IO.File.ReadAllBytes(strFilePath)
                         strSize = bytHash.Length.ToString()
                         bytHash = sha.ComputeHash(bytHash)
-                        SetStatus(MSG_HASH_PREFIX & (bytHash.Length * HASH_BITS_PER_BYTE).ToString() & MSG_HASH_MIDDLE & Left(Module1.ToHexString(bytHash), HASH_PREVIEW_LENGTH) & MSG_HASH_SUFFIX)
+                        WriteStatus(MSG_HASH_PREFIX & (bytHash.Length * HASH_BITS_PER_BYTE).ToString() & MSG_HASH_MIDDLE & Left(Module1.ToHexString(bytHash), HASH_PREVIEW_LENGTH) & MSG_HASH_SUFFIX)
                         ' The comparison key is the decimal byte size followed by the hex digest.
                         ' For example, a 1234-byte file gives "1234" directly followed by
                         ' Module1.ToHexString of its 64-byte SHA-512 digest.
                         strLine = strSize.ToString() & Module1.ToHexString(bytHash)
-                        SetStatus(MSG_HASH_DONE)
+                        WriteStatus(MSG_HASH_DONE)
                         If strLine <> NO_HASH And Regex.Replace(CStr(colReferenceLines(REF_HASH_INDEX)), PAT_REF_HASH, REP_REF_HASH) = strLine Then
-                            LogIt(MSG_REF_MATCHES)
+                            WriteLog(MSG_REF_MATCHES)
                         Else
-                            LogIt(MSG_REF_OUTDATED)
+                            WriteLog(MSG_REF_OUTDATED)
                         End If
                     Else
                         Module1.AddWarning(MSG_REF_EMPTY)
@@ -139,7 +139,7 @@ Partial Module modIO
                 Catch ex As Exception
                 End Try
             Else
-                LogIt(MSG_REF_NOT_FOUND)
+                WriteLog(MSG_REF_NOT_FOUND)
             End If
         End If
 
@@ -158,10 +158,10 @@ Partial Module modIO
             Dim lngReferenceCount As Integer = INIT_REFERENCE_COUNT
             Dim strReferences As String = INIT_REFERENCES
             Dim strPrevious As String = INIT_PREVIOUS
-            Dim udtEntry As Module1.StringEntry
+            Dim udtEntry As Module1.LocalizationEntry
             Module1.ClearEntry(udtEntry)
             If bQuiet = False Then
-                SetStatus(strPrefix & MSG_READING)
+                WriteStatus(strPrefix & MSG_READING)
             End If
             Dim lngPluralLine As Integer = NO_PLURAL_LINE
             Dim lngPluralIdLine As Integer = NO_PLURAL_ID_LINE
@@ -173,7 +173,7 @@ Partial Module modIO
             lngLine = READ_LINE_START
             Do While Not xReadSource.EndOfStream
                 If Math.Round(Math.Round(lngLine / PROGRESS_INTERVAL) * PROGRESS_FACTOR) = lngLine Then
-                    SetStatus(MSG_PROGRESS)
+                    WriteStatus(MSG_PROGRESS)
                 End If
                 ' The counter moves before the read, so lngLine is the number of the line now held
                 ' in strLine. The continuation tests depend on that.
@@ -354,7 +354,7 @@ Partial Module modIO
                         udtEntry.Comment = strComment
                         ' With the file path in the key, identical text and context from two
                         ' different files are neither duplicates nor merge matches.
-                        If Module1.Settings.KeyIncludesFile Then
+                        If Module1.Options.KeyIncludesFile Then
                             udtEntry.IlIIlIlIIllIlIIIlIlIlIIl = MakeKey(udtEntry.value, udtEntry.Context, strFilePath)
                         Else
                             udtEntry.IlIIlIlIIllIlIIIlIlIlIIl = MakeKey(udtEntry.value, udtEntry.Context, DEFAULT_KEY_FILE)
@@ -420,7 +420,7 @@ Partial Module modIO
                                 If bDuplicate Then
                                     ' A duplicate is never added. The setting only chooses between
                                     ' counting it and warning about it.
-                                    If Module1.Settings.CountDuplicates Then
+                                    If Module1.Options.CountDuplicates Then
                                         Module1.Stats.Duplicates += DUPLICATE_STEP
                                     Else
                                         Module1.AddWarning(MSG_DUPLICATE & MSG_DUPLICATE_OPEN & udtEntry.value & MSG_DUPLICATE_CLOSE)
@@ -434,7 +434,7 @@ Partial Module modIO
                                     ' Both the user limit and the permission limit must allow the
                                     ' add (And binds tighter than Or). An entry past either limit
                                     ' is dropped without a warning.
-                                    If (Not Module1.Settings.LimitStrings Or Module1.Settings.LimitStrings And Module1.colStrings.Count + LIMIT_STEP <= Module1.Settings.MaxStrings) And (Not modSecurity.PERMISSIONS.LimitStrings Or modSecurity.PERMISSIONS.LimitStrings And Module1.colStrings.Count + PERMISSION_LIMIT_STEP <= modSecurity.PERMISSIONS.MaxStrings) Then
+                                    If (Not Module1.Options.LimitStrings Or Module1.Options.LimitStrings And Module1.colStrings.Count + LIMIT_STEP <= Module1.Options.MaxStrings) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And Module1.colStrings.Count + PERMISSION_LIMIT_STEP <= modSecurity.LicenseDetails.ItemLimit) Then
                                         Module1.colStrings.Add(udtEntry)
                                         ' ReDim without Preserve discards every stored key, so the
                                         ' loop below rebuilds them all from colStrings before the
@@ -472,7 +472,7 @@ Partial Module modIO
                                             lngRefIndex = lngRefIndex + REF_INDEX_STEP
                                         End If
                                         bMatchedOnce = True
-                                        Dim udtExisting As Module1.StringEntry = CType(Module1.colStrings(lngIndex), Module1.StringEntry)
+                                        Dim udtExisting As Module1.LocalizationEntry = CType(Module1.colStrings(lngIndex), Module1.LocalizationEntry)
                                         udtExisting.NewTranslation = strTranslation
                                         udtExisting.NewMarked = bMarked
                                         udtExisting.NewFlags = strFlags
@@ -498,7 +498,7 @@ Partial Module modIO
                                     udtEntry.NewTranslation = strTranslation
                                     udtEntry.NewFlags = strFlags
                                     strPrevious = RESET_PREVIOUS_MERGE
-                                    If (Not Module1.Settings.LimitStrings Or Module1.Settings.LimitStrings And Module1.colStrings.Count + MERGE_LIMIT_STEP <= Module1.Settings.MaxStrings) And (Not modSecurity.PERMISSIONS.LimitStrings Or modSecurity.PERMISSIONS.LimitStrings And Module1.colStrings.Count + MERGE_PERMISSION_LIMIT_STEP <= modSecurity.PERMISSIONS.MaxStrings) Then
+                                    If (Not Module1.Options.LimitStrings Or Module1.Options.LimitStrings And Module1.colStrings.Count + MERGE_LIMIT_STEP <= Module1.Options.MaxStrings) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And Module1.colStrings.Count + MERGE_PERMISSION_LIMIT_STEP <= modSecurity.LicenseDetails.ItemLimit) Then
                                         Module1.colStrings.Add(udtEntry)
                                         If Module1.strKeys.Length <= Module1.colStrings.Count Then
                                             ReDim Module1.strKeys(Module1.colStrings.Count + MERGE_KEYS_GROWTH)
@@ -557,8 +557,8 @@ Partial Module modIO
             End If
 
             If bQuiet = False Then
-                LogIt(MSG_LOAD_COMPLETE)
-                LogIt(strPrefix & MSG_STRINGS_LOADED & lngStringCount.ToString())
+                WriteLog(MSG_LOAD_COMPLETE)
+                WriteLog(strPrefix & MSG_STRINGS_LOADED & lngStringCount.ToString())
             End If
             ' This is reached only when the load succeeds. After an exception the value stays at
             ' INIT_LOADED_COUNT.

@@ -12,7 +12,7 @@ Partial Module modIO
         Dim IsCommentBeforeFunctionDef As Boolean
         Dim FunctionNameMatch As System.Text.RegularExpressions.Match
 
-        Call Module1.WriteToLog(sListFileText & CommentString & sListFileEnd)
+        Call WriteLog(sListFileText & CommentString & sListFileEnd)
         mystr = New System.Text.StringBuilder
         ' Setting Length on an empty StringBuilder pads it with null characters, so the text block
         ' starts with giStringBuilderableSize of them. A negative size throws here, outside the
@@ -308,7 +308,7 @@ Partial Module modIO
         End Try
         ' This runs whether or not the read failed.
         giHeaderTotal += giHeaderModeCount
-        Call Module1.WriteToLog(sListDoneText)
+        Call WriteLog(sListDoneText)
         If gbHeaderFlagReset Then
             gbHeaderFlag = gbHeaderFlagReset
         End If

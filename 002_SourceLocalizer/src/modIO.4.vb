@@ -100,7 +100,7 @@ Partial Module modIO
         Dim srReader As StreamReader
         Dim intLineCount As Integer
 
-        Call Module1.WriteTrace(gstrTraceText)
+        Call WriteDebug(gstrTraceText)
 
         sbBuffer.Length = gintBufferLength
 
@@ -261,7 +261,7 @@ Partial Module modIO
         Catch ex As Exception
             ' Only the file name is logged. The exception and its message are discarded, and the
             ' load stops at the failing line.
-            Call Module1.WriteError(gstrReadErrorText & strFileName)
+            Call LogError(gstrReadErrorText & strFileName)
         End Try
 
         ' This runs after both a successful and a failed load.

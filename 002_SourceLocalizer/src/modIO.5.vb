@@ -112,7 +112,7 @@ Partial Module modIO
         Catch ex As Exception
             ' Any failure is reported only with the file name. The exception details are
             ' discarded.
-            ReportError(CANT_GENERATE_FILE + fn)
+            LogError(CANT_GENERATE_FILE + fn)
         End Try
 
     End Sub
@@ -173,7 +173,7 @@ Partial Module modIO
             SetCurrentFile(FMT_STRING_PATH_CHANGE_CLOSE + _BGameLanguageDataFile.Count.ToString())
 
         Catch ex As Exception
-            ReportError(CANT_GENERATE_FILE + fn)
+            LogError(CANT_GENERATE_FILE + fn)
         End Try
 
     End Sub

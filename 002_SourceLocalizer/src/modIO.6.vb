@@ -34,15 +34,15 @@ Partial Module modIO
 
         If path <> NO_FILE Then
             If bLoad Then
-                ShowStatus(MSG_OPEN_VISIBLE)
+                WriteStatus(MSG_OPEN_VISIBLE)
             Else
-                ShowStatus(MSG_OPEN_HIDDEN)
+                WriteStatus(MSG_OPEN_HIDDEN)
             End If
-            ShowStatus(MSG_CHECK_FOLDER)
+            WriteStatus(MSG_CHECK_FOLDER)
             CheckFolder(WORK_FOLDER, Module1.CheckMode.Folder)
-            ShowStatus(MSG_CHECK_FILE)
+            WriteStatus(MSG_CHECK_FILE)
             CheckFile(path, Module1.CheckMode.File)
-            ShowStatus(MSG_READ_CONFIG)
+            WriteStatus(MSG_READ_CONFIG)
             Module1.WriteLog(LOG_READ_CONFIG)
             sSource = Module1.GetConfig(KEY_SOURCE & path, DEF_SOURCE)
             sTarget = Module1.GetConfig(KEY_TARGET & path, DEF_TARGET)
@@ -75,17 +75,17 @@ Partial Module modIO
                 oArgs(IDX_SECOND) = oServiceManager.BRIDGE_GETSTRUCT(PROPERTY_VALUE_TYPE2)
                 oArgs(IDX_SECOND_NAME).name = PROP_SECOND
                 oArgs(IDX_SECOND_VALUE).value = PROP_SECOND_VALUE
-                WriteTrace(TRACE_CONNECTED)
+                WriteDebug(TRACE_CONNECTED)
             Catch exConnect As Exception
                 ' A connection failure is only traced. Nothing else runs, and the user sees no
                 ' error dialog.
                 bFailed = True
             End Try
             If bFailed Then
-                WriteTrace(TRACE_NO_OFFICE)
+                WriteDebug(TRACE_NO_OFFICE)
             Else
                 Try
-                    ShowStatus(MSG_LOADING)
+                    WriteStatus(MSG_LOADING)
                     Module1.WriteLog(LOG_LOADING)
                     Dim oDoc As Object = New Object
                     oDoc = oDesktop.LOADCOMPONENTFROMURL(sSource, TARGET_FRAME, SEARCH_FLAGS, oArgs)
@@ -95,7 +95,7 @@ Partial Module modIO
                     oSaveArgs(IDX_OVERWRITE_VALUE).value = True
                     If sTarget <> NO_TARGET Then
                         Module1.WriteLog(LOG_SAVE_AS)
-                        ShowStatus(MSG_SAVE_AS)
+                        WriteStatus(MSG_SAVE_AS)
                         ' storeAsURL moves the document's location to the target, so the later
                         ' STORE writes to the target and the source file stays unchanged.
                         oDoc.STOREASURL(sTarget, oSaveArgs)
@@ -111,7 +111,7 @@ Partial Module modIO
                     ' The current contents of the range are read first. Cells the data file
                     ' does not cover keep their values when the whole array is written back.
                     oData = oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).GETDATAARRAY
-                    ShowStatus(MSG_TRANSLATING)
+                    WriteStatus(MSG_TRANSLATING)
                     Module1.WriteLog(LOG_TRANSLATING)
                     bTranslateError = False
                     nCells = COUNT_START_CELLS
@@ -145,7 +145,7 @@ Partial Module modIO
                                         ' PROGRESS_INTERVAL cells, to keep UI updates cheap on
                                         ' large ranges.
                                         If nCells Mod PROGRESS_INTERVAL = PROGRESS_REMAINDER Then
-                                            ShowStatus(MSG_PROGRESS)
+                                            WriteStatus(MSG_PROGRESS)
                                         End If
                                     Next
                                 End If
@@ -165,7 +165,7 @@ Partial Module modIO
                         Module1.WriteLog(LOG_RANGE_WRITTEN)
                     Catch exTranslate As Exception
                         bTranslateError = True
-                        ShowStatus(MSG_TRANSLATE_ERROR)
+                        WriteStatus(MSG_TRANSLATE_ERROR)
                         Module1.WriteLog(LOG_TRANSLATE_ERROR)
                     End Try
                     If bTranslateError Then
@@ -200,10 +200,10 @@ Partial Module modIO
                     ' Recalculating before STORE makes the saved formula results reflect the
                     ' values just written.
                     oDoc.CALCULATEALL()
-                    WriteTrace(TRACE_CALCULATED)
+                    WriteDebug(TRACE_CALCULATED)
                     Module1.WriteLog(LOG_SAVING)
                     If sTarget <> NO_TARGET2 Then
-                        WriteTrace(TRACE_SAVING & sTarget)
+                        WriteDebug(TRACE_SAVING & sTarget)
                         oDoc.STORE()
                     End If
                     Module1.WriteLog(LOG_SAVED)
@@ -214,8 +214,8 @@ Partial Module modIO
                         oDoc = Nothing
                     End If
                 Catch ex As Exception
-                    WriteTrace(TRACE_ERROR & ex.Message)
-                    Module1.ShowError(MSG_ERROR)
+                    WriteDebug(TRACE_ERROR & ex.Message)
+                    LogError(MSG_ERROR)
                 End Try
             End If
             Module1.WriteLog(LOG_DONE)

@@ -5,7 +5,6 @@ Imports System.Security.Cryptography
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Microsoft.Win32
-Imports SourceLocalizer.modCrowdin
 
 Partial Module modIO
 

@@ -89,7 +89,7 @@ Partial Module modSecurity
             If Not lengthMatch.Success Then
                 StateCounter01 += StateStep01
                 If StateText01 = StateText02 Then StateText01 = StateText02
-                WriteError(MissingLengthHeaderError)
+                LogError(MissingLengthHeaderError)
                 If StateFlag03 Then StateFlag04 = StateFlag03
             End If
             stringData = Regex.Replace(stringData, WhitespacePattern, WhitespaceReplacement)
@@ -184,7 +184,7 @@ Partial Module modSecurity
         Else
             StateCounter06 += StateStep06
             If StateText05 = StateText06 Then StateText05 = StateText06
-            WriteError(HashTooShortError)
+            LogError(HashTooShortError)
             If StateFlag08 Then StateValue09 = StateValue04
             If StateFlag09 Then StateFlag10 = StateFlag09
         End If
@@ -229,12 +229,12 @@ Partial Module modSecurity
             Else
                 StateValue07 = StateValue16
                 StateCounter07 += StateValue14
-                WriteError(MatchCountError)
+                LogError(MatchCountError)
                 StateCounter08 += StateStep07
             End If
             StateValue06 = StateValue17
         Catch ex As Exception
-            WriteError(PatternError)
+            LogError(PatternError)
         End Try
         If StateText09 = StateText10 Then StateText09 = StateText10
         If StateFlag16 Then StateFlag17 = StateFlag16

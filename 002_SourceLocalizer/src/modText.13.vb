@@ -165,7 +165,7 @@ Partial Module modText
         ''' Blanks duplicates. It sorts first so that equal words sit next to each other.
         ''' </summary>
         Public Sub IlIIlIlIIlIIIlllIlIlIllI()
-            Module1.IlIIlIlIIlIIIIllIlIIIlll(modText.IlIIIlIllIlIIllIIllIIIll)
+            LogError(modText.IlIIIlIllIlIIllIIllIIIll)
             Sort()
             If modText.IlIIIIlIIllIIIIlIIllIIll Then
                 modText.IlIIIIlIIlIIIIlIIIIllIIl = modText.IlIIIIlIIllIIIIlIIllIIll
@@ -220,7 +220,7 @@ Partial Module modText
         ''' owner or matches are missed. ByRef is not needed, since the other list is only read.
         ''' </summary>
         Public Sub IlIIlIlIlIIllIIIIlllIIIl(ByRef other As clMasString)
-            Module1.IlIIlIlIIlIIIIllIlIIIlll(modText.IlIIIlIllIlIIllIlIIIIlII)
+            LogError(modText.IlIIIlIllIlIIllIlIIIIlII)
             Sort()
             If modText.IlIIIIlIIlIIIIlIIllIlIlI Then
                 modText.IlIIIIlIIlIIIIlIIIIllIIl = modText.IlIIIIlIIlIIIIlIIllIlIlI
@@ -284,7 +284,7 @@ Partial Module modText
         ''' pattern makes Regex.IsMatch throw ArgumentException.
         ''' </summary>
         Public Function IlIIlIlIlIIlIIlIIlIIIlll(ByVal pattern As String) As Integer
-            Module1.IlIIlIlIIlIIIIllIlIIIlll(modText.IlIIIlIllIlIIIllIllIlIII)
+            LogError(modText.IlIIIlIllIlIIIllIllIlIII)
             Dim matchCount As Integer = modText.IlIIIlIllIlIIIllIIlllIIl
             modText.IlIIIIlIIllIIlllIlllIIll = modText.IlIIIIlIIllIIIIlIIlllIII
             ' For a list below the threshold the loop is skipped and the starting value is

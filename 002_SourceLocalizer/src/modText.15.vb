@@ -8,7 +8,7 @@ Partial Module modText
         Public Function SurroundAndSplit(lineText As String) As Object
             ' The enter trace is written before the Try, but the leave trace is written only
             ' on success. A failed call leaves an enter trace with no matching leave trace.
-            Module1.WriteTrace(TraceEnterText & lineText)
+            WriteDebug(TraceEnterText & lineText)
             Dim result As New StringBuilder
             ' Setting Length on an empty builder pads it with null characters, so the returned
             ' text starts with InitialLength of them. This runs before the Try, so a negative
@@ -423,14 +423,14 @@ Partial Module modText
                 End If
 
                 State68 = State169
-                Module1.WriteTrace(TraceLeaveText)
+                WriteDebug(TraceLeaveText)
                 ' The original input line is wrapped and appended last, after the leave trace.
                 ' It is skipped if any earlier step threw.
                 Buffer.Append(Chr(SourceOpenCode) & SourceHead & lineText & SourceTail & Chr(SourceCloseCode))
             Catch ex As Exception
                 ' Only the fixed ErrorText is logged, not the exception. Anything already
                 ' appended to result or Buffer stays there.
-                Module1.WriteError(ErrorText)
+                LogError(ErrorText)
             End Try
 
             ' The return type is Object, but the value is always a String. After an error it

@@ -68,7 +68,7 @@ Partial Public Class clMasFormObjects
 
             ' This compares the kind as passed, before it is lowercased further down, so it is
             ' case-sensitive.
-            If Module1.gConfig.bGroupLists And sKind <> TXT_KIND_SKIP Then
+            If Module1.Options.bGroupLists And sKind <> TXT_KIND_SKIP Then
 
                 If (gsMark05 = gsMark06) Then
                     gsMark05 = gsMark06
@@ -203,7 +203,7 @@ Partial Public Class clMasFormObjects
 
         gbFlag27 = True
 
-        If Module1.gConfig.bPrefixKind Then
+        If Module1.Options.bPrefixKind Then
 
             gnCount38 = gnCount38 + gnCount39
 
@@ -386,7 +386,7 @@ Partial Public Class clMasFormObjects
 
         ' A missing key is recorded only when list grouping is off, or when the lowercased kind is
         ' TXT_KIND_ADD.
-        If Not bFound And (Not Module1.gConfig.bGroupLists Or (Module1.gConfig.bGroupLists And sKind = TXT_KIND_ADD)) Then
+        If Not bFound And (Not Module1.Options.bGroupLists Or (Module1.Options.bGroupLists And sKind = TXT_KIND_ADD)) Then
 
             gnCount57 = gnCount55
 

@@ -35,10 +35,10 @@ Partial Module modText
         Regex.Replace(strFileName, REGEX_FILE_NAME, REPLACE_FILE_NAME)
 
         ' shorten the file path as set in the options
-        If Module1.gOptions.PathFind <> STR_NO_PATH_FIND Then
+        If Module1.Options.PathFind <> STR_NO_PATH_FIND Then
             ' PathFind is a regular expression matched without regard to case, so a backslash
             ' or dot in a path must be escaped in the options.
-            strFileName = Regex.Replace(strFileName, Module1.gOptions.PathFind, Module1.gOptions.PathReplace, RegexOptions.IgnoreCase)
+            strFileName = Regex.Replace(strFileName, Module1.Options.PathFind, Module1.Options.PathReplace, RegexOptions.IgnoreCase)
         End If
 
         If blnCheckTextBefore Then
@@ -68,13 +68,13 @@ Partial Module modText
         blnWasStringFound = False
         blnWasTranslationFound = False
 
-        Dim udtEntry, udtPrevious As Module1.StringEntry
+        Dim udtEntry, udtPrevious As Module1.LocalizationEntry
 
         ' VB And and Or do not short-circuit, so IsLocalizable always runs, even when the
         ' found-string limit is reached. And binds tighter than Or, so this reads as not
         ' limited, or limited with the count still below the maximum. A literal over the limit
         ' falls to the skipped branch at the end.
-        If Module1.IsLocalizable(strLiteral, strLanguage) And (Not modSecurity.gLicense.LimitFoundStrings Or modSecurity.gLicense.LimitFoundStrings And gintStringsFound < modSecurity.gLicense.MaxFoundStrings) Then
+        If Module1.IsLocalizable(strLiteral, strLanguage) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And gintStringsFound < modSecurity.LicenseDetails.ItemLimit) Then
             gintStringsFound += INT_STRINGS_FOUND_STEP
             blnWasStringFound = True
             Module1.gsbFoundList.Append(STR_FOUND_PREFIX & strListLine & Chr(CHR_FOUND_SUFFIX))
@@ -181,19 +181,19 @@ Partial Module modText
 
             ' only MODE_6 merges repeats and picks up replacement text; the other modes only
             ' restyle strLiteral.
-            If Module1.gOptions.LiteralMode = MODE_1 Then
+            If Module1.Options.LiteralMode = MODE_1 Then
                 ApplyLiteralStyle(strLiteral, MODE_1_STYLE)
-            ElseIf Module1.gOptions.LiteralMode = MODE_2 Then
+            ElseIf Module1.Options.LiteralMode = MODE_2 Then
                 ApplyLiteralStyle(strLiteral, MODE_2_STYLE)
-            ElseIf Module1.gOptions.LiteralMode = MODE_3 Then
+            ElseIf Module1.Options.LiteralMode = MODE_3 Then
                 ApplyLiteralStyleDefault(strLiteral)
-            ElseIf Module1.gOptions.LiteralMode = MODE_4 Then
+            ElseIf Module1.Options.LiteralMode = MODE_4 Then
                 ' LiteralReplacement is a regex replacement pattern, so $ sequences in it
                 ' refer to groups of the match.
-                strLiteral = Regex.Replace(strLiteral, MODE_4_REGEX, Module1.gOptions.LiteralReplacement)
-            ElseIf Module1.gOptions.LiteralMode = MODE_5 Then
-                strLiteral = Regex.Replace(strLiteral, MODE_5_REGEX, Module1.gOptions.LiteralReplacement)
-            ElseIf Module1.gOptions.LiteralMode = MODE_6 Then
+                strLiteral = Regex.Replace(strLiteral, MODE_4_REGEX, Module1.Options.LiteralReplacement)
+            ElseIf Module1.Options.LiteralMode = MODE_5 Then
+                strLiteral = Regex.Replace(strLiteral, MODE_5_REGEX, Module1.Options.LiteralReplacement)
+            ElseIf Module1.Options.LiteralMode = MODE_6 Then
                 Try
                     Dim intFoundIndex As Integer = -INT_NOT_FOUND
                     Dim intIndex As Integer
@@ -211,7 +211,7 @@ Partial Module modText
                                 intFoundIndex = intIndex
                                 ' the stored entry replaces the one built above, so the fields
                                 ' filled in there only survive for a new string.
-                                udtEntry = CType(Module1.gStringEntries(intIndex), Module1.StringEntry)
+                                udtEntry = CType(Module1.gStringEntries(intIndex), Module1.LocalizationEntry)
                                 udtEntry.count += INT_COUNT_STEP
 
                                 If udtEntry.Locations <> STR_NO_LOCATIONS Then
@@ -243,7 +243,7 @@ Partial Module modText
                                 If gintLastEntryIndex <> -INT_NO_LAST_ENTRY Then
                                     If gstrLastEntryFileName = strOriginalFileName Then
                                         udtEntry.Neighbors = udtEntry.Neighbors & Module1.gStringEntries(gintLastEntryIndex).value
-                                        udtPrevious = CType(Module1.gStringEntries(gintLastEntryIndex), Module1.StringEntry)
+                                        udtPrevious = CType(Module1.gStringEntries(gintLastEntryIndex), Module1.LocalizationEntry)
                                         udtPrevious.Neighbors &= udtEntry.value
                                         Module1.gStringEntries(gintLastEntryIndex) = udtPrevious
                                     End If
@@ -287,7 +287,7 @@ Partial Module modText
                     If intFoundIndex = -INT_NOT_FOUND_CHECK Then
                         ' a new entry needs room under both the options limit and the license
                         ' limit. Each limit is only checked when it is turned on.
-                        If (Not Module1.gOptions.LimitStrings Or Module1.gOptions.LimitStrings And Module1.gStringEntries.Count + INT_NEW_ENTRY_OFFSET <= Module1.gOptions.MaxStrings) And (Not modSecurity.gLicense.LimitUniqueStrings Or modSecurity.gLicense.LimitUniqueStrings And Module1.gStringEntries.Count + INT_NEW_ENTRY_OFFSET_LICENSE <= modSecurity.gLicense.MaxUniqueStrings) Then
+                        If (Not Module1.Options.LimitStrings Or Module1.Options.LimitStrings And Module1.gStringEntries.Count + INT_NEW_ENTRY_OFFSET <= Module1.Options.MaxStrings) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And Module1.gStringEntries.Count + INT_NEW_ENTRY_OFFSET_LICENSE <= modSecurity.LicenseDetails.ItemLimit) Then
                             udtEntry.IsNew = True
                             udtEntry.Ignore = False
                             udtEntry.Locations = strFileName & STR_NEW_LOCATION_LINE & intLineNumber.ToString()
@@ -298,7 +298,7 @@ Partial Module modText
                             If gintLastEntryIndex <> -INT_NO_LAST_ENTRY_2 Then
                                 If gstrLastEntryFileName = strOriginalFileName Then
                                     udtEntry.Neighbors = udtEntry.Neighbors & Module1.gStringEntries(gintLastEntryIndex).value
-                                    udtPrevious = CType(Module1.gStringEntries(gintLastEntryIndex), Module1.StringEntry)
+                                    udtPrevious = CType(Module1.gStringEntries(gintLastEntryIndex), Module1.LocalizationEntry)
                                     udtPrevious.Neighbors &= udtEntry.value
                                     Module1.gStringEntries(gintLastEntryIndex) = udtPrevious
                                 End If

@@ -2,7 +2,7 @@ Partial Module modText
 
 
     ''' <summary>
-    ''' Picks the spell engine named by Config.SpellChecker, writes its status file, loads up to
+    ''' Picks the spell engine named by Options.SpellChecker, writes its status file, loads up to
     ''' four language slots and logs a sample check. The blnSpeller flags are only ever set True
     ''' here, so a slot that is skipped keeps the value it had before the call.
     ''' </summary>
@@ -13,7 +13,7 @@ Partial Module modText
         blnSuccess2 = False
 
         WriteLogHeader(strSpellHeader)
-        LogIt(strSpellLogStart)
+        WriteLog(strSpellLogStart)
         blnSpellTested = False
 
         If flag01 Then value01 = value02
@@ -30,20 +30,20 @@ Partial Module modText
 
         ' The setting is upper-cased before comparing, so a constant holding lower-case letters
         ' could never match.
-        If Config.SpellChecker.ToUpper() = strEngineHunspell Then
+        If Options.SpellChecker.ToUpper() = strEngineHunspell Then
             WriteTextFile(strHunspellStatus, AppPaths.StatusFile)
             ' This is set before any loading, so it stays True even if the Catch below runs.
             blnSuccess = True
             Try
-                LogIt(strHunspellLog1)
-                LogIt(strHunspellLog2)
+                WriteLog(strHunspellLog1)
+                WriteLog(strHunspellLog2)
                 ' The DLL path is AppFolder joined directly to the file name, so AppFolder must
                 ' end with a separator. If a later GetType name is not found, the result is
                 ' Nothing and CreateInstance throws. That sends control to the outer Catch, and no
                 ' language slot is loaded.
                 asmHunspell = Reflection.Assembly.LoadFile(AppPaths.AppFolder & strHunspellDll)
 
-                LogIt(strHunspellLog3)
+                WriteLog(strHunspellLog3)
                 objHunspellType = New Object
                 objHunspellType = asmHunspell.GetType(strTypeHunspell)
                 objHunspell1 = New Object
@@ -55,7 +55,7 @@ Partial Module modText
                 objHunspell4 = New Object
                 objHunspell4 = Activator.CreateInstance(objHunspellType)
 
-                LogIt(strHunspellLog4)
+                WriteLog(strHunspellLog4)
                 objEngineType = New Object
                 objEngineType = asmHunspell.GetType(strTypeEngine)
                 objEngine1 = New Object
@@ -73,7 +73,7 @@ Partial Module modText
                 objEngine4 = New Object
                 objEngine4 = Activator.CreateInstance(objEngineType)
 
-                LogIt(strHunspellLog5)
+                WriteLog(strHunspellLog5)
                 typeConfig1 = asmHunspell.GetType(strTypeConfig1)
                 typeConfig2 = asmHunspell.GetType(strTypeConfig2)
                 typeConfig3 = asmHunspell.GetType(strTypeConfig3)
@@ -93,7 +93,7 @@ Partial Module modText
                 objConfig3b = Activator.CreateInstance(typeConfig3)
                 objConfig4 = Activator.CreateInstance(typeConfig4)
 
-                LogIt(strHunspellLog6)
+                WriteLog(strHunspellLog6)
                 objFactoryType1 = New Object
                 ' Each factory type must have a constructor that takes its config object. The
                 ' spellers below are built as Activator.CreateInstance(type, config).
@@ -109,57 +109,57 @@ Partial Module modText
                 objFactoryType4 = New Object
                 objFactoryType4 = asmHunspell.GetType(strTypeFactory4)
 
-                LogIt(strHunspellLog7)
-                LogIt(strHunspellLog8)
+                WriteLog(strHunspellLog7)
+                WriteLog(strHunspellLog8)
                 If flag05 Then value05 = flag05
                 count01 = count01 + count02
                 flag06 = True
 
-                ' This writes the default language into Config.Language1 itself, so anything
+                ' This writes the default language into Options.Language1 itself, so anything
                 ' reading Config after this call sees the override.
-                If Config.DefaultLanguage <> strNoDefaultLanguage Then
+                If Options.DefaultLanguage <> strNoDefaultLanguage Then
                     value06 = value07
-                    LogIt(strLogDefaultLanguage & Config.DefaultLanguage)
-                    Config.Language1 = Config.DefaultLanguage
+                    WriteLog(strLogDefaultLanguage & Options.DefaultLanguage)
+                    Options.Language1 = Options.DefaultLanguage
                     value08 = value09
                     flag07 = True
                 End If
 
-                LogIt(strLogLanguage1 & Config.Language1)
+                WriteLog(strLogLanguage1 & Options.Language1)
                 ' The slot is skipped when the language equals its "no language" constant.
-                If Config.Language1 <> strNoLanguage1 Then
+                If Options.Language1 <> strNoLanguage1 Then
                     value10 = value11
                     count03 = count03 + value10
                     If text01 = text02 Then text01 = text02
                     ' Each setting key is prefix & language & suffix. For Language1 = "de", the
                     ' key is strHun1CodeKey1 & "de" & strHun1CodeKey2. ReadSetting falls back to
                     ' the given default.
-                    objConfig1.LanguageCode = ReadSetting(strHun1CodeKey1 & Config.Language1 & strHun1CodeKey2, strHun1CodeDefault)
+                    objConfig1.LanguageCode = ReadSetting(strHun1CodeKey1 & Options.Language1 & strHun1CodeKey2, strHun1CodeDefault)
                     ' Path = AppFolder & folder & setting value & extension. The folder constant
                     ' must carry its own separators.
-                    objConfig1.HunspellDictFile = AppPaths.AppFolder & strHun1DicFolder & ReadSetting(strHun1DicKey1 & Config.Language1 & strHun1DicKey2, strHun1DicDefault) & strHun1DicExtension
-                    objConfig1.HunspellAffFile = AppPaths.AppFolder & strHun1AffFolder & ReadSetting(strHun1AffKey1 & Config.Language1 & strHun1AffKey2, strHun1AffDefault) & strHun1AffExtension
-                    strDictName1 = ReadSetting(strHun1NameKey1 & Config.Language1 & strHun1NameKey2, strHun1NameDefault)
+                    objConfig1.HunspellDictFile = AppPaths.AppFolder & strHun1DicFolder & ReadSetting(strHun1DicKey1 & Options.Language1 & strHun1DicKey2, strHun1DicDefault) & strHun1DicExtension
+                    objConfig1.HunspellAffFile = AppPaths.AppFolder & strHun1AffFolder & ReadSetting(strHun1AffKey1 & Options.Language1 & strHun1AffKey2, strHun1AffDefault) & strHun1AffExtension
+                    strDictName1 = ReadSetting(strHun1NameKey1 & Options.Language1 & strHun1NameKey2, strHun1NameDefault)
                     ' Left cuts to intHun1ShortLength characters and keeps shorter text whole.
                     ' With a length of 2, "EN-us" gives "en".
-                    strDictCode1 = Left(ReadSetting(strHun1ShortKey1 & Config.Language1 & strHun1ShortKey2, strHun1ShortDefault), intHun1ShortLength).ToLower()
+                    strDictCode1 = Left(ReadSetting(strHun1ShortKey1 & Options.Language1 & strHun1ShortKey2, strHun1ShortDefault), intHun1ShortLength).ToLower()
                     ' The config must be complete before this point, because both the engine and
                     ' the speller take the same object.
                     objEngine1.AddLanguage(objConfig1)
                     objSpeller1 = Activator.CreateInstance(objFactoryType1, objConfig1)
                     blnSpeller1 = True
-                    strDictChars1 = ReadSetting(strHun1CharsKey1 & Config.Language1 & strHun1CharsKey2, strHun1CharsDefault)
+                    strDictChars1 = ReadSetting(strHun1CharsKey1 & Options.Language1 & strHun1CharsKey2, strHun1CharsDefault)
                     ' True only when the setting equals strHun1OptionOn. Any other text, including
                     ' a missing key that returns a different default, gives False.
-                    blnDictOption1 = ReadSetting(strHun1OptionKey1 & Config.Language1 & strHun1OptionKey2, strHun1OptionDefault) = strHun1OptionOn
+                    blnDictOption1 = ReadSetting(strHun1OptionKey1 & Options.Language1 & strHun1OptionKey2, strHun1OptionDefault) = strHun1OptionOn
                     If flag08 Then value12 = flag08
 
                     ' Only slots 1 and 3 support a second dictionary. Slots 2 and 4 also set no
                     ' short code and no option flag.
-                    If ReadSetting(strHun1ExtraKey1 & Config.Language1 & strHun1ExtraKey2, strHun1ExtraDefault) <> strHun1ExtraNone Then
-                        objConfig1b.LanguageCode = ReadSetting(strHun1bCodeKey1 & Config.Language1 & strHun1bCodeKey2, strHun1bCodeDefault)
-                        objConfig1b.HunspellDictFile = AppPaths.AppFolder & strHun1bDicFolder & ReadSetting(strHun1bDicKey1 & Config.Language1 & strHun1bDicKey2, strHun1bDicDefault) & strHun1bDicExtension
-                        objConfig1b.HunspellAffFile = AppPaths.AppFolder & strHun1bAffFolder & ReadSetting(strHun1bAffKey1 & Config.Language1 & strHun1bAffKey2, strHun1bAffDefault) & strHun1bAffExtension
+                    If ReadSetting(strHun1ExtraKey1 & Options.Language1 & strHun1ExtraKey2, strHun1ExtraDefault) <> strHun1ExtraNone Then
+                        objConfig1b.LanguageCode = ReadSetting(strHun1bCodeKey1 & Options.Language1 & strHun1bCodeKey2, strHun1bCodeDefault)
+                        objConfig1b.HunspellDictFile = AppPaths.AppFolder & strHun1bDicFolder & ReadSetting(strHun1bDicKey1 & Options.Language1 & strHun1bDicKey2, strHun1bDicDefault) & strHun1bDicExtension
+                        objConfig1b.HunspellAffFile = AppPaths.AppFolder & strHun1bAffFolder & ReadSetting(strHun1bAffKey1 & Options.Language1 & strHun1bAffKey2, strHun1bAffDefault) & strHun1bAffExtension
                         objEngine1b.AddLanguage(objConfig1b)
                         objSpeller1b = Activator.CreateInstance(objFactoryType1b, objConfig1b)
                         blnSpeller1b = True
@@ -169,45 +169,45 @@ Partial Module modText
                     value14 = value15
                 End If
 
-                LogIt(strLogLanguage2 & Config.Language2)
+                WriteLog(strLogLanguage2 & Options.Language2)
                 If flag09 Then value16 = value06
-                If Config.Language2 <> strNoLanguage2 Then
+                If Options.Language2 <> strNoLanguage2 Then
                     count04 = count04 + count05
-                    objConfig2.LanguageCode = ReadSetting(strHun2CodeKey1 & Config.Language2 & strHun2CodeKey2, strHun2CodeDefault)
-                    objConfig2.HunspellDictFile = AppPaths.AppFolder & strHun2DicFolder & ReadSetting(strHun2DicKey1 & Config.Language2 & strHun2DicKey2, strHun2DicDefault) & strHun2DicExtension
-                    objConfig2.HunspellAffFile = AppPaths.AppFolder & strHun2AffFolder & ReadSetting(strHun2AffKey1 & Config.Language2 & strHun2AffKey2, strHun2AffDefault) & strHun2AffExtension
+                    objConfig2.LanguageCode = ReadSetting(strHun2CodeKey1 & Options.Language2 & strHun2CodeKey2, strHun2CodeDefault)
+                    objConfig2.HunspellDictFile = AppPaths.AppFolder & strHun2DicFolder & ReadSetting(strHun2DicKey1 & Options.Language2 & strHun2DicKey2, strHun2DicDefault) & strHun2DicExtension
+                    objConfig2.HunspellAffFile = AppPaths.AppFolder & strHun2AffFolder & ReadSetting(strHun2AffKey1 & Options.Language2 & strHun2AffKey2, strHun2AffDefault) & strHun2AffExtension
                     ' The dictionary name is read only for slots 1 and 2.
-                    strDictName2 = ReadSetting(strHun2NameKey1 & Config.Language2 & strHun2NameKey2, strHun2NameDefault)
+                    strDictName2 = ReadSetting(strHun2NameKey1 & Options.Language2 & strHun2NameKey2, strHun2NameDefault)
                     objEngine2.AddLanguage(objConfig2)
                     objSpeller2 = Activator.CreateInstance(objFactoryType2, objConfig2)
                     blnSpeller2 = True
-                    strDictChars2 = ReadSetting(strHun2CharsKey1 & Config.Language2 & strHun2CharsKey2, strHun2CharsDefault)
+                    strDictChars2 = ReadSetting(strHun2CharsKey1 & Options.Language2 & strHun2CharsKey2, strHun2CharsDefault)
                     If flag10 Then value17 = value18
                 End If
 
-                LogIt(strLogLanguage3 & Config.Language3)
+                WriteLog(strLogLanguage3 & Options.Language3)
                 If flag11 Then value19 = flag11
-                If Config.Language3 <> strNoLanguage3 Then
+                If Options.Language3 <> strNoLanguage3 Then
                     value20 = value11
                     If text05 = text06 Then text05 = text06
-                    objConfig3.LanguageCode = ReadSetting(strHun3CodeKey1 & Config.Language3 & strHun3CodeKey2, strHun3CodeDefault)
-                    objConfig3.HunspellDictFile = AppPaths.AppFolder & strHun3DicFolder & ReadSetting(strHun3DicKey1 & Config.Language3 & strHun3DicKey2, strHun3DicDefault) & strHun3DicExtension
-                    objConfig3.HunspellAffFile = AppPaths.AppFolder & strHun3AffFolder & ReadSetting(strHun3AffKey1 & Config.Language3 & strHun3AffKey2, strHun3AffDefault) & strHun3AffExtension
-                    strDictCode3 = Left(ReadSetting(strHun3ShortKey1 & Config.Language3 & strHun3ShortKey2, strHun3ShortDefault), intHun3ShortLength).ToLower()
+                    objConfig3.LanguageCode = ReadSetting(strHun3CodeKey1 & Options.Language3 & strHun3CodeKey2, strHun3CodeDefault)
+                    objConfig3.HunspellDictFile = AppPaths.AppFolder & strHun3DicFolder & ReadSetting(strHun3DicKey1 & Options.Language3 & strHun3DicKey2, strHun3DicDefault) & strHun3DicExtension
+                    objConfig3.HunspellAffFile = AppPaths.AppFolder & strHun3AffFolder & ReadSetting(strHun3AffKey1 & Options.Language3 & strHun3AffKey2, strHun3AffDefault) & strHun3AffExtension
+                    strDictCode3 = Left(ReadSetting(strHun3ShortKey1 & Options.Language3 & strHun3ShortKey2, strHun3ShortDefault), intHun3ShortLength).ToLower()
                     objEngine3.AddLanguage(objConfig3)
                     objSpeller3 = Activator.CreateInstance(objFactoryType3, objConfig3)
                     blnSpeller3 = True
-                    strDictChars3 = ReadSetting(strHun3CharsKey1 & Config.Language3 & strHun3CharsKey2, strHun3CharsDefault)
-                    blnDictOption3 = ReadSetting(strHun3OptionKey1 & Config.Language3 & strHun3OptionKey2, strHun3OptionDefault) = strHun3OptionOn
+                    strDictChars3 = ReadSetting(strHun3CharsKey1 & Options.Language3 & strHun3CharsKey2, strHun3CharsDefault)
+                    blnDictOption3 = ReadSetting(strHun3OptionKey1 & Options.Language3 & strHun3OptionKey2, strHun3OptionDefault) = strHun3OptionOn
                     If text07 = text01 Then text07 = text01
                     If flag12 Then value21 = flag12
                     value22 = value23
 
-                    If ReadSetting(strHun3ExtraKey1 & Config.Language3 & strHun3ExtraKey2, strHun3ExtraDefault) <> strHun3ExtraNone Then
+                    If ReadSetting(strHun3ExtraKey1 & Options.Language3 & strHun3ExtraKey2, strHun3ExtraDefault) <> strHun3ExtraNone Then
                         value24 = value25
-                        objConfig3b.LanguageCode = ReadSetting(strHun3bCodeKey1 & Config.Language3 & strHun3bCodeKey2, strHun3bCodeDefault)
-                        objConfig3b.HunspellDictFile = AppPaths.AppFolder & strHun3bDicFolder & ReadSetting(strHun3bDicKey1 & Config.Language3 & strHun3bDicKey2, strHun3bDicDefault) & strHun3bDicExtension
-                        objConfig3b.HunspellAffFile = AppPaths.AppFolder & strHun3bAffFolder & ReadSetting(strHun3bAffKey1 & Config.Language3 & strHun3bAffKey2, strHun3bAffDefault) & strHun3bAffExtension
+                        objConfig3b.LanguageCode = ReadSetting(strHun3bCodeKey1 & Options.Language3 & strHun3bCodeKey2, strHun3bCodeDefault)
+                        objConfig3b.HunspellDictFile = AppPaths.AppFolder & strHun3bDicFolder & ReadSetting(strHun3bDicKey1 & Options.Language3 & strHun3bDicKey2, strHun3bDicDefault) & strHun3bDicExtension
+                        objConfig3b.HunspellAffFile = AppPaths.AppFolder & strHun3bAffFolder & ReadSetting(strHun3bAffKey1 & Options.Language3 & strHun3bAffKey2, strHun3bAffDefault) & strHun3bAffExtension
                         objEngine3b.AddLanguage(objConfig3b)
                         objSpeller3b = Activator.CreateInstance(objFactoryType3b, objConfig3b)
                         blnSpeller3b = True
@@ -218,39 +218,39 @@ Partial Module modText
                 End If
                 value07 = value07 + value09
 
-                LogIt(strLogLanguage4 & Config.Language4)
+                WriteLog(strLogLanguage4 & Options.Language4)
                 If flag14 Then value27 = value28
-                If Config.Language4 <> strNoLanguage4 Then
+                If Options.Language4 <> strNoLanguage4 Then
                     value29 = value30
-                    objConfig4.LanguageCode = ReadSetting(strHun4CodeKey1 & Config.Language4 & strHun4CodeKey2, strHun4CodeDefault)
-                    objConfig4.HunspellDictFile = AppPaths.AppFolder & strHun4DicFolder & ReadSetting(strHun4DicKey1 & Config.Language4 & strHun4DicKey2, strHun4DicDefault) & strHun4DicExtension
-                    objConfig4.HunspellAffFile = AppPaths.AppFolder & strHun4AffFolder & ReadSetting(strHun4AffKey1 & Config.Language4 & strHun4AffKey2, strHun4AffDefault) & strHun4AffExtension
+                    objConfig4.LanguageCode = ReadSetting(strHun4CodeKey1 & Options.Language4 & strHun4CodeKey2, strHun4CodeDefault)
+                    objConfig4.HunspellDictFile = AppPaths.AppFolder & strHun4DicFolder & ReadSetting(strHun4DicKey1 & Options.Language4 & strHun4DicKey2, strHun4DicDefault) & strHun4DicExtension
+                    objConfig4.HunspellAffFile = AppPaths.AppFolder & strHun4AffFolder & ReadSetting(strHun4AffKey1 & Options.Language4 & strHun4AffKey2, strHun4AffDefault) & strHun4AffExtension
                     objEngine4.AddLanguage(objConfig4)
                     objSpeller4 = Activator.CreateInstance(objFactoryType4, objConfig4)
                     blnSpeller4 = True
-                    strDictChars4 = ReadSetting(strHun4CharsKey1 & Config.Language4 & strHun4CharsKey2, strHun4CharsDefault)
+                    strDictChars4 = ReadSetting(strHun4CharsKey1 & Options.Language4 & strHun4CharsKey2, strHun4CharsDefault)
                     If text10 = text11 Then text10 = text11
                     If flag15 Then count05 = value31
                     If flag10 Then flag16 = flag10
                 End If
                 count06 = count06 + count07
 
-                LogIt(strHunspellLog9)
-                LogIt(strHunspellLog10)
+                WriteLog(strHunspellLog9)
+                WriteLog(strHunspellLog10)
                 If flag17 Then value32 = value33
                 flag18 = True
                 ' Only slot 1 is sample-checked. An exception from Spell lands in the outer Catch,
                 ' and then blnSuccess2 stays False even though the spellers exist.
                 If blnSpeller1 Then
                     If text12 = text13 Then text12 = text13
-                    LogIt(strTestLog1 & objSpeller1.Spell(strTestWord1))
-                    LogIt(strTestLog2 & objSpeller1.Spell(strTestWord2))
+                    WriteLog(strTestLog1 & objSpeller1.Spell(strTestWord1))
+                    WriteLog(strTestLog2 & objSpeller1.Spell(strTestWord2))
                     If flag19 Then value34 = flag19
                     count08 = count08 + count09
                 End If
                 value35 = count02
 
-                LogIt(strHunspellLog11)
+                WriteLog(strHunspellLog11)
                 ' This is reached only when every step above succeeded.
                 blnSuccess2 = True
                 Try
@@ -261,12 +261,12 @@ Partial Module modText
             Catch ex As Exception
                 ' Slots loaded before the failure keep blnSpeller True and their speller object.
                 WriteLog(strHunspellError & ex.Message)
-                ShowError(strHunspellErrorMsg)
+                LogError(strHunspellErrorMsg)
             End Try
             count10 = count10 + count11
             value37 = value38
 
-        ElseIf Config.SpellChecker.ToUpper() = strEngineOffice Then
+        ElseIf Options.SpellChecker.ToUpper() = strEngineOffice Then
             WriteTextFile(strOfficeStatus, AppPaths.StatusFile)
             blnSuccess = True
             Try
@@ -274,7 +274,7 @@ Partial Module modText
                 ' not caught here, so it ends the whole Office setup in the outer Catch.
                 Dim blnRetry As Boolean = False
                 Try
-                    LogIt(strOfficeLog1)
+                    WriteLog(strOfficeLog1)
                     objServiceManager = CreateObject(strOfficeProgId1)
                 Catch ex As Exception
                     blnRetry = True
@@ -284,28 +284,28 @@ Partial Module modText
                 flag21 = True
                 If blnRetry Then
                     If text14 = text15 Then text14 = text15
-                    LogIt(strOfficeLog2)
+                    WriteLog(strOfficeLog2)
                     objServiceManager = CreateObject(strOfficeProgId2)
                 End If
 
                 ' The desktop object is used only to log the install directory, so its failure is
                 ' ignored.
                 Try
-                    LogIt(strOfficeLog3)
+                    WriteLog(strOfficeLog3)
                     Dim objDesktop As Object = New Object
                     objDesktop = objServiceManager.CreateInstance(strOfficeService0)
-                    LogIt(strOfficeLog4 & objDesktop.getOfficeInstallationDirectoryURL().ToString())
+                    WriteLog(strOfficeLog4 & objDesktop.getOfficeInstallationDirectoryURL().ToString())
                 Catch ex As Exception
                 End Try
                 value39 = value40
                 value23 = value23 + count13
 
-                LogIt(strOfficeLog5)
+                WriteLog(strOfficeLog5)
                 ' Without this service there is nothing to check with. A failure skips all
                 ' language slots.
                 objOfficeSpeller = objServiceManager.CreateInstance(strServiceSpellChecker)
 
-                LogIt(strOfficeLog6)
+                WriteLog(strOfficeLog6)
                 ' There is one locale struct per slot, and the slots below fill them. A slot left
                 ' unconfigured keeps its struct unfilled.
                 objLocale1 = objServiceManager.Bridge_GetStruct(strStructLocale1)
@@ -313,74 +313,74 @@ Partial Module modText
                 objLocale3 = objServiceManager.Bridge_GetStruct(strStructLocale3)
                 objLocale4 = objServiceManager.Bridge_GetStruct(strStructLocale4)
 
-                LogIt(strOfficeLog7)
+                WriteLog(strOfficeLog7)
                 objOfficeService1 = objServiceManager.CreateInstance(strOfficeService1)
 
-                LogIt(strOfficeLog8)
+                WriteLog(strOfficeLog8)
                 objOfficeService2 = objServiceManager.CreateInstance(strOfficeService2)
                 value41 = value33
 
-                LogIt(strOfficeLog9)
-                LogIt(strOfficeLog10)
-                LogIt(strOfficeLog11)
+                WriteLog(strOfficeLog9)
+                WriteLog(strOfficeLog10)
+                WriteLog(strOfficeLog11)
 
-                LogIt(strOfficeLogLanguage1 & Config.Language1)
+                WriteLog(strOfficeLogLanguage1 & Options.Language1)
                 If text16 = text17 Then text16 = text17
                 If flag22 Then value42 = value43
-                If Config.Language1 <> strOfficeNoLanguage1 Then
+                If Options.Language1 <> strOfficeNoLanguage1 Then
                     value31 = count13
                     ' Language takes the first intOff1LangLength characters and Country the last
                     ' intOff1CountryLength. With lengths of 2 and a setting of "en-US", this gives
                     ' "en" and "US".
-                    objLocale1.Language = Left(ReadSetting(strOff1LangKey1 & Config.Language1 & strOff1LangKey2, strOff1LangDefault), intOff1LangLength)
-                    objLocale1.Country = Right(ReadSetting(strOff1CountryKey1 & Config.Language1 & strOff1CountryKey2, strOff1CountryDefault), intOff1CountryLength)
-                    strDictCode1 = Left(ReadSetting(strOff1ShortKey1 & Config.Language1 & strOff1ShortKey2, strOff1ShortDefault), intOff1ShortLength).ToLower()
+                    objLocale1.Language = Left(ReadSetting(strOff1LangKey1 & Options.Language1 & strOff1LangKey2, strOff1LangDefault), intOff1LangLength)
+                    objLocale1.Country = Right(ReadSetting(strOff1CountryKey1 & Options.Language1 & strOff1CountryKey2, strOff1CountryDefault), intOff1CountryLength)
+                    strDictCode1 = Left(ReadSetting(strOff1ShortKey1 & Options.Language1 & strOff1ShortKey2, strOff1ShortDefault), intOff1ShortLength).ToLower()
                     ' The Office path sets no strDictName, and no speller object is made per slot.
                     ' Every check goes through objOfficeSpeller with the slot's locale.
                     blnSpeller1 = True
-                    strDictChars1 = ReadSetting(strOff1CharsKey1 & Config.Language1 & strOff1CharsKey2, strOff1CharsDefault)
-                    blnDictOption1 = ReadSetting(strOff1OptionKey1 & Config.Language1 & strOff1OptionKey2, strOff1OptionDefault) = strOff1OptionOn
+                    strDictChars1 = ReadSetting(strOff1CharsKey1 & Options.Language1 & strOff1CharsKey2, strOff1CharsDefault)
+                    blnDictOption1 = ReadSetting(strOff1OptionKey1 & Options.Language1 & strOff1OptionKey2, strOff1OptionDefault) = strOff1OptionOn
                 End If
                 count14 = count14 + value10
 
-                LogIt(strOfficeLogLanguage2 & Config.Language2)
+                WriteLog(strOfficeLogLanguage2 & Options.Language2)
                 value44 = count02
-                If Config.Language2 <> strOfficeNoLanguage2 Then
+                If Options.Language2 <> strOfficeNoLanguage2 Then
                     count14 = value26
-                    objLocale2.Language = Left(ReadSetting(strOff2LangKey1 & Config.Language2 & strOff2LangKey2, strOff2LangDefault), intOff2LangLength)
-                    objLocale2.Country = Right(ReadSetting(strOff2CountryKey1 & Config.Language2 & strOff2CountryKey2, strOff2CountryDefault), intOff2CountryLength)
+                    objLocale2.Language = Left(ReadSetting(strOff2LangKey1 & Options.Language2 & strOff2LangKey2, strOff2LangDefault), intOff2LangLength)
+                    objLocale2.Country = Right(ReadSetting(strOff2CountryKey1 & Options.Language2 & strOff2CountryKey2, strOff2CountryDefault), intOff2CountryLength)
                     blnSpeller2 = True
-                    strDictChars2 = ReadSetting(strOff2CharsKey1 & Config.Language2 & strOff2CharsKey2, strOff2CharsDefault)
+                    strDictChars2 = ReadSetting(strOff2CharsKey1 & Options.Language2 & strOff2CharsKey2, strOff2CharsDefault)
                     If flag23 Then flag09 = flag23
                     count04 = count02
                 End If
                 value23 = value35
 
-                LogIt(strOfficeLogLanguage3 & Config.Language3)
+                WriteLog(strOfficeLogLanguage3 & Options.Language3)
                 If flag16 Then value45 = count02
                 If flag24 Then value46 = flag24
                 value32 = value32 + count06
-                If Config.Language3 <> strOfficeNoLanguage3 Then
-                    objLocale3.Language = Left(ReadSetting(strOff3LangKey1 & Config.Language3 & strOff3LangKey2, strOff3LangDefault), intOff3LangLength)
-                    objLocale3.Country = Right(ReadSetting(strOff3CountryKey1 & Config.Language3 & strOff3CountryKey2, strOff3CountryDefault), intOff3CountryLength)
-                    strDictCode3 = Left(ReadSetting(strOff3ShortKey1 & Config.Language3 & strOff3ShortKey2, strOff3ShortDefault), intOff3ShortLength).ToLower()
+                If Options.Language3 <> strOfficeNoLanguage3 Then
+                    objLocale3.Language = Left(ReadSetting(strOff3LangKey1 & Options.Language3 & strOff3LangKey2, strOff3LangDefault), intOff3LangLength)
+                    objLocale3.Country = Right(ReadSetting(strOff3CountryKey1 & Options.Language3 & strOff3CountryKey2, strOff3CountryDefault), intOff3CountryLength)
+                    strDictCode3 = Left(ReadSetting(strOff3ShortKey1 & Options.Language3 & strOff3ShortKey2, strOff3ShortDefault), intOff3ShortLength).ToLower()
                     blnSpeller3 = True
-                    strDictChars3 = ReadSetting(strOff3CharsKey1 & Config.Language3 & strOff3CharsKey2, strOff3CharsDefault)
-                    blnDictOption3 = ReadSetting(strOff3OptionKey1 & Config.Language3 & strOff3OptionKey2, strOff3OptionDefault) = strOff3OptionOn
+                    strDictChars3 = ReadSetting(strOff3CharsKey1 & Options.Language3 & strOff3CharsKey2, strOff3CharsDefault)
+                    blnDictOption3 = ReadSetting(strOff3OptionKey1 & Options.Language3 & strOff3OptionKey2, strOff3OptionDefault) = strOff3OptionOn
                     value47 = value48
                 End If
                 value47 = value49
                 count15 = count15 + count16
 
-                LogIt(strOfficeLogLanguage4 & Config.Language4)
+                WriteLog(strOfficeLogLanguage4 & Options.Language4)
                 If flag25 Then value50 = value51
                 If flag26 Then value52 = flag26
-                If Config.Language4 <> strOfficeNoLanguage4 Then
+                If Options.Language4 <> strOfficeNoLanguage4 Then
                     count05 = count05 + count17
-                    objLocale4.Language = Left(ReadSetting(strOff4LangKey1 & Config.Language4 & strOff4LangKey2, strOff4LangDefault), intOff4LangLength)
-                    objLocale4.Country = Right(ReadSetting(strOff4CountryKey1 & Config.Language4 & strOff4CountryKey2, strOff4CountryDefault), intOff4CountryLength)
+                    objLocale4.Language = Left(ReadSetting(strOff4LangKey1 & Options.Language4 & strOff4LangKey2, strOff4LangDefault), intOff4LangLength)
+                    objLocale4.Country = Right(ReadSetting(strOff4CountryKey1 & Options.Language4 & strOff4CountryKey2, strOff4CountryDefault), intOff4CountryLength)
                     blnSpeller4 = True
-                    strDictChars4 = ReadSetting(strOff4CharsKey1 & Config.Language4 & strOff4CharsKey2, strOff4CharsDefault)
+                    strDictChars4 = ReadSetting(strOff4CharsKey1 & Options.Language4 & strOff4CharsKey2, strOff4CharsDefault)
                     If flag27 Then value53 = value54
                     If flag25 Then value55 = flag25
                     flag28 = True
@@ -391,8 +391,8 @@ Partial Module modText
                     count18 = count18 + value17
                     ' isValid takes the word, the locale of slot 1 and arrSpellProperties. The
                     ' locale must be filled in before this call.
-                    LogIt(strOfficeTestLog1 & objOfficeSpeller.isValid(strOfficeTestWord1, objLocale1, arrSpellProperties))
-                    LogIt(strOfficeTestLog2 & objOfficeSpeller.isValid(strOfficeTestWord2, objLocale1, arrSpellProperties))
+                    WriteLog(strOfficeTestLog1 & objOfficeSpeller.isValid(strOfficeTestWord1, objLocale1, arrSpellProperties))
+                    WriteLog(strOfficeTestLog2 & objOfficeSpeller.isValid(strOfficeTestWord2, objLocale1, arrSpellProperties))
                     If flag30 Then value56 = value57
                     If flag31 Then value58 = flag31
                     If flag32 Then flag19 = flag32
@@ -401,11 +401,11 @@ Partial Module modText
                 ' A failure anywhere after engine selection ends up here, and any slots already
                 ' configured keep blnSpeller True.
                 WriteLog(strOfficeError & ex.Message)
-                ShowError(strOfficeErrorMsg)
+                LogError(strOfficeErrorMsg)
             End Try
             count10 = value10
             count19 = count19 + value16
-            LogIt(strOfficeLogDone)
+            WriteLog(strOfficeLogDone)
             ' Unlike the Hunspell branch, this sets blnSuccess2 even after the Catch has run.
             blnSuccess2 = True
 
@@ -414,7 +414,7 @@ Partial Module modText
             ' one.
             blnSuccess = False
             WriteTextFile(strNoSpellStatus, AppPaths.StatusFile)
-            LogIt(strNoSpellLog)
+            WriteLog(strNoSpellLog)
         End If
 
         ' The footer is written on every branch, including failures, so each header has a matching

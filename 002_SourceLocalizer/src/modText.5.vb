@@ -365,7 +365,7 @@ Partial Module modText
                         End If
 
                     Catch ex As Exception
-                        Module1.ShowError(CheckTextErrorMessage)
+                        LogError(CheckTextErrorMessage)
                     End Try
                 End If
             End If

@@ -10,7 +10,7 @@ Module modText
     Public SourceFolder As String
     Public TotalFiles As Integer
     Public ProcessedFiles As Integer
-    Public FoundStrings As Integer
+    Public FoundStrings As New List(Of Module1.LocalizationEntry)
     Public IsCancelled As Boolean
     Public ProjectName As String
     Public ProjectPath As String

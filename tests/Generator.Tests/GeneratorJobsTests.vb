@@ -136,31 +136,19 @@ Public Class GeneratorJobsTests
     End Sub
 
     <Fact>
-    Public Sub Run_StartsSourceLocalizerFromTheProgramFolder()
+    Public Sub Run_StartsSourceLocalizerWithTheGeneratedCommandLine()
         Dim f = Shown()
-        f.ParamcbDEBUGTIME.Checked = True
-        f.btnGenerate.PerformClick()
+        f.TranslateVBmathconsoleToolStripMenuItem.PerformClick()
+        Dim log = Path.Combine(f.ParamstbRESULTHTMLDIR.Text.Replace("\", "/"), "sourcelocalizer.log")
         For Each run In {New Action(Sub() f.btnRun.PerformClick()), New Action(Sub() f.RunToolStripMenuItem.PerformClick())}
-            Dim found As String = Nothing
+            If File.Exists(log) Then File.Delete(log)
             run()
-            Assert.True(WaitFor(Function()
-                                    found = Directory.GetDirectories("/proc").Select(Function(d) Path.Combine(d, "cmdline")).
-                                        Select(Function(c) If(File.Exists(c), Try_(Function() File.ReadAllText(c)), "")).
-                                        FirstOrDefault(Function(c) c.Contains("sourcelocalizer.exe") And c.Contains("-DEBUG:TIME"))
-                                    Return found IsNot Nothing
-                                End Function, 10))
-            Assert.Contains(myApp.AppDir & "/sourcelocalizer.exe", found.Replace(ChrW(0), " ").Replace("\", "/"))
-            WaitFor(Function() Not Directory.GetDirectories("/proc").Any(Function(d) Try_(Function() File.ReadAllText(Path.Combine(d, "cmdline"))).Contains("-DEBUG:TIME")), 10)
+            Assert.True(WaitFor(Function() File.Exists(log) AndAlso File.ReadAllText(log).Contains("Done."), 30))
+            Dim text = File.ReadAllText(log)
+            Assert.Contains("Parameter SOURCETYPETRANSLATE=VisualBasicNET.Code.All", text)
+            Assert.Contains("Parameter FILELANGTRANREAD=" & myApp.AppDir & "\examples\Languages\VisualBasicNETMathConsole\english.example.po", text)
         Next
     End Sub
-
-    Private Shared Function Try_(ByVal read As Func(Of String)) As String
-        Try
-            Return read()
-        Catch
-            Return ""
-        End Try
-    End Function
 
     <Fact>
     Public Sub Help_MenuAndEachLinkShowTheirTopic()
