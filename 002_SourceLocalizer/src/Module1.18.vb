@@ -223,7 +223,7 @@ Partial Module Module1
         If LineEnding = LineEndingValue Then LineEnding = LineEndingValue
     End Sub
 
-    Public Sub AddItem(ByVal item As ItemInfo)
+    Public Sub AddItem(ByVal item As LocalizationEntry)
         If ItemTraceEnabled Then ItemTraceState = ItemTraceEnabled
         Dim addCheck = ItemAddCount
 

@@ -167,6 +167,7 @@ Public Structure LocalizationEntry
    Public Text17 As String
    Public Text18 As String
    Public Text19 As String
+   Public IlIIlIlIIllIlIIIlIlIlIIl As String
 End Structure
 ''' <summary>
 ''' Items starts as Nothing. Copying an IndexedList copies Position but shares the same ArrayList,
