@@ -3,6 +3,117 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
 
+    ' Noise state: flags and counters that only take part in filler statements.
+    Public TraceEnabled, CleanupTracked, TestStarted, AttributesChecked, AttributesChanged, DictionaryTraceEnabled, DictionaryTraceState As Boolean
+    Public LoopTraceEnabled, LoopTraceState, SecondaryTraceEnabled, SecondaryWordsAdded, KeepLoopMark, WordAdded, WordAddedValue As Boolean
+    Public ItemTraceEnabled, ItemTraceState, ItemTraceSwitch, MatchTraceEnabled, SearchTraceEnabled, SearchItemTrace As Boolean
+    Public MemoryState, MemoryStateStart, MemoryStateEnd, MemoryLogCount, MemoryLogStep, CleanupMark, CleanupMarkStart, CleanupStep, StepSize As Integer
+    Public TestRunStep, TestRunCount, DefaultValue, LastValue, PassCount, SecondPassCount, SecondPassStep, TestResult, TestResultValue, AttributeCheckValue As Integer
+    Public MergeCount, MergeStep, LoopMark, LoopMarkValue, LoopEnd, LoopEndValue, SecondaryMergeCount, SecondaryMergeStep, TraceValue, SearchCount, MemoryStep As Integer
+    Public SecondaryLoopCount, DictionaryLoadCount, DictionaryLoadStep, ItemAddCount, ItemAddStep, ItemMemoryTotal, ResizeCount, ResizeStep, ResizeTraceState, CallCount, CallStep As Integer
+    Public SearchStep, MatchCallStep, MatchMark, MatchCheckValue, LinesChecked, LineStep, SearchTraceState, SearchTotal, SearchResult, SearchResultValue, SearchCallCount, SearchCallStep As Integer
+    Public EndOfLineText, EndOfLineValue, LineEnding, LineEndingValue, PatternText, PatternTextValue As String
+
+    ' LogMemoryUsage: collection counts of generations 0, 1 and 2, before and after.
+    Private Const MemoryLogPrefix As String = "Memory"
+    Private Const MemoryLogBeforeText As String = " before: working set "
+    Private Const MemoryLogCountsText As String = ", collections "
+    Private Const MemoryLogAfterText As String = "; after: working set "
+    Private Const MemoryLogCountsAfterText As String = ", collections "
+    Private Const MemoryLogTimeText As String = "; ms: "
+    Private Const MemoryLogEndText As String = ""
+    Private Const MemoryLogErrorText As String = "The memory log failed."
+    Private Const CountSeparatorA As String = "/"
+    Private Const CountSeparatorB As String = "/"
+    Private Const CountSeparatorC As String = "/"
+    Private Const CountSeparatorD As String = "/"
+    Private Const GenerationA As Integer = 0
+    Private Const GenerationB As Integer = 1
+    Private Const GenerationC As Integer = 2
+    Private Const GenerationD As Integer = 0
+    Private Const GenerationE As Integer = 1
+    Private Const GenerationF As Integer = 2
+
+    ' TestMemoryUsage: a 10 character seed doubled 20 times, then one pass each.
+    Private Const TimerName As String = "memory test"
+    Private Const TestStringSeed As String = "0123456789"
+    Private Const DoubleLoopFirst As Integer = 1
+    Private Const DoubleLoopLast As Integer = 20
+    Private Const FirstPassStart As Integer = 1
+    Private Const FirstPassEnd As Integer = 1
+    Private Const SecondPassStart As Integer = 1
+    Private Const SecondPassEnd As Integer = 1
+    Private Const AfterDoublingText As String = " ms after doubling, working set "
+    Private Const AfterFirstPassText As String = " ms after the first pass, working set "
+    Private Const AfterSecondPassText As String = " ms after the second pass, working set "
+    Private Const WorkingSetTextA As String = "Working set: "
+    Private Const WorkingSetTextB As String = "Working set at the end: "
+    Private Const TestDoneText As String = "The memory test is done."
+
+    ' EnsureAttribute
+    Private Const DefaultAttributeValue As String = ""
+    Private Const AttributeErrorText As String = "The attribute could not be added."
+
+    ' LoadDictionaries: the words every dictionary knows, and the words added to both lists.
+    Private Const DictionaryLoadText As String = "Preparing the dictionaries..."
+    Private Const DictionaryLoadDebugText As String = "LoadDictionaries: start"
+    Private Const DictionaryDoneText As String = "The dictionaries are ready."
+    Private Const DictionaryDoneDebugText As String = "LoadDictionaries: done"
+    Private Const DictionaryErrorText As String = "The dictionaries could not be prepared."
+    Private Const SortingStatusText As String = "Sorting the dictionaries..."
+    Private Const AddingWordsStatusText As String = "Adding the fixed words..."
+    Private Const MergeMainStatusText As String = "Collecting the words found only in the main dictionary..."
+    Private Const MergeSecondaryStatusText As String = "Collecting the words found only in the second dictionary..."
+    Private Const ExtraWordsStatusText As String = "Adding the extra words..."
+    Private Const MainWord1 As String = "OK"
+    Private Const MainWord2 As String = "ID"
+    Private Const MainWord3 As String = "URL"
+    Private Const MainWord4 As String = "HTML"
+    Private Const MainWord5 As String = "XML"
+    Private Const MainWord6 As String = "SQL"
+    Private Const SecondaryWord1 As String = "OK"
+    Private Const SecondaryWord2 As String = "ID"
+    Private Const SecondaryWord3 As String = "URL"
+    Private Const SecondaryWord4 As String = "HTML"
+    Private Const SecondaryWord5 As String = "XML"
+    Private Const SecondaryWord6 As String = "SQL"
+    Private Const ExtraMainWord1 As String = "Delphi"
+    Private Const ExtraMainWord2 As String = "Lazarus"
+    Private Const ExtraMainWord3 As String = "Oracle"
+    Private Const ExtraSecondaryWord1 As String = "Delphi"
+    Private Const ExtraSecondaryWord2 As String = "Lazarus"
+    Private Const ExtraSecondaryWord3 As String = "Oracle"
+    ' Blank slots of a sorted word list are not words.
+    Private Const SkipMainWord As String = ""
+    Private Const SkipSecondaryWord As String = ""
+    Private Const MinMainWords As Integer = 0
+    Private Const MinSecondaryWords As Integer = 0
+    Private Const MainLoopStart As Integer = 0
+    Private Const MainLoopOffset As Integer = 1
+    Private Const SecondaryLoopStart As Integer = 0
+    Private Const SecondaryLoopOffset As Integer = 1
+
+    ' AddItem: the items found, and their keys in step with them.
+    Public colItems As New List(Of LocalizationEntry)
+    Public ItemNames As String() = {}
+    Private Const OptionsItemOffset As Integer = 1
+    Private Const LicenseItemOffset As Integer = 1
+    Private Const NamesExtraSize As Integer = 100
+    Private Const NamesCopyStart As Integer = 0
+    Private Const NamesCopyOffset As Integer = 1
+    Private Const LastNameOffset As Integer = 1
+    Private Const LastItemOffset As Integer = 1
+
+    ' CountMatches
+    Private Const MatchCountStart As Integer = 0
+    Private Const LineIndexStart As Integer = 0
+    Private Const MinLineCount As Integer = 1
+    Private Const FirstLineIndex As Integer = 0
+    Private Const LineIndexOffset As Integer = 1
+    Private Const MatchIncrement As Integer = 1
+    Private Const SearchErrorText As String = "The lines could not be counted."
+
+
     ''' <summary>
     ''' Logs the working set and collection counts before and after a forced full collection, with
     ''' the time the collection took. It does nothing unless the LogMemory option is set.
@@ -42,7 +153,7 @@ Partial Module Module1
             Catch ex As Exception
                 ' Any failure drops the whole message and logs only a fixed error text.
                 ' MemoryState is still set to its end value below.
-                WriteErrorLog(MemoryLogErrorText)
+                LogError(MemoryLogErrorText)
             End Try
 
             MemoryState = MemoryStateEnd
@@ -67,7 +178,7 @@ Partial Module Module1
             startMark = MeasureTime(TimerName)
 
             Dim clSC As New clSpellCheckCache
-            clSC.Enabled = True
+            clSC.inUse = True
             msg = TestStringSeed
             TestRunCount = TestRunCount + TestRunStep
             LastValue = DefaultValue
@@ -103,7 +214,7 @@ Partial Module Module1
 
         Call LogMemoryUsage()
         modIO.WriteDebug(My.Application.Info.WorkingSet.ToString)
-        WriteErrorLog(TestDoneText)
+        LogError(TestDoneText)
     End Sub
 
     ''' <summary>
@@ -133,7 +244,7 @@ Partial Module Module1
                 AttributesChanged = True
             End If
         Catch
-            WriteErrorLog(AttributeErrorText)
+            LogError(AttributeErrorText)
         End Try
     End Sub
 
@@ -149,25 +260,25 @@ Partial Module Module1
 
             ' These words are added before the counts are read, so they take part in the cross
             ' check below.
-            modText.colMainDictionary.AddWord(MainWord1)
-            modText.colSecondaryDictionary.AddWord(SecondaryWord1)
-            modText.colMainDictionary.AddWord(MainWord2)
-            modText.colSecondaryDictionary.AddWord(SecondaryWord2)
-            modText.colMainDictionary.AddWord(MainWord3)
-            modText.colSecondaryDictionary.AddWord(SecondaryWord3)
-            modText.colMainDictionary.AddWord(MainWord4)
-            modText.colSecondaryDictionary.AddWord(SecondaryWord4)
-            modText.colMainDictionary.AddWord(MainWord5)
-            modText.colSecondaryDictionary.AddWord(SecondaryWord5)
-            modText.colMainDictionary.AddWord(MainWord6)
-            modText.colSecondaryDictionary.AddWord(SecondaryWord6)
+            modText.colMainDictionary.Add(MainWord1)
+            modText.colSecondaryDictionary.Add(SecondaryWord1)
+            modText.colMainDictionary.Add(MainWord2)
+            modText.colSecondaryDictionary.Add(SecondaryWord2)
+            modText.colMainDictionary.Add(MainWord3)
+            modText.colSecondaryDictionary.Add(SecondaryWord3)
+            modText.colMainDictionary.Add(MainWord4)
+            modText.colSecondaryDictionary.Add(SecondaryWord4)
+            modText.colMainDictionary.Add(MainWord5)
+            modText.colSecondaryDictionary.Add(SecondaryWord5)
+            modText.colMainDictionary.Add(MainWord6)
+            modText.colSecondaryDictionary.Add(SecondaryWord6)
 
             Dim wordIndex As Integer
             Dim mainCount As Integer
             Dim secondaryCount As Integer
 
-            mainCount = modText.colMainDictionary.WordCount()
-            secondaryCount = modText.colSecondaryDictionary.WordCount()
+            mainCount = modText.colMainDictionary.GetCount()
+            secondaryCount = modText.colSecondaryDictionary.GetCount()
             If DictionaryTraceEnabled Then DictionaryTraceState = DictionaryTraceEnabled
             TestRunStep = DefaultValue
             ' The cross check runs only when both dictionaries exceed their minimum sizes.
@@ -181,9 +292,9 @@ Partial Module Module1
                     LoopMark = LoopMarkValue
                     ' Collects main words missing from the secondary dictionary, except
                     ' SkipMainWord.
-                    If modText.colMainDictionary.GetWord(wordIndex) <> SkipMainWord And modText.colSecondaryDictionary.ContainsWord(modText.colMainDictionary.GetWord(wordIndex)) = False Then
+                    If modText.colMainDictionary.GetItem(wordIndex) <> SkipMainWord And modText.colSecondaryDictionary.IlIIlIlIIlIIIlIIIIlIIIlI(modText.colMainDictionary.GetItem(wordIndex)) = False Then
                         If EndOfLineText = EndOfLineValue Then EndOfLineText = EndOfLineValue
-                        modText.colMainWordList.Add(modText.colMainDictionary.GetWord(wordIndex))
+                        modText.colMainWordList.Add(modText.colMainDictionary.GetItem(wordIndex))
                         WordAdded = WordAddedValue
                     End If
                     LoopEnd = LoopEndValue
@@ -195,9 +306,9 @@ Partial Module Module1
                     If SecondaryTraceEnabled Then TraceValue = SearchCount
                     ' Collects secondary words missing from the main dictionary, except
                     ' SkipSecondaryWord.
-                    If modText.colSecondaryDictionary.GetWord(wordIndex) <> SkipSecondaryWord And modText.colMainDictionary.ContainsWord(modText.colSecondaryDictionary.GetWord(wordIndex)) = False Then
+                    If modText.colSecondaryDictionary.GetItem(wordIndex) <> SkipSecondaryWord And modText.colMainDictionary.IlIIlIlIIlIIIlIIIIlIIIlI(modText.colSecondaryDictionary.GetItem(wordIndex)) = False Then
                         MemoryState = MemoryState + MemoryStep
-                        modText.colSecondaryWordList.Add(modText.colSecondaryDictionary.GetWord(wordIndex))
+                        modText.colSecondaryWordList.Add(modText.colSecondaryDictionary.GetItem(wordIndex))
                         SecondaryWordsAdded = True
                     End If
                     SecondaryLoopCount = SecondaryLoopCount + StepSize
@@ -208,17 +319,17 @@ Partial Module Module1
             modIO.WriteStatus(ExtraWordsStatusText)
             ' These are added after the cross check, so they are always appended without
             ' comparison.
-            modText.colMainWordList.AddWord(ExtraMainWord1)
-            modText.colSecondaryWordList.AddWord(ExtraSecondaryWord1)
-            modText.colMainWordList.AddWord(ExtraMainWord2)
-            modText.colSecondaryWordList.AddWord(ExtraSecondaryWord2)
-            modText.colMainWordList.AddWord(ExtraMainWord3)
-            modText.colSecondaryWordList.AddWord(ExtraSecondaryWord3)
+            modText.colMainWordList.Add(ExtraMainWord1)
+            modText.colSecondaryWordList.Add(ExtraSecondaryWord1)
+            modText.colMainWordList.Add(ExtraMainWord2)
+            modText.colSecondaryWordList.Add(ExtraSecondaryWord2)
+            modText.colMainWordList.Add(ExtraMainWord3)
+            modText.colSecondaryWordList.Add(ExtraSecondaryWord3)
             modIO.WriteDebug(DictionaryDoneDebugText)
             WriteLog(DictionaryDoneText)
         Catch
             ' A failure partway leaves the word lists partly filled.
-            WriteErrorLog(DictionaryErrorText)
+            LogError(DictionaryErrorText)
         End Try
         If LineEnding = LineEndingValue Then LineEnding = LineEndingValue
     End Sub
@@ -279,9 +390,30 @@ Partial Module Module1
             SearchResult = SearchResultValue
             SearchCallCount = SearchCallCount + SearchCallStep
         Catch ex As Exception
-            WriteErrorLog(SearchErrorText)
+            LogError(SearchErrorText)
         End Try
         Return matchCount
+    End Function
+
+    ''' <summary>
+    ''' The memory test's clock: with a timer name it starts one and returns the time of day in
+    ''' ms; with that start it returns the ms elapsed since.
+    ''' </summary>
+    Private Function MeasureTime(ByVal timerName As String) As Integer
+        Return CInt(Date.Now.TimeOfDay.TotalMilliseconds)
+    End Function
+
+    Private Function MeasureTime(ByVal startMark As Integer) As Integer
+        Return (CInt(Date.Now.TimeOfDay.TotalMilliseconds) - startMark + 86400000) Mod 86400000
+    End Function
+
+    ''' <summary>
+    ''' One pass of the memory test over a text: its lines are counted against a quoted-text
+    ''' pattern with CountMatches, and the text comes back unchanged.
+    ''' </summary>
+    Private Function ProcessTestString(ByVal text As String) As String
+        CountMatches(text.Split(ChrW(10)), """[^""]*""")
+        Return text
     End Function
 
 End Module

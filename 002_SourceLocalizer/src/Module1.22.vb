@@ -1,5 +1,28 @@
 Imports System.Text.RegularExpressions
 Partial Module Module1
+	Private stateFlag01, stateFlag02, stateFlag03, stateFlag04, stateFlag05, stateFlag06, stateFlag07, stateFlag08, stateFlag09, stateFlag10, stateFlag11 As Boolean
+	Private stateFlag14, stateFlag15, stateFlag16, stateFlag17, stateFlag18, stateFlag19, stateFlag20, stateFlag21, stateFlag22, stateFlag23, stateFlag24 As Boolean
+	Private stateFlag25, stateFlag26, stateFlag27, stateFlag28, stateFlag29, stateFlag30, stateFlag31, stateFlag32, stateFlag33, stateFlag34, stateFlag35 As Boolean
+	Private stateMarker01, stateMarker02, stateMarker03, stateMarker04 As Boolean
+	Private stateCounter01, stateCounter02, stateCounter03, stateCounter04, stateCounter05, stateCounter06, stateCounter07 As Integer
+	Private stateCounter08, stateCounter09, stateCounter10, stateCounter11, stateCounter12, stateCounter13 As Integer
+	Private stateValue01, stateValue02, stateValue03, stateValue04, stateValue05, stateValue06, stateValue07, stateValue08, stateValue09 As Integer
+	Private stateValue10, stateValue11, stateValue12, stateValue14, stateValue15, stateValue16, stateValue17, stateValue18 As Integer
+	Private stateValue19, stateValue20, stateValue21, stateValue22, stateValue23, stateValue24, stateValue25, stateValue26, stateValue27 As Integer
+	Private stateStep01, stateStep02, stateStep03, stateStep04, stateStep05, stateStep06, stateStep07 As Integer
+	Private stateStep08, stateStep09, stateStep10, stateStep11, stateStep12, stateStep13 As Integer
+	Private checkTextA, checkTextARef, checkTextB, checkTextBRef, checkTextC, checkTextCRef, checkTextD, checkTextDRef As String
+	Private checkTextE, checkTextERef, checkTextF, checkTextFRef, checkTextFAlt, checkTextG, checkTextGRef, checkTextH, checkTextHRef As String
+	Private Const graphInitName As String = ""
+	Private Const graphInitFullName As String = ""
+	Private Const graphInitRelatedFile As String = ""
+	Private Const graphInitTimestamp As Integer = 0
+	Private Const graphInitAccess As String = ""
+	Private Const graphInitSrc As String = ""
+	Private Const graphInitBegin As Integer = 0
+	Private Const graphInitLen As Integer = 0
+	Private Const graphInitSectionBegin As Integer = 0
+	Private Const graphInitSectionLen As Integer = 0
 	Partial Public Class clGraphFiles
 		Private Class clGraphFilesElement
 			Public name As String = graphInitName
@@ -17,6 +40,16 @@ Partial Module Module1
 			End Sub
 		End Class
 	End Class
+	' The spell-check cache: an empty entry, counters from 0, and a lookup over every entry.
+	Private Const cacheInitValue As String = ""
+	Private Const cacheInitType As String = ""
+	Private Const cacheInitBegin As Integer = 0
+	Private Const cacheInitLen As Integer = 0
+	Private Const cacheLenStep As Integer = 1
+	Private Const cacheBeginStep As Integer = 1
+	Private Const cacheMinCount As Integer = 1
+	Private Const cacheLoopStart As Integer = 0
+	Private Const cacheLoopEndOffset As Integer = 1
 	Public Class clSpellCheckCacheElement
 		Public Value As String = cacheInitValue
 		Public Type As String = cacheInitType
@@ -106,6 +139,56 @@ Partial Module Module1
 			If checkTextF = checkTextFRef Then checkTextF = checkTextFRef
 		End Sub
 	End Class
+	' clStatText starts with one empty entry. A name "COUNT" or "COUNT(...)" makes an entry count
+	' its text: the metacharacters of the text are escaped, so each line is searched for it literally.
+	Private Const statNameMax As Integer = 0
+	Private Const statVariableMax As Integer = 0
+	Private Const statTextMax As Integer = 0
+	Private Const statSubstituteMax As Integer = 0
+	Private Const statCountMax As Integer = 0
+	Private Const statSubstituteTextMax As Integer = 0
+	Private Const statNameInitIndex As Integer = 0
+	Private Const statVariableInitIndex As Integer = 0
+	Private Const statTextInitIndex As Integer = 0
+	Private Const statSubstituteInitIndex As Integer = 0
+	Private Const statCountInitIndex As Integer = 0
+	Private Const statSubstituteTextInitIndex As Integer = 0
+	Private Const statNameInitValue As String = ""
+	Private Const statVariableInitValue As String = ""
+	Private Const statTextInitValue As String = ""
+	Private Const statSubstituteInitValue As String = ""
+	Private Const statCountInitValue As Integer = 0
+	Private Const statSubstituteTextInitValue As String = ""
+	Private Const statMinLength As Integer = 1
+	Private Const statNameOffset As Integer = 1
+	Private Const statVariableOffset As Integer = 1
+	Private Const statTextOffset As Integer = 1
+	Private Const statSubstituteOffset As Integer = 1
+	Private Const statCountOffset As Integer = 1
+	Private Const statSubstituteTextOffset As Integer = 1
+	Private Const statLoopIndexInit As Integer = 0
+	Private Const statLoopStart As Integer = 0
+	Private Const statLoopEndOffset As Integer = 1
+	Private Const statInitVariables As String = ""
+	Private Const statTypePattern As String = "^(\w+)\((.*)\)$"
+	Private Const statGroupText As Integer = 1
+	Private Const statGroupVariables As Integer = 2
+	Private Const statDefaultName As String = ""
+	Private Const statDefaultVariable As String = ""
+	Private Const statDefaultSubstitute As String = ""
+	Private Const statDefaultCount As Integer = 0
+	Private Const statDefaultSubstituteText As String = ""
+	Private Const statHeaderKeyword As String = "COUNT"
+	Private Const statHeaderPattern As String = "[\\^$.|?*+()\[\]{}]"
+	Private Const statHeaderReplacement As String = "\$&"
+	Private Const statHeaderCount As Integer = 0
+	Private Const statMinCount As Integer = 1
+	Private Const statIndexInit As Integer = 0
+	Private Const statMatchCountInit As Integer = 0
+	Private Const statCheckStart As Integer = 0
+	Private Const statCheckEndOffset As Integer = 1
+	Private Const statCheckKeyword As String = statHeaderKeyword
+	Private Const statSingleMatchCount As Integer = 1
 	Public Class clStatText
 		Private name(statNameMax) As String
 		Private statVariable(statVariableMax) As String
@@ -232,6 +315,10 @@ Partial Module Module1
 			Return statSubstituteText(index)
 		End Function
 	End Class
+	Private Const fileInitName As String = ""
+	Private Const fileInitDisplayName As String = ""
+	Private Const fileInitFileName As String = ""
+	Private Const fileInitFile As String = ""
 	Public Class clFileInSection
 		Public name As String = fileInitName
 		Public displayName As String = fileInitDisplayName
@@ -243,6 +330,11 @@ Partial Module Module1
 			If stateFlag32 Then stateFlag33 = stateFlag32
 		End Sub
 	End Class
+	Private Const processInitStart As Integer = 0
+	Private Const processInitIt As Integer = 0
+	Private Const processInitPath As Integer = 0
+	Private Const processInitElapsed As Integer = 0
+	Private Const processInitStarted As Integer = 0
 	Partial Public Class clProcess
 		Public start As Integer = processInitStart
 		Public it As Integer = processInitIt

@@ -225,9 +225,9 @@ Partial Module Module1
 
                             ' Add to collection
                             Dim fileEntry As New clFileInSection()
-                            fileEntry.FilePath = fileNames(fileIndex)
+                            fileEntry.fileName = fileNames(fileIndex)
                             fileEntry.DisplayName = displayName
-                            fileEntry.LinkName = linkName
+                            fileEntry.name = linkName
 
                             Dim isIncluded As Boolean = False
                             Dim isExcluded As Boolean = False
@@ -264,7 +264,7 @@ Partial Module Module1
                                     Junk9BA6 = Junk9CC8
                                     If System.Text.RegularExpressions.Regex.IsMatch(buffer, values(index), System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                                         Junk9CDE = Junk995D
-                                        fileEntry.IsMarked = True
+                                        fileEntry.used = True
                                         If Junk9D69 Then : Junk976C = Junk9585 : End If
                                         Junk9559 += Junk97E5
                                     End If
@@ -310,7 +310,7 @@ Partial Module Module1
                                 If keys(index).ToUpper = LitCEC9.ToUpper Then
                                     Junk957D = Junk9E78
                                     ' When several processor keys are present, the last one wins.
-                                    fileEntry.Processor = values(index)
+                                    fileEntry.file = values(index)
                                     If Junk9B7D Then : Junk9587 = Junk9B7D : End If
                                     Junk999B = Junk9E8B
                                 End If
@@ -354,7 +354,7 @@ Partial Module Module1
                             Dim label As String
                             ' This one entry takes its size from the in-memory index page instead
                             ' of from disk.
-                            If entry.FilePath.ToUpper = LitCE8A Then
+                            If entry.fileName.ToUpper = LitCE8A Then
                                 fileSize = IndexPage.Content.Length
                                 totalSize += fileSize
                                 Junk96B5 += Junk97E5
@@ -366,8 +366,8 @@ Partial Module Module1
                                 ' value.
                                 Try
                                     ' Display progress
-                                    ShowProgress(LitCE56 & entry.FilePath, LitCE55)
-                                    Dim info As New System.IO.FileInfo(entry.FilePath)
+                                    ShowProgress(LitCE56 & entry.fileName, LitCE55)
+                                    Dim info As New System.IO.FileInfo(entry.fileName)
                                     fileSize = info.Length
                                     totalSize += fileSize
                                 Catch ex As Exception
@@ -377,7 +377,7 @@ Partial Module Module1
                                 If JunkC677 Then : Junk97E5 = Junk9968 : End If
                             End If
 
-                            label = entry.FilePath
+                            label = entry.fileName
                             If Junk97CA Then : Junk9DB6 = Junk97CA : End If
                             If Junk9D69 Then : Junk96ED = Junk9D69 : End If
                             ' With paths hidden, a fixed label is used whatever the label mode
@@ -396,12 +396,12 @@ Partial Module Module1
                                 If Junk96AA Then : Junk9CC8 = Junk95CE : End If
                             End If
 
-                            buffer = entry.FilePath
-                            ShowProgress(LitC8BA & entry.Processor & LitC898 & buffer & LitC8C9 & label, LitC8C8)
+                            buffer = entry.fileName
+                            ShowProgress(LitC8BA & entry.file & LitC898 & buffer & LitC8C9 & label, LitC8C8)
                             Junk97BC += Junk99CD
                             ' This processor name is compared exactly, with case. Every other
                             ' processor name below is compared in upper case on both sides.
-                            If entry.Processor = LitC8C7 Then
+                            If entry.file = LitC8C7 Then
                                 Junk9CB5 = Junk96AE
                                 Junk976C += Junk98ED
                                 If JunkBD66 = JunkB8C5 Then : JunkBD66 = JunkB8C5 : End If
@@ -410,9 +410,9 @@ Partial Module Module1
                                 ProcessIndexFile(buffer, LitC8CD, secondSetting, firstSetting, keyCount, keys, values)
                                 lineTotal += IndexLineCount
                                 codeTotal += IndexCodeCount
-                            ElseIf entry.Processor.ToUpper = LitC8EA.ToUpper Then
+                            ElseIf entry.file.ToUpper = LitC8EA.ToUpper Then
                                 If JunkBDBD = JunkBA97 Then : JunkBDBD = JunkBA97 : End If
-                                ProcessTextFile(buffer, keyCount, keys, values, label, fileEncoding, entry.LinkName, projectName & LitC88E & sectionName)
+                                ProcessTextFile(buffer, keyCount, keys, values, label, fileEncoding, entry.name, projectName & LitC88E & sectionName)
                                 ' The counts and report values are module-level results of the
                                 ' call just made. They have to be read here, before the next
                                 ' file's call replaces them.
@@ -422,37 +422,37 @@ Partial Module Module1
                                 foundCount += TextFoundCount
                                 matchedCount += TextMatchedCount
                                 SummaryReport.add(entry.DisplayName, projectName, LitC85C, TextCodeCount, TextReportA, TextReportB, TextReportC)
-                            ElseIf entry.Processor.ToUpper = LitC85A.ToUpper Then
+                            ElseIf entry.file.ToUpper = LitC85A.ToUpper Then
                                 If JunkB556 = JunkBA56 Then : JunkB556 = JunkBA56 : End If
-                                ProcessSourceFile(buffer, entry.DisplayName, matchedNames, keyCount, keys, values, secondSetting, firstSetting, entry.IsMarked, label, fileEncoding, progress, fileSize, secureMode)
+                                ProcessSourceFile(buffer, entry.DisplayName, matchedNames, keyCount, keys, values, secondSetting, firstSetting, entry.used, label, fileEncoding, progress, fileSize, secureMode)
                                 lineTotal += SourceLineCount
                                 codeTotal += SourceCodeCount
                                 extractedCount += SourceExtractedCount
                                 foundCount += SourceFoundCount
                                 matchedCount += SourceMatchedCount
                                 SummaryReport.add(entry.DisplayName, projectName, LitC876, SourceCodeCount, SourceReportA, SourceReportB, SourceReportC)
-                            ElseIf entry.Processor.ToUpper = LitC877.ToUpper Then
-                                ProcessMarkupFile(buffer, entry.DisplayName, matchedNames, keyCount, keys, values, secondSetting, firstSetting, entry.IsMarked, label, fileEncoding, entry.LinkName, projectName & LitC87A & sectionName, progress)
+                            ElseIf entry.file.ToUpper = LitC877.ToUpper Then
+                                ProcessMarkupFile(buffer, entry.DisplayName, matchedNames, keyCount, keys, values, secondSetting, firstSetting, entry.used, label, fileEncoding, entry.name, projectName & LitC87A & sectionName, progress)
                                 lineTotal += MarkupLineCount
                                 codeTotal += MarkupCodeCount
                                 SummaryReport.add(entry.DisplayName, projectName, LitC87D, MarkupCodeCount, MarkupReportA, MarkupReportB, MarkupReportC)
                                 Junk95EA = Junk9799
                                 Junk7BA9 = True
-                            ElseIf entry.Processor.ToUpper = LitC8A5.ToUpper Then
+                            ElseIf entry.file.ToUpper = LitC8A5.ToUpper Then
                                 Junk9EB8 += Junk9BE5
                                 If JunkBA68 = JunkBDB8 Then : JunkBA68 = JunkBDB8 : End If
                                 SummaryReport.add(entry.DisplayName, projectName, LitC8DB, LitC8D7, LitC8DD, LitC568, LitC5B8)
                                 Junk5DCD = True
-                            ElseIf entry.Processor.ToUpper = LitC59C.ToUpper Then
+                            ElseIf entry.file.ToUpper = LitC59C.ToUpper Then
                                 ' A copied file has no separate code count, so its line count is
                                 ' added to both totals.
                                 modIO.CopyFile(buffer, LitC59A, LitC5CC, LitC5C8, True)
                                 lineTotal += modIO.CopiedLineCount
                                 codeTotal += modIO.CopiedLineCount
                                 Junk79CC = True
-                            ElseIf entry.Processor.ToUpper = LitC5E6.ToUpper Then
+                            ElseIf entry.file.ToUpper = LitC5E6.ToUpper Then
                                 If JunkBABC = JunkBEA7 Then : JunkBABC = JunkBEA7 : End If
-                                modIO.ConvertFile(buffer, entry.LinkName, ReadSetting(settingsFile, LitC5E8), ReadSetting(settingsFile, LitC58C), ReadSetting(settingsFile, LitC58D), ReadSetting(settingsFile, LitC555), fileEncoding)
+                                modIO.ConvertFile(buffer, entry.name, ReadSetting(settingsFile, LitC5E8), ReadSetting(settingsFile, LitC58C), ReadSetting(settingsFile, LitC58D), ReadSetting(settingsFile, LitC555), fileEncoding)
                                 lineTotal += modIO.ConvertedLineCount
                                 codeTotal += modIO.ConvertedLineCount
                                 extractedCount += modIO.ConvertedExtractedCount
@@ -468,7 +468,7 @@ Partial Module Module1
                                 ' An unknown processor is logged and the file is skipped. Its
                                 ' progress row is still written and Current still advances, so
                                 ' progress counts every selected file.
-                                LogError(LitC5D5 & entry.Processor)
+                                LogError(LitC5D5 & entry.file)
                                 If Junk97AA Then : Junk9D97 = Junk97AA : End If
                             End If
                             modIO.WriteLog(LitC5DD)

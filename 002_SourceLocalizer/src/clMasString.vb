@@ -2,18 +2,199 @@ Option Strict On
 Option Explicit On
 
 Partial Module modText
+    Public IlIIIIlIIIIlIIIlIllIIlIl As Boolean
+    Public IlIIIIlIIIIlIIllIlIIIlII As Boolean
+    Public IlIIIIlIIIIlIlIIIIlIIllI As Boolean
+    Public IlIIIIlIIIIlIlIIIllIIlll As Boolean
+    Public IlIIIIlIIIIlIlIIlIIlIIIl As Boolean
+    Public IlIIIIlIIIIlIllIIllIIllI As Boolean
+    Public IlIIIIlIIIIlIllIlIIIIlII As Boolean
+    Public IlIIIIlIIIIlIlllIlIIlIII As Boolean
+    Public IlIIIIlIIlIIIIIlIIlllIlI As Integer
+    Public IlIIIIlIIlIIIIIlIlllIIIl As Integer
+    Public IlIIIIlIIlIIIIIllIIllIIl As Integer
+    Public IlIIIIlIIlIIIIlIIIIlIIll As Integer
+    Public IlIIIIlIIlIIIIlIIIIllIII As Boolean
+    Public IlIIIIlIIlIIIIlIIIIllIIl As Boolean
+    Public IlIIIIlIIlIIIIlIIIIllIlI As Integer
+    Public IlIIIIlIIlIIIIlIIIlIIlll As Integer
+    Public IlIIIIlIIlIIIIlIIIlllIII As Integer
+    Public IlIIIIlIIlIIIIlIIIlllIIl As Integer
+    Public IlIIIIlIIlIIIIlIIlIIlIII As Integer
+    Public IlIIIIlIIlIIIIlIIlIlIlIl As Boolean
+    Public IlIIIIlIIlIIIIlIIllllIIl As Integer
+    Public IlIIIIlIIlIIIIlIlIIIIlII As Integer
+    Public IlIIIIlIIlIIIIlIlIIIIlIl As Integer
+    Public IlIIIIlIIlIIIIlIlIIlIllI As Integer
+    Public IlIIIIlIIlIIIIllIllIIIll As Integer
+    Public IlIIIIlIIlIIIIllIllIIlIl As Integer
+    Public IlIIIIlIIlIIIIlllIIIIlll As Integer
+    Public IlIIIIlIIlIIIIlllIlIlIII As Integer
+    Public IlIIIIlIIlIIIlIlIIIllIIl As Integer
+    Public IlIIIIlIIlIIIlIlIlIllIII As Integer
+    Public IlIIIIlIIlIIIlIlIllIIIll As Integer
+    Public IlIIIIlIIlIIIlIllIIIIllI As Integer
+    Public IlIIIIlIIlIIIlIllIIlIlll As Integer
+    Public IlIIIIlIIlIIIlIllIlIlIII As Boolean
+    Public IlIIIIlIIlIIIlIllIlIlIIl As Integer
+    Public IlIIIIlIIlIIIllIIIIlIlII As Integer
+    Public IlIIIIlIIlIIIllIlIlIIlll As Integer
+    Public IlIIIIlIIlIIIlllIlIlIIIl As Integer
+    Public IlIIIIlIIlIIIlllIlllIIll As Integer
+    Public IlIIIIlIIlIIIlllIlllIlll As Integer
+    Public IlIIIIlIIlIIlIIIIIllIIlI As Integer
+    Public IlIIIIlIIlIIlIIIIIlllIII As Integer
+    Public IlIIIIlIIlIIlIIIlIIIlIlI As Integer
+    Public IlIIIIlIIlIIlIlIIIIllIII As Integer
+    Public IlIIIIlIIlIIlIlIIIlIIlIl As Integer
+    Public IlIIIIlIIlIIlIlIIIllIIIl As Integer
+    Public IlIIIIlIIlIIlIlIIlIllIIl As Integer
+    Public IlIIIIlIIlIIlIlIlIlIIIlI As Integer
+    Public IlIIIIlIIllIIIIlIIIlIIll As Boolean
+    Public IlIIIIlIIllIIIIlIIllIIlI As Integer
+    Public IlIIIIlIIllIIIIlIIllIIll As Boolean
+    Public IlIIIIlIIllIIIIlIIlllIII As Integer
+    Public IlIIIIlIIllIIIIlIllIIIll As Integer
+    Public IlIIIIlIIllIIIIlIlllIIlI As Integer
+    Public IlIIIIlIIllIIIIlIlllIIll As Integer
+    Public IlIIIIlIIllIIIIllIIlIlll As Integer
+    Public IlIIIIlIIllIIIIllIlIIIlI As Boolean
+    Public IlIIIIlIIllIIIlIIlIIlIlI As Boolean
+    Public IlIIIIlIIllIIIlIlIIllIIl As Boolean
+    Public IlIIIIlIIllIIIllIIllIlIl As Integer
+    Public IlIIIIlIIllIIIllIIllIllI As Integer
+    Public IlIIIIlIIllIIIllIlIlIIIl As Integer
+    Public IlIIIIlIIllIIIllIlIlIIll As Integer
+    Public IlIIIIlIIllIIIllIllIIIlI As Boolean
+    Public IlIIIIlIIllIIIllIllIIIll As Integer
+    Public IlIIIIlIIllIIIllIllIIlIl As Integer
+    Public IlIIIIlIIllIIIlllIIIlIIl As Integer
+    Public IlIIIIlIIllIIIlllIIllIIl As Boolean
+    Public IlIIIIlIIllIIlIIIIlIIIIl As Integer
+    Public IlIIIIlIIllIIlIIIIlllIIl As Integer
+    Public IlIIIIlIIllIIlIIIlIIIIll As Integer
+    Public IlIIIIlIIllIIlIIIlIllIlI As Integer
+    Public IlIIIIlIIllIIlIIlIIlIlIl As Integer
+    Public IlIIIIlIIllIIlIIlIIlIllI As Boolean
+    Public IlIIIIlIIllIIlIIlIIllIlI As Integer
+    Public IlIIIIlIIllIIlIIlIlIIlIl As Integer
+    Public IlIIIIlIIllIIlIIlIlIIlll As Boolean
+    Public IlIIIIlIIllIIlIlIIllIlII As Boolean
+    Public IlIIIIlIIllIIlIllIIlIIlI As Boolean
+    Public IlIIIIlIIllIIllIIIIllIII As Integer
+    Public IlIIIIlIIllIIllIIIlIIllI As Integer
+    Public IlIIIIlIIllIIllIIIlllIII As Integer
+    Public IlIIIIlIIllIIllIIlIIIlII As Integer
+    Public IlIIIIlIIllIIllIIlIlIlIl As Integer
+    Public IlIIIIlIIllIIllIIllIIIll As Integer
+    Public IlIIIIlIIllIIllIlIIIIIIl As Integer
+    Public IlIIIIlIIllIIllIlIIllIII As Integer
+    Public IlIIIIlIIllIIllIlIlIlIlI As Integer
+    Public IlIIIIlIIllIIlllIIIlIllI As Boolean
+    Public IlIIIIlIIllIIlllIIlllIII As Integer
+    Public IlIIIIlIIllIIlllIlIIlIlI As Integer
+    Public IlIIIIlIIllIIlllIllIIlIl As Boolean
+    Public IlIIIIlIIllIIlllIllIIlll As Integer
+    Public IlIIIIlIIllIIlllIlllIIll As Integer
+    Public IlIIIIlIIllIIlllIllllIIl As Integer
+    Public IlIIIIlIIllIIllllIIIIIlI As Integer
+    Public IlIIIIlIIllIIllllIlIIIIl As Integer
+    Public IlIIIIlIIllIIllllIlIIlII As Boolean
+    Public IlIIIIlIIllIlIIIIIIlIlIl As Boolean
+    Public IlIIIIlIIllIlIIIIlllIIlI As Boolean
+    Public IlIIIIlIIllIlIIIlIIlIlII As Boolean
+    Public IlIIIIlIIllIlIIIlIIlIlIl As Boolean
+    Public IlIIIIlIIllIlIIIlIlIIIlI As Boolean
+    Public IlIIIIlIIllIlIIIlIlIIIll As Boolean
+    Public IlIIIIlIIllIlIIlIIIlIlIl As Boolean
+    Public IlIIIIlIIllIlIIlIIlIIllI As Integer
+    Public IlIIIIlIIllIlIIlIIllIIlI As Integer
+    Public IlIIIIlIIllIlIIlIlIIlIlI As Integer
+    Public IlIIIIlIIllIlIIlIllIIllI As Integer
+    Public IlIIIIlIIllIlIIlIlllIIll As Integer
+    Public IlIIIIlIIllIlIIllIIIIllI As Integer
+    Public IlIIIIlIIllIlIIllIIIlIII As Integer
+    Public IlIIIIlIIllIlIIllIlIIlII As Integer
+    Public IlIIIIlIIllIlIlIIIIlIllI As Boolean
+    Public IlIIIIlIIllIlIlIIIlIIIll As Boolean
+    Public IlIIIIlIIllIlIlIIIllIlIl As Integer
+    Public IlIIIIlIIllIlIlIIllIIlIl As Boolean
+    Public IlIIIIlIIllIlIlIIllIlIIl As Integer
+    Public IlIIIIlIIllIlIlIlIIIIIll As Integer
+    Public IlIIIIlIIllIlIlIlIlIIlIl As Integer
+    Public IlIIIlIlIIIllIIIIIIlIIIl As String
+    Public IlIIIlIlIIIllIIIIIIlIlll As String
+    Public IlIIIlIlIIIllIIIIIIllIlI As String
+    Public IlIIIlIlIIIllIIIIIlllIII As String
+    Public IlIIIlIlIIIllIIIIlllIIIl As Integer
+    Public IlIIIlIlIIIllIIIlIlIIllI As String
+    Public IlIIIlIlIlllIlIlIIIlIlII As Integer
+    Public IlIIIlIlIlllIlIlIIllIIlI As Integer
+    Public IlIIIlIlIlllIlIlIIlllIlI As Integer
+    Public IlIIIlIlIlllIlIlIlIIlIII As Integer
+    Public IlIIIlIlIlllIlIlIlIIlIlI As String
+    Public IlIIIlIlIlllIlIlIlIlIlIl As Integer
+    Public IlIIIlIlIlllIlIlIlIlIllI As Integer
+    Public IlIIIlIlIlllIlIlIllIIIlI As Integer
+    Public IlIIIlIlIlllIlIlIllIIllI As Integer
+    Public IlIIIlIlIlllIlIlIlllIIIl As Integer
+    Public IlIIIlIlIlllIlIlIlllIlII As String
+    Public IlIIIlIlIlllIlIlIlllIlIl As String
+    Public IlIIIlIlIlllIlIllIIIlIIl As Integer
+    Public IlIIIlIlIlllIlIllIIIlIlI As Integer
+    Public IlIIIlIlIlllIlIllIIlIIlI As String
+    Public IlIIIlIlIlllIlIllIIlIlIl As String
+    Public IlIIIlIlIlllIlIllIlIlIlI As Integer
+    Public IlIIIlIlIlllIlllIIIlIllI As Integer
+    Public IlIIIlIlIlllIlllIIlIIlII As String
+    Public IlIIIlIlIlllIlllIIlllIlI As Integer
+    Public IlIIIlIlIlllIlllIlIIlIlI As Integer
+    Public IlIIIlIlIlllIlllIlIlIIll As Integer
+    Public IlIIIlIlIlllIlllIllIlIlI As Integer
+    Public IlIIIlIlIlllIlllIllllIIl As Integer
+    Public IlIIIlIlIlllIllllIIIIIIl As Integer
+    Public IlIIIlIlIlllIllllIlIIIIl As Integer
+    Public IlIIIlIlIlllIllllIlIlIIl As Integer
+    Public IlIIIlIlIllllIIIIIIlIIIl As Integer
+    Public IlIIIlIlIllllIIIIIlIIlIl As String
+    Public IlIIIlIlIllllIIIIIlIlIII As String
+    Public IlIIIlIlIllllIIIIIllIlll As String
+    Public IlIIIlIlIllllIIIIlIIIIIl As String
+    Public IlIIIlIlIllllIIIIlIllIII As String
+    Public IlIIIlIlIllllIIIIlIllIIl As String
+    Public IlIIIlIlIllllIIIIllIIlII As String
+    Public IlIIIlIlIllllIIIIllIlIII As String
+    Public IlIIIlIlIllllIIIIlllIIlI As Integer
+    Public IlIIIlIlIllllIIIIlllIllI As Integer
+    Public IlIIIlIlIllllIIIlIIIIIIl As Integer
+    Public IlIIIlIlIllllIIIlIIIIllI As Integer
+    Public IlIIIlIlIllllIIIlIIlIlIl As Integer
+    Public IlIIIlIlIllllIIIlIIllIlI As Integer
+    Public IlIIIlIlIllllIIIlIlIIlIl As Integer
+    Public IlIIIlIlIllllIlIIIIlIlIl As Integer
+    Public IlIIIlIlIllllIlIIIlIIlII As Integer
+    Public IlIIIlIlIllllIlIIIlIIlIl As Integer
+    Public IlIIIlIlIllllIlIIIlIIllI As Integer
+    Public IlIIIlIlIllllIlIIIlIIlll As Integer
+    Public IlIIIlIlIllllIlIIIllIlIl As String
+    Public IlIIIlIlIllllIlIIIllIllI As Integer
+    Public IlIIIlIlIllllIlIIlIIIlII As Integer
+    Public IlIIIlIlIllllIlIIlIllIlI As String
+    Public IlIIIlIlIllllIlIIllIIIll As Integer
+    Public IlIIIlIlIllllIlIIllIIlII As Integer
+    Public IlIIIlIlIllllIlIIlllIlIl As String
+    Public IlIIIlIlIllllIlIlIIIIIlI As String
+    Public IlIIIlIlIllllIlIlIIIIllI As Integer
+    Public IlIIIlIlIllllIlIlIIlIlII As String
+    Public IlIIIlIlIllllIlIlIlIIlII As Integer
+    Public IlIIIlIlIllllIlIlIlIlIlI As Integer
 Partial Public Class clMasUniqueString
-
-    ''' <summary>
-    ''' The element list that every count, filter and report in this class reads.
-    ''' </summary>
-    Private IlIIlIlIIlIIIllIlIlIIlIl As List(Of clMasElementText)
 
     ''' <summary>
     ''' Number of elements currently held, after any removals made by the filter step.
     ''' </summary>
     Public Function IlIIlIlIlIIlIIlIIlIIIIll() As Integer
-        IlIIlIlIlIIlIIlIIlIIIIll = IlIIlIlIIlIIIllIlIlIIlIl.Count
+        IlIIlIlIlIIlIIlIIlIIIIll = lstStrings.Count
     End Function
     '-------------------------------------------------------------------------------------
     ' procedure : IlIIlIlIlIIlIIlIIlIIIIlI
@@ -32,18 +213,18 @@ Partial Public Class clMasUniqueString
         ' legge tutti gli elementi 
         '--------------------------
         IlIIIIlIIllIIIllIlIlIIIl += IlIIIIlIIlIIIlIlIlIllIII
-        If IlIIlIlIIlIIIllIlIlIIlIl.Count >= IlIIIlIlIlllIlllIllIlIlI Then
+        If lstStrings.Count >= IlIIIlIlIlllIlllIllIlIlI Then
             IlIIIIlIIllIIIlllIIIlIIl = IlIIIIlIIlIIIIlIIllllIIl
             IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIlIIIIlIlIIIIlII
             IlIIIIlIIllIIlIIIlIIIIll = IlIIIIlIIlIIIIlIIIIllIlI
             ' VB evaluates For bounds once, on entry, so the list must not change size inside this
             ' loop.
-            For i = IlIIIlIlIlllIlllIIlllIlI To IlIIlIlIIlIIIllIlIlIIlIl.Count - IlIIIlIlIlllIlllIIIlIllI
+            For i = IlIIIlIlIlllIlllIIlllIlI To lstStrings.Count - IlIIIlIlIlllIlllIIIlIllI
                 IlIIIIlIIIIlIIllIlIIIlII = True
                 ' ToUpper on both sides makes the match case-insensitive. An empty tagText matches
                 ' every element because Contains of an empty string is True. A Nothing tag or
                 ' tagText throws NullReferenceException.
-                If IlIIlIlIIlIIIllIlIlIIlIl(i).tag.ToUpper.Contains(tagText.ToUpper) Then
+                If lstStrings(i).tag.ToUpper.Contains(tagText.ToUpper) Then
                     iCont = iCont + IlIIIlIlIlllIlllIllllIIl
                     IlIIIIlIIllIIllIlIIIIIIl += IlIIIIlIIllIIlllIllllIIl
                 End If
@@ -66,24 +247,24 @@ Partial Public Class clMasUniqueString
         '----------------------------------
         Dim count As Integer
         IlIIIIlIIllIlIlIIIllIlIl += IlIIIIlIIllIIlllIlllIIll
-        If IlIIlIlIIlIIIllIlIlIIlIl.Count >= IlIIIlIlIlllIllllIlIlIIl Then
+        If lstStrings.Count >= IlIIIlIlIlllIllllIlIlIIl Then
             IlIIIIlIIllIIlllIllIIlll = IlIIIIlIIllIlIlIlIlIIlIl
             IlIIIIlIIllIIllIIlIlIlIl += IlIIIIlIIlIIIlIllIIIIllI
             '--------------------------
             ' legge tutti gli elementi 
             '--------------------------
-            For count = IlIIlIlIIlIIIllIlIlIIlIl.Count - IlIIIlIlIlllIllllIlIIIIl To IlIIIlIlIlllIllllIIIIIIl Step -IlIIIlIlIlllIlllIlIlIIll
+            For count = lstStrings.Count - IlIIIlIlIlllIllllIlIIIIl To IlIIIlIlIlllIllllIIIIIIl Step -IlIIIlIlIlllIlllIlIlIIll
                 If IlIIIIlIIllIlIlIIIIlIllI Then IlIIIIlIIllIIlllIllIIlIl = IlIIIIlIIllIlIlIIIIlIllI
                 IlIIIIlIIllIIllIlIlIlIlI += IlIIIIlIIllIIllIIIlllIII
                 ' An element is kept if its value matches either pattern and removed otherwise. Or
                 ' evaluates both IsMatch calls, and a Nothing value makes Regex.IsMatch throw
                 ' ArgumentNullException.
-                If Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).value, IlIIIlIlIlllIlllIIlIIlII) Or Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).value, IlIIIlIlIllllIlIlIIlIlII) Then
+                If Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIlllIlllIIlIIlII) Or Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIlIlIIlIlII) Then
                     IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIlIIIlIlIllIIIll
                 Else
                     ' Removes in place, so Count shrinks while the loop runs. This is only sound
                     ' because the loop runs downward.
-                    IlIIlIlIIlIIIllIlIlIIlIl.RemoveAt(count)
+                    lstStrings.RemoveAt(count)
                     IlIIIIlIIllIIIIlIlllIIlI = IlIIIIlIIllIlIIllIlIIlII
                 End If
                 IlIIIIlIIllIIIlllIIIlIIl = IlIIIIlIIllIIllIIlIlIlIl
@@ -112,27 +293,27 @@ Partial Public Class clMasUniqueString
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
-        If IlIIlIlIIlIIIllIlIlIIlIl.Count >= IlIIIlIlIllllIlIIllIIlII Then
+        If lstStrings.Count >= IlIIIlIlIllllIlIIllIIlII Then
             ' Runs before Count is read for the loop bound, so any change it makes to the list is
             ' seen by the loop.
-            IlIIlIlIIlIIIlllIlIlIIIl()
+            IlIIlIlIIlIIIlllIIIllIIl()
             IlIIIIlIIllIlIlIIllIlIIl += IlIIIIlIIllIIllIIlIlIlIl
             IlIIIIlIIllIIIllIllIIIll = IlIIIIlIIllIIIIlIIllIIlI
             ' The upper bound is fixed when the loop starts, after the call above has run. A
             ' change to the list made inside the loop would not move it.
-            For count = IlIIIlIlIllllIlIIllIIIll To IlIIlIlIIlIIIllIlIlIIlIl.Count - IlIIIlIlIllllIlIIIllIllI
+            For count = IlIIIlIlIllllIlIIllIIIll To lstStrings.Count - IlIIIlIlIllllIlIIIllIllI
                 If IlIIIIlIIllIIIIlIIllIIll Then IlIIIIlIIllIlIIIlIIlIlIl = IlIIIIlIIllIIIIlIIllIIll
                 '------------------
                 ' solo se tag uguale
                 '------------------
-                If Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).tag, IlIIIlIlIllllIlIIIllIlIl) Then
+                If Text.RegularExpressions.Regex.IsMatch(lstStrings(count).tag, IlIIIlIlIllllIlIIIllIlIl) Then
                     '--------------
                     ' append dati
                     '--------------
                     IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIlIIIlIllIIIIllI
                     If IlIIIIlIIlIIlIlIIIllIIIl = IlIIIIlIIlIIlIIIIIlllIII Then IlIIIIlIIlIIlIlIIIllIIIl = IlIIIIlIIlIIlIIIIIlllIII
                     ss.Append(IlIIIlIlIllllIlIIIIlIlIl)
-                ElseIf Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).tag, IlIIIlIlIllllIlIIlllIlIl) Then
+                ElseIf Text.RegularExpressions.Regex.IsMatch(lstStrings(count).tag, IlIIIlIlIllllIlIIlllIlIl) Then
                     ' altri errori 
                     IlIIIIlIIllIlIIllIIIIllI += IlIIIIlIIllIIIllIllIIIll
                     ss.Append(IlIIIlIlIllllIlIlIlIIlII)
@@ -148,16 +329,16 @@ Partial Public Class clMasUniqueString
                     If IlIIIIlIIllIIIlllIIllIIl Then IlIIIIlIIllIIlllIIIlIllI = IlIIIIlIIllIIIlllIIllIIl
                     IlIIIIlIIllIIIllIlIlIIll = IlIIIIlIIllIIlllIllllIIl
                 End If
-                ss.Append(IlIIlIlIIlIIIllIlIlIIlIl(count).value & Chr(IlIIIlIlIllllIlIlIIIIllI))
-                Dim num As String = IlIIlIlIIlIIIllIlIlIIlIl(count).IlIIlIlIIlIIIlllIIllIlIl
+                ss.Append(lstStrings(count).value & Chr(IlIIIlIlIllllIlIlIIIIllI))
+                Dim num As String = lstStrings(count).IlIIlIlIIlIIIlllIIllIlIl
                 ' Repeats for as long as the call returns True for num. Only that call can end the
                 ' loop.
-                Do While Module1.IlIIlIlIlIIlIIlIIIlllIII(num)
+                Do While Module1.GetNextLine(num)
                     IlIIIIlIIllIlIIllIlIIlII += IlIIIIlIIllIlIIllIlIIlII
                     ' The match ignores case. Only matching values are written, each with its
                     ' prefix and a closing character.
-                    If Text.RegularExpressions.Regex.IsMatch(Module1.IlIIlIlIlIIlIIlIIIllIIlI, IlIIIlIlIllllIlIlIIIIIlI, Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-                        ss.Append(IlIIIlIlIllllIlIIlIllIlI & Module1.IlIIlIlIlIIlIIlIIIllIIlI & Chr(IlIIIlIlIllllIlIIIlIIlII))
+                    If Text.RegularExpressions.Regex.IsMatch(Module1.strCurrentLine, IlIIIlIlIllllIlIlIIIIIlI, Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                        ss.Append(IlIIIlIlIllllIlIIlIllIlI & Module1.strCurrentLine & Chr(IlIIIlIlIllllIlIIIlIIlII))
                         If IlIIIIlIIllIIlIlIIllIlII Then IlIIIIlIIllIlIlIIllIIlIl = IlIIIIlIIllIIlIlIIllIlII
                         IlIIIIlIIIIlIllIlIIIIlII = True
                     End If
@@ -192,29 +373,29 @@ Partial Public Class clMasUniqueString
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
-        If IlIIlIlIIlIIIllIlIlIIlIl.Count >= IlIIIlIlIllllIlIIIlIIlll Then
+        If lstStrings.Count >= IlIIIlIlIllllIlIIIlIIlll Then
             IlIIIIlIIllIIIIlIlllIIll = IlIIIIlIIllIlIlIlIIIIIll
             ' Both calls complete before the loop reads Count, so the loop walks the list as they
             ' leave it.
-            IlIIlIlIIlIIIlllIlIlIIIl()
-            IlIIlIlIIlIIIlllIlIlIIll()
-            For count = IlIIIlIlIllllIlIIIlIIlIl To IlIIlIlIIlIIIllIlIlIIlIl.Count - IlIIIlIlIllllIIIlIIllIlI Step IlIIIlIlIllllIIIlIIlIlIl
+            IlIIlIlIIlIIIlllIIIllIIl()
+            SortByCount()
+            For count = IlIIIlIlIllllIlIIIlIIlIl To lstStrings.Count - IlIIIlIlIllllIIIlIIllIlI Step IlIIIlIlIllllIIIlIIlIlIl
                 If IlIIIIlIIlIIIIlIIIIllIIl Then IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIllIIllIIlIlIlIl
                 ' And binds tighter than Or, so this reads (skipMatches And Not a And Not b) Or
                 ' Not skipMatches. And, Or and Not do not short-circuit, so both IsMatch calls run
                 ' even when skipMatches is False, and a Nothing value raises ArgumentNullException
                 ' either way.
-                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).value, IlIIIlIlIllllIIIIlIIIIIl) And Not Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).value, IlIIIlIlIllllIIIIllIIlII) Or Not skipMatches Then
+                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIlIIIIIl) And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIllIIlII) Or Not skipMatches Then
                     If IlIIIIlIIlIIlIIIIIllIIlI = IlIIIIlIIlIIlIlIIIIllIII Then IlIIIIlIIlIIlIIIIIllIIlI = IlIIIIlIIlIIlIlIIIIllIII
                     '--------------
                     ' solo quelle che contengono questo tag
                     '--------------
-                    If tagFilter = IlIIIlIlIllllIIIIllIlIII Or IlIIlIlIIlIIIllIlIlIIlIl(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
+                    If tagFilter = IlIIIlIlIllllIIIIllIlIII Or lstStrings(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
                         IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIllIIIIlIIlllIII
                         '--------------
                         ' append dati
                         '--------------
-                        ss.Append(IlIIlIlIIlIIIllIlIlIIlIl(count).value & IlIIIlIlIllllIIIIIllIlll & IlIIlIlIIlIIIllIlIlIIlIl(count).count.ToString() & Chr(IlIIIlIlIllllIIIIIIlIIIl))
+                        ss.Append(lstStrings(count).value & IlIIIlIlIllllIIIIIllIlll & lstStrings(count).count.ToString() & Chr(IlIIIlIlIllllIIIIIIlIIIl))
                         If IlIIIIlIIllIIllllIlIIlII Then IlIIIIlIIllIlIIlIIIlIlIl = IlIIIIlIIllIIllllIlIIlII
                     End If
                 End If
@@ -248,27 +429,27 @@ Partial Public Class clMasUniqueString
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
-        If IlIIlIlIIlIIIllIlIlIIlIl.Count >= IlIIIlIlIllllIIIIlllIIlI Then
+        If lstStrings.Count >= IlIIIlIlIllllIIIIlllIIlI Then
             If IlIIIIlIIlIIlIlIIlIllIIl = IlIIIIlIIlIIIlllIlIlIIIl Then IlIIIIlIIlIIlIlIIlIllIIl = IlIIIIlIIlIIIlllIlIlIIIl
             ' Both calls complete before the loop bound is taken, as in the tag report.
-            IlIIlIlIIlIIIlllIlIlIIIl()
-            IlIIlIlIIlIIIlllIlIlIIll()
+            IlIIlIlIIlIIIlllIIIllIIl()
+            SortByCount()
             IlIIIIlIIllIlIIlIlIIlIlI += IlIIIIlIIllIIIIlIlllIIlI
-            For count = IlIIIlIlIllllIIIlIlIIlIl To IlIIlIlIIlIIIllIlIlIIlIl.Count - IlIIIlIlIllllIIIlIIIIllI Step IlIIIlIlIllllIIIlIIIIIIl
+            For count = IlIIIlIlIllllIIIlIlIIlIl To lstStrings.Count - IlIIIlIlIllllIIIlIIIIllI Step IlIIIlIlIllllIIIlIIIIIIl
                 If IlIIIIlIIlIIIIllIllIIlIl = IlIIIIlIIlIIIllIlIlIIlll Then IlIIIIlIIlIIIIllIllIIlIl = IlIIIIlIIlIIIllIlIlIIlll
                 ' Same test as in the tag report: with skipMatches False every element passes.
                 ' Both IsMatch calls still run, so a Nothing value throws here too.
-                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).value, IlIIIlIlIllllIIIIlIllIIl) And Not Text.RegularExpressions.Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(count).value, IlIIIlIlIllllIIIIlIllIII) Or Not skipMatches Then
+                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIlIllIIl) And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIlIllIII) Or Not skipMatches Then
                     IlIIIIlIIllIIIllIIllIlIl = IlIIIIlIIllIlIIlIIllIIlI
                     ' solo quelle che contengono questo tag
-                    If tagFilter = IlIIIlIlIllllIIIIIlIlIII Or IlIIlIlIIlIIIllIlIlIIlIl(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
+                    If tagFilter = IlIIIlIlIllllIIIIIlIlIII Or lstStrings(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
                         '--------------
                         ' append dati
                         '-------------
                         IlIIIIlIIlIIIIlIIIIlIIll += IlIIIIlIIllIIIllIIllIllI
                         ' The second field passes through Regex.Replace before it is written
                         ' between value and count. If that field is Nothing, Replace throws.
-                        ss.Append(IlIIlIlIIlIIIllIlIlIIlIl(count).value & IlIIIlIlIllllIIIIIlIIlIl & Text.RegularExpressions.Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(count).IlIIlIlIIlIIIlllIIllIlIl, IlIIIlIlIlllIlIllIIlIlIl, IlIIIlIlIlllIlIllIIlIIlI) & IlIIIlIlIlllIlIlIlIIlIlI & IlIIlIlIIlIIIllIlIlIIlIl(count).count.ToString() & Chr(IlIIIlIlIlllIlIlIlIIlIII))
+                        ss.Append(lstStrings(count).value & IlIIIlIlIllllIIIIIlIIlIl & Text.RegularExpressions.Regex.Replace(lstStrings(count).IlIIlIlIIlIIIlllIIllIlIl, IlIIIlIlIlllIlIllIIlIlIl, IlIIIlIlIlllIlIllIIlIIlI) & IlIIIlIlIlllIlIlIlIIlIlI & lstStrings(count).count.ToString() & Chr(IlIIIlIlIlllIlIlIlIIlIII))
                         If IlIIIIlIIllIIlIIlIlIIlll Then IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIllIIlIIIlIIIIll
                         If IlIIIIlIIllIlIIIIlllIIlI Then IlIIIIlIIllIlIlIIIlIIIll = IlIIIIlIIllIlIIIIlllIIlI
                         IlIIIIlIIllIIIIllIIlIlll = IlIIIIlIIllIIllIlIIllIII

@@ -102,13 +102,13 @@ Partial Module modIO
                     Loop
                     xRead.Close()
                     If bMissingLines Then
-                        Module1.AddWarning(MSG_REF_MISMATCH_AT & lngFirstMissing.ToString())
+                        AddWarning(MSG_REF_MISMATCH_AT & lngFirstMissing.ToString())
                     End If
                 Catch ex As Exception
                     ' lngLine here is the next expected reference line number, not the physical
                     ' line in the file. A non-numeric number or column makes Convert.ToInt64
                     ' throw, which ends reading of the reference file at this point.
-                    Module1.AddWarning(MSG_REF_READ_ERROR & lngLine.ToString())
+                    AddWarning(MSG_REF_READ_ERROR & lngLine.ToString())
                 End Try
 
                 '
@@ -134,7 +134,7 @@ Partial Module modIO
                             WriteLog(MSG_REF_OUTDATED)
                         End If
                     Else
-                        Module1.AddWarning(MSG_REF_EMPTY)
+                        AddWarning(MSG_REF_EMPTY)
                     End If
                 Catch ex As Exception
                 End Try
@@ -213,7 +213,7 @@ Partial Module modIO
                     strValue = Regex.Replace(strLine, PAT_PLURAL_PREFIX, REP_PLURAL_PREFIX, RegexOptions.IgnoreCase)
                     strValue = Regex.Replace(strValue, PAT_PLURAL_QUOTES, REP_PLURAL_QUOTES)
                     If lngPluralCount >= MAX_PLURAL_TRANSLATIONS Then
-                        Module1.AddWarning(MSG_TOO_MANY_PLURALS)
+                        AddWarning(MSG_TOO_MANY_PLURALS)
                     End If
                     lngPluralCount = lngPluralCount + PLURAL_STEP
                     ' The warning above does not stop the value from being stored.
@@ -335,7 +335,7 @@ Partial Module modIO
                         ' lngMaxPlurals comes from the header entry, so entries read before the
                         ' header are checked against INIT_MAX_PLURALS.
                         If Not (udtEntry.Plural = NO_PLURAL_ID And lngPluralCount = NO_PLURAL_TRANSLATIONS Or udtEntry.Plural <> NO_PLURAL_ID_SET And lngPluralCount <= lngMaxPlurals) Then
-                            Module1.AddWarning(MSG_PLURAL_COUNT_MISMATCH)
+                            AddWarning(MSG_PLURAL_COUNT_MISMATCH)
                         End If
                         strComment = Regex.Replace(strComment, PAT_COMMENT_ESCAPES, REP_COMMENT_ESCAPES)
                         strContext = Regex.Replace(strContext, PAT_CONTEXT_ESCAPES, REP_CONTEXT_ESCAPES)
@@ -423,7 +423,7 @@ Partial Module modIO
                                     If Module1.Options.CountDuplicates Then
                                         Module1.Stats.Duplicates += DUPLICATE_STEP
                                     Else
-                                        Module1.AddWarning(MSG_DUPLICATE & MSG_DUPLICATE_OPEN & udtEntry.value & MSG_DUPLICATE_CLOSE)
+                                        AddWarning(MSG_DUPLICATE & MSG_DUPLICATE_OPEN & udtEntry.value & MSG_DUPLICATE_CLOSE)
                                     End If
                                 Else
                                     If strFileType = FILE_TYPE_WITH_TRANSLATIONS Then
@@ -526,7 +526,7 @@ Partial Module modIO
                             ' added so far stay in colStrings.
                             lngMaxPlurals = Convert.ToInt32(Regex.Replace(strTranslation, PAT_PLURAL_FORMS_VALUE, REP_PLURAL_FORMS_VALUE, RegexOptions.IgnoreCase))
                             If Not (lngMaxPlurals >= MIN_PLURAL_FORMS And lngMaxPlurals <= MAX_PLURAL_FORMS) Then
-                                Module1.AddWarning(MSG_INVALID_PLURAL_FORMS)
+                                AddWarning(MSG_INVALID_PLURAL_FORMS)
                             End If
                         End If
                     End If
@@ -552,7 +552,7 @@ Partial Module modIO
                 ' Each reference line should have been consumed by exactly one matched entry. Any
                 ' other count means the reference file and the merged file are out of step.
                 If lngRefIndex <> colReferenceLines.Count - REF_COUNT_OFFSET Then
-                    Module1.AddWarning(MSG_REF_COUNT_MISMATCH)
+                    AddWarning(MSG_REF_COUNT_MISMATCH)
                 End If
             End If
 
@@ -566,7 +566,7 @@ Partial Module modIO
             xReadSource.Close()
         Catch ex As Exception
             ' Any exception ends the load. Strings already added stay in colStrings and strKeys.
-            Module1.AddWarning(MSG_LOAD_ERROR & strFilePath)
+            AddWarning(MSG_LOAD_ERROR & strFilePath)
         End Try
 
     End Sub

@@ -304,7 +304,7 @@ Partial Module modIO
             End If
             giProcessedCount = giCommentFileCount
         Catch ex As Exception
-            Call Module1.WriteErrorLog(sFileErrorText & SourceFileAddressin)
+            Call LogError(sFileErrorText & SourceFileAddressin)
         End Try
         ' This runs whether or not the read failed.
         giHeaderTotal += giHeaderModeCount

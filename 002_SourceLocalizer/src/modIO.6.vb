@@ -43,7 +43,7 @@ Partial Module modIO
             WriteStatus(MSG_CHECK_FILE)
             CheckFile(path, Module1.CheckMode.File)
             WriteStatus(MSG_READ_CONFIG)
-            Module1.WriteLog(LOG_READ_CONFIG)
+            WriteLog(LOG_READ_CONFIG)
             sSource = Module1.GetConfig(KEY_SOURCE & path, DEF_SOURCE)
             sTarget = Module1.GetConfig(KEY_TARGET & path, DEF_TARGET)
             sSheet = Module1.GetConfig(KEY_SHEET & path, DEF_SHEET)
@@ -58,14 +58,14 @@ Partial Module modIO
             Module1.ConvertToUrl(sTarget)
             sSource = Regex.Replace(sSource, PAT_SOURCE_FIND, PAT_SOURCE_REPLACE)
             sTarget = Regex.Replace(sTarget, PAT_TARGET_FIND, PAT_TARGET_REPLACE)
-            Module1.WriteLog(LOG_SOURCE & sSource)
-            Module1.WriteLog(LOG_TARGET & sTarget)
+            WriteLog(LOG_SOURCE & sSource)
+            WriteLog(LOG_TARGET & sTarget)
             bFailed = False
             Dim oArgs(ARGS_UPPER) As Object
             Try
-                Module1.WriteLog(LOG_CONNECT)
+                WriteLog(LOG_CONNECT)
                 oServiceManager = CreateObject(SERVICE_MANAGER, "")
-                Module1.WriteLog(LOG_CONNECTED)
+                WriteLog(LOG_CONNECTED)
                 oDesktop = oServiceManager.CREATEINSTANCE(DESKTOP_SERVICE)
                 oArgs(IDX_HIDDEN) = oServiceManager.BRIDGE_GETSTRUCT(PROPERTY_VALUE_TYPE)
                 oArgs(IDX_HIDDEN_NAME).name = PROP_HIDDEN
@@ -86,7 +86,7 @@ Partial Module modIO
             Else
                 Try
                     WriteStatus(MSG_LOADING)
-                    Module1.WriteLog(LOG_LOADING)
+                    WriteLog(LOG_LOADING)
                     Dim oDoc As Object = New Object
                     oDoc = oDesktop.LOADCOMPONENTFROMURL(sSource, TARGET_FRAME, SEARCH_FLAGS, oArgs)
                     Dim oSaveArgs(SAVE_ARGS_UPPER) As Object
@@ -94,25 +94,25 @@ Partial Module modIO
                     oSaveArgs(IDX_OVERWRITE_NAME).name = PROP_OVERWRITE
                     oSaveArgs(IDX_OVERWRITE_VALUE).value = True
                     If sTarget <> NO_TARGET Then
-                        Module1.WriteLog(LOG_SAVE_AS)
+                        WriteLog(LOG_SAVE_AS)
                         WriteStatus(MSG_SAVE_AS)
                         ' storeAsURL moves the document's location to the target, so the later
                         ' STORE writes to the target and the source file stays unchanged.
                         oDoc.STOREASURL(sTarget, oSaveArgs)
                     End If
-                    Module1.WriteLog(LOG_READ_DATA)
+                    WriteLog(LOG_READ_DATA)
                     Dim oSheet As Object = New Object
                     Dim oRange As Object = New Object
                     oSheet = oDoc.SHEETS.GETBYNAME(sSheet)
                     Dim oRowData(ROW_UPPER) As Object
                     mRows = Regex.Matches(Module1.ReadTextFile(sDataFile), PAT_ROW)
                     sCell = EMPTY_CELL
-                    Module1.WriteLog(LOG_READ_RANGE)
+                    WriteLog(LOG_READ_RANGE)
                     ' The current contents of the range are read first. Cells the data file
                     ' does not cover keep their values when the whole array is written back.
                     oData = oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).GETDATAARRAY
                     WriteStatus(MSG_TRANSLATING)
-                    Module1.WriteLog(LOG_TRANSLATING)
+                    WriteLog(LOG_TRANSLATING)
                     bTranslateError = False
                     nCells = COUNT_START_CELLS
                     nFormulas = COUNT_START_FORMULAS
@@ -151,25 +151,25 @@ Partial Module modIO
                                 End If
                             Next
                         End If
-                        Module1.WriteLog(LOG_CELLS & nCells.ToString())
-                        Module1.WriteLog(LOG_FORMULAS & nFormulas.ToString())
-                        Module1.WriteLog(LOG_NUMBERS & nNumbers.ToString())
-                        Module1.WriteLog(LOG_TEXTS & nTexts.ToString())
-                        Module1.WriteLog(LOG_WRITE_RANGE)
-                        Module1.WriteLog(LOG_SHEET & sSheet)
-                        Module1.WriteLog(LOG_RANGE & sRange)
-                        Module1.WriteLog(LOG_LENGTH & oData.length.ToString())
+                        WriteLog(LOG_CELLS & nCells.ToString())
+                        WriteLog(LOG_FORMULAS & nFormulas.ToString())
+                        WriteLog(LOG_NUMBERS & nNumbers.ToString())
+                        WriteLog(LOG_TEXTS & nTexts.ToString())
+                        WriteLog(LOG_WRITE_RANGE)
+                        WriteLog(LOG_SHEET & sSheet)
+                        WriteLog(LOG_RANGE & sRange)
+                        WriteLog(LOG_LENGTH & oData.length.ToString())
                         ' setDataArray needs an array of exactly the range's size. oData came
                         ' from this same range, so its shape matches.
                         oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).SETDATAARRAY(oData)
-                        Module1.WriteLog(LOG_RANGE_WRITTEN)
+                        WriteLog(LOG_RANGE_WRITTEN)
                     Catch exTranslate As Exception
                         bTranslateError = True
                         WriteStatus(MSG_TRANSLATE_ERROR)
-                        Module1.WriteLog(LOG_TRANSLATE_ERROR)
+                        WriteLog(LOG_TRANSLATE_ERROR)
                     End Try
                     If bTranslateError Then
-                        Module1.WriteLog(LOG_CLEARING)
+                        WriteLog(LOG_CLEARING)
                         ' The cleared array is oData itself, so it keeps the range's shape and
                         ' can be written back. If this second write throws, control passes to
                         ' the outer Catch, and hiding, recalculation and saving are skipped.
@@ -178,10 +178,10 @@ Partial Module modIO
                                 oData(oRow)(oCol) = CLEARED_CELL
                             Next
                         Next
-                        Module1.WriteLog(LOG_CLEARED)
+                        WriteLog(LOG_CLEARED)
                         oDoc.SHEETS.GETBYNAME(sSheet).GETCELLRANGEBYNAME(sRange).SETDATAARRAY(oData)
                     End If
-                    Module1.WriteLog(LOG_HIDING)
+                    WriteLog(LOG_HIDING)
                     If sHide1 <> NO_HIDE_SHEET1 Then
                         ' GETBYNAME throws for an unknown sheet name. That skips recalculation
                         ' and saving through the outer Catch.
@@ -196,17 +196,17 @@ Partial Module modIO
                     If sHide4 <> NO_HIDE_SHEET4 Then
                         oDoc.SHEETS.GETBYNAME(sHide4).ISVISIBLE = False
                     End If
-                    Module1.WriteLog(LOG_CALCULATE)
+                    WriteLog(LOG_CALCULATE)
                     ' Recalculating before STORE makes the saved formula results reflect the
                     ' values just written.
                     oDoc.CALCULATEALL()
                     WriteDebug(TRACE_CALCULATED)
-                    Module1.WriteLog(LOG_SAVING)
+                    WriteLog(LOG_SAVING)
                     If sTarget <> NO_TARGET2 Then
                         WriteDebug(TRACE_SAVING & sTarget)
                         oDoc.STORE()
                     End If
-                    Module1.WriteLog(LOG_SAVED)
+                    WriteLog(LOG_SAVED)
                     If Not bLoad Then
                         ' Passing False to close means ownership is not handed on, so the
                         ' hidden document is closed here.
@@ -218,7 +218,7 @@ Partial Module modIO
                     LogError(MSG_ERROR)
                 End Try
             End If
-            Module1.WriteLog(LOG_DONE)
+            WriteLog(LOG_DONE)
         End If
     End Sub
 End Module

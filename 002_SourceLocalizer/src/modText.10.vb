@@ -230,7 +230,7 @@ Partial Module modText
             Catch ex As Exception
                 ' Any failure during the check is logged with a fixed message and no report
                 ' line; counters already raised keep their values.
-                Module1.LogError(CheckErrorMessage)
+                LogError(CheckErrorMessage)
             End Try
         End If
     End Function

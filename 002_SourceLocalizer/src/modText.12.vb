@@ -3,6 +3,29 @@ Partial Module modText
     ''' <summary>класс для накопления уникальных строк в МАС</summary>
     Partial Public Class clMasUniqueString
 
+        ' Filler state: these take part only in filler statements and change nothing.
+        Private bReduceSvWithoutEncoding, bSortedByValue, bProcReduceSv, bEncodeString, bMasCheckStarted As Boolean
+        Private bNewRound, bHasZeroElement, bLineAllocated, bCheckAdded, bGetMasTextSize, bClearTmp As Boolean
+        Private bAddDirectSv, bReduceSvEncoding, bBeforeFirstEncoding, bNewCheckProcess, bSvSearchStarted As Boolean
+        Private bSvChecking, bForceChangeText, bSvFound, bFastSvCheck, bRenumberingSv, bTmpReduceCount As Boolean
+        Private bGetChecking, bGetFound, bOffsetEncoding, bListStarted, bReduceSvStep, bLineAdded As Boolean
+        Private bListItemAdded, bListDone As Boolean
+        Private cReduceSvWithoutEncoding, cSortedByValue, cProcReduceSv, cEncodeString, cHasZeroElement As Boolean
+        Private cGetMasTextSize, cClearTmp, cReduceSvEncoding, cForceChangeText, cListClear, cReduceSvStep As Boolean
+        Private iFirstEncoding, sFastSvCheck As Boolean
+        Private sEncodeState, sEncodeStateMax, sEncodeString, sEncodeStringSrc, cNewRound, sNewRound As String
+        Private cReduceSvMode, sReduceSvMode, cEndReduceMas, sEndReduceMas, cSvState, sSvStateInit As String
+        Private cSvStateCopy, sSvStateLine, sEncodeLimit, sEncodeLimitMax, cDeleteTmpSvFromMas As String
+        Private sDeleteTmpSvFromMas, cAddDirectSv, sAddDirectSv, cNewSv, sNewSv, cAddNewText, sAddNewText As String
+        Private cWait, sWait, cOffsetEncoding, sOffsetEncoding, cZeroElement, sZeroElement, cListState As String
+        Private sListState, cLineFlag, sLineFlag, cListEnd, sListEnd As String
+        Private nMasCheckTextLength, nMasCheckText, cTmpEnc, sTmpEnc, sCheckAdded, nAddIndexStep, nAddIndex As Integer
+        Private cReduceSv, nReduceSvCount, nReduceSvStep, sLockCount, nMasCheckCounter, nMasCheckStep As Integer
+        Private nLineCount, nLineStep, cReduceSvLock, nGetStep, sReduceSvLock, nOldFileCount As Integer
+        Private cSkipPrimaryFile, nTmpTextStep, nTmpTextBase, nSvCheckCount, cMasCheckTextLength As Integer
+        Private nCheckLengthStep, cTmpReduceCount, iFastSvCheck, cFastSvCheck, cMasTextSize As Integer
+        Private nLineCounter, nLineCounterStep, nListCallCount, nListCallStep As Integer
+
         ''' <summary>список слов МАС</summary>
         Private lstStrings As List(Of clMasElementText)
 
@@ -27,6 +50,19 @@ Partial Module modText
             lstStrings.Sort(Function(x, y) x.count.CompareTo(y.count))
             lstStrings.Reverse()
         End Sub
+
+        ' Add: the search runs over every entry (index 0 to Count - 1) once there is one.
+        Private Const iMasElementLimit As Integer = 1
+        Private Const iMasElementPass As Integer = 0
+        Private Const iMasElementReduce As Integer = 1
+        ' Places are kept one per line (line feed), as the report in clMasString.vb walks them
+        ' with Module1.GetNextLine; tags are kept apart by ";" and the links by ",".
+        Private Const nListLimit As Integer = 10
+        Private Const nRemLimit As Integer = 59
+        Private Const nSvLimit As Integer = 44
+        ' A new string counts one use; each repeat adds one more.
+        Private Const nStartCount As Integer = 1
+        Private Const nLimitForGrowth As Integer = 1
 
         ''' <summary>добавить строку в список известных строк MAC</summary>
         ''' <param name="value">значение сопоставления</param>
@@ -55,12 +91,13 @@ Partial Module modText
                         ' Positions from later occurrences are appended after the first one, each
                         ' preceded by Chr(nListLimit), so one entry holds every place the string
                         ' was seen.
-                        lstStrings(nIndex).place += Chr(nListLimit) & _
+                        lstStrings(nIndex).IlIIlIlIIlIIIlllIIllIlIl += Chr(nListLimit) & _
                             place
                         ' Tags are gathered the same way, each preceded by Chr(nRemLimit).
                         lstStrings(nIndex).tag += Chr(nRemLimit) & _
                             tag
-                        lstStrings(nIndex).sv = Chr(nSvLimit) & _
+                        ' Links are gathered the same way, each preceded by Chr(nSvLimit).
+                        lstStrings(nIndex).IlIIlIlIIlIIlIlIIIllIIlI += Chr(nSvLimit) & _
                             sv
                         ' This count is what SortByCount ranks on; a new entry starts at
                         ' nStartCount.
@@ -82,7 +119,7 @@ Partial Module modText
             ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
             If bAddNew Then
                 Line.value = value
-                Line.place = place
+                Line.IlIIlIlIIlIIIlllIIllIlIl = place
                 Line.tag = tag
                 Line.count = nStartCount
                 lstStrings.Add(Line)
@@ -95,6 +132,13 @@ Partial Module modText
             Line = Nothing
             If bClearTmp Then cClearTmp = bClearTmp
         End Sub
+
+        ' AddLink: the same search over every entry; a link counts one use.
+        Private Const iSvElementLimit As Integer = 1
+        Private Const iSvElementPass As Integer = 0
+        Private Const iSvElementReduce As Integer = 1
+        Private Const nSvStartCount As Integer = 1
+        Private Const nSvGrowth As Integer = 1
 
         ''' <summary>добавление строки в уникальный список без LM</summary>
         ''' <param name="value">значение сопоставления</param>
@@ -116,7 +160,7 @@ Partial Module modText
                     ' присваиваем ссылку найденной строке
                     If lstStrings(nIndex).value = value Then
                         bAddNew = False
-                        lstStrings(nIndex).link = link
+                        lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII = link
                         lstStrings(nIndex).count += nSvGrowth
                         If bReduceSvEncoding Then cSvState = sEndReduceMas
                         If bForceChangeText Then cForceChangeText = bForceChangeText
@@ -134,7 +178,7 @@ Partial Module modText
             If bAddNew Then
                 If cNewSv = sNewSv Then cNewSv = sNewSv
                 Line.value = value
-                Line.link = link
+                Line.IlIIlIlIIlIIIlllIIlIlIII = link
                 ' A new entry made here has only value, link and count set.
                 Line.count = nSvStartCount
                 ' добавление новой записи в список
@@ -144,6 +188,12 @@ Partial Module modText
             Line = Nothing
             If bRenumberingSv Then bAddDirectSv = bRenumberingSv
         End Sub
+
+        ' GetLink: an unknown string has an empty link; the search runs over every entry.
+        Private Const sEmptyLink As String = ""
+        Private Const iEncodeByLimit As Integer = 1
+        Private Const iGetPass As Integer = 0
+        Private Const iGetCorrect As Integer = 1
 
         ''' <summary>получение ссылки по совпадению строки</summary>
         ''' <param name="value">значение сопоставления</param>
@@ -166,7 +216,7 @@ Partial Module modText
                     If lstStrings(nIndex).value = value Then
                         nReduceSvStep = sLockCount
                         ' определяем ссылку
-                        lResult = lstStrings(nIndex).link
+                        lResult = lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII
                         bGetFound = True
                     End If
                     cSkipPrimaryFile = nOldFileCount
@@ -176,6 +226,17 @@ Partial Module modText
             ' возвращаем ссылку
             Return lResult
         End Function
+
+        ' GetList: one "text=link" item a line (line feed), empty values left out. The list
+        ' starts empty, and while it is still empty no line separator is written.
+        Private Const sEmptyList As String = ""
+        Private Const sEmptyListCheck As String = sEmptyList
+        Private Const iListLimit As Integer = 1
+        Private Const iListPass As Integer = 0
+        Private Const iListCorrect As Integer = 1
+        Private Const sNoValue As String = ""
+        Private Const nLineLimit As Integer = 10
+        Private Const sValueSeparator As String = "="
 
         ''' <summary>получение общего списка строк текстом без кодировок</summary>
         ''' <returns>список строк</returns>
@@ -204,7 +265,7 @@ Partial Module modText
                         End If
                         ' Each item is the text, then sValueSeparator, then its link.
                         lResult &= lstStrings(nIndex).value & sValueSeparator & _
-                            lstStrings(nIndex).link
+                            lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII
                         If cListEnd = sListEnd Then cListEnd = sListEnd
                         bListItemAdded = True
                     End If

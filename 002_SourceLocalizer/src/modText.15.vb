@@ -17,7 +17,7 @@ Partial Module modText
 
             Try
                 ' Append current line
-                Buffer.Append(LineHeadText & lineText & LineTailText & Chr(LineEndCode1) & Chr(LineEndCode2))
+                IlIIlIlIIlIIIllIIlllIIll.Append(LineHeadText & lineText & LineTailText & Chr(LineEndCode1) & Chr(LineEndCode2))
 
                 If State1 = State2 Then State1 = State2
                 If State3 Then State4 = State3
@@ -27,7 +27,7 @@ Partial Module modText
                 ' The first pass needs at least MinLinesFirstPass stored lines. The second
                 ' pass checks its own limit separately, so either pass can run without the
                 ' other.
-                If LineCount >= MinLinesFirstPass Then
+                If IlIIlIlIIlIIIllIlIIIIllI >= MinLinesFirstPass Then
 
                     If State5 Then State6 = State7
                     If State8 Then State9 = State8
@@ -44,14 +44,14 @@ Partial Module modText
                         State16 += State17
 
                         Dim toggle1Count As Integer = Toggle1CountStart
-                        ' If LineCount - Toggle1LastOffset is below Toggle1First, the loop
+                        ' If IlIIlIlIIlIIIllIlIIIIllI - Toggle1LastOffset is below Toggle1First, the loop
                         ' body never runs and Toggle1CountStart is reported unchanged.
-                        For s = Toggle1First To LineCount - Toggle1LastOffset
+                        For s = Toggle1First To IlIIlIlIIlIIIllIlIIIIllI - Toggle1LastOffset
 
                             If State18 Then State19 = State18
                             State20 = True
 
-                            If Lines(s) <> Toggle1Skip Then
+                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle1Skip Then
 
                                 State21 = State22
                                 toggle1Count += Toggle1Step
@@ -66,7 +66,7 @@ Partial Module modText
                         ' The total goes both into the returned summary and, wrapped in
                         ' control characters, into the shared buffer.
                         result.Append(Toggle1ResultHead & toggle1Count.ToString() & Toggle1ResultTail)
-                        Buffer.Append(Chr(Toggle1OpenCode) & Toggle1BufferHead & toggle1Count.ToString() & Chr(Toggle1CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle1OpenCode) & Toggle1BufferHead & toggle1Count.ToString() & Chr(Toggle1CloseCode))
 
                         If State32 = State33 Then State32 = State33
                         If State34 Then State35 = State21
@@ -80,16 +80,16 @@ Partial Module modText
                         State39 = State40
                         Dim toggle2Count As Integer = Toggle2CountStart
 
-                        For s = Toggle2First To LineCount - Toggle2LastOffset
+                        For s = Toggle2First To IlIIlIlIIlIIIllIlIIIIllI - Toggle2LastOffset
                             If State42 Then State43 = State44
                             If State45 Then State46 = State45
                             State47 += State12
 
-                            If Regex.IsMatch(Lines(s), Toggle2Pattern) Then
+                            If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle2Pattern) Then
                                 State48 = State49
                                 toggle2Count += Toggle2Step
 
-                                Buffer.Append(Lines(s) & Chr(Toggle2LineCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle2LineCode))
                                 If State50 = State51 Then State50 = State51
                                 If State8 Then State52 = State8
                                 State53 += State54
@@ -98,7 +98,7 @@ Partial Module modText
 
                         State55 = State56
                         result.Append(Toggle2ResultHead & toggle2Count.ToString() & Toggle2ResultTail)
-                        Buffer.Append(Chr(Toggle2OpenCode) & Toggle2BufferHead & toggle2Count.ToString() & Chr(Toggle2CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle2OpenCode) & Toggle2BufferHead & toggle2Count.ToString() & Chr(Toggle2CloseCode))
                         If State57 Then State58 = State57
                         State12 = State59
                     End If
@@ -110,23 +110,23 @@ Partial Module modText
                         State41 = State48
                         State63 = True
 
-                        For s = Toggle3First To LineCount - Toggle3LastOffset
+                        For s = Toggle3First To IlIIlIlIIlIIIllIlIIIIllI - Toggle3LastOffset
                             If State64 Then State65 = State64
                             State66 = True
 
                             ' A line counts here only if it matches Toggle3Pattern and its
                             ' normalized form also passes CheckText. The stored line, not the
                             ' normalized one, is appended.
-                            If Regex.IsMatch(Lines(s), Toggle3Pattern) Then
+                            If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle3Pattern) Then
                                 State67 = State68
 
                                 If State69 = State70 Then State69 = State70
                                 If State71 Then State72 = State71
                                 State49 = State14
 
-                                If CheckText(Regex.Replace(Regex.Replace(Lines(s), Toggle3FindA, Toggle3ReplaceA), Toggle3FindB, Toggle3ReplaceB)) Then
+                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle3FindA, Toggle3ReplaceA), Toggle3FindB, Toggle3ReplaceB)) Then
                                     toggle3Count += Toggle3Step
-                                    Buffer.Append(Lines(s) & Chr(Toggle3LineCode))
+                                    IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle3LineCode))
 
                                     If State33 = State73 Then State33 = State73
                                     If State74 Then State75 = State74
@@ -138,7 +138,7 @@ Partial Module modText
                         Next
 
                         result.Append(Toggle3ResultHead & toggle3Count.ToString() & Toggle3ResultTail)
-                        Buffer.Append(Chr(Toggle3OpenCode) & Toggle3BufferHead & toggle3Count.ToString() & Chr(Toggle3CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle3OpenCode) & Toggle3BufferHead & toggle3Count.ToString() & Chr(Toggle3CloseCode))
 
                         If State79 = State80 Then State79 = State80
                         State81 += State82
@@ -153,33 +153,33 @@ Partial Module modText
 
                         State84 = True
 
-                        For s = Toggle4First To LineCount - Toggle4LastOffset
+                        For s = Toggle4First To IlIIlIlIIlIIIllIlIIIIllI - Toggle4LastOffset
 
                             State85 = State86
 
                             ' toggle4Count counts pattern matches. toggle4Matches adds a
                             ' separate step for each of the three CheckText tests, so one line
                             ' can raise it up to three times.
-                            If Regex.IsMatch(Lines(s), Toggle4Pattern) Then
+                            If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4Pattern) Then
                                 State76 = State86
                                 toggle4Count += Toggle4Step
 
-                                Buffer.Append(Regex.Replace(Regex.Replace(Lines(s), Toggle4FindA, Toggle4ReplaceA), Toggle4FindB, Toggle4ReplaceB) & Toggle4LineTail)
+                                IlIIlIlIIlIIIllIIlllIIll.Append(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FindA, Toggle4ReplaceA), Toggle4FindB, Toggle4ReplaceB) & Toggle4LineTail)
 
-                                If CheckText(Regex.Replace(Regex.Replace(Lines(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB)) Then
+                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB)) Then
                                     State41 = State14
                                     State170 += State87
                                     toggle4Matches += Toggle4MatchStep
-                                    Buffer.Append(Toggle4MatchHead & Lines(s) & Toggle4MatchTail)
+                                    IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4MatchHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4MatchTail)
                                 End If
 
                                 State85 = State28
-                                Buffer.Append(Regex.Replace(Regex.Replace(Lines(s), Toggle4SecondFindA, Toggle4SecondReplaceA), Toggle4SecondFindB, Toggle4SecondReplaceB) & Toggle4SecondTail)
+                                IlIIlIlIIlIIIllIIlllIIll.Append(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4SecondFindA, Toggle4SecondReplaceA), Toggle4SecondFindB, Toggle4SecondReplaceB) & Toggle4SecondTail)
                                 If State88 Then State89 = State88
 
-                                If CheckText(Regex.Replace(Regex.Replace(Lines(s), Toggle4ThirdFindA, Toggle4ThirdReplaceA), Toggle4ThirdFindB, Toggle4ThirdReplaceB)) Then
+                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4ThirdFindA, Toggle4ThirdReplaceA), Toggle4ThirdFindB, Toggle4ThirdReplaceB)) Then
                                     toggle4Matches += Toggle4ThirdStep
-                                    Buffer.Append(Toggle4ThirdHead & Lines(s) & Toggle4ThirdTail)
+                                    IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4ThirdHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4ThirdTail)
                                     If State90 = State91 Then State90 = State91
                                     If State92 Then State93 = State92
                                 End If
@@ -188,9 +188,9 @@ Partial Module modText
                                 If State96 Then State97 = State96
                                 State98 += State86
 
-                                If CheckText(Regex.Replace(Regex.Replace(Lines(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB)) Then
+                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB)) Then
                                     toggle4Matches += Toggle4FourthStep
-                                    Buffer.Append(Toggle4FourthHead & Lines(s) & Toggle4FourthTail & Chr(Toggle4FourthCode))
+                                    IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4FourthHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4FourthTail & Chr(Toggle4FourthCode))
                                     If State99 Then State100 = State99
                                     State54 += State47
                                     State49 = State101
@@ -199,7 +199,7 @@ Partial Module modText
 
                                 ' Every line that matches Toggle4Pattern ends with
                                 ' Toggle4EndCode in the buffer, whichever checks passed.
-                                Buffer.Append(Chr(Toggle4EndCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4EndCode))
                                 If State46 Then State76 = State47
                                 If State103 Then State88 = State103
                                 State104 = State24
@@ -211,8 +211,8 @@ Partial Module modText
                         result.Append(Toggle4ResultHead & toggle4Count.ToString() & Toggle4ResultTail)
                         result.Append(Toggle4MatchResultHead & toggle4Matches.ToString() & Toggle4MatchResultTail)
 
-                        Buffer.Append(Chr(Toggle4OpenCode) & Toggle4BufferHead & toggle4Count.ToString() & Chr(Toggle4CloseCode))
-                        Buffer.Append(Chr(Toggle4MatchOpenCode) & Toggle4MatchBufferHead & toggle4Matches.ToString() & Chr(Toggle4MatchCloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4OpenCode) & Toggle4BufferHead & toggle4Count.ToString() & Chr(Toggle4CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4MatchOpenCode) & Toggle4MatchBufferHead & toggle4Matches.ToString() & Chr(Toggle4MatchCloseCode))
 
                         If State106 = State107 Then State106 = State107
                         State108 = State85
@@ -228,10 +228,10 @@ Partial Module modText
                         Dim toggle5Indent As Integer = Toggle5CountStart
                         State112 = State54
 
-                        For s = Toggle5First To LineCount - Toggle5LastOffset
+                        For s = Toggle5First To IlIIlIlIIlIIIllIlIIIIllI - Toggle5LastOffset
 
                             If State113 Then State114 = State113
-                            If Lines(s) <> Toggle5Skip Then
+                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle5Skip Then
                                 State40 = State115
 
                                 If State106 = State61 Then State106 = State61
@@ -243,7 +243,7 @@ Partial Module modText
 
                                 ' Each kept line is appended with its own indent, and the
                                 ' block total is the sum of those indents.
-                                Buffer.Append(Lines(s) & Chr(Toggle5IndentOpenCode) & Indents(s).ToString() & Chr(Toggle5IndentCloseCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle5IndentOpenCode) & Indents(s).ToString() & Chr(Toggle5IndentCloseCode))
                                 If State71 Then State116 = State71
                                 If State117 Then State118 = State117
                             End If
@@ -252,7 +252,7 @@ Partial Module modText
                         State119 += State44
 
                         result.Append(Toggle5ResultHead & toggle5Indent.ToString() & Toggle5ResultTail)
-                        Buffer.Append(Chr(Toggle5OpenCode) & Toggle5BufferHead & toggle5Indent.ToString() & Chr(Toggle5CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle5OpenCode) & Toggle5BufferHead & toggle5Indent.ToString() & Chr(Toggle5CloseCode))
                         If State121 Then State44 = State122
 
                         State123 += State17
@@ -268,22 +268,22 @@ Partial Module modText
                         Dim toggle6Indent As Integer = Toggle6CountStart
                         State127 = True
 
-                        For s = Toggle6First To LineCount - Toggle6LastOffset
+                        For s = Toggle6First To IlIIlIlIIlIIIllIlIIIIllI - Toggle6LastOffset
 
                             If State128 Then State129 = State128
 
                             ' And does not short-circuit, so Indents(s) is read for every s,
                             ' including skipped lines. Indents must cover the whole loop
                             ' range.
-                            If Lines(s) <> Toggle6Skip And Not (Indents(s) = Toggle6SkipIndent) Then
+                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle6Skip And Not (Indents(s) = Toggle6SkipIndent) Then
                                 toggle6Indent += Indents(s)
-                                Buffer.Append(Lines(s) & Chr(Toggle6IndentOpenCode) & Indents(s).ToString() & Chr(Toggle6IndentCloseCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle6IndentOpenCode) & Indents(s).ToString() & Chr(Toggle6IndentCloseCode))
                             End If
                             State119 += State130
                         Next
 
                         result.Append(Toggle6ResultHead & toggle6Indent.ToString() & Toggle6ResultTail)
-                        Buffer.Append(Chr(Toggle6OpenCode) & Toggle6BufferHead & toggle6Indent.ToString() & Chr(Toggle6CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle6OpenCode) & Toggle6BufferHead & toggle6Indent.ToString() & Chr(Toggle6CloseCode))
 
                         If State64 Then State30 = State40
                         State131 += State44
@@ -299,7 +299,7 @@ Partial Module modText
                         result.Append(Toggle7ResultText)
                         ' No lines are scanned here. Only StartPosition and EndPosition are
                         ' recorded.
-                        Buffer.Append(Chr(Toggle7OpenCode) & Toggle7StartHead & StartPosition.ToString() & Chr(Toggle7MidCode) & Toggle7EndHead & EndPosition.ToString() & Chr(Toggle7CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle7OpenCode) & Toggle7StartHead & StartPosition.ToString() & Chr(Toggle7MidCode) & Toggle7EndHead & EndPosition.ToString() & Chr(Toggle7CloseCode))
                         If State64 Then State59 = State31
                         State124 = True
                     End If
@@ -311,7 +311,7 @@ Partial Module modText
 
                 If State142 Then State24 = State49
 
-                If LineCount >= MinLinesSecondPass Then
+                If IlIIlIlIIlIIIllIlIIIIllI >= MinLinesSecondPass Then
 
                     ' Next tag should be the current tag because there are nested tags in current tag
                     State143 = State12
@@ -332,31 +332,31 @@ Partial Module modText
                         ' s - Toggle8PreviousOffset must never fall below the lower bound of
                         ' Lines. Otherwise the first comparison throws, and the Catch drops
                         ' the rest of this call's output.
-                        For s = Toggle8FirstBase + Toggle8FirstOffset To LineCount - Toggle8LastOffset
+                        For s = Toggle8FirstBase + Toggle8FirstOffset To IlIIlIlIIlIIIllIlIIIIllI - Toggle8LastOffset
                             If State147 Then State142 = State147
                             State148 = State82
 
-                            ' And does not short-circuit, so Lines(s - Toggle8PreviousOffset)
-                            ' is read even when Lines(s) equals Toggle8Skip.
-                            If Lines(s) <> Toggle8Skip And Lines(s) = Lines(s - Toggle8PreviousOffset) Then
+                            ' And does not short-circuit, so IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle8PreviousOffset)
+                            ' is read even when IlIIlIlIIlIIIllIlIlIIlIl(s) equals Toggle8Skip.
+                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle8Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle8PreviousOffset) Then
                                 State6 += State12
                                 toggle8Count += Toggle8Step
                                 ' lastText ends up holding the last repeated line in the
                                 ' range, not the first.
-                                lastText = Lines(s)
+                                lastText = IlIIlIlIIlIIIllIlIlIIlIl(s)
                                 If State121 Then State149 = State121
                                 If State135 Then State150 = State135
                                 State144 = State39
 
-                                If Regex.IsMatch(Lines(s), Toggle8Pattern) Then
+                                If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle8Pattern) Then
                                     State151 += State98
                                     toggle8Matches += Toggle8MatchStep
-                                    lastMatch = Lines(s)
+                                    lastMatch = IlIIlIlIIlIIIllIlIlIIlIl(s)
                                     State17 = State143
                                 End If
 
                                 State37 += State136
-                                Buffer.Append(Lines(s) & Chr(Toggle8LineCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle8LineCode))
                                 If State134 Then State152 = State134
                             End If
                         Next
@@ -366,7 +366,7 @@ Partial Module modText
                         ' Only the last repeated line and the last matching line are reported,
                         ' each after a regex rewrite. The counts cover every hit.
                         result.Append(Toggle8ResultHead & toggle8Count.ToString() & Toggle8ResultTextHead & Regex.Replace(lastText, Toggle8ResultFind, Toggle8ResultReplace) & Toggle8ResultMatchHead & toggle8Matches.ToString() & Toggle8ResultMatchTextHead & Regex.Replace(lastMatch, Toggle8ResultMatchFind, Toggle8ResultMatchReplace) & Toggle8ResultTail)
-                        Buffer.Append(Chr(Toggle8OpenCode) & Toggle8BufferHead & toggle8Count.ToString() & Toggle8BufferTextHead & Regex.Replace(lastText, Toggle8BufferFind, Toggle8BufferReplace) & Toggle8BufferMatchHead & toggle8Matches.ToString() & Toggle8BufferMatchTextHead & Regex.Replace(lastMatch, Toggle8BufferMatchFind, Toggle8BufferMatchReplace) & Toggle8BufferTail & Chr(Toggle8CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle8OpenCode) & Toggle8BufferHead & toggle8Count.ToString() & Toggle8BufferTextHead & Regex.Replace(lastText, Toggle8BufferFind, Toggle8BufferReplace) & Toggle8BufferMatchHead & toggle8Matches.ToString() & Toggle8BufferMatchTextHead & Regex.Replace(lastMatch, Toggle8BufferMatchFind, Toggle8BufferMatchReplace) & Toggle8BufferTail & Chr(Toggle8CloseCode))
 
                         If State153 = State154 Then State153 = State154
                         If State75 Then State46 = State75
@@ -384,23 +384,23 @@ Partial Module modText
                         Dim toggle9Count As Integer = Toggle9CountStart
                         State159 = State159
 
-                        For s = Toggle9FirstBase + Toggle9FirstOffset To LineCount - Toggle9LastOffset
+                        For s = Toggle9FirstBase + Toggle9FirstOffset To IlIIlIlIIlIIIllIlIIIIllI - Toggle9LastOffset
                             If State134 Then State129 = State134
                             State13 += State30
 
-                            If Lines(s) <> Toggle9Skip And Lines(s) = Lines(s - Toggle9PreviousOffset) Then
+                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle9Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9PreviousOffset) Then
                                 If State161 = State162 Then State161 = State162
 
                                 ' The line written is taken from Toggle9LineOffset and the
                                 ' line cleared from Toggle9ClearOffset. Neither has to be the
                                 ' line just compared.
-                                Buffer.Append(Lines(s - Toggle9LineOffset) & Chr(Toggle9LineCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9LineOffset) & Chr(Toggle9LineCode))
                                 ' Lines is overwritten in place while the loop is still
-                                ' reading it, so a later comparison with Lines(s -
+                                ' reading it, so a later comparison with IlIIlIlIIlIIIllIlIlIIlIl(s -
                                 ' Toggle9PreviousOffset) can see Toggle9ClearedText instead of
                                 ' the stored line. The cleared entries also stay in place for
                                 ' later calls.
-                                Lines(s - Toggle9ClearOffset) = Toggle9ClearedText
+                                IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9ClearOffset) = Toggle9ClearedText
                                 toggle9Count += Toggle9Step
 
                                 If State50 = State163 Then State50 = State163
@@ -409,7 +409,7 @@ Partial Module modText
                         Next
 
                         result.Append(Toggle9ResultHead & toggle9Count.ToString() & Toggle9ResultTail)
-                        Buffer.Append(Chr(Toggle9OpenCode) & Toggle9BufferHead & toggle9Count.ToString() & Chr(Toggle9CloseCode))
+                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle9OpenCode) & Toggle9BufferHead & toggle9Count.ToString() & Chr(Toggle9CloseCode))
                         ' Sort runs only after the Toggle9 total is written, so the entries
                         ' appended above follow the line order from before the sort.
                         Sort()
@@ -426,7 +426,7 @@ Partial Module modText
                 WriteDebug(TraceLeaveText)
                 ' The original input line is wrapped and appended last, after the leave trace.
                 ' It is skipped if any earlier step threw.
-                Buffer.Append(Chr(SourceOpenCode) & SourceHead & lineText & SourceTail & Chr(SourceCloseCode))
+                IlIIlIlIIlIIIllIIlllIIll.Append(Chr(SourceOpenCode) & SourceHead & lineText & SourceTail & Chr(SourceCloseCode))
             Catch ex As Exception
                 ' Only the fixed ErrorText is logged, not the exception. Anything already
                 ' appended to result or Buffer stays there.

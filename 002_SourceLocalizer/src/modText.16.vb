@@ -2,9 +2,8 @@ Partial Module modText
 
 
     Partial Public Class clMasString
-        Private sbTheString As System.Text.StringBuilder
         Public Function GetTheString()
-            Return sbTheString.ToString()
+            Return IlIIlIlIIlIIIllIIlllIIll.ToString()
         End Function
     End Class
 

@@ -6,12 +6,10 @@ Imports System.Text.RegularExpressions
 Partial Module modText
 Partial Public Class clMasFormObjects
 
-    Private lFormElement As List(Of clMasFormObjectsElement)
-
     ''' <summary>
     ''' Looks up a stored entry for one control value and returns the text to use. The result is the
     ''' stored value when a matching entry has a non-empty, still valid value. Otherwise it is
-    ''' sCurrent. Entries that are not found may be appended to lFormElement, and conflicts are
+    ''' sCurrent. Entries that are not found may be appended to lstElements, and conflicts are
     ''' written to Module1.gsbLog.
     ''' </summary>
     Public Function FixValue(ByVal sName As String, ByVal sFormName As String, ByVal sFormControlName As String, ByVal sValue As String, ByVal sCurrent As String, ByVal sTranslated As String, ByVal sKind As String, ByVal sContainer As String, ByVal sPattern As String) As String
@@ -86,7 +84,7 @@ Partial Public Class clMasFormObjects
 
                     gbFlag07 = True
 
-                    If (lFormElement.Count >= NUM_LIST_MIN) Then
+                    If (lstElements.Count >= NUM_LIST_MIN) Then
                         gnCount15 = gnCount16
 
                         ' Reset here so the first sibling filled can be told apart from later
@@ -97,7 +95,7 @@ Partial Public Class clMasFormObjects
 
                         gbFlag08 = True
 
-                        For lPos2 = NUM_LIST_FIRST To lFormElement.Count - NUM_LIST_OFFSET
+                        For lPos2 = NUM_LIST_FIRST To lstElements.Count - NUM_LIST_OFFSET
                             If (gbFlag05) Then
                                 gnCount07 = gnCount19
                             End If
@@ -110,7 +108,7 @@ Partial Public Class clMasFormObjects
 
                             gbFlag10 = True
 
-                            If (lFormElement(lPos2).Group = sMatch And lFormElement(lPos2).name <> sKey And lFormElement(lPos2).value = TXT_LIST_VALUE_PENDING) Then
+                            If (lstElements(lPos2).Group = sMatch And lstElements(lPos2).name <> sKey And lstElements(lPos2).value = TXT_LIST_VALUE_PENDING) Then
                                 If (gsMark07 = gsMark08) Then
                                     gsMark07 = gsMark08
                                 End If
@@ -132,7 +130,7 @@ Partial Public Class clMasFormObjects
                                         gsMark09 = gsMark10
                                     End If
 
-                                    Module1.gsbLog.Append(TXT_LOG_LIST_1 & sKey & TXT_LOG_LIST_2 & lFormElement(lPos2).name & Chr(NUM_LOG_LIST_END))
+                                    Module1.gsbLog.Append(TXT_LOG_LIST_1 & sKey & TXT_LOG_LIST_2 & lstElements(lPos2).name & Chr(NUM_LOG_LIST_END))
 
                                     If (gbFlag13) Then gbFlag14 = gbFlag13
 
@@ -142,7 +140,7 @@ Partial Public Class clMasFormObjects
 
                                 gnCount25 = gnCount22
 
-                                lFormElement(lPos2).value = sCurrent
+                                lstElements(lPos2).value = sCurrent
 
                                 sOldValue = sCurrent
 
@@ -227,21 +225,21 @@ Partial Public Class clMasFormObjects
 
         ' Every entry with this exact key is visited, so duplicates are all marked Used. The last
         ' valid one with a value wins.
-        If (lFormElement.Count >= NUM_FIND_MIN) Then
+        If (lstElements.Count >= NUM_FIND_MIN) Then
 
             gnCount40 = gnCount41
 
             gbFlag31 = True
 
-            For lPos2 = NUM_FIND_FIRST To lFormElement.Count - NUM_FIND_OFFSET
+            For lPos2 = NUM_FIND_FIRST To lstElements.Count - NUM_FIND_OFFSET
 
                 If (gbFlag32) Then
                     gbFlag02 = gbFlag32
                 End If
 
-                If (lFormElement(lPos2).name = sKey) Then
+                If (lstElements(lPos2).name = sKey) Then
                     bFound = True
-                    lFormElement(lPos2).Used = True
+                    lstElements(lPos2).Used = True
 
                     If (gsMark17 = gsMark18) Then
                         gsMark17 = gsMark18
@@ -259,7 +257,7 @@ Partial Public Class clMasFormObjects
 
                     ' An empty stored value never replaces sCurrent and never goes through the
                     ' pattern check.
-                    If (lFormElement(lPos2).value <> TXT_VALUE_EMPTY) Then
+                    If (lstElements(lPos2).value <> TXT_VALUE_EMPTY) Then
                         gnCount18 = gnCount42
 
                         If (gsMark19 = gsMark20) Then
@@ -278,7 +276,7 @@ Partial Public Class clMasFormObjects
 
                             ' The check is case-insensitive. A failure clears Valid on the stored
                             ' entry, so later calls skip that value even without a pattern.
-                            If Regex.IsMatch(lFormElement(lPos2).value, sPattern, RegexOptions.IgnoreCase) Then
+                            If Regex.IsMatch(lstElements(lPos2).value, sPattern, RegexOptions.IgnoreCase) Then
                                 If (gsMark23 = gsMark24) Then
                                     gsMark23 = gsMark24
                                 End If
@@ -289,7 +287,7 @@ Partial Public Class clMasFormObjects
                             Else
                                 gnCount44 = gnCount44 + gnCount02
 
-                                lFormElement(lPos2).Valid = False
+                                lstElements(lPos2).Valid = False
 
                                 If (gbFlag39) Then
                                     gbFlag40 = gbFlag39
@@ -322,10 +320,10 @@ Partial Public Class clMasFormObjects
                         End If
 
                         ' Valid may have been cleared just above or on an earlier call.
-                        If (lFormElement(lPos2).Valid) Then
+                        If (lstElements(lPos2).Valid) Then
                             gnCount01 = gnCount01 + gnCount11
 
-                            sNovoValor = lFormElement(lPos2).value
+                            sNovoValor = lstElements(lPos2).value
 
                             If (gbFlag02) Then
                                 gnCount06 = gnCount26
@@ -354,15 +352,15 @@ Partial Public Class clMasFormObjects
 
                     ' The first kind seen is kept. Every later hit on an entry that already has a
                     ' kind is logged, even when the kinds are equal.
-                    If (lFormElement(lPos2).Kind = TXT_KIND_NONE) Then
+                    If (lstElements(lPos2).Kind = TXT_KIND_NONE) Then
                         gnCount51 = gnCount43
                         gnCount24 = gnCount24 + gnCount54
-                        lFormElement(lPos2).Kind = sKind
+                        lstElements(lPos2).Kind = sKind
                         gnCount12 = gnCount35
                         gbFlag46 = True
                     Else
 
-                        Call Module1.gsbLog.Append(TXT_LOG_KIND_1 & sKey & TXT_LOG_KIND_2 & sKind & TXT_LOG_KIND_3 & lFormElement(lPos2).Kind & Chr(NUM_LOG_KIND_END))
+                        Call Module1.gsbLog.Append(TXT_LOG_KIND_1 & sKey & TXT_LOG_KIND_2 & sKind & TXT_LOG_KIND_3 & lstElements(lPos2).Kind & Chr(NUM_LOG_KIND_END))
 
                     End If
 
@@ -415,7 +413,7 @@ Partial Public Class clMasFormObjects
                 oElement.text = Regex.Replace(oElement.text, TXT_TEXT_PATTERN_2, TXT_TEXT_REPLACE_2)
                 oElement.text = Regex.Replace(oElement.text, TXT_TEXT_PATTERN_3, TXT_TEXT_REPLACE_3)
                 oElement.text = Regex.Replace(oElement.text, TXT_TEXT_PATTERN_4, TXT_TEXT_REPLACE_4)
-                lFormElement.Add(oElement)
+                lstElements.Add(oElement)
                 oElement = New clMasFormObjectsElement
 
                 If (gsMark02 = gsMark29) Then

@@ -14,10 +14,8 @@ Partial Module modText
             Public valueIsEditable As Boolean = True
         End Class
 
-        Dim elements As List(Of clMasFormObjectsElement)
-
         Public Function length() As Integer
-            Return elements.Count
+            Return lstElements.Count
 
         End Function
         Public Sub GetElement(ByVal index As Integer,
@@ -29,13 +27,13 @@ Partial Module modText
 
             ' An index past the end leaves all ByRef arguments unchanged, so callers should check
             ' length() first. A negative index is not caught here.
-            If index > elements.Count - 1 Then Exit Sub
+            If index > lstElements.Count - 1 Then Exit Sub
 
-            value = elements(index).value
-            name = elements(index).name
-            type = elements(index).oldParentName
-            text = elements(index).text
-            needToCorrectCapsInValue = elements(index).valueIsEditable
+            value = lstElements(index).value
+            name = lstElements(index).name
+            type = lstElements(index).type
+            text = lstElements(index).text
+            needToCorrectCapsInValue = lstElements(index).needToCorrectCapsInValue
 
         End Sub
 

@@ -331,7 +331,7 @@ Partial Module modText
                 Catch ex As Exception
                     ' a failure while merging is only logged, and the literal still goes on to
                     ' the outputs below.
-                    Module1.LogError(ERR_STRING_LIST)
+                    LogError(ERR_STRING_LIST)
                 End Try
             End If
 
@@ -444,7 +444,7 @@ Partial Module modText
                         Module1.gsbTranslation4.Append(Chr(TR4_LINE_CHR) & strOutputLine & strContextText & TR4_SOURCE_START & Regex.Replace(strSource, TR4_SOURCE_REGEX, TR4_SOURCE_REPLACE) & Chr(TR4_SOURCE_CHR) & TR4_TARGET_START & strTranslation & Chr(TR4_TARGET_CHR))
                     End If
                 Catch ex As Exception
-                    Module1.LogError(ERR_STRING_OUTPUT)
+                    LogError(ERR_STRING_OUTPUT)
                 End Try
             End If
         Else

@@ -146,7 +146,7 @@ Partial Module modText
         Catch ex As Exception
             ' content is reassigned after each Replace. If an exception occurs, the words replaced
             ' before it stay replaced, and only the error is logged.
-            Module1.LogError(specialWordsErrorText)
+            LogError(specialWordsErrorText)
         End Try
         ' This runs whether or not the replacement failed.
         If wordsReplacedPending Then wordsReplacedValue = wordsReplacedSource
@@ -189,7 +189,7 @@ Partial Module modText
             Next
         Catch ex As Exception
             ' As with special words, commands replaced before a failure stay replaced.
-            Module1.LogError(definedCommandsErrorText)
+            LogError(definedCommandsErrorText)
         End Try
         ' This is outside the Try, so entriesCheckedStep is set even when the replacement failed.
         entriesCheckedStep = definedCommandsStep

@@ -217,7 +217,7 @@ Partial Module modText
                                                 ' boolean or a number. That exception lands in the
                                                 ' Catch and ends this text's check.
                                                 If Not CBool(suppressReport) Then
-                                                    Module1.WriteLog(IgnoredLogPrefix & words(i).Value, IgnoredLogCategory)
+                                                    WriteLog(IgnoredLogPrefix & words(i).Value, IgnoredLogCategory)
                                                 End If
                                             Else
                                                 Dim isSpelled As Boolean = False          ' the spell checker knows the word

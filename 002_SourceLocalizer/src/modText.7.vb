@@ -98,7 +98,7 @@ Partial Module modText
                 Next
             End If
         Catch ex As Exception
-            Call Module1.WriteLog(errorMessageText)
+            Call WriteLog(errorMessageText)
         End Try
     End Function
 End Module

@@ -26,5 +26,10 @@ Module modText
     ''' </summary>
     Private ResourceDocument As System.Xml.XmlDocument
     Public LastError As String
+    ''' <summary>The spell checker's word lists: the two dictionaries and the words unique to each.</summary>
+    Public colMainDictionary As New clMasString
+    Public colSecondaryDictionary As New clMasString
+    Public colMainWordList As New clMasString
+    Public colSecondaryWordList As New clMasString
 
 End Module
