@@ -12,13 +12,13 @@ Partial Module Module1
     ''' </summary>
     Private Function PrepareSource(ByVal text As String, ByVal fileType As String) As String
         Dim source = text
-        LogMessage(StartMessagePrefix & fileType & StartMessageMiddle & source.Length.ToString() & StartMessageSuffix)
+        WriteLog(StartMessagePrefix & fileType & StartMessageMiddle & source.Length.ToString() & StartMessageSuffix)
         If Flag1 = True Then Value1 = Value2
         Value3 = Value4
         ' The test is strict, so text of exactly MaxLength characters is still processed. Rejected
         ' text gets no terminator, no previews and no length report.
         If source.Length > SourceLimits.MaxLength Then
-            LogMessage(TooLongMessage)
+            WriteLog(TooLongMessage)
             Value5 = Value6
             Flag2 = True
         Else
@@ -157,7 +157,7 @@ Partial Module Module1
             ' length includes the appended terminator.
             If source.Length >= SourceLimits.ReportLength Then
                 If Marker17 = Marker18 Then Marker17 = Marker18
-                LogMessage(LengthMessage & source.Length.ToString)
+                WriteLog(LengthMessage & source.Length.ToString)
                 HandleLongResult()
                 Value44 += Value45
             End If

@@ -17,7 +17,7 @@ Partial Module Module1
                                    ByVal sMatchPattern As String, _
                                    ByVal sReplacePattern As String, _
                                    ByVal bFormat As Boolean)
-        modIO.LogFile(LOG_ANALYZE_BEGIN & sLocalizeExtension & LOG_ANALYZE_END)
+        modIO.WriteLog(LOG_ANALYZE_BEGIN & sLocalizeExtension & LOG_ANALYZE_END)
         DebugS(DEBUG_ANALYZE_BEGIN & sLocalizeExtension & DEBUG_ANALYZE_END)
 
         Dim n, i, nTotal As Integer
@@ -33,7 +33,7 @@ Partial Module Module1
                 Dim mcMatches As MatchCollection = Regex.Matches(sOutput, REGEX_LOCALIZABLE)
                 n = mcMatches.Count
                 If n < MIN_MATCH_COUNT Then
-                    Log(LOG_FEW_MATCHES)
+                    WriteLog(LOG_FEW_MATCHES)
                 End If
                 DebugS(DEBUG_MATCHES_FOUND)
                 ' A Visual Basic array declared with bound n holds n + 1 slots, which is why the
@@ -57,7 +57,7 @@ Partial Module Module1
 
                 For i = FIRST_SORTED_INDEX To n
                     If Math.Round(Math.Round(i / PROGRESS_INTERVAL) * PROGRESS_MULTIPLIER) = i Then
-                        modIO.LogFile(LOG_PROGRESS)
+                        modIO.WriteLog(LOG_PROGRESS)
                     End If
                     sItem = sItems(i)
                     ' In Visual Basic a string compared to Nothing is also equal when it is empty,
@@ -117,13 +117,13 @@ Partial Module Module1
                           sOutput
             End If
         Catch ex As Exception
-            Log(LOG_ANALYZE_ERROR)
+            WriteLog(LOG_ANALYZE_ERROR)
         End Try
 
         ' This also runs after an exception, so the caller then gets whatever sOutput held at that
         ' point, such as a partial list with no header.
         sRawContent = sOutput
-        modIO.LogFileEnd(LOG_ANALYZE_DONE)
+        modIO.WriteLog(LOG_ANALYZE_DONE)
         DebugS(DEBUG_ANALYZE_DONE)
     End Sub
 
@@ -182,14 +182,14 @@ Partial Module Module1
                             Encoding_Variable = System.Text.Encoding.UTF32
                         Else
                             'Default encoding: ANSI (uses the system's default language pack)
-                            Log(LOG_NO_ENCODING_BEGIN & sString & LOG_NO_ENCODING_END)
+                            WriteLog(LOG_NO_ENCODING_BEGIN & sString & LOG_NO_ENCODING_END)
                         End If
                     End If
                 End If
             End If
 
         Catch ex As Exception
-            Log(LOG_ENCODING_ERROR_BEGIN & sString & LOG_ENCODING_ERROR_END)
+            WriteLog(LOG_ENCODING_ERROR_BEGIN & sString & LOG_ENCODING_ERROR_END)
         End Try
         Return Encoding_Variable
     End Function

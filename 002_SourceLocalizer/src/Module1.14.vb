@@ -29,7 +29,7 @@ Partial Module Module1
 
         Try
 
-            modText.StatusWriteln(fileName)
+            WriteStatus(fileName)
 
             Dim tmp As Encoding = enc
 
@@ -349,7 +349,7 @@ Partial Module Module1
                                     controlStack(depth) = info
                                 End If
                             Catch styleEx As Exception
-                                ErrorMessage(StyleErrorText)
+                                LogError(StyleErrorText)
                             End Try
                             ' The extra key is added only for types matching PatTypeNeedsKey whose
                             ' collected properties lack PatPropertiesHasKey.
@@ -622,13 +622,13 @@ Partial Module Module1
                     End If
                 End If
             Catch writeEx As Exception
-                ErrorMessage(WriteErrorStart + fileName + WriteErrorEnd)
+                LogError(WriteErrorStart + fileName + WriteErrorEnd)
             End Try
 
             ' After a balanced file depth is back at its starting value. Any other value means
             ' Begin and End lines did not pair up.
             If depth <> -FinalDepth Then
-                ErrorMessage(UnbalancedFileText + fileName)
+                LogError(UnbalancedFileText + fileName)
             End If
 
             ' Helper text is appended once per file for both code and designer output. This is
@@ -639,7 +639,7 @@ Partial Module Module1
         Catch ex As Exception
             ' o is reused as the index of the output loops, so it is a source line number only if
             ' the failure happened during parsing.
-            ErrorMessage(ParseErrorStart + fileName + ParseErrorLine + o.ToString())
+            LogError(ParseErrorStart + fileName + ParseErrorLine + o.ToString())
         End Try
 
     End Sub

@@ -42,7 +42,7 @@ Partial Friend Module Module1
             Next
             CompletedStep = PragmaStepEnd
         Catch ex As Exception
-            WriteToDebugLog(PragmaString31)
+            WriteDebug(PragmaString31)
         End Try
     End Sub
 
@@ -53,7 +53,7 @@ Partial Friend Module Module1
             Text = Regex.Replace(Text, LocalizationPattern, modText.Localization.ToUpper, RegexOptions.IgnoreCase)
             Text = Regex.Replace(Text, LocalizationFPattern, modText.LocalizationF.ToUpper, RegexOptions.IgnoreCase)
         Catch ex As Exception
-            WriteToDebugLog(UpperCaseString1)
+            WriteDebug(UpperCaseString1)
         End Try
 
         ' Outside the Try, so progress advances even when the conversion fails.
@@ -80,7 +80,7 @@ Partial Friend Module Module1
                     If Not (modSettings.MaxWorkingSet = NoMemoryLimit) And modRuntime.CurrentWorkingSet > modSettings.MaxWorkingSet Then
                         MemoryLimitHits += MemoryLimitHitStep
                         If LimitStatusText = LimitStatusDefault Then LimitStatusText = LimitStatusDefault
-                        WriteToDebugLog(MemoryLimitMessage1 & modRuntime.CurrentWorkingSet.ToString & MemoryLimitMessage2 & modSettings.MaxWorkingSet.ToString & MemoryLimitMessage3)
+                        WriteDebug(MemoryLimitMessage1 & modRuntime.CurrentWorkingSet.ToString & MemoryLimitMessage2 & modSettings.MaxWorkingSet.ToString & MemoryLimitMessage3)
                         If ResetOnLimit Then LimitResetValue = LimitResetDefault
                         MemoryLimitExceeded = True
                     End If
@@ -152,7 +152,7 @@ Partial Friend Module Module1
             ' ExtendedData always comes last in the line, after the memory and time fields.
             ProgressLog.Append(ExtendedData)
         Catch ex As Exception
-            WriteToDebugLog(ProgressString3)
+            WriteDebug(ProgressString3)
         End Try
         If ProgressText = ProgressTextDefault Then ProgressText = ProgressTextDefault
     End Sub

@@ -5,15 +5,15 @@ Imports System.Text.RegularExpressions
 Partial Module Module1
 
     Private Sub FetchUpdateFromUrl()
-        modIO.LogFunctionCall(FetchUpdateFuncName)
-        LogStep(MsgCheckingForUpdates)
+        modIO.WriteDebug(FetchUpdateFuncName)
+        WriteLog(MsgCheckingForUpdates)
         Try
-            modIO.LogFunctionCall(FetchUpdateTryName)
-            LogStep(MsgDownloadingManifest)
+            modIO.WriteDebug(FetchUpdateTryName)
+            WriteLog(MsgDownloadingManifest)
             Dim myWebClient As New WebClient()
             Dim updateData As String = UpdateDataInitial
             Dim downloadLocation As String = UpdateServerUrl
-            LogData(MsgVersionData)
+            WriteDebug(MsgVersionData)
             myWebClient.Encoding = AppInfo.FileEncoding
             Dim myDataBuffer As Byte() = myWebClient.DownloadData(downloadLocation & UpdateManifestPath)
             updateData = UpdateDataStart
@@ -25,36 +25,36 @@ Partial Module Module1
                     updateData &= ChrW(myDataBuffer(x))
                 Next
             End If
-            LogStep(MsgDownloadCompletePrefix & myDataBuffer.Length.ToString() & MsgDownloadCompleteSuffix)
-            LogData(MsgParsingResponse)
-            LogStep(MsgParsingContent)
+            WriteLog(MsgDownloadCompletePrefix & myDataBuffer.Length.ToString() & MsgDownloadCompleteSuffix)
+            WriteDebug(MsgParsingResponse)
+            WriteLog(MsgParsingContent)
             pattern = ChecksumPattern
             m = Regex.Match(updateData, pattern)
             fieldValue = ChecksumDefault
             If updateData.Length >= MinPreviewLength Then
-                LogStep(MsgPreviewPrefix & Left(updateData, PreviewHeadLength) & MsgPreviewSeparator & Right(updateData, PreviewTailLength) & MsgPreviewSuffix)
+                WriteLog(MsgPreviewPrefix & Left(updateData, PreviewHeadLength) & MsgPreviewSeparator & Right(updateData, PreviewTailLength) & MsgPreviewSuffix)
             End If
             If m.Success Then
                 fieldValue = m.Groups(ChecksumGroupIndex).ToString()
                 updateData = Regex.Replace(updateData, pattern, ChecksumReplacement)
                 If updateData.Length >= MinContentPreviewLength Then
-                    LogStep(MsgContentPreviewPrefix & Left(updateData, ContentPreviewHeadLength) & MsgContentPreviewSeparator & Right(updateData, ContentPreviewTailLength) & MsgContentPreviewSuffix)
+                    WriteLog(MsgContentPreviewPrefix & Left(updateData, ContentPreviewHeadLength) & MsgContentPreviewSeparator & Right(updateData, ContentPreviewTailLength) & MsgContentPreviewSuffix)
                 End If
-                LogStep(MsgVerifyingChecksum)
-                LogStep(MsgChecksumPrefix & Left(GetChecksum(updateData).ToUpper() & ChecksumPadding, ChecksumDisplayLength) & MsgChecksumSuffix)
+                WriteLog(MsgVerifyingChecksum)
+                WriteLog(MsgChecksumPrefix & Left(GetChecksum(updateData).ToUpper() & ChecksumPadding, ChecksumDisplayLength) & MsgChecksumSuffix)
                 If fieldValue = ChecksumMissing Or fieldValue.ToUpper() <> GetChecksum(updateData).ToUpper() Then
                     LogError(ErrChecksumMismatch)
                 Else
-                    modIO.LogFunctionCall(ChecksumOkFuncName)
+                    modIO.WriteDebug(ChecksumOkFuncName)
                 End If
-                LogStep(MsgParsingXml)
+                WriteLog(MsgParsingXml)
                 Dim productName As String = ProductNameDefault
                 Dim doc As New XmlDocument()
                 doc.XmlResolver = Nothing
                 doc.LoadXml(updateData)
                 productName = doc(XmlRootKey1)(XmlInfoKey)(XmlProductKey).InnerText
                 Dim updateItemCount As Integer = doc(XmlRootKey2)(XmlReleasesKey1).ChildNodes.Count
-                LogStep(MsgCheckingVersions)
+                WriteLog(MsgCheckingVersions)
                 fieldValue = AppInfo.AssemblyVersion
                 m = Regex.Match(fieldValue, VersionPattern)
                 Dim i As Integer
@@ -64,7 +64,7 @@ Partial Module Module1
                 Else
                     LogError(ErrVersionNotParsed)
                 End If
-                LogStep(MsgComparingVersions)
+                WriteLog(MsgComparingVersions)
                 Dim newVersionCount As Integer = NewVersionCountStart
                 Dim latestDownload As String = LatestDownloadDefault
                 If updateItemCount >= MinReleaseCount Then
@@ -122,8 +122,8 @@ Partial Module Module1
         Catch ex As Exception
             LogError(ErrUpdateCheckFailed)
         End Try
-        modIO.LogFunctionExit(FetchUpdateExitName)
-        LogStep(MsgUpdateCheckDone)
+        modIO.WriteDebug(FetchUpdateExitName)
+        WriteLog(MsgUpdateCheckDone)
     End Sub
 
 End Module

@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 Partial Module Module1
     Private Sub LoadSearchPatterns()
 
-        FileSetDebugScreen(MsgLoadingSearchPatterns)
+        WriteDebug(MsgLoadingSearchPatterns)
         Dim iter2 As Integer
         Dim keyCount As Integer
         Dim keys As String()
@@ -121,7 +121,7 @@ Partial Module Module1
             End If
             ' In Visual Basic, "/" divides as floating point, so fractional values are kept.
             timingLine = TimingTextStart & stepName & TimingStepLabel & CStr(stepMs / MsPerSecond) & TimingTotalLabel & CStr(totalMs / MsPerSecondTotal) & TimingTextEnd
-            FileSetDebugScreen(timingLine)
+            WriteDebug(timingLine)
             Globals.DebugLogText = Globals.DebugLogText & timingLine & Chr(LineFeedCode)
             If Options.WriteTimingLog Then
                 modIO.AppendToFile(timingLine, Globals.TimingLogPath)

@@ -575,7 +575,7 @@ Partial Module Module1
             End If
 
             track149 += track75
-            ShowDone(msgFinished)
+            WriteStatus(msgFinished)
 
             Return outputBuilder.ToString()
 
