@@ -31,6 +31,14 @@ Module Run
         Return Tuple.Create(p.ExitCode, output)
     End Function
 
+    ''' <summary>Checks that the program still waits after a while, then types a key and lets it end.</summary>
+    Sub PressAKeyOnceItWaits(ByVal p As Process)
+        Assert.False(p.WaitForExit(3000))
+        p.StandardInput.Write("x")
+        p.StandardInput.Close()
+        Assert.True(p.WaitForExit(30000))
+    End Sub
+
     Function TempDir() As String
         Dim d = Path.Combine(Path.GetTempPath(), "sl-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)

@@ -45,10 +45,7 @@ Public Class StartTests
 
         ' With -PAUSEIFERROR it waits for a key before it ends.
         Dim p = Start("-PAUSEIFERROR", "-NOSUCHPARAM")
-        Assert.False(p.WaitForExit(3000))
-        p.StandardInput.Write("x")
-        p.StandardInput.Close()
-        Assert.True(p.WaitForExit(30000))
+        PressAKeyOnceItWaits(p)
         Assert.NotEqual(0, p.ExitCode)
         Assert.Contains("Unknown parameter: -NOSUCHPARAM", p.StandardOutput.ReadToEnd())
     End Sub
@@ -56,10 +53,7 @@ Public Class StartTests
     <Fact>
     Public Sub Pause_WaitsForAKeyAtTheEnd()
         Dim p = Start("-PAUSE")
-        Assert.False(p.WaitForExit(3000))
-        p.StandardInput.Write("x")
-        p.StandardInput.Close()
-        Assert.True(p.WaitForExit(30000))
+        PressAKeyOnceItWaits(p)
         Assert.Equal(0, p.ExitCode)
         Assert.Contains("Done.", p.StandardOutput.ReadToEnd())
     End Sub
