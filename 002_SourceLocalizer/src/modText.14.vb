@@ -34,7 +34,7 @@ Partial Module modText
         Private Const SwapMaxOffset2 As Integer = 1
 
         ''' <summary>
-        ''' Leaves the order unchanged when IlIIlIlIIlIIIllIlIIIIllI is below MinShuffleCount or passes is
+        ''' Leaves the order unchanged when the used count is below MinShuffleCount or passes is
         ''' below MinShufflePasses.
         ''' </summary>
         Public Sub Shuffle(passes As Integer)
@@ -137,7 +137,7 @@ Partial Module modText
         End Function
 
         ''' <summary>
-        ''' Has no bounds check, so an index outside IlIIlIlIIlIIIllIlIlIIlIl throws IndexOutOfRangeException.
+        ''' Has no bounds check, so an index outside the word array throws IndexOutOfRangeException.
         ''' </summary>
         Public Function GetItem(index As Integer) As String
             padFlag7 = True

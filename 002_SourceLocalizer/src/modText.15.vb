@@ -44,7 +44,7 @@ Partial Module modText
                         State16 += State17
 
                         Dim toggle1Count As Integer = Toggle1CountStart
-                        ' If IlIIlIlIIlIIIllIlIIIIllI - Toggle1LastOffset is below Toggle1First, the loop
+                        ' If LineCount - Toggle1LastOffset is below Toggle1First, the loop
                         ' body never runs and Toggle1CountStart is reported unchanged.
                         For s = Toggle1First To IlIIlIlIIlIIIllIlIIIIllI - Toggle1LastOffset
 
@@ -336,8 +336,8 @@ Partial Module modText
                             If State147 Then State142 = State147
                             State148 = State82
 
-                            ' And does not short-circuit, so IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle8PreviousOffset)
-                            ' is read even when IlIIlIlIIlIIIllIlIlIIlIl(s) equals Toggle8Skip.
+                            ' And does not short-circuit, so Lines(s - Toggle8PreviousOffset)
+                            ' is read even when Lines(s) equals Toggle8Skip.
                             If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle8Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle8PreviousOffset) Then
                                 State6 += State12
                                 toggle8Count += Toggle8Step
@@ -396,7 +396,7 @@ Partial Module modText
                                 ' line just compared.
                                 IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9LineOffset) & Chr(Toggle9LineCode))
                                 ' Lines is overwritten in place while the loop is still
-                                ' reading it, so a later comparison with IlIIlIlIIlIIIllIlIlIIlIl(s -
+                                ' reading it, so a later comparison with Lines(s -
                                 ' Toggle9PreviousOffset) can see Toggle9ClearedText instead of
                                 ' the stored line. The cleared entries also stay in place for
                                 ' later calls.
