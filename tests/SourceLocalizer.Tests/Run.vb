@@ -1,3 +1,6 @@
+' The program keeps its options and lists in modules, so its tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Runs sourcelocalizer.exe from the build folder as a user does, under Mono.</summary>
 Module Run
 
