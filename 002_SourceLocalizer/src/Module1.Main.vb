@@ -66,7 +66,7 @@ Partial Module Module1
         If Not Regex.IsMatch(name, ValuedParameters) Then ExitWithError("Unknown parameter: " & arg)
         If Not hasValue OrElse value = "" Then ExitWithError("The parameter -" & name & " needs a value: " & arg)
         Select Case name
-            Case "FILEWRITE" : Options.OutputSuffix = ".tmp" : CheckValue(name, value, "^ONLYTEMP$")
+            Case "FILEWRITE" : CheckValue(name, value, "^ONLYTEMP$") : Options.OutputSuffix = ".tmp"
             Case "TRANSLATE"
                 Dim t As Match = Regex.Match(value, "^(?<mode>TRANSLATE|TRANSLIT|TRANSLITSHORT|SYMBOL|ALLSYMBOL)(?:=(?<symbol>[A-Za-z0-9]))?$", RegexOptions.IgnoreCase)
                 If Not t.Success OrElse t.Groups("symbol").Success <> t.Groups("mode").Value.ToUpper().EndsWith("SYMBOL") Then ExitWithError("Bad value for -TRANSLATE: " & value)
