@@ -2,6 +2,188 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
 
+    ' Noise state: flags and counters that only take part in filler statements.
+    Public Flag1, Flag2, Flag3, Flag4, Flag5, Flag6, Flag7, Flag8, Flag9, Flag10, Flag11, Flag12, Flag13 As Boolean
+    Public Flag14, Flag15, Flag16, Flag17, Flag18, Flag19, Flag20, Flag21, Flag22, Flag23, Flag24, Flag25, Flag26 As Boolean
+    Public Value1, Value2, Value3, Value4, Value5, Value6, Value7, Value8, Value9, Value10, Value11, Value12 As Integer
+    Public Value13, Value14, Value15, Value16, Value17, Value18, Value19, Value20, Value21, Value22, Value23, Value24 As Integer
+    Public Value25, Value26, Value27, Value28, Value29, Value30, Value31, Value32, Value33, Value34, Value35, Value36 As Integer
+    Public Value37, Value38, Value39, Value40, Value41, Value42, Value43, Value44, Value45, Value46, Value47, Value48 As Integer
+    Public Marker1, Marker2, Marker3, Marker4, Marker5, Marker6, Marker7, Marker8, Marker9 As Integer
+    Public Marker10, Marker11, Marker12, Marker13, Marker14, Marker15, Marker16, Marker17, Marker18 As Integer
+
+    ' PrepareSource: the caller splits the result at line feeds and keeps the file's line
+    ' numbers, so every pass removes text within one line and keeps the string literals, which
+    ' each alternation matches first and puts back as $1. Comments that span lines stay.
+    Private NotInheritable Class SourceLimits
+        Public Const MaxLength As Integer = 50000000
+        Public Const ReportLength As Integer = 10000000
+    End Class
+
+    Private Const StartMessagePrefix As String = "Preparing the source of type "
+    Private Const StartMessageMiddle As String = ", "
+    Private Const StartMessageSuffix As String = " characters."
+    Private Const TooLongMessage As String = "The source is too long to prepare; it is searched unchanged."
+    Private Const BeforeMessagePrefix As String = "Type "
+    Private Const BeforeMessageMiddle As String = ", first characters: "
+    Private Const BeforeMessageTitle As String = "Source before preparing"
+    Private Const AfterMessagePrefix As String = "Type "
+    Private Const AfterMessageMiddle As String = ", first characters: "
+    Private Const AfterMessageTitle As String = "Source after preparing"
+    Private Const LengthMessage As String = "Length of the prepared source: "
+    Private Const LongResultMessage As String = "The prepared source is very long; searching it may take a while."
+    Private Const BeforePreviewLength As Integer = 200
+    Private Const AfterPreviewLength As Integer = 200
+    ' Line feed: the caller splits at it.
+    Private Const TerminatorCharCode As Integer = 10
+
+    ' (?!) never matches: the passes that no file type needs.
+    Private Const NoMatchPattern As String = "(?!)"
+
+    Private Const CommonPattern1 As String = "\r\n?"
+    Private Const CommonReplacement1 As String = vbLf
+    Private Const CommonPattern2 As String = "(?m)[ \t]+$"
+    Private Const CommonReplacement2 As String = ""
+    Private Const CommonPattern3 As String = NoMatchPattern
+    Private Const CommonReplacement3 As String = ""
+    Private Const CommonPattern4 As String = NoMatchPattern
+    Private Const CommonReplacement4 As String = ""
+    Private Const CommonPattern5 As String = NoMatchPattern
+    Private Const CommonReplacement5 As String = ""
+    Private Const CommonPattern6 As String = NoMatchPattern
+    Private Const CommonReplacement6 As String = ""
+    Private Const CommonPattern7 As String = NoMatchPattern
+    Private Const CommonReplacement7 As String = ""
+    Private Const CommonPattern8 As String = NoMatchPattern
+    Private Const CommonReplacement8 As String = ""
+    Private Const CommonPattern9 As String = NoMatchPattern
+    Private Const CommonReplacement9 As String = ""
+    Private Const CommonPattern10 As String = NoMatchPattern
+    Private Const CommonReplacement10 As String = ""
+    Private Const CommonPattern11 As String = NoMatchPattern
+    Private Const CommonReplacement11 As String = ""
+    Private Const CommonPattern12 As String = NoMatchPattern
+    Private Const CommonReplacement12 As String = ""
+    Private Const CommonPattern13 As String = NoMatchPattern
+    Private Const CommonReplacement13 As String = ""
+    Private Const CommonPattern14 As String = NoMatchPattern
+    Private Const CommonReplacement14 As String = ""
+    Private Const CommonPattern15 As String = NoMatchPattern
+    Private Const CommonReplacement15 As String = ""
+
+    ' Group A, Pascal: // comments, { } and (* *) on one line; strings '...'.
+    Private Const GroupAExtension1 As String = "pas"
+    Private Const GroupAExtension2 As String = "pp"
+    Private Const GroupAExtension3 As String = "lpr"
+    Private Const GroupAExtension4 As String = "dpr"
+    Private Const GroupAExtension5 As String = "inc"
+    Private Const GroupAExtension6 As String = "dpk"
+    Private Const GroupAExtension7 As String = "lpk"
+    Private Const GroupAPattern1 As String = "('[^'\n]*')|//.*|\{[^}\n]*\}|\(\*.*?\*\)"
+    Private Const GroupAReplacement1 As String = "$1"
+    Private Const GroupAPattern2 As String = NoMatchPattern
+    Private Const GroupAReplacement2 As String = ""
+    Private Const GroupAPattern3 As String = NoMatchPattern
+    Private Const GroupAReplacement3 As String = ""
+    Private Const GroupAPattern4 As String = NoMatchPattern
+    Private Const GroupAReplacement4 As String = ""
+    Private Const GroupAPattern5 As String = NoMatchPattern
+    Private Const GroupAReplacement5 As String = ""
+    Private Const GroupAPattern6 As String = NoMatchPattern
+    Private Const GroupAReplacement6 As String = ""
+    Private Const GroupAPattern7 As String = NoMatchPattern
+    Private Const GroupAReplacement7 As String = ""
+
+    ' Group B, Visual Basic: ' comments and REM at a statement's start; strings "...".
+    Private Const GroupBExtension1 As String = "vb"
+    Private Const GroupBExtension2 As String = "vbs"
+    Private Const GroupBExtension3 As String = "bas"
+    Private Const GroupBExtension4 As String = "cls"
+    Private Const GroupBExtension5 As String = "frm"
+    Private Const GroupBExtension6 As String = "ctl"
+    Private Const GroupBExtension7 As String = "pag"
+    Private Const GroupBExtension8 As String = "dob"
+    Private Const GroupBExtension9 As String = "dsr"
+    Private Const GroupBExtension10 As String = "asp"
+    Private Const GroupBExtension11 As String = "asa"
+    Private Const GroupBExtension12 As String = "vba"
+    Private Const GroupBPattern1 As String = "(?im)(""[^""\n]*"")|'.*|(?<=^|:)[ \t]*REM\b.*"
+    Private Const GroupBReplacement1 As String = "$1"
+    Private Const GroupBPattern2 As String = NoMatchPattern
+    Private Const GroupBReplacement2 As String = ""
+    Private Const GroupBPattern3 As String = NoMatchPattern
+    Private Const GroupBReplacement3 As String = ""
+    Private Const GroupBPattern4 As String = NoMatchPattern
+    Private Const GroupBReplacement4 As String = ""
+    Private Const GroupBPattern5 As String = NoMatchPattern
+    Private Const GroupBReplacement5 As String = ""
+    Private Const GroupBPattern6 As String = NoMatchPattern
+    Private Const GroupBReplacement6 As String = ""
+
+    ' Group C, Inno Setup: ; comment lines; // and { } in [Code]; strings "..." and '...'.
+    Private Const GroupCExtension As String = "iss"
+    Private Const GroupCPattern1 As String = "(?m)^[ \t]*;.*"
+    Private Const GroupCReplacement1 As String = ""
+    Private Const GroupCPattern2 As String = "(""[^""\n]*""|'[^'\n]*')|//.*|\{[^}\n]*\}"
+    Private Const GroupCReplacement2 As String = "$1"
+    Private Const GroupCPattern3 As String = NoMatchPattern
+    Private Const GroupCReplacement3 As String = ""
+
+    ' Group D, ini: lines whose first non-blank character is ; or #.
+    Private Const GroupDExtension As String = "ini"
+    Private Const GroupDPattern1 As String = "(?m)^[ \t]*[;#].*"
+    Private Const GroupDReplacement1 As String = ""
+    Private Const GroupDPattern2 As String = NoMatchPattern
+    Private Const GroupDReplacement2 As String = ""
+    Private Const GroupDPattern3 As String = NoMatchPattern
+    Private Const GroupDReplacement3 As String = ""
+    Private Const GroupDPattern4 As String = NoMatchPattern
+    Private Const GroupDReplacement4 As String = ""
+    Private Const GroupDPattern5 As String = NoMatchPattern
+    Private Const GroupDReplacement5 As String = ""
+
+    ' Groups E, G and H, form files: another routine reads them, so nothing is removed here.
+    Private Const GroupEExtension As String = "dfm"
+    Private Const GroupEPattern1 As String = NoMatchPattern
+    Private Const GroupEReplacement1 As String = ""
+    Private Const GroupEPattern2 As String = NoMatchPattern
+    Private Const GroupEReplacement2 As String = ""
+    Private Const GroupEPattern3 As String = NoMatchPattern
+    Private Const GroupEReplacementCharCode As Integer = 32
+    Private Const GroupEPattern4 As String = NoMatchPattern
+    Private Const GroupEReplacement4 As String = ""
+    Private Const GroupEPattern5 As String = NoMatchPattern
+    Private Const GroupEReplacement5 As String = ""
+    Private Const GroupEPattern6 As String = NoMatchPattern
+    Private Const GroupEReplacement6 As String = ""
+    Private Const GroupGExtension As String = "lfm"
+    Private Const GroupGPattern1 As String = NoMatchPattern
+    Private Const GroupGReplacement1 As String = ""
+    Private Const GroupHExtension As String = "xfm"
+    Private Const GroupHPattern1 As String = NoMatchPattern
+    Private Const GroupHReplacement1 As String = ""
+    Private Const GroupHPattern2 As String = NoMatchPattern
+    Private Const GroupHReplacement2 As String = ""
+    Private Const GroupHPattern3 As String = NoMatchPattern
+    Private Const GroupHReplacement3 As String = ""
+
+    ' Group F, Oracle SQL: -- comments and /* */ on one line; strings '...'.
+    Private Const GroupFExtension1 As String = "sql"
+    Private Const GroupFExtension2 As String = "pls"
+    Private Const GroupFExtension3 As String = "pks"
+    Private Const GroupFExtension4 As String = "pkb"
+    Private Const GroupFPattern1 As String = "('[^'\n]*')|--.*|/\*.*?\*/"
+    Private Const GroupFReplacement1 As String = "$1"
+    Private Const GroupFPattern2 As String = NoMatchPattern
+    Private Const GroupFReplacement2 As String = ""
+    Private Const GroupFPattern3 As String = NoMatchPattern
+    Private Const GroupFReplacement3 As String = ""
+
+    Private Const FinalPattern1 As String = NoMatchPattern
+    Private Const FinalReplacement1 As String = ""
+    Private Const FinalPattern2 As String = NoMatchPattern
+    Private Const FinalReplacement2 As String = ""
+
 #Region "Source Code"
 
     ''' <summary>
@@ -169,6 +351,16 @@ Partial Module Module1
         ' inside the Else branch.
         Return source
     End Function
+
+    ''' <summary>A titled message of the preparation, written to the debug log.</summary>
+    Private Sub ShowMessage(ByVal text As String, ByVal title As String)
+        modIO.WriteDebug(title & ": " & text)
+    End Sub
+
+    ''' <summary>Warns that the prepared source is long.</summary>
+    Private Sub HandleLongResult()
+        modIO.AddWarning(LongResultMessage)
+    End Sub
 
 #End Region
 

@@ -3,6 +3,135 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
+    ' AnalyzeLocalizable: messages.
+    Private Const LOG_ANALYZE_BEGIN As String = "Analyzing the localizable strings of "
+    Private Const LOG_ANALYZE_END As String = "..."
+    Private Const LOG_ANALYZE_DONE As String = "The analysis of the localizable strings is done."
+    Private Const LOG_ANALYZE_ERROR As String = "The localizable strings could not be analyzed."
+    Private Const LOG_FEW_MATCHES As String = "No localizable strings were found."
+    Private Const LOG_PROGRESS As String = "Analyzing the localizable strings..."
+    Private Const DEBUG_ANALYZE_BEGIN As String = "AnalyzeLocalizable: start ("
+    Private Const DEBUG_ANALYZE_END As String = ")"
+    Private Const DEBUG_ANALYZE_DONE As String = "AnalyzeLocalizable: done"
+    Private Const DEBUG_MATCHES_FOUND As String = "AnalyzeLocalizable: matches found"
+    Private Const DEBUG_SORT_BEGIN As String = "AnalyzeLocalizable: sorting"
+    Private Const DEBUG_SORT_END As String = "AnalyzeLocalizable: sorted"
+
+    ' AnalyzeLocalizable: counts and bounds.
+    Private Const MIN_CONTENT_LENGTH As Integer = 1
+    Private Const INITIAL_COUNT As Integer = 0
+    Private Const MIN_MATCH_COUNT As Integer = 1
+    ' Every match of the zero-based MatchCollection is copied.
+    Private Const FIRST_MATCH_INDEX As Integer = 0
+    Private Const LAST_MATCH_OFFSET As Integer = 1
+    Private Const FIRST_SORTED_INDEX As Integer = 0
+    ' PROGRESS_MULTIPLIER equals PROGRESS_INTERVAL, so the test fires once every PROGRESS_INTERVAL items.
+    Private Const PROGRESS_INTERVAL As Integer = 1000
+    Private Const PROGRESS_MULTIPLIER As Integer = PROGRESS_INTERVAL
+    Private Const INITIAL_TOTAL As Integer = 0
+    Private Const TOTAL_STEP As Integer = 1
+    Private Const INITIAL_MARKED As Integer = 0
+    Private Const MARKED_STEP As Integer = 1
+    Private Const MIN_TOTAL_FOR_PERCENT As Integer = 1
+
+    ' AnalyzeLocalizable: strings. SKIPPED_ITEM equals EMPTY_ITEM, so the spare slot of sItems is not listed.
+    Private Const EMPTY_STRING As String = ""
+    Private Const EMPTY_CONTENT As String = ""
+    Private Const EMPTY_OUTPUT As String = ""
+    Private Const EMPTY_ITEM As String = ""
+    Private Const SKIPPED_ITEM As String = EMPTY_ITEM
+    Private Const NO_MATCH_PATTERN As String = ""
+    Private Const NO_REPLACE_PATTERN As String = ""
+    Private Const REPLACE_WITH As String = ""
+    ' A string literal in double quotes on one line.
+    Private Const REGEX_LOCALIZABLE As String = """[^""\r\n]*"""
+
+    ' AnalyzeLocalizable: list lines (character codes: 10 is a line feed).
+    Private Const MARKED_FLAG As String = "*"
+    Private Const UNMARKED_FLAG As String = " "
+    Private Const FORMAT_PREFIX As String = ""
+    Private Const FORMAT_SEPARATOR As String = " "
+    Private Const FORMAT_LINE_END As Integer = 10
+    Private Const NUMBER_PAD As String = " "
+    Private Const NUMBER_SEPARATOR As String = ". "
+    Private Const FLAG_SEPARATOR As String = " "
+    Private Const LINE_END As Integer = 10
+
+    ' AnalyzeLocalizable: percentages. A small share rounded to 0 is shown as 1, a partial share
+    ' rounded to 100 as 99.
+    Private Const PERCENT_SCALE As Integer = 100
+    Private Const PERCENT_ROUNDED_FULL As Integer = 0
+    Private Const MIN_MARKED As Integer = 1
+    Private Const PERCENT_MIN_NONZERO As Integer = 1
+    Private Const PERCENT_FULL As Integer = PERCENT_SCALE
+    Private Const PERCENT_MAX_PARTIAL As Integer = PERCENT_FULL - 1
+    Private Const PERCENT_TOTAL As Integer = PERCENT_SCALE
+    Private Const EMPTY_PERCENT_MARKED As String = ""
+    Private Const EMPTY_PERCENT_UNMARKED As String = ""
+    Private Const PERCENT_WIDTH As Integer = 3
+    Private Const PERCENT_PAD As String = " "
+    Private Const PERCENT_SIGN As String = "%"
+    Private Const PERCENT_WIDTH2 As Integer = 3
+    Private Const PERCENT_PAD2 As String = " "
+    Private Const PERCENT_SIGN2 As String = "%"
+
+    ' AnalyzeLocalizable: header. The character pairs 1-2 and 5-6 leave a blank line.
+    Private Const HEADER_TITLE As String = "Localizable strings" & vbLf
+    Private Const HEADER_RULE As String = "-------------------"
+    Private Const HEADER_CHAR1 As Integer = 10
+    Private Const HEADER_CHAR2 As Integer = 10
+    Private Const HEADER_CHAR3 As Integer = 10
+    Private Const HEADER_CHAR4 As Integer = 10
+    Private Const HEADER_CHAR5 As Integer = 10
+    Private Const HEADER_CHAR6 As Integer = 10
+    Private Const HEADER_TOTAL_LABEL As String = "Total:    "
+    Private Const HEADER_TOTAL_PAD As String = " "
+    Private Const HEADER_MARKED_LABEL As String = "Marked:   "
+    Private Const HEADER_MARKED_PAD As String = " "
+    Private Const HEADER_MARKED_SEPARATOR As String = " "
+    Private Const HEADER_UNMARKED_LABEL As String = "Unmarked: "
+    Private Const HEADER_UNMARKED_PAD As String = " "
+    Private Const HEADER_UNMARKED_SEPARATOR As String = " "
+
+    ' PadString: a pad of at least one character, or the loop would not end.
+    Private Const SINGLE_SPACED As Integer = 1
+
+    ' GetFileEncoding: "1251", "cp1251" and "windows-1251" name code page 1251. The Replace call
+    ' passes no options, so REGEX_GET_CODEPAGE sets its own case-insensitivity.
+    Private Const REGEX_CODEPAGE As String = "^\d+$"
+    Private Const REGEX_CODEPAGE2 As String = "^(cp|windows-?)\d+$"
+    Private Const REGEX_GET_CODEPAGE As String = "(?i)^(?:cp|windows-?)?(\d+)$"
+    Private Const REGEX_GET_CODEPAGE_GROUP As String = "$1"
+    Private Const REGEX_UTF8 As String = "^utf-?8$"
+    Private Const REGEX_UTF7 As String = "^utf-?7$"
+    Private Const REGEX_UTF32 As String = "^utf-?32$"
+    Private Const LOG_NO_ENCODING_BEGIN As String = "Unknown encoding """
+    Private Const LOG_NO_ENCODING_END As String = """: the default encoding is used."
+    Private Const LOG_ENCODING_ERROR_BEGIN As String = "The encoding """
+    Private Const LOG_ENCODING_ERROR_END As String = """ could not be loaded: the default encoding is used."
+
+    ' GenerateMasterASPX: four lines per entry, a comment and a Label whose ID and resource key
+    ' carry the number. Zeros pad the number because an ID cannot hold a space.
+    Private Const MASTER_ASPX_PATH As String = "Master.aspx"
+    Private Const MASTER_FIRST As Integer = 1
+    Private Const MASTER_LAST As Integer = 100
+    Private Const MASTER_LINE1_BEGIN As String = "<%-- Entry "
+    Private Const MASTER_LINE1_WIDTH As Integer = 3
+    Private Const MASTER_LINE1_PAD As String = "0"
+    Private Const MASTER_LINE1_END As String = " --%>"
+    Private Const MASTER_LINE2_BEGIN As String = "<asp:Label ID=""Label"
+    Private Const MASTER_LINE2_WIDTH As Integer = 3
+    Private Const MASTER_LINE2_PAD As String = "0"
+    Private Const MASTER_LINE2_END As String = """ runat=""server"""
+    Private Const MASTER_LINE3_BEGIN As String = "    meta:resourcekey=""Label"
+    Private Const MASTER_LINE3_WIDTH As Integer = 3
+    Private Const MASTER_LINE3_PAD As String = "0"
+    Private Const MASTER_LINE3_END As String = """"
+    Private Const MASTER_LINE4_BEGIN As String = "    Text=""Text "
+    Private Const MASTER_LINE4_WIDTH As Integer = 3
+    Private Const MASTER_LINE4_PAD As String = "0"
+    Private Const MASTER_LINE4_END As String = """ />"
+
 #Region "Source-code analysis & localizing"
     ''' <summary>
     ''' Collects the localizable strings of a file, sorts them and lists them with a summary header.
@@ -18,7 +147,7 @@ Partial Module Module1
                                    ByVal sReplacePattern As String, _
                                    ByVal bFormat As Boolean)
         modIO.WriteLog(LOG_ANALYZE_BEGIN & sLocalizeExtension & LOG_ANALYZE_END)
-        DebugS(DEBUG_ANALYZE_BEGIN & sLocalizeExtension & DEBUG_ANALYZE_END)
+        modIO.WriteDebug(DEBUG_ANALYZE_BEGIN & sLocalizeExtension & DEBUG_ANALYZE_END)
 
         Dim n, i, nTotal As Integer
         Dim sItem As String = EMPTY_STRING
@@ -35,7 +164,7 @@ Partial Module Module1
                 If n < MIN_MATCH_COUNT Then
                     WriteLog(LOG_FEW_MATCHES)
                 End If
-                DebugS(DEBUG_MATCHES_FOUND)
+                modIO.WriteDebug(DEBUG_MATCHES_FOUND)
                 ' A Visual Basic array declared with bound n holds n + 1 slots, which is why the
                 ' loop below runs up to n inclusive.
                 Dim sItems(n) As String
@@ -45,9 +174,9 @@ Partial Module Module1
                     sItems(n) = mcMatches(n).Value
                 Next
                 n = mcMatches.Count
-                DebugS(DEBUG_SORT_BEGIN)
+                modIO.WriteDebug(DEBUG_SORT_BEGIN)
                 Array.Sort(sItems)
-                DebugS(DEBUG_SORT_END)
+                modIO.WriteDebug(DEBUG_SORT_END)
                 sOutput = EMPTY_OUTPUT
                 nTotal = INITIAL_TOTAL
                 nMarked = INITIAL_MARKED
@@ -124,7 +253,7 @@ Partial Module Module1
         ' point, such as a partial list with no header.
         sRawContent = sOutput
         modIO.WriteLog(LOG_ANALYZE_DONE)
-        DebugS(DEBUG_ANALYZE_DONE)
+        modIO.WriteDebug(DEBUG_ANALYZE_DONE)
     End Sub
 
 #End Region

@@ -2,6 +2,22 @@ Imports SourceLocalizer.Globals
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
+    ' The text filter's settings file: KEY=VALUE lines, ";" starts a comment line. The filter keeps
+    ' the texts that match SEARCHPATTERN and not EXCLUDEPATTERN (-TEXTALLOW and -TEXTDENY replace
+    ' them); USEBUILTINPATTERNS=True also keeps what modText's built-in patterns match.
+    Private Const PatternsFileName As String = "sourcelocalizer.ini", PatternsFileOption1 As String = "=", PatternsFileOption2 As String = ";"
+    Private Const KeySearchPattern As String = "SEARCHPATTERN", KeyExcludePattern As String = "EXCLUDEPATTERN", KeyUseBuiltInPatterns As String = "USEBUILTINPATTERNS", TrueText As String = "True"
+    Private Const MinPatternCount As Integer = 1, FirstPatternIndex As Integer = 0, LastPatternOffset As Integer = 1
+    Private Const SearchModeText As String = "TEXT", NoSearchPattern As String = "", NoExcludePattern As String = "", NoStringLiteralPattern As String = "", NoCaptionPattern As String = ""
+    Private Const MsgLoadingSearchPatterns As String = "Loading the text filter.", ErrLoadSearchPatterns As String = "The text filter could not be loaded."
+    Private Const ErrSearchLanguagePattern As String = "A text could not be tested against the text filter.", ErrElapsedMilliseconds As String = "The time could not be measured.", ErrLogTiming As String = "The timing line could not be written."
+    Private Const InitialElapsed As Integer = 0, MsPerDay As Integer = 86400000, MillisecondsPerDay As Integer = 86400000, MsPerSecond As Integer = 1000, MsPerSecondTotal As Integer = 1000
+    Private LastTimeOfDay As Integer
+    ' A timing line: "Time [step]: step 0.12 s, total 3.4 s"; profiled steps are those named "profile ...".
+    Private Const NoStepName As String = "", StepNamePrefix As String = "[", StepNameSuffix As String = "]", TimingTextStart As String = "Time ", TimingStepLabel As String = ": step ", TimingTotalLabel As String = " s, total ", TimingTextEnd As String = " s", LineFeedCode As Integer = 10
+    Private Const ProfileStepPattern As String = "^profile", ProfileMemoryLabel As String = "ms, memory", ProfileFilesLabel As String = "files,", ProfileStringsLabel As String = "texts"
+    Private Const ProfileSepCode1 As Integer = 58, ProfileSepCode2 As Integer = 32, ProfileSepCode3 As Integer = 32, ProfileSepCode4 As Integer = 32, ProfileSepCode5 As Integer = 32
+    Private Const ProfileSepCode6 As Integer = 32, ProfileSepCode7 As Integer = 32, ProfileSepCode8 As Integer = 32, ProfileSepCode9 As Integer = 32, ProfileSepCode10 As Integer = 10
     Private Sub LoadSearchPatterns()
 
         WriteDebug(MsgLoadingSearchPatterns)

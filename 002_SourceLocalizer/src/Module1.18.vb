@@ -400,11 +400,11 @@ Partial Module Module1
     ''' ms; with that start it returns the ms elapsed since.
     ''' </summary>
     Private Function MeasureTime(ByVal timerName As String) As Integer
-        Return CInt(Date.Now.TimeOfDay.TotalMilliseconds)
+        Return GetElapsedMilliseconds(0)
     End Function
 
     Private Function MeasureTime(ByVal startMark As Integer) As Integer
-        Return (CInt(Date.Now.TimeOfDay.TotalMilliseconds) - startMark + 86400000) Mod 86400000
+        Return GetElapsedMilliseconds(startMark)
     End Function
 
     ''' <summary>

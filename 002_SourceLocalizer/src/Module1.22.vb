@@ -339,6 +339,7 @@ Partial Module Module1
 		Public start As Integer = processInitStart
 		Public it As Integer = processInitIt
 		Public path As Integer = processInitPath
+		Public Title As String
 		Private processElapsed As Integer = processInitElapsed
 		Private processStarted As Integer = processInitStarted
 		Public Sub New()

@@ -1,6 +1,78 @@
 Partial Module Module1
-    ' The line of the section list being read: not the line counters of modIO and modText.
-    Private CurrentLine As String
+    ' Filler state of ProcessSection: set and compared only, read by nothing else.
+    Private Junk5ACA, Junk5DB6, Junk5DCD, Junk7669, Junk768C, Junk76A5, Junk76BB, Junk76D9, Junk79CC, Junk79EA, Junk7B69, Junk7B77 As Boolean
+    Private Junk7BA9, Junk7BBB, Junk7BEB, Junk7BED, Junk7C85, Junk7CCA, Junk7CE6 As Boolean
+    Private Junk9559, Junk9565, Junk9576, Junk957D, Junk9585, Junk9587, Junk9598, Junk959C, Junk95B5, Junk95CA, Junk95CE, Junk95EA As Integer
+    Private Junk9655, Junk9659, Junk966C, Junk9676, Junk9678, Junk9697, Junk9699, Junk96AA, Junk96AD, Junk96AE, Junk96B5, Junk96BC As Integer
+    Private Junk96CD, Junk96D6, Junk96ED, Junk9755, Junk9766, Junk976C, Junk978A, Junk9799, Junk979D, Junk97AA, Junk97BB, Junk97BC As Integer
+    Private Junk97CA, Junk97CD, Junk97DD, Junk97DE, Junk97E5, Junk9859, Junk9868, Junk986C, Junk9879, Junk9885, Junk989C, Junk98A6 As Integer
+    Private Junk98B5, Junk98B9, Junk98CC, Junk98DA, Junk98EA, Junk98ED, Junk995D, Junk9968, Junk998C, Junk998D, Junk9999, Junk999B As Integer
+    Private Junk99BB, Junk99CD, Junk99DB, Junk99EA, Junk99EC, Junk9A55, Junk9A5B, Junk9A6A, Junk9A77, Junk9A78, Junk9A96, Junk9AAE As Integer
+    Private Junk9AC5, Junk9AD6, Junk9B55, Junk9B66, Junk9B7B, Junk9B7D, Junk9B8E, Junk9B98, Junk9B9D, Junk9BA6, Junk9BA8, Junk9BBD As Integer
+    Private Junk9BD5, Junk9BDB, Junk9BE5, Junk9C66, Junk9C76, Junk9C7E, Junk9C86, Junk9C8D, Junk9C9D, Junk9CA7, Junk9CB5, Junk9CBC As Integer
+    Private Junk9CBE, Junk9CC8, Junk9CD7, Junk9CDE, Junk9CEB, Junk9D55, Junk9D58, Junk9D69, Junk9D86, Junk9D97, Junk9DA8, Junk9DB6 As Integer
+    Private Junk9DC5, Junk9DD9, Junk9E58, Junk9E65, Junk9E6E, Junk9E78, Junk9E8B, Junk9E98, Junk9EAE, Junk9EB8, Junk9EB9, Junk9EC8 As Integer
+    Private Junk9ECA, Junk9ECD, Junk9EDC, JunkB556, JunkB58C, JunkB5AA, JunkB5B6, JunkB5B8, JunkB5EE, JunkB756, JunkB766, JunkB767 As Integer
+    Private JunkB76A, JunkB789, JunkB79B, JunkB7A6, JunkB7A7, JunkB7B5, JunkB7B6, JunkB7B8, JunkB7BD, JunkB7E9, JunkB85A, JunkB85D As Integer
+    Private JunkB86D, JunkB87C, JunkB8BD, JunkB8C5, JunkB8D6, JunkBA56, JunkBA57, JunkBA68, JunkBA78, JunkBA8B, JunkBA95, JunkBA97 As Integer
+    Private JunkBA9E, JunkBAA5, JunkBAAD, JunkBABC, JunkBADC, JunkBD66, JunkBD88, JunkBD9E, JunkBDA7, JunkBDB5, JunkBDB8, JunkBDBD As Integer
+    Private JunkBDCD, JunkBDCE, JunkBDD8, JunkBE57, JunkBE5D, JunkBE7D, JunkBEA6, JunkBEA7, JunkBED5, JunkBED6, JunkBED8, JunkC65C As Integer
+    Private JunkC677, JunkC67B, JunkC69B, JunkC6AE, JunkC6B5, JunkC6BC, JunkC6CE, JunkC6EE As Integer
+    ' ProcessSection's constants. Key names, label modes and the index path are upper case: the
+    ' code compares them with upper-cased text. Counters start at 0 and step by 1, so keys(i) and
+    ' values(i) pair up at the same zero-based slot.
+    Private Const LitC6AE As String = "", LitCB6C As String = "", LitC9A5 As String = "", LitCCB6 As String = "", LitCCBB As String = ""
+    Private Const LitCCC8 As String = "", LitCC57 As String = "", LitCC79 As String = "", LitC8CD As String = "", LitC5DD As String = ""
+    Private Const LitC6D9 As String = "Section ", LitC6DA As String = " (", LitCB66 As String = ")"
+    Private Const LitCB77 As String = "Section ", LitCB7A As String = " (", LitCB7D As String = ")", LitCBAA As String = "----", LitCBDB As String = ""
+    ' A line of the section list: Project.Section.Name, as -SOURCETYPETRANSLATE gives it.
+    Private Const LitCBB9 As String = "^\s*(?<project>[^.\s]+)\.(?<section>[^.\s]+)\.(?<name>\S+)\s*$"
+    Private Const LitCB9B As String = "project", LitCB98 As String = "section", LitCBCE As String = "name"
+    Private Const LitCBEB As String = "project", LitCBE8 As String = "section", LitCB5E As String = "name"
+    ' Each matched name is kept as [NAME] in matchedNames.
+    Private Const LitCB8E As String = "[", LitCB5D As String = "]"
+    Private Const LitCBDA As Integer = 0, LitC96C As Integer = 0, LitC968 As Integer = 0, LitC965 As Integer = 0, LitC9B8 As Integer = 0
+    Private Const LitC996 As Integer = 0, LitC995 As Integer = 1, LitC99D As Integer = 0, LitC9C5 As Integer = 1, LitC9C7 As Integer = 1
+    Private Const LitC9E7 As Integer = 0, LitC986 As Integer = 1, LitC989 As Integer = 1
+    Private Const LitC985 As String = "The section's keys and values differ in number."
+    Private Const LitC958 As Integer = 0, LitC955 As Integer = 0, LitC97B As Integer = 0, LitC97C As Integer = 0
+    Private Const LitC9A9 As String = "system default", LitC9DE As String = "project default", LitCCCB As String = "section key", LitCCE8 As String = "project section encoding"
+    Private Const LitC9D7 As String = "Selecting the files of the section."
+    Private Const LitCC67 As Integer = 1, LitCCB8 As Integer = 0, LitCCB5 As Integer = 1, LitCC88 As Integer = 0, LitCC87 As Integer = 1
+    Private Const LitCCDE As Integer = 0, LitCE6B As Integer = 1, LitCECA As Integer = 1, LitCEEE As Integer = 0, LitCEEA As Integer = 1
+    ' Section keys: the quote of a text, the way a quote is written inside a text, the encoding,
+    ' file patterns and the processor.
+    Private Const LitCCB7 As String = "QUOTE", LitCCBD As String = "ESCAPEDQUOTE", LitCC97 As String = "ENCODING"
+    Private Const LitCE6A As String = "INCLUDE", LitCEBB As String = "MARK", LitCEB8 As String = "EXCLUDE", LitCE9E As String = "ALLOWEDPATH", LitCEC9 As String = "PROCESSOR"
+    ' The link name uses forward slashes.
+    Private Const LitCC7D As String = "\\", LitCCA7 As String = "/"
+    Private Const LitCE9D As String = "Path not allowed: ", LitCECD As String = "Files", LitCE8A As String = "INDEX.HTML"
+    Private Const LitCE56 As String = "Reading ", LitCE55 As String = "file", LitCE79 As String = "Cannot read the size of a file."
+    ' File labels: hidden, none, the file name only, or the full path.
+    Private Const LitCE75 As String = "(hidden)", LitCEAB As String = "NONE", LitCED6 As String = "", LitCEDB As String = "NAME", LitCED5 As String = "SHORT", LitC86A As String = "FULL"
+    Private Const LitC86B As String = "^.*[\\/]", LitC867 As String = ""
+    Private Const LitC8BA As String = "Processor ", LitC898 As String = ": ", LitC8C9 As String = " as ", LitC8C8 As String = "processor"
+    ' Processor names; the summary row kinds are numbered in the same order.
+    Private Const LitC8C7 As String = "Index", LitC8EA As String = "Text", LitC85A As String = "Source", LitC877 As String = "Markup", LitC8A5 As String = "Report", LitC59C As String = "Copy", LitC5E6 As String = "Convert"
+    Private Const LitC85C As Integer = 1, LitC876 As Integer = 2, LitC87D As Integer = 3, LitC8DB As Integer = 4, LitC57A As Integer = 5
+    Private Const LitC88E As String = ".", LitC87A As String = "."
+    Private Const LitC8D7 As Integer = 0, LitC8DD As Integer = 0, LitC568 As Integer = 0, LitC5B8 As Integer = 0, LitC579 As Integer = 0, LitC578 As Integer = 0, LitC5A6 As Integer = 0, LitC5A5 As Integer = 0, LitC5AD As Integer = 0
+    ' A copy goes to the result folder under its own name.
+    Private Const LitC59A As String = "", LitC5CC As String = "", LitC5C8 As String = ""
+    Private Const LitC5E8 As String = "CONVERTENCODING", LitC58C As String = "CONVERTFIND", LitC58D As String = "CONVERTREPLACE", LitC555 As String = "CONVERTSUFFIX"
+    Private Const LitC5D5 As String = "Unknown processor: "
+    ' Progress rows: each file counts as one whole step; the last row shows the full scale.
+    Private Const LitC769 As Double = 1, LitC76C As Integer = 0, LitC767 As Integer = 1, LitC7B6 As String = "% of the files processed"
+    Private Const LitC798 As Double = 0, LitC7C6 As Integer = 0, LitC7E6 As Integer = 1, LitC786 As String = "% of the files processed"
+    Private Const LitC796 As Integer = 1, LitC78D As Integer = 1
+    Private Const LitC788 As String = "No file of the section was selected."
+    Private Const LitC757 As String = "Files: ", LitC779 As String = ", code lines: ", LitC777 As String = ", lines: "
+    Private Const LitC7A6 As String = "Encoding: code page ", LitC7AD As String = ", ", LitC7D5 As String = ", from the "
+    Private Const LitCA66 As String = "Texts: ", LitCA65 As String = ", found: ", LitCA6A As String = ", matched: ", LitCABC As String = ", KB: "
+    Private Const LitCA99 As Integer = 1024, LitCAC6 As Integer = 0, LitCACD As Integer = 1000, LitCA8B As Integer = 1000, LitCA5C As Integer = 1024, LitCA5A As Integer = 1000
+    Private Const LitCAC8 As String = "Seconds: ", LitCAEA As String = ", texts per second: ", LitCA8C As String = ", KB per second: "
+    Private Const LitCA7E As String = "Time: under a millisecond.", LitCAA9 As String = "No files, no statistics."
+    Private Const LitCAD9 As String = "The section stopped on an error."
     ''' <summary>
     ''' Processes one section of the project. It finds the section in the project's section list,
     ''' pairs the section's keys with their values, and selects files by the include and exclude
@@ -16,10 +88,10 @@ Partial Module Module1
             Dim index, valueIndex, fileIndex As Integer
             Dim found As Boolean = False
             Dim matchedNames As String = LitCB6C
-            While ReadNextLine(buffer)
+            While GetNextLine(buffer)
                 ' Each line of the section list is tested against one pattern. The shared
                 ' Regex.Match caches the compiled pattern, so building it per line costs little.
-                Dim lineMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(CurrentLine, LitCBB9, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                Dim lineMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strCurrentLine, LitCBB9, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 If JunkB8D6 = JunkB7E9 Then : JunkB8D6 = JunkB7E9 : End If
                 If lineMatch.Success Then
                     If JunkBDCE = JunkBEA7 Then : JunkBDCE = JunkBEA7 : End If
@@ -91,7 +163,7 @@ Partial Module Module1
                 index = LitC996
                 buffer = keyList
                 Junk768C = True
-                While ReadNextLine(buffer)
+                While GetNextLine(buffer)
                     index += LitC995
                     Junk9859 += JunkBDA7
                 End While
@@ -104,9 +176,9 @@ Partial Module Module1
                 buffer = keyList
                 index = LitC99D
                 Junk7C85 = True
-                While ReadNextLine(buffer)
+                While GetNextLine(buffer)
                     index += LitC9C5
-                    keys(index - LitC9C7) = CurrentLine
+                    keys(index - LitC9C7) = strCurrentLine
                 End While
                 ' Values pair with keys by position: the i-th line of valueList belongs to the
                 ' i-th line of keyList.
@@ -114,9 +186,9 @@ Partial Module Module1
                 valueIndex = LitC9E7
                 Junk9B55 = Junk9CC8
                 Junk76A5 = True
-                While ReadNextLine(buffer)
+                While GetNextLine(buffer)
                     valueIndex += LitC986
-                    values(valueIndex - LitC989) = CurrentLine
+                    values(valueIndex - LitC989) = strCurrentLine
                     Junk9678 = Junk986C
                     Junk7BBB = True
                 End While
@@ -135,7 +207,7 @@ Partial Module Module1
                 Dim extractedCount As Integer = LitC958
                 Dim matchedCount As Integer = LitC955
                 Dim foundCount As Integer = LitC97B
-                Dim elapsed As Integer = ElapsedSince(LitC97C)
+                Dim elapsed As Integer = GetElapsedMilliseconds(LitC97C)
                 ' Encoding precedence grows through the method. The system default comes first,
                 ' then the project default, then any encoding key in the section. The project's
                 ' section encoding is applied last and so overrides all of them. encodingSource
@@ -145,7 +217,7 @@ Partial Module Module1
                 If JunkC6AE Then : Junk9DC5 = JunkC6AE : End If
                 If CurrentProject.DefaultEncodingName <> LitC9A5 Then
                     If JunkBA8B = JunkBE5D Then : JunkBA8B = JunkBE5D : End If
-                    fileEncoding = ResolveEncoding(CurrentProject.DefaultEncodingName)
+                    fileEncoding = GetFileEncoding(CurrentProject.DefaultEncodingName)
                     encodingSource = LitC9DE
                     If Junk9A55 Then : Junk97DE = Junk96AD : End If
                 End If
@@ -184,7 +256,7 @@ Partial Module Module1
                         If Junk9CD7 Then : Junk99BB = Junk9CD7 : End If
                         If Junk9B7B Then : End If
                         If keys(index).ToUpper = LitCC97 Then
-                            fileEncoding = ResolveEncoding(values(index))
+                            fileEncoding = GetFileEncoding(values(index))
                             encodingSource = LitCCCB
                             If JunkBED5 = JunkBA78 Then : JunkBED5 = JunkBA78 : End If
                         End If
@@ -195,7 +267,7 @@ Partial Module Module1
                     ' This runs after the key loop, so a project-level section encoding overrides
                     ' an encoding key set in the section itself.
                     If CurrentProject.SectionEncodingName <> LitCCC8 Then
-                        fileEncoding = ResolveEncoding(CurrentProject.SectionEncodingName)
+                        fileEncoding = GetFileEncoding(CurrentProject.SectionEncodingName)
                         encodingSource = LitCCE8
                         If JunkC69B Then : Junk9565 = Junk9699 : End If
                         Junk957D += Junk998D
@@ -341,7 +413,7 @@ Partial Module Module1
 
                         Dim progress As New clProcess()
                         progress.Title = LitCECD
-                        progress.Total = fileCount
+                        progress.StepCount = fileCount
 
                         ' Process the files of this section
                         For fileIndex = LitCEEE To sectionFiles.Count - LitCEEA
@@ -407,9 +479,9 @@ Partial Module Module1
                                 If JunkBD66 = JunkB8C5 Then : JunkBD66 = JunkB8C5 : End If
                                 ' All three processors that take both settings receive
                                 ' secondSetting before firstSetting.
-                                ProcessIndexFile(buffer, LitC8CD, secondSetting, firstSetting, keyCount, keys, values)
-                                lineTotal += IndexLineCount
-                                codeTotal += IndexCodeCount
+                                IlIIlIlIIllIIllIlIIIIllI(buffer, LitC8CD, secondSetting, firstSetting, keyCount, keys, values)
+                                lineTotal += IlIIlIlIIllIIllIlIIIIIll
+                                codeTotal += IlIIlIlIIllIIllIlIIIIIIl
                             ElseIf entry.file.ToUpper = LitC8EA.ToUpper Then
                                 If JunkBDBD = JunkBA97 Then : JunkBDBD = JunkBA97 : End If
                                 ProcessTextFile(buffer, keyCount, keys, values, label, fileEncoding, entry.name, projectName & LitC88E & sectionName)
@@ -472,13 +544,13 @@ Partial Module Module1
                                 If Junk97AA Then : Junk9D97 = Junk97AA : End If
                             End If
                             modIO.WriteLog(LitC5DD)
-                            modIO.WriteLog(progress.FormatRow(LitC769, LitC76C, LitC767, LitC7B6))
+                            modIO.WriteLog(progress.GetProgressText(LitC769, LitC76C, LitC767, LitC7B6))
                             ' Current advances after the row is written, so each row is formatted
                             ' before its own file is counted.
-                            progress.Current += LitC796
+                            progress.CurrentStep += LitC796
                         Next
                         Junk9968 += Junk97CD
-                        modIO.WriteLog(progress.FormatRow(LitC798, LitC7C6, LitC7E6, LitC786))
+                        modIO.WriteLog(progress.GetProgressText(LitC798, LitC7C6, LitC7E6, LitC786))
                         Junk979D += Junk99EA
                     Else
                         If JunkBAA5 = JunkBE57 Then : JunkBAA5 = JunkBE57 : End If
@@ -504,7 +576,7 @@ Partial Module Module1
                         modIO.WriteLog(LitCA66 & extractedCount.ToString() & LitCA65 & foundCount.ToString() & LitCA6A & matchedCount.ToString() & LitCABC & Math.Round(totalSize / LitCA99).ToString())
                         ' Until this line, elapsed holds the starting mark taken before
                         ' processing. After it, elapsed holds the time spent on the section.
-                        elapsed = ElapsedSince(elapsed)
+                        elapsed = GetElapsedMilliseconds(elapsed)
                         If Junk9CEB Then : Junk9676 = Junk9CEB : End If
                         If Junk9999 Then : End If
                         Junk9B7B += Junk95B5

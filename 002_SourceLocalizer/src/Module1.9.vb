@@ -1,6 +1,170 @@
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
+    ' Hidden routines: declared only so their callers compile; their code is not rewritten.
+    Public Function IlIIlIlIIllIlIlIIllllIII(ByVal source As String) As String
+        Return Nothing
+    End Function
+    Public Function IlIIlIlIlIIlIIlIlIIIIlII(ByVal name As String) As System.Text.Encoding
+        Return Nothing
+    End Function
+    Public Sub IlIIlIlIIlIIIIllIllIlIIl(ByVal message As String)
+    End Sub
+
+    Public Class clHiddenReport
+        Public IlIIlIlIIllIlIlIIIllIlIl As String
+        Public IlIIlIlIIllIIllllIIlIIIl As String
+        Public IlIIlIlIIllIIllllIIlIIll As String
+        Public IlIIlIlIIllIIIIlIIlIIlll As String
+        Public IlIIlIlIIllIIIIlIIlIlIlI As String
+    End Class
+    Private Class clHiddenSettings
+        Public IlIIlIlIIlIIIlllIIlIlIlI As Boolean
+        Public IlIIlIlIlIIlIlIlIIlIlIII As String
+        Public IlIIlIlIlIIlIlIlIIlIIlIl As String
+    End Class
+    Public IlIIlIlIIlIIIIlllIIlIIll As New clHiddenReport
+    Private IlIIlIlIIlIIIIlllIIlIlIl As New clHiddenSettings
+    Public IlIIlIlIIllIIlllIIlIIlll As New System.Text.StringBuilder
+    Public IlIIlIlIIllIIlllIIlIIIll As New System.Text.StringBuilder
+    Public IlIIlIlIIllIIlllIIlIlIII As New System.Text.StringBuilder
+    Public IlIIlIlIIllIIllIlIIIIIll As Integer
+    Public IlIIlIlIIllIIllIlIIIIIIl As Integer
+    Public IllIIlIIIIllIlIlIIlIIIIl As Integer
+    Public IllIIlIIIIllIIlIIIllIIll As Integer
+    Public IllIIlIIIIllIIlIIIllIlIl As Integer
+    Public IllIIlIIIIllIIlIIlllIllI As Integer
+    Public IllIIlIIIIllIIlIlIlIlIIl As Integer
+    Public IllIIlIIIIllIIlIlIlIIIll As Integer
+    Public IllIIlIIIIllIIlIlIlIlIlI As Integer
+    Public IllIIlIIIIllIIlIIlIllIII As Integer
+    Public IllIIlIIIIllIIlIIIlIIllI As Integer
+    Public IllIIlIIIIIllIIllIIlIlII As Integer
+    Public IllIIlIIIIIllIIlIlllIlII As Integer
+    Public IllIIlIIIIIllIIlIlllIlIl As Integer
+    Public IllIIlIIIIIllIIllIlIlIII As Integer
+    Public IllIIlIIIIIllIIllIIIIIlI As Integer
+    Public IllIIlIIIIIllIIlIIlIIlll As Integer
+    Public IllIIlIIIIIlIlIIIlIIIIlI As Integer
+    Public IllIIlIIIIIlIlIIIllIlIlI As Integer
+    Public IllIIlIIIIIlIIllIIllIIll As Integer
+    Public IllIIlIIIIIlIIllIIllIIIl As Integer
+    Public IllIIlIIIIIlIIllIIllIIlI As Integer
+    Public IllIIlIIIIIlIIllIlllIIlI As Integer
+    Public IllIIlIIIIIlIIIlIIlIIIll As Integer
+    Public IllIIlIIIIIlIllllIIllIII As Integer
+    Public IllIIlIIIIIlIlllIlIIIIIl As Integer
+    Public IllIIlIIIIIlIlllIlllIIIl As Integer
+    Public IllIIlIIIIIlIllllIIIIIll As Integer
+    Public IllIIlIIIIIllIlIlIlIIIll As Integer
+    Public IllIIlIIIIIllIlIlIlIIlll As Integer
+    Public IllIIlIIIIIllIlIlIlIlIII As Integer
+    Public IllIIlIIIIIllIlIlIIIIlll As Integer
+    Public IllIIlIIIIllIlIlIIlIIlIl As String
+    Public IllIIlIIIIllIIlIlIIllIIl As String
+    Public IllIIlIIIIllIIlIlIIlIIll As String
+    Public IllIIlIIIIllIIlIIlIIIlII As String
+    Public IllIIlIIIIllIIlIIlIIIIlI As String
+    Public IllIIlIIIIllIIlIIllIIIlI As String
+    Public IllIIlIIIIllIIlIIIlllIIl As String
+    Public IllIIlIIIIllIIlIIIIlIlIl As String
+    Public IllIIlIIIIllIIlIlIIIlIIl As String
+    Public IllIIlIIIIllIIlIlIIIlIlI As String
+    Public IllIIlIIIIllIIlIlIIIIIlI As String
+    Public IllIIlIIIIIllIIllIIllIlI As String
+    Public IllIIlIIIIIllIIllIIlIIlI As String
+    Public IllIIlIIIIIllIIlIlIIIlIl As String
+    Public IllIIlIIIIIllIIlIllIlIII As String
+    Public IllIIlIIIIIllIIlIIlllIlI As String
+    Public IllIIlIIIIIllIIllIIIlIIl As String
+    Public IllIIlIIIIIllIIllIIIIlII As String
+    Public IllIIlIIIIIllIIllIIIIllI As String
+    Public IllIIlIIIIIllIIlIlIlIIlI As String
+    Public IllIIlIIIIIlIlIIlIIlIlII As String
+    Public IllIIlIIIIIlIlIIIIllIllI As String
+    Public IllIIlIIIIIlIlIIIIllIIIl As String
+    Public IllIIlIIIIIlIlIIIIlllIlI As String
+    Public IllIIlIIIIIlIlIIIIIlIllI As String
+    Public IllIIlIIIIIlIlIIlIlIIlll As String
+    Public IllIIlIIIIIlIlIIlIIIlIIl As String
+    Public IllIIlIIIIIlIlIIlIIIIIIl As String
+    Public IllIIlIIIIIlIlIIIlIlIIIl As String
+    Public IllIIlIIIIIlIlIIIIlIIIIl As String
+    Public IllIIlIIIIIlIlIIIIlIIlIl As String
+    Public IllIIlIIIIIlIllIlIIllIII As String
+    Public IllIIlIIIIIlIllIIlIIIIIl As String
+    Public IllIIlIIIIIlIllIIllIIllI As String
+    Public IllIIlIIIIIlIllIIIlllIIl As String
+    Public IllIIlIIIIIlIllIIIllIIll As String
+    Public IllIIlIIIIIlIllIIIllIIIl As String
+    Public IllIIlIIIIIlIllIIIIlIIIl As String
+    Public IllIIlIIIIIlIllIIlllIllI As String
+    Public IllIIlIIIIIlIllIlIlIIllI As String
+    Public IllIIlIIIIIlIllIlIlIIIll As String
+    Public IllIIlIIIIIlIllIlIlIIIIl As String
+    Public IllIIlIIIIIlIllIlIIIIIIl As String
+    Public IllIIlIIIIIlIllIIlIlIllI As String
+    Public IllIIlIIIIIlIllIIlIlIIlI As String
+    Public IllIIlIIIIIlIllIIIlIlIII As String
+    Public IllIIlIIIIIlIllIIIlIIIlI As String
+    Public IllIIlIIIIIlIIlllIIlIIll As String
+    Public IllIIlIIIIIlIIllIlIIlIIl As String
+    Public IllIIlIIIIIlIIllIlIIIlII As String
+    Public IllIIlIIIIIlIIllIlIIIlll As String
+    Public IllIIlIIIIIlIIllIllIIIll As String
+    Public IllIIlIIIIIlIIllIllIIlll As String
+    Public IllIIlIIIIIlIIllIIllIlII As String
+    Public IllIIlIIIIIlIIllIIIlIlll As String
+    Public IllIIlIIIIIlIIllIlllIllI As String
+    Public IllIIlIIIIIlIIlllIlIIIll As String
+    Public IllIIlIIIIIlIIlllIIIIIll As String
+    Public IllIIlIIIIIlIIlllIIIIIIl As String
+    Public IllIIlIIIIIlIIlllIIIlIlI As String
+    Public IllIIlIIIIIlIIlllIIIIIlI As String
+    Public IllIIlIIIIIlIIllIlIllIIl As String
+    Public IllIIlIIIIIlIIllIlIlIIlI As String
+    Public IllIIlIIIIIlIIllIIlIIlIl As String
+    Public IllIIlIIIIIlIIIllIIlIllI As String
+    Public IllIIlIIIIIlIIIlIlIIIllI As String
+    Public IllIIlIIIIIlIIIlIlIIlIlI As String
+    Public IllIIlIIIIIlIIIlIllIIlll As String
+    Public IllIIlIIIIIlIIIlIllIIIlI As String
+    Public IllIIlIIIIIlIIIlIIlllIII As String
+    Public IllIIlIIIIIlIIIlIIIlIIll As String
+    Public IllIIlIIIIIlIIIlIIIlIIIl As String
+    Public IllIIlIIIIIlIIIlIIIllIII As String
+    Public IllIIlIIIIIlIIIlIlllIlll As String
+    Public IllIIlIIIIIlIIIlIlllIIlI As String
+    Public IllIIlIIIIIlIIIllIlIIlll As String
+    Public IllIIlIIIIIlIIIllIIIIIIl As String
+    Public IllIIlIIIIIlIIIllIIIlIlI As String
+    Public IllIIlIIIIIlIIIlIlIlIIll As String
+    Public IllIIlIIIIIlIllllIIllIIl As String
+    Public IllIIlIIIIIlIlllIlIIlIlI As String
+    Public IllIIlIIIIIlIlllIllIIllI As String
+    Public IllIIlIIIIIlIlllIllIIIlI As String
+    Public IllIIlIIIIIlIlllIIlllIII As String
+    Public IllIIlIIIIIlIlllIIIlIllI As String
+    Public IllIIlIIIIIlIlllIIIllIlI As String
+    Public IllIIlIIIIIlIlllIIIlIlIl As String
+    Public IllIIlIIIIIlIlllIlllIlll As String
+    Public IllIIlIIIIIlIllllIlIIlll As String
+    Public IllIIlIIIIIlIllllIIIIlIl As String
+    Public IllIIlIIIIIlIlllIlIlIIIl As String
+    Public IllIIlIIIIIlIlllIIlIIIll As String
+    Public IllIIlIIIIIlIlllIIlIlIlI As String
+    Public IllIIlIIIIIllIlIlIIllIlI As String
+    Public IllIIlIIIIIllIlIIlIIIIll As String
+    Public IllIIlIIIIIllIlIIllIIlII As String
+    Public IllIIlIIIIIllIlIIllIlIlI As String
+    Public IllIIlIIIIIllIlIIIllIlII As String
+    Public IllIIlIIIIIllIlIIIlllIlI As String
+    Public IllIIlIIIIIllIlIIIIllIlI As String
+    Public IllIIlIIIIIllIlIIIIllIII As String
+    Public IllIIlIIIIIllIlIIllllIlI As String
+    Public IllIIlIIIIIllIlIlIIIlIII As String
+    Public IllIIlIIIIIllIlIIlIllIIl As String
+
     Private Sub IlIIlIlIIllIIllIlIIIIllI(sFilePath As String, sText As String, sExcludeText As String, sFile As String, iStart As Integer, arrTypes As String(), arrPatterns As String())
 
         ' Headers go to all three report buffers before any checks, so a file with too few rules

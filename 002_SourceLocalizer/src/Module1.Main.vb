@@ -24,6 +24,7 @@ Partial Module Module1
             IO.File.WriteAllText(modIO.LogPath, modIO.OutputBuffer.ToString())
         End If
         If args.Length = 0 Then modIO.WriteStatus("Nothing to do: no parameters given.")
+        If Options.SourceDir <> "" Then CollectTexts()
 
         modIO.CurrentTask = "end"
         modIO.WriteStatus("Done.")

@@ -18,7 +18,8 @@ Partial Public Class clProcess
     ''' </summary>
     Public CurrentStep As Integer
     Public StepCount As Integer
-    Public StepWeight As Integer
+    ' 1 unless a caller weighs its steps: GetProgressText divides by it.
+    Public StepWeight As Integer = 1
     Private lastPercent As Integer
     Private callCounter As Integer
     ''' <summary>
@@ -168,6 +169,21 @@ Public Structure LocalizationEntry
    Public Text18 As String
    Public Text19 As String
    Public IlIIlIlIIllIlIIIlIlIlIIl As String
+   Public CodeLine As String
+   Public CodeLines As String
+   Public Context As String
+   Public Details As String
+   Public FileName As String
+   Public LineNumber As String
+   Public ModuleName As String
+   Public Neighbors As String
+   Public ProcedureNames As String
+   Public Locations As String
+   Public ReplacementText As String
+   Public ReplacementTextAlt As String
+   Public LocationCount As Integer
+   Public Ignore As Boolean
+   Public IsNew As Boolean
 End Structure
 ''' <summary>
 ''' Items starts as Nothing. Copying an IndexedList copies Position but shares the same ArrayList,

@@ -1,6 +1,108 @@
 Imports System.Text.RegularExpressions
 
 Partial Module modText
+    ' what the last call did with its literal, and the scan's place in the string table
+    Public blnWasStringResourceAdded, blnWasDotNetAlreadyLocalized, blnWasStringFound, blnWasTranslationFound As Boolean
+    Public gintStringsFound As Integer
+    Public gstrLastFileName, gstrLastEntryFileName As String
+    Public gintLastEntryIndex As Integer = -INT_NO_LAST_ENTRY
+    ' FormatEntry's composite formats: text a, the literal, text b
+    Public gstrFormatA As String = "{0}{2}{1}", gstrFormatB As String = "{0}{2}{1}", gstrFormatC As String = "{0}{2}{1}", gstrFormatD As String = "{0}{2}{1}", gstrFormatE As String = "{0}{2}{1}"
+    ' nothing extra is listed until a text is set
+    Public gstrExtraText1 As String = "", gstrExtraText2 As String = ""
+    Public gintExtraStep1 As Integer = 1, gintExtraStep2 As Integer = 1
+
+    ' nothing pins the rewrites of the file name and the literal, nor the display rewrites
+    ' below: each pattern is "(?!)", which never matches, so no rewrite happens.
+    Private Const REGEX_FILE_NAME As String = "(?!)", REPLACE_FILE_NAME As String = ""
+    Private Const REGEX_BEFORE_1 As String = "(?!)", REGEX_BEFORE_1_FIND_A As String = "", REGEX_BEFORE_1_REPLACE_A As String = "", REGEX_BEFORE_1_FIND_B As String = "", REGEX_BEFORE_1_REPLACE_B As String = ""
+    Private Const REGEX_BEFORE_2 As String = "(?!)", REGEX_BEFORE_2_FIND_A As String = "", REGEX_BEFORE_2_REPLACE_A As String = "", REGEX_BEFORE_2_FIND_B As String = "", REGEX_BEFORE_2_REPLACE_B As String = ""
+    Private Const REGEX_BEFORE_3 As String = "(?!)", REGEX_BEFORE_4 As String = "(?!)"
+    Private Const REGEX_AFTER_1 As String = "(?!)", REGEX_AFTER_1_FIND As String = "", REGEX_AFTER_1_REPLACE As String = ""
+    Private Const REGEX_AFTER_2 As String = "(?!)", REGEX_AFTER_2_FIND As String = "", REGEX_AFTER_2_REPLACE As String = ""
+    Private Const REGEX_AFTER_3 As String = "(?!)", REGEX_AFTER_3_FIND As String = "", REGEX_AFTER_3_REPLACE As String = ""
+    Private Const REGEX_AFTER_4 As String = "(?!)", REGEX_AFTER_4_FIND As String = "", REGEX_AFTER_4_REPLACE As String = ""
+    Private Const WRAP_1_START As String = "", WRAP_1_END As String = "", WRAP_2_START As String = "", WRAP_2_END As String = ""
+    Private Const REGEX_OUTPUT_LITERAL As String = "(?!)", STR_OUTPUT_LITERAL_REPLACE As String = "", CHR_OUTPUT_LITERAL As Integer = 32
+    Private Const REGEX_TRANSLATION_TEXT As String = "(?!)", REPLACE_TRANSLATION_TEXT As String = "", REGEX_CONTEXT As String = "(?!)", REPLACE_CONTEXT As String = ""
+    Private Const TR1_SOURCE_REGEX As String = "(?!)", TR1_SOURCE_REPLACE As String = "", TR2_SOURCE_REGEX As String = "(?!)", TR2_SOURCE_REPLACE As String = "", TR3_SOURCE_REGEX As String = "(?!)", TR3_SOURCE_REPLACE As String = "", TR4_SOURCE_REGEX As String = "(?!)", TR4_SOURCE_REPLACE As String = ""
+    Private Const STR_NO_PATH_FIND As String = ""
+
+    ' a list line: the literal, two tabs, "file <path>, line <n>", a line end
+    Private Const CHR_LIST_SEP_A As Integer = 9, CHR_LIST_SEP_B As Integer = 9
+    Private Const STR_LIST_FILE As String = "file ", STR_LIST_LINE As String = ", line "
+    Private Const STR_FOUND_PREFIX As String = "", STR_ALL_PREFIX As String = "", STR_ALL_PREFIX_2 As String = "", STR_SKIPPED_PREFIX As String = ""
+    Private Const CHR_FOUND_SUFFIX As Integer = 10, CHR_ALL_SUFFIX As Integer = 10, CHR_ALL_SUFFIX_2 As Integer = 10, CHR_SKIPPED_SUFFIX As Integer = 10
+    Private Const INT_STRINGS_FOUND_STEP As Integer = 1, INT_FOUND_COUNT_STEP As Integer = 1, INT_ALL_COUNT_STEP As Integer = 1, INT_ALL_COUNT_STEP_2 As Integer = 1, INT_SKIPPED_COUNT_STEP As Integer = 1
+    Private Const INT_PROCESSED_STEP As Integer = 1, INT_OUTPUT_STEP As Integer = 1, INT_COUNT_STEP As Integer = 1, INT_LOCATION_STEP As Integer = 1, INT_NEW_LOCATION_STEP As Integer = 1, INT_INITIAL_COUNT As Integer = 1
+    Private Const TR1_COUNT_STEP As Integer = 1, TR2_COUNT_STEP As Integer = 1, TR3_COUNT_STEP As Integer = 1, TR4_COUNT_STEP As Integer = 1
+
+    ' "" is also Module1.gstrPendingLine's start value: no summary line pending; no line 0 exists
+    Private Const STR_NO_PENDING_LINE As String = "", STR_NO_PENDING_LINE_2 As String = "", STR_NO_PENDING_LINE_3 As String = "", STR_PENDING_LINE_RESET As String = "", STR_PENDING_LINE_RESET_2 As String = ""
+    Private Const INT_PENDING_LINE_RESET As Integer = 0, INT_PENDING_LINE_RESET_2 As Integer = 0
+    Private Const STR_PENDING_START As String = "line ", STR_PENDING_END As String = ": not translated", STR_PENDING_TRANSLATED_START As String = "line ", STR_PENDING_TRANSLATED_END As String = ": translated"
+    Private Const CHR_PENDING As Integer = 10, CHR_PENDING_TRANSLATED As Integer = 10
+
+    ' a section header "# File: <path>" and a line end; two line ends before every later
+    ' section, and one in the translation and summary outputs
+    Private Const HDR1_EMPTY_LENGTH As Integer = 0, HDR1_SEP_CHR_A As Integer = 10, HDR1_SEP_CHR_B As Integer = 10, HDR1_CHR_A As Integer = 35, HDR1_CHR_B As Integer = 32, HDR1_CHR_END As Integer = 10, HDR1_TEXT As String = "File: "
+    Private Const HDR2_EMPTY_LENGTH As Integer = 0, HDR2_SEP_CHR_A As Integer = 10, HDR2_SEP_CHR_B As Integer = 10, HDR2_CHR_A As Integer = 35, HDR2_CHR_B As Integer = 32, HDR2_CHR_END As Integer = 10, HDR2_TEXT As String = "File: "
+    Private Const HDR3_EMPTY_LENGTH As Integer = 0, HDR3_SEP_CHR_A As Integer = 10, HDR3_SEP_CHR_B As Integer = 10, HDR3_CHR_A As Integer = 35, HDR3_CHR_B As Integer = 32, HDR3_CHR_END As Integer = 10, HDR3_TEXT As String = "File: "
+    Private Const HDR4_EMPTY_LENGTH As Integer = 0, HDR4_SEP_CHR_A As Integer = 10, HDR4_SEP_CHR_B As Integer = 10, HDR4_CHR_A As Integer = 35, HDR4_CHR_B As Integer = 32, HDR4_CHR_END As Integer = 10, HDR4_TEXT As String = "File: "
+    Private Const HDR5_EMPTY_LENGTH As Integer = 0, HDR5_SEP_CHR_A As Integer = 10, HDR5_SEP_CHR_B As Integer = 10, HDR5_CHR_A As Integer = 35, HDR5_CHR_B As Integer = 32, HDR5_CHR_END As Integer = 10, HDR5_TEXT As String = "File: "
+    Private Const HDR6_EMPTY_LENGTH As Integer = 0, HDR6_SEP_CHR_A As Integer = 10, HDR6_SEP_CHR_B As Integer = 10, HDR6_CHR_A As Integer = 35, HDR6_CHR_B As Integer = 32, HDR6_CHR_END As Integer = 10, HDR6_TEXT As String = "File: "
+    Private Const HDR7_EMPTY_LENGTH As Integer = 0, HDR7_SEP_CHR_A As Integer = 10, HDR7_SEP_CHR_B As Integer = 10, HDR7_CHR_A As Integer = 35, HDR7_CHR_B As Integer = 32, HDR7_CHR_END As Integer = 10, HDR7_TEXT As String = "File: "
+    Private Const TR1_EMPTY_LENGTH As Integer = 0, TR1_SEP_CHR As Integer = 10, TR1_CHR_A As Integer = 35, TR1_CHR_B As Integer = 32, TR1_CHR_END As Integer = 10, TR1_TEXT As String = "File: "
+    Private Const TR2_EMPTY_LENGTH As Integer = 0, TR2_SEP_CHR As Integer = 10, TR2_CHR_A As Integer = 35, TR2_CHR_B As Integer = 32, TR2_CHR_END As Integer = 10, TR2_TEXT As String = "File: "
+    Private Const TR3_EMPTY_LENGTH As Integer = 0, TR3_SEP_CHR As Integer = 10, TR3_CHR_A As Integer = 35, TR3_CHR_B As Integer = 32, TR3_CHR_END As Integer = 10, TR3_TEXT As String = "File: "
+    Private Const TR4_EMPTY_LENGTH As Integer = 0, TR4_SEP_CHR As Integer = 10, TR4_CHR_A As Integer = 35, TR4_CHR_B As Integer = 32, TR4_CHR_END As Integer = 10, TR4_TEXT As String = "File: "
+    Private Const SUMMARY_MIN_LENGTH As Integer = 1, SUMMARY_SEPARATOR_CHR As Integer = 10, SUMMARY_FILE_CHR As Integer = 10
+    Private Const SUMMARY_SEPARATOR As String = "", SUMMARY_FILE_PREFIX As String = "", SUMMARY_FILE_SUFFIX As String = ""
+
+    ' the string entry's list fields keep one item a line
+    Private Const KEY_OPTION As String = ""
+    Private Const STR_NO_LOCATIONS As String = "", STR_NO_CODE_LINES As String = "", STR_NO_DETAILS As String = "", STR_NO_NEIGHBORS As String = "", STR_NO_PROCEDURES As String = "", STR_NO_REPLACEMENT As String = "", STR_NO_REPLACEMENT_ALT As String = ""
+    Private Const CHR_LOCATION_SEP As Integer = 10, CHR_CODE_LINE_SEP As Integer = 10, CHR_DETAILS_SEP As Integer = 10, CHR_NEIGHBOR_SEP As Integer = 10, CHR_PROCEDURE_SEP As Integer = 10
+    Private Const STR_LOCATION_LINE As String = ", line ", STR_NEW_LOCATION_LINE As String = ", line ", STR_DETAILS_LINE As String = ", line ", STR_NEW_DETAILS_LINE As String = ", line "
+    Private Const STR_DETAILS_TEXT As String = "", STR_NEW_DETAILS_TEXT As String = "", STR_NEIGHBOR_END As String = vbLf, STR_NEW_NEIGHBOR_END As String = vbLf
+    Private Const CHR_DETAILS_FILE As Integer = 9, CHR_NEW_DETAILS_FILE As Integer = 9
+
+    ' -1 marks "no entry found" and "no last entry"; gStringKeys(i) is entry i's key
+    Private Const INT_NOT_FOUND As Integer = 1, INT_NOT_FOUND_CHECK As Integer = 1, INT_NO_LAST_ENTRY As Integer = 1, INT_NO_LAST_ENTRY_2 As Integer = 1
+    Private Const INT_MIN_ENTRIES As Integer = 1, INT_FIRST_INDEX_INIT As Integer = 0, INT_FIRST_INDEX As Integer = 0, INT_LAST_INDEX_OFFSET As Integer = 1, INT_LAST_ENTRY_OFFSET As Integer = 1, INT_NEW_ENTRY_OFFSET As Integer = 1, INT_NEW_ENTRY_OFFSET_LICENSE As Integer = 1
+    Private Const INT_KEYS_EXTRA As Integer = 100, INT_KEYS_FIRST As Integer = 0, INT_KEYS_LAST_OFFSET As Integer = 1, INT_NEW_KEY_OFFSET As Integer = 1, INT_NEW_ENTRY_KEY_OFFSET As Integer = 1
+
+    ' Options.LiteralMode as -TRANSLATE sets it; SYMBOL replaces the source language's letters
+    ' (Cyrillic), ALLSYMBOL every letter
+    Private Const MODE_1 As String = "TRANSLIT", MODE_2 As String = "TRANSLITSHORT", MODE_3 As String = "DEFAULT", MODE_4 As String = "SYMBOL", MODE_5 As String = "ALLSYMBOL", MODE_6 As String = "TRANSLATE"
+    Private Const MODE_1_STYLE As String = "FULL", MODE_2_STYLE As String = "SHORT", MODE_4_REGEX As String = "[\u0410-\u044F\u0401\u0451]", MODE_5_REGEX As String = "\p{L}"
+    Private Const LANGUAGE_A As String = "ru", LANGUAGE_B As String = "en"
+
+    ' a report line: a line end, the line number right-aligned in 6 columns, a tab, the literal
+    Private Const STR_OUTPUT_LINE_START As String = "", STR_LINE_PAD As String = "      ", STR_OUTPUT_SEPARATOR As String = vbTab, STR_OUTPUT_LITERAL_START As String = ""
+    Private Const CHR_OUTPUT_LINE As Integer = 10, INT_LINE_WIDTH As Integer = 6
+    Private Const STR_TRANSLATION_LINE As String = ", line ", STR_TRANSLATION_END As String = "", STR_NO_TRANSLATION As String = ""
+    ' each FormatEntry output gets the literal and a line end
+    Private Const FMT2A_A As String = "", FMT2B_A As String = "", FMT2C_A As String = "", FMT3_A As String = "", FMT4_A As String = "", FMT5_A As String = "", FMT6_A As String = "", FMT7_A As String = ""
+    Private Const FMT2A_B As String = vbLf, FMT2B_B As String = vbLf, FMT2C_B As String = vbLf, FMT3_B As String = vbLf, FMT4_B As String = vbLf, FMT5_B As String = vbLf, FMT6_B As String = vbLf, FMT7_B As String = vbLf
+    Private Const STR_NO_EXTRA_1 As String = "", STR_NO_EXTRA_2 As String = ""
+    Private Const INT_EXTRA_1_MIN As Integer = 1, INT_EXTRA_2_MIN As Integer = 1, CHR_EXTRA_1_SEP As Integer = 10, CHR_EXTRA_2_SEP As Integer = 10
+
+    ' a translation record: a space, the line number in 6 columns, " [context]", a tab, the
+    ' source, a tab, the translation, a line end. TRn_ARG picks the table (gLookupA..D).
+    Private Const STR_TRANSLATION_SOURCE_INIT As String = "", STR_NO_CONTEXT As String = "", STR_NO_CONTEXT_TEXT As String = "", STR_CONTEXT_START As String = " [", STR_CONTEXT_END As String = "", CHR_CONTEXT As Integer = 93
+    Private Const TR1_LOOKUP_INIT As String = "", TR1_NOT_FOUND As String = "", TR1_LANGUAGE As String = "", TR1_OPTION As String = "", TR1_LINE_PAD As String = "      ", TR1_SOURCE_START As String = vbTab, TR1_TARGET_START As String = ""
+    Private Const TR1_ARG As Integer = 0, TR1_LINE_CHR As Integer = 32, TR1_LINE_WIDTH As Integer = 6, TR1_SOURCE_CHR As Integer = 9, TR1_TARGET_CHR As Integer = 10
+    Private Const TR2_LOOKUP_INIT As String = "", TR2_NOT_FOUND As String = "", TR2_LANGUAGE As String = "", TR2_OPTION As String = "", TR2_LINE_PAD As String = "      ", TR2_SOURCE_START As String = vbTab, TR2_TARGET_START As String = ""
+    Private Const TR2_ARG As Integer = 1, TR2_LINE_CHR As Integer = 32, TR2_LINE_WIDTH As Integer = 6, TR2_SOURCE_CHR As Integer = 9, TR2_TARGET_CHR As Integer = 10
+    Private Const TR3_LOOKUP_INIT As String = "", TR3_NOT_FOUND As String = "", TR3_LANGUAGE As String = "", TR3_OPTION As String = "", TR3_LINE_PAD As String = "      ", TR3_SOURCE_START As String = vbTab, TR3_TARGET_START As String = ""
+    Private Const TR3_ARG As Integer = 2, TR3_LINE_CHR As Integer = 32, TR3_LINE_WIDTH As Integer = 6, TR3_SOURCE_CHR As Integer = 9, TR3_TARGET_CHR As Integer = 10
+    Private Const TR4_LOOKUP_INIT As String = "", TR4_NOT_FOUND As String = "", TR4_LANGUAGE As String = "", TR4_OPTION As String = "", TR4_LINE_PAD As String = "      ", TR4_SOURCE_START As String = vbTab, TR4_TARGET_START As String = ""
+    Private Const TR4_ARG As Integer = 3, TR4_LINE_CHR As Integer = 32, TR4_LINE_WIDTH As Integer = 6, TR4_SOURCE_CHR As Integer = 9, TR4_TARGET_CHR As Integer = 10
+
+    Private Const ERR_STRING_LIST As String = "The string could not be added to the string table."
+    Private Const ERR_STRING_OUTPUT As String = "The string could not be written to the outputs."
+
     ''' <summary>
     ''' records one literal found in strCodeLine: it lists it, merges repeats when LiteralMode
     ''' is MODE_6, and writes the report, resource and translation outputs. strLiteral is ByRef,
@@ -79,7 +181,7 @@ Partial Module modText
             blnWasStringFound = True
             Module1.gsbFoundList.Append(STR_FOUND_PREFIX & strListLine & Chr(CHR_FOUND_SUFFIX))
             Module1.gsbAllList.Append(STR_ALL_PREFIX & strListLine & Chr(CHR_ALL_SUFFIX))
-            Module1.gFoundStrings.AddString(strLiteral)
+            Module1.gFoundStrings.Add(strLiteral)
             Module1.gintFoundCount += INT_FOUND_COUNT_STEP
             Module1.gintAllCount += INT_ALL_COUNT_STEP
 
@@ -163,8 +265,8 @@ Partial Module modText
                 Module1.gsbTranslation4.Append(Chr(TR4_CHR_A) & Chr(TR4_CHR_B) & TR4_TEXT & strFileName & Chr(TR4_CHR_END))
             End If
 
-            Module1.InitStringEntry(udtEntry)
-            Module1.InitStringEntry(udtPrevious)
+            Module1.ResetRecord(udtEntry)
+            Module1.ResetRecord(udtPrevious)
             udtEntry.value = strLiteral
             udtEntry.CodeLine = strCodeLine
             udtEntry.CodeLines = strCodeLine

@@ -3,6 +3,89 @@ Imports System.Text.RegularExpressions
 
 Partial Module modText
 
+    ' SearchCodePart: Match.Index is zero-based and Mid is one-based, so starts are shifted by 1;
+    ' the offsets of 1 pick the last match (Count - 1).
+    Private Const minimumMatchCount As Integer = 1
+    Private Const firstMatch As Integer = 0
+    Private Const leadingCodeMatch As Integer = 0
+    Private Const minimumLeadingCodeIndex As Integer = 1
+    Private Const leadingCodeStart As Integer = 1
+    Private Const firstPartIndex As Integer = 0
+    Private Const lastPartOffset As Integer = 1
+    Private Const lastPartIndexOffset As Integer = 1
+    Private Const openingQuoteLength As Integer = 1
+    Private Const closingQuoteLength As Integer = 1
+    Private Const nextMatchOffset As Integer = 1
+    Private Const lastMatchOffset As Integer = 1
+    Private Const lastMatchLengthOffset As Integer = 1
+    Private Const trailingMatchOffset As Integer = 1
+    Private Const trailingMatchLengthOffset As Integer = 1
+    Private Const remainingMatchOffset As Integer = 1
+    Private Const remainingMatchLengthOffset As Integer = 1
+    Private Const trailingStartOffset As Integer = 1
+    Private Const emptyResult As String = ""
+    Private Const stringPartOption As String = ""
+
+    ' Loop bounds cover every entry of the word tables (33 special words, 66 defined commands).
+    Private Const firstSpecialWord As Integer = 0
+    Private Const lastSpecialWord As Integer = 32
+    Private Const firstDefinedCommand As Integer = 0
+    Private Const lastDefinedCommand As Integer = 65
+    Private Const alternateWordsMode As Integer = 1
+    Private Const alternateIndex01 As Integer = 0
+    Private Const alternateIndex02 As Integer = 1
+    Private Const alternateIndex03 As Integer = 2
+    Private Const alternateIndex04 As Integer = 3
+    Private Const alternateIndex05 As Integer = 4
+    Private Const alternateIndex06 As Integer = 5
+    Private Const alternateIndex07 As Integer = 6
+    Private Const alternateIndex08 As Integer = 7
+    Private Const alternateIndex09 As Integer = 8
+    Private Const alternateIndex10 As Integer = 9
+    Private Const alternateIndex11 As Integer = 10
+    Private Const specialWordsErrorText As String = "Special words could not be replaced."
+    Private Const definedCommandsErrorText As String = "Defined commands could not be replaced."
+
+    Private specialWordEn00, specialWordEn01, specialWordEn02, specialWordEn03, specialWordEn04, specialWordEn05, specialWordEn06, specialWordEn07, specialWordEn08, specialWordEn09, specialWordEn10 As String
+    Private specialWordEn11, specialWordEn12, specialWordEn13, specialWordEn14, specialWordEn15, specialWordEn16, specialWordEn17, specialWordEn18, specialWordEn19, specialWordEn20, specialWordEn21 As String
+    Private specialWordEn22, specialWordEn23, specialWordEn24, specialWordEn25, specialWordEn26, specialWordEn27, specialWordEn28, specialWordEn29, specialWordEn30, specialWordEn31, specialWordEn32 As String
+    Private specialWordDe00, specialWordDe01, specialWordDe02, specialWordDe03, specialWordDe04, specialWordDe05, specialWordDe06, specialWordDe07, specialWordDe08, specialWordDe09, specialWordDe10 As String
+    Private specialWordDe11, specialWordDe12, specialWordDe13, specialWordDe14, specialWordDe15, specialWordDe16, specialWordDe17, specialWordDe18, specialWordDe19, specialWordDe20, specialWordDe21 As String
+    Private specialWordDe22, specialWordDe23, specialWordDe24, specialWordDe25, specialWordDe26, specialWordDe27, specialWordDe28, specialWordDe29, specialWordDe30, specialWordDe31, specialWordDe32 As String
+    Private alternateWordDe01, alternateWordDe02, alternateWordDe03, alternateWordDe04, alternateWordDe05, alternateWordDe06, alternateWordDe07, alternateWordDe08, alternateWordDe09, alternateWordDe10, alternateWordDe11 As String
+    Private definedCommandEn00, definedCommandEn01, definedCommandEn02, definedCommandEn03, definedCommandEn04, definedCommandEn05, definedCommandEn06, definedCommandEn07, definedCommandEn08, definedCommandEn09, definedCommandEn10 As String
+    Private definedCommandEn11, definedCommandEn12, definedCommandEn13, definedCommandEn14, definedCommandEn15, definedCommandEn16, definedCommandEn17, definedCommandEn18, definedCommandEn19, definedCommandEn20, definedCommandEn21 As String
+    Private definedCommandEn22, definedCommandEn23, definedCommandEn24, definedCommandEn25, definedCommandEn26, definedCommandEn27, definedCommandEn28, definedCommandEn29, definedCommandEn30, definedCommandEn31, definedCommandEn32 As String
+    Private definedCommandEn33, definedCommandEn34, definedCommandEn35, definedCommandEn36, definedCommandEn37, definedCommandEn38, definedCommandEn39, definedCommandEn40, definedCommandEn41, definedCommandEn42, definedCommandEn43 As String
+    Private definedCommandEn44, definedCommandEn45, definedCommandEn46, definedCommandEn47, definedCommandEn48, definedCommandEn49, definedCommandEn50, definedCommandEn51, definedCommandEn52, definedCommandEn53, definedCommandEn54 As String
+    Private definedCommandEn55, definedCommandEn56, definedCommandEn57, definedCommandEn58, definedCommandEn59, definedCommandEn60, definedCommandEn61, definedCommandEn62, definedCommandEn63, definedCommandEn64, definedCommandEn65 As String
+    Private definedCommandDe00, definedCommandDe01, definedCommandDe02, definedCommandDe03, definedCommandDe04, definedCommandDe05, definedCommandDe06, definedCommandDe07, definedCommandDe08, definedCommandDe09, definedCommandDe10 As String
+    Private definedCommandDe11, definedCommandDe12, definedCommandDe13, definedCommandDe14, definedCommandDe15, definedCommandDe16, definedCommandDe17, definedCommandDe18, definedCommandDe19, definedCommandDe20, definedCommandDe21 As String
+    Private definedCommandDe22, definedCommandDe23, definedCommandDe24, definedCommandDe25, definedCommandDe26, definedCommandDe27, definedCommandDe28, definedCommandDe29, definedCommandDe30, definedCommandDe31, definedCommandDe32 As String
+    Private definedCommandDe33, definedCommandDe34, definedCommandDe35, definedCommandDe36, definedCommandDe37, definedCommandDe38, definedCommandDe39, definedCommandDe40, definedCommandDe41, definedCommandDe42, definedCommandDe43 As String
+    Private definedCommandDe44, definedCommandDe45, definedCommandDe46, definedCommandDe47, definedCommandDe48, definedCommandDe49, definedCommandDe50, definedCommandDe51, definedCommandDe52, definedCommandDe53, definedCommandDe54 As String
+    Private definedCommandDe55, definedCommandDe56, definedCommandDe57, definedCommandDe58, definedCommandDe59, definedCommandDe60, definedCommandDe61, definedCommandDe62, definedCommandDe63, definedCommandDe64, definedCommandDe65 As String
+
+    Private initialPart, initialCollectedParts, processedStringParts As String
+    Private currentLineText, lastLineText, currentAlternateText, lineStartAlternateText As String
+    Private initialChangedPartsCount, changedStringPartsCount, changedPartStep As Integer
+    Private initialProcessedPartsCount, processedStringPartsCount, processedPartStep As Integer
+    Private initialTrackedPartsCount, trackedStringPartsCount, trackedPartStep As Integer
+    Private entriesCheckedInCurrentFile, entriesCheckedStep, singleLineStartStep, definedCommandsStep As Integer
+    Private beforeOccurrence, beforeOccurrenceProgress, beforeOccurrenceNonStatic, beforeOccurrenceNonStatic_Backup As Integer
+    Private beforeOccurrenceNonStatic_noStringProcessing, beforeOccurrenceNonStatic_noStringProcessing_Backup, noStringProcessingReset As Integer
+    Private lineOffset, lineOffsetStep, lineStartNonStatic, line, lineBackup As Integer
+    Private changedPartsLength, changedPartsLengthStep, firstIgnoredStringStart_, firstIgnoredStringStep As Integer
+    Private strContentCharsChecked, strContentCharsStep As Integer
+    Private replacedWordsCount, replacedWordsStep, alternateWordsStep, wordsReplacedValue, wordsReplacedSource As Integer
+    Private codePartSearchStarted, codePartLoopStarted, codePartProcessed, codePartChanged As Boolean
+    Private alternateIndicator, alternateIndicatorNoStrings, alternateIndicatorNoStrings_Backup As Boolean
+    Private lineStartPending, lineStartRecorded, trackStringParts, singleLineStart As Boolean
+    Private startNonStatic, startNonStaticValue, startNonStatic_Backup, end_, endValue, end_Backup, end_noStringProcessing As Boolean
+    Private additionalSeparatorStart, additionalSeparatorStart_, additionalSeparatorValue As Boolean
+    Private conversionIgnoredStringsStart, conversionIgnoredTotalLinesStart_ As Boolean
+    Private specialWordsReplacing, wordsReplacedPending As Boolean
+
     Public Sub SearchCodePart(ByRef doc As String, ByVal matches As MatchCollection, ByVal openingQuote As String, ByVal closingQuote As String, ByVal quoteReplacerOpen As String, ByVal quoteReplacerClose As String, ByVal currentIgnoredStringsCount As Integer, ByVal formatSpecifier As String, ByVal firstQuote As Boolean, ByVal formatSpecifierFirst As String, ByVal formatSpecifierLast As String)
         Dim tmp As String = initialPart
         Dim returnDoc As String = doc

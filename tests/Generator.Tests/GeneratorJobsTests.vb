@@ -140,6 +140,8 @@ Public Class GeneratorJobsTests
         Dim f = Shown()
         f.TranslateVBmathconsoleToolStripMenuItem.PerformClick()
         Dim log = Path.Combine(f.ParamstbRESULTHTMLDIR.Text.Replace("\", "/"), "sourcelocalizer.log")
+        ' The preset's example sources are not shipped: an empty folder stands in for them.
+        Directory.CreateDirectory(f.ParamstbSOURCEDIR.Text)
         For Each run In {New Action(Sub() f.btnRun.PerformClick()), New Action(Sub() f.RunToolStripMenuItem.PerformClick())}
             If File.Exists(log) Then File.Delete(log)
             run()

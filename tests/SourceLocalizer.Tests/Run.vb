@@ -15,8 +15,8 @@ Module Run
     ''' </summary>
     Function Start(ByVal ParamArray args As String()) As Process
         Dim command = "MONO_IOMAP=all exec mono " & Quote(Path.Combine(ExeDir(), "sourcelocalizer.exe")) & " " & String.Join(" ", args.Select(AddressOf Quote))
-        ' One argument for script, quoted the way the runtime splits a command line.
-        Dim argument = """" & Text.RegularExpressions.Regex.Replace(Text.RegularExpressions.Regex.Replace(command, "(\\*)""", "$1$1\"""), "(\\+)$", "$1$1") & """"
+        ' One argument for script, double-quoted the way Mono splits a command line (as a shell does).
+        Dim argument = """" & Text.RegularExpressions.Regex.Replace(command, "([\\""$`])", "\$1") & """"
         Return Process.Start(New ProcessStartInfo("script", "-qefc " & argument & " /dev/null") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
     End Function

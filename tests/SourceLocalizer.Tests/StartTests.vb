@@ -6,6 +6,7 @@ Public Class StartTests
     <Fact>
     Public Sub FullTranslateExampleCommandLine_IsReadIntoOptionsAndEndsWithZero()
         Dim dir = TempDir()
+        Directory.CreateDirectory(dir & "\MathConsole")
         Dim args = {"-PAUSEIFERROR", "-FILEWRITE=ONLYTEMP", "-SOURCEWRITE",
                     "-FILELANGMAINREAD=" & dir & "\russian.example.po", "-FILELANGTRANREAD=" & dir & "\english.example.po",
                     "-FILELANGMAINWRITE=" & dir & "\russian.example.write.po", "-FILELANGTRANWRITE=""" & dir & "\english.example.write.po""",

@@ -1,0 +1,68 @@
+Imports System.Text.RegularExpressions
+
+Partial Module modText
+
+    ''' <summary>The built-in text patterns of the text filter: a text with a letter; a caption.</summary>
+    Public Const StringLiteralPattern As String = "\p{L}", CaptionPattern As String = "^\p{Lu}"
+
+    ''' <summary>The texts of the file being scanned: all, found, found with a translation, and the words and characters found.</summary>
+    Public PartCount, PartFoundCount, PartMatchedCount, PartWordCount, PartCharCount As Integer
+
+    Public Sub ResetPartCounts()
+        PartCount = 0 : PartFoundCount = 0 : PartMatchedCount = 0 : PartWordCount = 0 : PartCharCount = 0
+    End Sub
+
+    ''' <summary>
+    ''' One quoted part of a code line (doc): its quotes (closingQuote) come off, a quote written
+    ''' inside it (quoteReplacerOpen) becomes a plain one (quoteReplacerClose), and ProcessCodeLine
+    ''' records the text at CurrentFile and CurrentLine. A text that ProcessCodeLine gives back
+    ''' changed goes back into part, written and quoted as before.
+    ''' </summary>
+    Public Sub ProcessStringPart(ByRef part As String, ByVal doc As String, ByVal closingQuote As String, ByVal quoteReplacerOpen As String, ByVal quoteReplacerClose As String, ByVal ignoredCount As Integer, ByVal formatSpecifier As String, ByVal formatSpecifierFirst As String, ByVal formatSpecifierLast As String, ByVal checkTextBefore As Boolean, ByVal partOption As String)
+        Dim quoted As Boolean = closingQuote <> "" AndAlso part.Length >= 2 * closingQuote.Length AndAlso part.StartsWith(closingQuote) AndAlso part.EndsWith(closingQuote)
+        Dim literal As String = If(quoted, part.Substring(closingQuote.Length, part.Length - 2 * closingQuote.Length), part)
+        If quoteReplacerOpen <> "" Then literal = literal.Replace(quoteReplacerOpen, quoteReplacerClose)
+        Dim original As String = literal
+        Dim at As Integer = Math.Max(doc.IndexOf(part), 0)
+        ProcessCodeLine(literal, doc, doc.Substring(0, at), doc.Substring(Math.Min(at + part.Length, doc.Length)), CurrentFile, CurrentLine, "", IO.Path.GetFileNameWithoutExtension(CurrentFile), "", checkTextBefore, "")
+        PartCount += 1
+        If blnWasStringFound Then
+            PartFoundCount += 1
+            PartWordCount += Regex.Matches(original, "\p{L}+").Count
+            PartCharCount += original.Length
+        End If
+        If blnWasTranslationFound Then PartMatchedCount += 1
+        If literal <> original Then
+            If quoteReplacerOpen <> "" Then literal = literal.Replace(quoteReplacerClose, quoteReplacerOpen)
+            part = If(quoted, closingQuote & literal & closingQuote, literal)
+        End If
+    End Sub
+
+
+    ' The Russian letters and their Latin forms: in full, and short (one letter or none each).
+    Private ReadOnly CyrillicLetters As String = "абвгдеёжзийклмнопрстуфхцчшщъыьэюя"
+    Private ReadOnly LatinFull() As String = {"a", "b", "v", "g", "d", "e", "yo", "zh", "z", "i", "y", "k", "l", "m", "n", "o", "p", "r", "s", "t", "u", "f", "kh", "ts", "ch", "sh", "shch", "", "y", "", "e", "yu", "ya"}
+    Private ReadOnly LatinShort() As String = {"a", "b", "v", "g", "d", "e", "e", "j", "z", "i", "y", "k", "l", "m", "n", "o", "p", "r", "s", "t", "u", "f", "h", "c", "c", "s", "s", "", "y", "", "e", "u", "a"}
+
+    ''' <summary>Transliterates the Russian letters of literal into Latin ones: style FULL, or SHORT.</summary>
+    Public Sub ApplyLiteralStyle(ByRef literal As String, ByVal style As String)
+        Dim forms() As String = If(style.ToUpper = "SHORT", LatinShort, LatinFull)
+        Dim result As New System.Text.StringBuilder
+        For Each letter As Char In literal
+            Dim index As Integer = CyrillicLetters.IndexOf(Char.ToLower(letter))
+            If index < 0 Then
+                result.Append(letter)
+            ElseIf Char.IsUpper(letter) AndAlso forms(index) <> "" Then
+                result.Append(Char.ToUpper(forms(index)(0)) & forms(index).Substring(1))
+            Else
+                result.Append(forms(index))
+            End If
+        Next
+        literal = result.ToString()
+    End Sub
+
+    Public Sub ApplyLiteralStyleDefault(ByRef literal As String)
+        ApplyLiteralStyle(literal, "FULL")
+    End Sub
+
+End Module
