@@ -4,6 +4,109 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
 
+    ' One control of a form while its block is open; Left/Top/Width/Height stay text.
+    Public Structure ControlInfo
+        Public Name, [Type], Left, Top, Height, Width, Text, Properties As String
+        Public Style, ChildCount As Integer
+    End Structure
+
+    ' The counts of the form last read; ResourcePrefix "" writes no string table line.
+    Public FileStringCount, FileDuplicateCount, FileReplacedCount, FileCharCount, FileCodeCharCount, FileLineCount, FileSkippedCount, FileIgnoredCount As Integer
+    Public ResourcePrefix As String = ""
+
+    ' A text form (Delphi .dfm, Lazarus .lfm): "object|inherited|inline Name: TType [n]" ... "end" blocks,
+    ' collection "item" ... "end"/"end>" blocks, and "Name = value" property lines. The root form is
+    ' depth 0 and its own opener is seen at depth -1, so a balanced file ends at -1.
+    Private Const CountStartStrings As Integer = 0, CountStartDuplicates As Integer = 0, CountStartReplaced As Integer = 0, CountStartChars As Integer = 0, CountStartCodeChars As Integer = 0, CountStartLines As Integer = 0, CountStartSkipped As Integer = 0, CountStartIgnored As Integer = 0
+    Private Const LineNumberStart As Integer = 0, StringCountStart As Integer = 0, DuplicateCountStart As Integer = 0, ReadBufferStart As String = "", BufferReset As String = "", PrevLineStart As String = ""
+    Private Const LineCountStep As Integer = 1, StringStep As Integer = 1, DuplicateStep As Integer = 1, ReplacedStep As Integer = 1, SkippedStep As Integer = 1, IgnoredStep As Integer = 1, FileCountStep As Integer = 1, ChildCountStep As Integer = 1
+    Private Const PatWhitespace As String = "\s", ReplWhitespace As String = ""
+    Private Const FirstLineNumber As Integer = 1, ContinuedLineOffset As Integer = 1, MinStringsPerFile As Integer = 1
+    Private Const MinOutputLines As Integer = 1, OutputLineStart As Integer = 1, OutputLineOffset As Integer = 1, MinControlLines As Integer = 1, ControlLineStart As Integer = 1, ControlLineOffset As Integer = 1, MinResourceLines As Integer = 1, ResourceLineStart As Integer = 1, ResourceLineOffset As Integer = 1
+    Private Const DepthStart As Integer = 1, FinalDepth As Integer = DepthStart, DepthMinimum As Integer = DepthStart, DepthStep As Integer = 1, DepthStepDown As Integer = 1, StackCountOffset As Integer = 0
+    Private Const RootIndex As Integer = 0, RootIndexKey As Integer = 0, RootIndexRes As Integer = 0, RootDepth As Integer = 0, DeclDepthMin As Integer = 0, PropertyDepthMin As Integer = 0, OutputDepthMin As Integer = 0, RootDepthMin As Integer = 0, TextDepthMin As Integer = 0
+    ' A child's own name goes into its keys; the root's is added once, for every level.
+    Private Const KeyDepthMin As Integer = 1, ResKeyDepthMin As Integer = 1, ChildDepthMin As Integer = 1, CaptionLevelStart As Integer = 0, ResLevelStart As Integer = 0
+    Private Const ParentOffsetA As Integer = 1, ParentOffsetB As Integer = 1, ParentOffsetC As Integer = 1, ParentOffsetD As Integer = 1
+    Private Const PatBegin As String = "^\s*(object|inherited|inline)\s+(\w+\s*:\s*[\w.]+)", GroupControlType As Integer = 2
+    Private Const PatBlockStart As String = "^\s*(?:(?:object|inherited|inline)\s+|item\s*$)", PatEnd As String = "^\s*end>?\s*$", EmptyDefinition As String = ""
+    Private Const PatControlType As String = "^[^:]*", PatNameA As String = "^\s+", ReplNameA As String = "", PatNameB As String = "\s+$", ReplNameB As String = ""
+    Private Const PatTypeA As String = "^\s*:\s*", ReplTypeA As String = "", PatTypeB As String = "\s*(\[\d+\])?\s*$", ReplTypeB As String = ""
+    ' Collection items ("item" lines) are named only under these types: status bar panels, list view columns.
+    Private Const ContainerTypeA As String = "TStatusBar", ContainerTypeB As String = "TListView", PatChildControl As String = "^\s*item\s*$", ChildNamePrefix As String = "Item"
+    Private ReadOnly EmptyControl As New ControlInfo
+    Private Const DefaultName As String = "", DefaultType As String = "", DefaultLeft As String = "", DefaultTop As String = "", DefaultHeight As String = "", DefaultWidth As String = "", DefaultText As String = "", DefaultProperties As String = "", DefaultStyle As Integer = 0, DefaultChildCount As Integer = 0
+
+    ' String lists ("Lines.Strings = (") number their items from 0 in the resource file; each
+    ' bare string line is a section line.
+    Private Const PatSectionLine As String = "^\s*['#]", PatSectionA As String = "=\s*\(\s*$", PatSectionB As String = "=\s*<\s*$", SectionNameA As String = "Strings", SectionNameB As String = "Items", SectionNameStart As String = ""
+    Private Const SectionLineStart As Integer = 0, LastSectionLineStart As Integer = 1, SectionOriginStart As Integer = 1, SectionLineStep As Integer = 1, SectionLineDelta As Integer = 1, SectionLineDelta2 As Integer = 1
+
+    ' Properties: "Caption = 'OK'" (groups indent, name, value; a value still continued is not taken).
+    Private Const PatCaption As String = "^(\s*)(Caption)\s*=\s*(.*[^\s+])\s*$", GroupCaptionIndent As Integer = 1, GroupCaptionName As Integer = 2, GroupCaptionValue As Integer = 3
+    Private Const CaptionAssign As String = "Caption = ", CaptionNameStart As String = "", CaptionNameSep As String = ".", CaptionStartA As String = "", CaptionStartB As String = "", LineNumberSep As String = ":"
+    Private Const CaptionArg1 As String = "", CaptionArg2 As String = "", CaptionArg3 As String = "", CaptionArg4 As String = ""
+    Private Const PatLeft As String = "^\s*Left\s*=\s*(-?\d+)\s*$", ReplLeft As String = "$1", PatTop As String = "^\s*Top\s*=\s*(-?\d+)\s*$", ReplTop As String = "$1", TopStart As String = ""
+    Private Const PatWidth As String = "^\s*Width\s*=\s*(-?\d+)\s*$", ReplWidth As String = "$1", WidthStart As String = "", PatHeight As String = "^\s*Height\s*=\s*(-?\d+)\s*$", ReplHeight As String = "$1", HeightStart As String = ""
+    Private Const PatFontProperty As String = "^\s*Font\.(\w+)\s*=\s*(.*?)\s*$", ReplFontName As String = "$1", ReplFontValue As String = "$2", FontStart As String = "", FontNameStart As String = "", FontNameEnd As String = "=", FontValueEnd As String = ";"
+    ' The style value is not written anywhere: no style rule is applied.
+    Private Const PatStyleA As String = "(?!)", PatStyleB As String = "(?!)", PatStyleC As String = "(?!)", ReplStyleB As String = "", ReplStyleC As String = "", StyleValueA As String = "", StyleValueB As String = "", StyleValueC As String = ""
+    Private Const PatNoStyleA As String = "(?!)", PatNoStyleB As String = "(?!)"
+
+    ' The layout values of each control (modText.AddResourceValue), and its line in the report:
+    ' "file: Form1.Button1 (TButton) left 8, top 8, width 75, height 25, text: OK".
+    Private Const ResNameStart As String = "", ResNameSep As String = "."
+    Private Const KeyControlName As String = "Name", KeyFullName As String = "FullName", KeyA As String = "Source", ValueA As String = "Form", KeyB As String = "Localizable", ValueB As String = "True", KeyC As String = "Layout", ValueC As String = "Pixels"
+    Private Const KeyLeft As String = "Left", KeyTop As String = "Top", KeyWidth As String = "Width", KeyHeight As String = "Height", KeyType As String = "Type", KeyText As String = "Text"
+    ' A control with no Font line of its own uses its parent's font.
+    Private Const PatTypeNeedsKey As String = "\w", PatPropertiesHasKey As String = "\S", KeyExtra As String = "ParentFont", ValueExtra As String = "True"
+    Private Const PatKind1 As String = "Button$", KeyKind1 As String = "Kind", ValueKind1 As String = "button", PatKind2 As String = "Label$", KeyKind2 As String = "Kind", ValueKind2 As String = "label"
+    Private Const PatKind3 As String = "(Edit|Memo|ComboBox|ListBox)$", KeyKind3 As String = "Kind", ValueKind3 As String = "input", PatKind4 As String = "(Form|Frame|Panel|GroupBox|TabSheet|PageControl)\d*$", KeyKind4 As String = "Kind", ValueKind4 As String = "container"
+    Private Const KeyKind5 As String = "Kind", ValueKind5 As String = "control"
+    ' A control's texts are joined by "; " and shown on one line.
+    Private Const TextLineSep As String = "; ", PatText1 As String = ";\s*$", ReplText1 As String = "", PatText2 As String = "[\r\n]+", ReplText2 As String = " ", PatText3 As String = "\t", ReplText3 As String = " ", PatText4 As String = "^\s+|\s+$", ReplText4 As String = ""
+    Private Const ReportNewLineA As Integer = 10, ReportNewLineB As Integer = 10, ReportNewLineC As Integer = 10, ReportNewLineD As Integer = 10
+    Public Const ReportLineEnd As Integer = 10
+    Private Const ReportFormText As String = "Form: ", ReportFormText2 As String = "Controls", ReportFormText3 As String = ":" & vbLf
+    Private Const ReportSep1 As String = ": ", ReportSep2 As String = " (", ReportSep3 As String = ")", ReportSep4 As String = " left ", ReportSep5 As String = ", top ", ReportSep6 As String = ", width ", ReportSep7 As String = ", height ", ReportSep8 As String = ", text: "
+    Private Const ReportDupText As String = "A resource name may repeat in ", ReportDupKey As String = "Name: "
+
+    ' The include file (-CREATEFILEDFMPASINCLUDE): the texts as Pascal constants,
+    ' "  TForm1_Button1_Caption = 'OK';", then the controls as fields, "  { TForm1, parent Form1 } Button1: TButton;".
+    Private Const ResourceFileSuffix As String = "-PASINCLUDE", ResKeyPrefix As String = "  ", ResKeyTypeSep As String = "_", ResKeySep As String = "_", PatResKeyClean As String = "\W+", ReplResKeyClean As String = ""
+    Private Const PatResourceLine As String = "^", PatFormProperty As String = "^\s*[\w.]+\s*=", PatResKeyExcluded As String = "(?!)"
+    Private Const ResLineA As String = "", ResLineB As String = " = '", ResLineC As String = "';", ResLineD As String = "", ResLineE As String = " = '", ResLineF As String = "';"
+    Private Const ResSectionA As String = "_", ResSectionB As String = " = ", ResSectionC As String = "'", ResSectionD As String = "';"
+    Private Const FormDeclLine As String = "{ Controls }", DeclPrefix As String = "  { ", DeclTypeSep As String = ", parent ", DeclNameSep As String = " }", DeclPart1 As String = " ", DeclPart2 As String = "", DeclPart3 As String = "", DeclEnd As String = ";"
+
+    ' String lines: a property whose value is a text ("Hint = 'a'#1050"; a font's name is none), or a bare item of a
+    ' list. A line ending in "+" (or a bare "=") goes on in the next one; a ")" that closes a
+    ' list after its last item is put back after the text.
+    Private Const PatContinuation As String = "(\+|=)\s*$", PatContinuationMark As String = "\s*\+\s*$", ReplContinuationMark As String = " ", PatContinuationOnly As String = "(?!)", ContinuationEmpty As String = ""
+    Private Const PatLeadingSpace As String = "^\s+", ReplLeadingSpace As String = ""
+    Private Const PatAttribute As String = "^\s*(?!Font\.Name\b)[\w.]+\s*=\s*(?=['#])|^\s*(?=['#])", PatNoStrings As String = "^[^'#]*$"
+    Private Const PatAttrA As String = "(?!)", PatAttrB As String = "(?!)", PatAttrC As String = "(?!)", PatAttrJoined As String = "(?!)", AttrPrefix As String = ""
+    Private Const PatPrevContinues As String = "(?!)", PatJoinEnd As String = "(?!)", PatJoined As String = "(?!)", JoinPrefix As String = ""
+    Private Const PatTrailingComment As String = "\)\s*$", PatTrailingCommentFull As String = "\s*\)\s*$", ReplTrailingComment As String = "", SuffixDefault As String = "", SuffixComment As String = ")"
+    Private Const WrapStart As String = "'", WrapEnd As String = "'"
+    Private Const PatStringExpression As String = "^\s*(?:(?:'(?:[^']|'')*'|#\d+)\s*)+$", PatStringPart As String = "'((?:[^']|'')*)'|#(\d+)"
+    Private Const NoResourcePrefix As String = "", TableStart As String = vbLf, TableMiddle As String = " = ", TableQuoteA As Integer = 39, TableQuoteB As Integer = 39
+    ' A text's key: "Form1.Button1.Caption"; with -CONTEXT=FILENAME.OBJECT, "Unit1.Form1.Button1.Caption".
+    Private Const PatKeyClean As String = "^\s*([\w.]*)\s*=?\s*$", ReplKeyClean As String = "$1", KeyNameSep As String = ".", RootKeySep As String = "."
+    Private Const CommentStart As String = "", CommentTypeSep As String = ".", CommentRootA As String = "form", CommentRootB As String = "."
+    Private Const LanguageKey As String = "FILENAME.OBJECT", EmptyKeyName As String = "", EmptyKeyPrefix As String = "", KeyPrefixSep As String = "."
+    Private Const ReplaceArg1 As String = "", ReplaceArg2 As String = "", ReplaceArg3 As String = ""
+    Private Const PatWarning As String = "(?!)", WarnNewLineA As Integer = 10, WarnNewLineB As Integer = 10, WarnFileText As String = "Check the text in ", WarnLineText As String = ", line ", WarnLineEnd As String = ":", WarnCodeText As String = "  "
+
+    ' The converted copy, listed as changed and as a project item.
+    Private Const NoOutputSuffix As String = "", NoOutputSuffix2 As String = "", ChangedFileText As String = "Changed file: ", ChangedFileEnd As Integer = 10, NewFileText As String = "New file: ", NewFileEnd As Integer = 10
+    Private Const ItemStart As String = "    <Content ", ItemInclude As String = "Include=""", PatItemPath As String = "(?!)", ReplItemPath As String = "", ItemMiddle As String = """>" & vbLf & "      <Link>", ItemEnd As String = "</Link>" & vbLf
+    Private Const ItemStart2 As String = "      <Output Include=""", PatItemPath2 As String = "(?!)", ReplItemPath2 As String = "", ItemMiddle2 As String = """>", ItemEnd2 As String = "</Output>" & vbLf, ItemClose As String = "    </Content>", ItemCloseEnd As Integer = 10
+
+    Private Const StyleErrorText As String = "A font style value is not a number.", UnbalancedEndText As String = "An end line has no object line to close."
+    Private Const UnbalancedFileText As String = "The object and end lines do not pair up in ", WriteErrorStart As String = "The converted form could not be written: ", WriteErrorEnd As String = ""
+    Private Const ParseErrorStart As String = "The form could not be read: ", ParseErrorLine As String = ", line "
+
     ''' <summary>
     ''' Reads one source file with the given encoding and walks it line by line. It tracks nested
     ''' Begin/End blocks on controlStack, records control layout and text as resource values, and
@@ -235,7 +338,7 @@ Partial Module Module1
                             For j As Integer = CaptionLevelStart To depth
                                 value = CStr(value & controlStack(j).name & CaptionNameSep)
                             Next
-                            s = captionMatch.Groups(GroupCaptionIndent).Value + CaptionAssign + modText.Localizer.BuildLookup(CaptionArg1, relativePath, targetName, value + captionMatch.Groups(GroupCaptionName).Value, captionMatch.Groups(GroupCaptionValue).Value, CaptionArg2, fileName + LineNumberSep + o.ToString(), CaptionArg3, CaptionArg4)
+                            s = captionMatch.Groups(GroupCaptionIndent).Value + CaptionAssign + modText.Localizer.FixValue(CaptionArg1, relativePath, targetName, value + captionMatch.Groups(GroupCaptionName).Value, captionMatch.Groups(GroupCaptionValue).Value, CaptionArg2, fileName + LineNumberSep + o.ToString(), CaptionArg3, CaptionArg4)
                         End If
 
                         pattern = PatLeft
@@ -315,7 +418,8 @@ Partial Module Module1
                             info.Text = Regex.Replace(info.Text, PatText2, ReplText2)
                             info.Text = Regex.Replace(info.Text, PatText3, ReplText3)
                             info.Text = Regex.Replace(info.Text, PatText4, ReplText4)
-                            modText.AddResourceValue(fileName, resName, KeyName, info.Name)
+                            controlStack(depth) = info
+                            modText.AddResourceValue(fileName, resName, KeyControlName, info.Name)
                             modText.AddResourceValue(fileName, resName, KeyFullName, resName)
                             modText.AddResourceValue(fileName, resName, KeyA, ValueA)
                             modText.AddResourceValue(fileName, resName, KeyB, ValueB)
@@ -483,7 +587,7 @@ Partial Module Module1
                                 ' added only when the prefix already had text.
                                 keyPrefix = namePrefix
                                 If Options.UseKeyPrefix Then
-                                    If Options.Language.ToUpper() = LanguageKey Then
+                                    If Options.Context = LanguageKey Then
                                         If keyName <> EmptyKeyName Then
                                             If keyPrefix <> EmptyKeyPrefix Then
                                                 keyPrefix += KeyPrefixSep
@@ -494,7 +598,7 @@ Partial Module Module1
                                 End If
                                 ' The modText.Last* flags describe only this call, so they must be
                                 ' read right after it, before another ReplaceStrings call.
-                                modText.ReplaceStrings(s, ReplaceArg1, ReplaceArg2, ReplaceArg3, fileName, o, Options.ReplaceMode, keyName, comment, False, keyPrefix)
+                                modText.ProcessCodeLine(s, ReplaceArg1, ReplaceArg2, ReplaceArg3, fileName, o, Options.ReplaceMode, keyName, comment, False, keyPrefix)
                                 If modText.LastReplaced Then
                                     FileReplacedCount += ReplacedStep
                                 End If
@@ -644,4 +748,39 @@ Partial Module Module1
 
     End Sub
 
+    ''' <summary>
+    ''' The text of a string expression such as 'Press '#1050#1085'it': its quoted parts (a doubled
+    ''' quote inside is one quote) and #NNN character codes, blanks between them ignored. Anything
+    ''' else is returned as it is.
+    ''' </summary>
+    Private Function NormalizeText(s As String) As String
+        If Not Regex.IsMatch(s, PatStringExpression) Then
+            Return s
+        End If
+        Dim text As New StringBuilder
+        For Each part As Match In Regex.Matches(s, PatStringPart)
+            If part.Groups(1).Success Then
+                text.Append(part.Groups(1).Value.Replace("''", "'"))
+            Else
+                text.Append(ChrW(CInt(part.Groups(2).Value)))
+            End If
+        Next
+        Return text.ToString()
+    End Function
+
+    ''' <summary>The file name of path without its folder ("\" or "/").</summary>
+    Private Function GetShortName(path As String) As String
+        Return path.Substring(path.LastIndexOfAny({"\"c, "/"c}) + 1)
+    End Function
+
+    Private Function HasMatch(s As String, pattern As String) As Boolean
+        Return Regex.IsMatch(s, pattern)
+    End Function
+
+End Module
+
+''' <summary>The totals of all forms read, and the lists of changed files, project items and warnings.</summary>
+Module modSummary
+    Public Warnings, ChangedFiles, ProjectItems As String
+    Public TotalStrings, PendingStrings, FilesWithStrings As Integer
 End Module

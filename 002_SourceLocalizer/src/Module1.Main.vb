@@ -102,7 +102,7 @@ Partial Module Module1
             Case "SPELLCHECKLANGEN" : CheckValue(name, value, "^(IGNORE|enUS|DEFAULT)$") : Options.SpellCheckLangEn = value
             Case "TEXTALLOW" : CheckPattern(name, value) : Options.SearchPattern = value : Options.SearchPatternSet = True
             Case "TEXTDENY" : CheckPattern(name, value) : Options.ExcludePattern = value : Options.ExcludePatternSet = True
-            Case "CONTEXT" : CheckValue(name, value, "^FILENAME\.OBJECT$") : Options.Context = value.ToUpper()
+            Case "CONTEXT" : CheckValue(name, value, "^FILENAME\.OBJECT$") : Options.Context = value.ToUpper() : Options.UseKeyPrefix = True
             Case "SOURCETYPETRANSLATE" : CheckValue(name, value, "^[A-Za-z0-9]+\.[A-Za-z0-9]+\.[A-Za-z0-9_]+$") : Options.FileTypes &= value & " "
         End Select
     End Sub

@@ -183,9 +183,12 @@ Partial Module Module1
     End Sub
 
     Private Sub ProcessMarkupFile(ByVal path As String, ByVal displayName As String, ByVal matchedNames As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String, ByVal escapedQuote As String, ByVal quote As String, ByVal isMarked As Boolean, ByVal label As String, ByVal fileEncoding As System.Text.Encoding, ByVal linkName As String, ByVal title As String, ByVal progress As clProcess)
-        ScanFile(path, SectionPatterns(matchedNames, keyCount, keys, values), quote, escapedQuote, fileEncoding)
-        MarkupLineCount = ScanLineCount : MarkupCodeCount = ScanCodeCount
-        MarkupReportA = modText.PartMatchedCount : MarkupReportB = modText.PartWordCount : MarkupReportC = modText.PartCharCount
+        ' A form (Delphi .dfm, Lazarus .lfm): with -CONTEXT=FILENAME.OBJECT each text's context
+        ' starts with the file's name.
+        ParseFiles(path, 0, Nothing, Nothing, If(Options.Context = "FILENAME.OBJECT", IO.Path.GetFileNameWithoutExtension(path), ""), fileEncoding, displayName, linkName)
+        Globals.FilesProcessed += 1
+        MarkupLineCount = FileLineCount : MarkupCodeCount = FileStringCount
+        MarkupReportA = FileReplacedCount : MarkupReportB = FileSkippedCount : MarkupReportC = FileCharCount
     End Sub
 
     ''' <summary>A text passes the text filter of -TEXTALLOW and -TEXTDENY.</summary>

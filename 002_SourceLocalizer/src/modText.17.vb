@@ -4,13 +4,47 @@ Option Strict Off
 Imports System.Text.RegularExpressions
 
 Partial Module modText
+    Public gnCount01, gnCount02, gnCount03, gnCount04, gnCount05, gnCount06, gnCount07, gnCount08, gnCount09, gnCount10, gnCount11, gnCount12 As Integer
+    Public gnCount13, gnCount14, gnCount15, gnCount16, gnCount17, gnCount18, gnCount19, gnCount20, gnCount21, gnCount22, gnCount23, gnCount24 As Integer
+    Public gnCount25, gnCount26, gnCount27, gnCount28, gnCount29, gnCount30, gnCount31, gnCount32, gnCount33, gnCount34, gnCount35, gnCount36 As Integer
+    Public gnCount37, gnCount38, gnCount39, gnCount40, gnCount41, gnCount42, gnCount43, gnCount44, gnCount45, gnCount46, gnCount47, gnCount48 As Integer
+    Public gnCount49, gnCount50, gnCount51, gnCount52, gnCount53, gnCount54, gnCount55, gnCount56, gnCount57, gnCount58, gnCount59, gnCount60 As Integer
+    Public gnCount61, gnCount62, gnCount63, gnCount64, gnCount65, gnCount66, gnCount67 As Integer
+    Public gbFlag01, gbFlag02, gbFlag03, gbFlag04, gbFlag05, gbFlag06, gbFlag07, gbFlag08, gbFlag09, gbFlag10, gbFlag11, gbFlag12, gbFlag13 As Boolean
+    Public gbFlag14, gbFlag15, gbFlag16, gbFlag17, gbFlag18, gbFlag19, gbFlag20, gbFlag21, gbFlag22, gbFlag23, gbFlag24, gbFlag25, gbFlag26 As Boolean
+    Public gbFlag27, gbFlag28, gbFlag29, gbFlag30, gbFlag31, gbFlag32, gbFlag33, gbFlag34, gbFlag35, gbFlag36, gbFlag37, gbFlag38, gbFlag39 As Boolean
+    Public gbFlag40, gbFlag41, gbFlag42, gbFlag43, gbFlag44, gbFlag45, gbFlag46, gbFlag47, gbFlag48, gbFlag49, gbFlag50 As Boolean
+    Public gsMark01, gsMark02, gsMark03, gsMark04, gsMark05, gsMark06, gsMark07, gsMark08, gsMark09, gsMark10, gsMark11, gsMark12, gsMark13, gsMark14, gsMark15 As String
+    Public gsMark16, gsMark17, gsMark18, gsMark19, gsMark20, gsMark21, gsMark22, gsMark23, gsMark24, gsMark25, gsMark26, gsMark27, gsMark28, gsMark29 As String
+
+    ' FixValue: the key is "form.control.value=current"; its group is the part before the "=",
+    ' so the entries of one control value with different current texts are siblings.
+    Private Const TXT_KEY_SEP1 As String = ".", TXT_KEY_SEP2 As String = ".", TXT_KEY_SEP3 As String = "="
+    Private Const TXT_NO_NAME As String = "", TXT_KEY_NONE As String = TXT_KEY_SEP1 & TXT_KEY_SEP2 & TXT_KEY_SEP3
+    Private Const TXT_GROUP_INIT As String = "", TXT_GROUP_PATTERN As String = "^([^=]*)=", TXT_GROUP_NAME As Integer = 1
+    ' a sibling without a value is pending, so the list mark fills the ones not translated yet
+    Private Const TXT_KIND_SKIP As String = "skip", TXT_LIST_MARK As String = "*"
+    Private Const TXT_LIST_VALUE_INIT As String = "", TXT_LIST_VALUE_EMPTY As String = "", TXT_LIST_VALUE_NONE As String = TXT_LIST_VALUE_EMPTY, TXT_LIST_VALUE_PENDING As String = ""
+    Private Const NUM_LIST_MIN As Integer = 1, NUM_LIST_FIRST As Integer = 0, NUM_LIST_OFFSET As Integer = 1
+    Private Const TXT_LOG_LIST_1 As String = "List value of ", TXT_LOG_LIST_2 As String = " also given to ", NUM_LOG_LIST_END As Integer = 10
+    ' the kind prefix is the kind itself: the pattern never matches
+    Private Const TXT_KIND_PATTERN As String = "(?!)", TXT_KIND_REPLACE As String = "", TXT_KIND_SEP As String = "."
+    ' an element's kind (its type) starts empty; TXT_KIND_ADD is compared with the lowercased kind
+    Private Const TXT_KIND_NONE As String = "", TXT_KIND_ADD As String = "add"
+    Private Const NUM_FIND_MIN As Integer = 1, NUM_FIND_FIRST As Integer = 0, NUM_FIND_OFFSET As Integer = 1
+    Private Const TXT_VALUE_EMPTY As String = "", TXT_PATTERN_NONE As String = ""
+    Private Const TXT_LOG_KIND_1 As String = "Repeated key ", TXT_LOG_KIND_2 As String = ": ", TXT_LOG_KIND_3 As String = ", first ", NUM_LOG_KIND_END As Integer = 10
+    ' nothing pins the rewrites of the stored text: each pattern never matches
+    Private Const TXT_TEXT_PATTERN_1 As String = "(?!)", TXT_TEXT_REPLACE_1 As String = "", TXT_TEXT_PATTERN_2 As String = "(?!)", TXT_TEXT_REPLACE_2 As String = ""
+    Private Const TXT_TEXT_PATTERN_3 As String = "(?!)", TXT_TEXT_REPLACE_3 As String = "", TXT_TEXT_PATTERN_4 As String = "(?!)", TXT_TEXT_REPLACE_4 As String = ""
+
 Partial Public Class clMasFormObjects
 
     ''' <summary>
     ''' Looks up a stored entry for one control value and returns the text to use. The result is the
     ''' stored value when a matching entry has a non-empty, still valid value. Otherwise it is
     ''' sCurrent. Entries that are not found may be appended to lstElements, and conflicts are
-    ''' written to Module1.gsbLog.
+    ''' written to Module1.ReportBuilder.
     ''' </summary>
     Public Function FixValue(ByVal sName As String, ByVal sFormName As String, ByVal sFormControlName As String, ByVal sValue As String, ByVal sCurrent As String, ByVal sTranslated As String, ByVal sKind As String, ByVal sContainer As String, ByVal sPattern As String) As String
 
@@ -130,7 +164,7 @@ Partial Public Class clMasFormObjects
                                         gsMark09 = gsMark10
                                     End If
 
-                                    Module1.gsbLog.Append(TXT_LOG_LIST_1 & sKey & TXT_LOG_LIST_2 & lstElements(lPos2).name & Chr(NUM_LOG_LIST_END))
+                                    Module1.ReportBuilder.Append(TXT_LOG_LIST_1 & sKey & TXT_LOG_LIST_2 & lstElements(lPos2).name & Chr(NUM_LOG_LIST_END))
 
                                     If (gbFlag13) Then gbFlag14 = gbFlag13
 
@@ -352,15 +386,15 @@ Partial Public Class clMasFormObjects
 
                     ' The first kind seen is kept. Every later hit on an entry that already has a
                     ' kind is logged, even when the kinds are equal.
-                    If (lstElements(lPos2).Kind = TXT_KIND_NONE) Then
+                    If (lstElements(lPos2).type = TXT_KIND_NONE) Then
                         gnCount51 = gnCount43
                         gnCount24 = gnCount24 + gnCount54
-                        lstElements(lPos2).Kind = sKind
+                        lstElements(lPos2).type = sKind
                         gnCount12 = gnCount35
                         gbFlag46 = True
                     Else
 
-                        Call Module1.gsbLog.Append(TXT_LOG_KIND_1 & sKey & TXT_LOG_KIND_2 & sKind & TXT_LOG_KIND_3 & lstElements(lPos2).Kind & Chr(NUM_LOG_KIND_END))
+                        Call Module1.ReportBuilder.Append(TXT_LOG_KIND_1 & sKey & TXT_LOG_KIND_2 & sKind & TXT_LOG_KIND_3 & lstElements(lPos2).type & Chr(NUM_LOG_KIND_END))
 
                     End If
 
@@ -405,7 +439,7 @@ Partial Public Class clMasFormObjects
                 ' For a grouped list mark, sTranslated now holds the value given to the siblings.
                 oElement.value = sTranslated
                 oElement.Used = True
-                oElement.Kind = sKind
+                oElement.type = sKind
                 oElement.text = sContainer
                 ' The four replacements run in this order, and each one works on the output of the
                 ' previous one. Reordering them can change the stored text.

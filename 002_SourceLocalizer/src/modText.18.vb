@@ -12,6 +12,10 @@ Partial Module modText
             Public newParentName As String = ""
             Public text As String = vbNullString
             Public valueIsEditable As Boolean = True
+            Public Group As String = ""
+            Public Used As Boolean = False
+            ' FixValue only clears it, when a stored value fails its pattern
+            Public Valid As Boolean = True
         End Class
 
         Public Function length() As Integer

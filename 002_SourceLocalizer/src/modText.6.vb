@@ -4,7 +4,7 @@ Imports System.Xml
 Partial Module modText
     ''' <summary>
     ''' Shared by every method in this module. SetMethod must run first, or the other methods fail
-    ''' and only report through Module1.debug.
+    ''' and only report through modIO.WriteDebug.
     ''' </summary>
     Private languageDocument As XmlDocument
     Public NewEntryAttribute8 As String
@@ -163,7 +163,7 @@ Partial Module modText
             ' stored.
             languageDocument.SelectSingleNode(MethodNodePath).Attributes.GetNamedItem(MethodAttributeName).Value = methodName
         Catch ébug As Exception
-            Module1.debug(SetMethodErrorText)
+            modIO.WriteDebug(SetMethodErrorText)
         End Try
         TraceCount15 = TraceCount03
         TraceCount32 += TraceCount07
@@ -320,7 +320,7 @@ Partial Module modText
             End If
             TraceCount18 = TraceCount23
         Catch ébug As Exception
-            Module1.debug(RewriteControlErrorText)
+            modIO.WriteDebug(RewriteControlErrorText)
         End Try
         TraceCount23 += TraceCount01
     End Sub
@@ -350,7 +350,7 @@ Partial Module modText
             ' returned.
             xmlText &= XmlOutputEnd
         Catch ébug As Exception
-            Module1.debug(WriteXmlErrorText)
+            modIO.WriteDebug(WriteXmlErrorText)
         End Try
         TraceCount14 = TraceCount27
         Dim result As String = xmlText

@@ -8,6 +8,53 @@ Partial Module modText
     ''' <summary>The texts of the file being scanned: all, found, found with a translation, and the words and characters found.</summary>
     Public PartCount, PartFoundCount, PartMatchedCount, PartWordCount, PartCharCount As Integer
 
+    ''' <summary>The form controls' values that the form reader's captions reuse (FixValue).</summary>
+    Public Localizer As New clMasFormObjects
+
+    ' What ProcessCodeLine made of the last text the form reader gave it.
+    Public ReadOnly Property LastReplaced As Boolean
+        Get
+            Return blnWasTranslationFound
+        End Get
+    End Property
+    Public ReadOnly Property LastSkipped As Boolean
+        Get
+            Return Not blnWasStringFound
+        End Get
+    End Property
+    Public ReadOnly Property LastIgnored As Boolean
+        Get
+            Return blnWasDotNetAlreadyLocalized
+        End Get
+    End Property
+    ''' <summary>The text was found before: its entry in the string table counts it more than once.</summary>
+    Public ReadOnly Property LastDuplicate As Boolean
+        Get
+            Return blnWasStringFound AndAlso gintLastEntryIndex >= 0 AndAlso gintLastEntryIndex < Module1.gStringEntries.Count AndAlso CType(Module1.gStringEntries(gintLastEntryIndex), Module1.LocalizationEntry).count > 1
+        End Get
+    End Property
+
+    ''' <summary>The form controls' layout values, a "file|control|key" each.</summary>
+    Public ResourceValues As New Dictionary(Of String, String)
+
+    Public Sub AddResourceValue(ByVal fileName As String, ByVal resName As String, ByVal key As String, ByVal value As String)
+        ResourceValues(fileName & "|" & resName & "|" & key) = value
+    End Sub
+
+    ''' <summary>The code that a translated form needs to load its texts: none for the text forms read here.</summary>
+    Public Function ReturnNewTextHelperText(ByVal designer As Boolean) As String
+        Return ""
+    End Function
+
+    ''' <summary>The controls of a language XML below node, an element a line, indented by level.</summary>
+    Public Function BuildControlsXml(ByVal node As System.Xml.XmlNode, ByVal level As Integer, ByVal includeDetails As Boolean, ByRef buildMarker As String, ByRef extraXml As String) As String
+        Dim result As New System.Text.StringBuilder
+        For Each child As System.Xml.XmlNode In node.ChildNodes
+            result.Append(New String(" "c, 2 * level) & If(includeDetails, child.OuterXml, "<" & child.Name & " />") & vbLf)
+        Next
+        Return result.ToString()
+    End Function
+
     Public Sub ResetPartCounts()
         PartCount = 0 : PartFoundCount = 0 : PartMatchedCount = 0 : PartWordCount = 0 : PartCharCount = 0
     End Sub
@@ -24,7 +71,14 @@ Partial Module modText
         If quoteReplacerOpen <> "" Then literal = literal.Replace(quoteReplacerOpen, quoteReplacerClose)
         Dim original As String = literal
         Dim at As Integer = Math.Max(doc.IndexOf(part), 0)
-        ProcessCodeLine(literal, doc, doc.Substring(0, at), doc.Substring(Math.Min(at + part.Length, doc.Length)), CurrentFile, CurrentLine, "", IO.Path.GetFileNameWithoutExtension(CurrentFile), "", checkTextBefore, "")
+        ' With -CONTEXT=FILENAME.OBJECT the context is the file's name and the object whose
+        ' property the text is set to ("Button1" in "Me.Button1.Text = ").
+        Dim context As String = ""
+        If Module1.Options.Context = "FILENAME.OBJECT" Then
+            Dim owner As Match = Regex.Match(doc.Substring(0, at), "(?:\bMe\.)?([\w.]+?)\.\w+\s*:?=\s*$")
+            context = IO.Path.GetFileNameWithoutExtension(CurrentFile) & If(owner.Success, "." & owner.Groups(1).Value, "")
+        End If
+        ProcessCodeLine(literal, doc, doc.Substring(0, at), doc.Substring(Math.Min(at + part.Length, doc.Length)), CurrentFile, CurrentLine, "", IO.Path.GetFileNameWithoutExtension(CurrentFile), "", checkTextBefore, context)
         PartCount += 1
         If blnWasStringFound Then
             PartFoundCount += 1

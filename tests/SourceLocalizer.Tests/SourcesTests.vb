@@ -2,7 +2,7 @@
 Public Class SourcesTests
 
     ''' <summary>Writes the files (name, text) into a new folder, in UTF-8 unless the name ends in "|1251".</summary>
-    Private Shared Function Sources(ByVal ParamArray files As String()) As String
+    Friend Shared Function Sources(ByVal ParamArray files As String()) As String
         Dim dir = TempDir()
         For i = 0 To files.Length - 1 Step 2
             Dim name = files(i).Split("|"c)
@@ -14,13 +14,13 @@ Public Class SourcesTests
     End Function
 
     ''' <summary>Runs the scan over dir with the result folder dir/out; returns the found and skipped lists.</summary>
-    Private Shared Function Scan(ByVal dir As String, ByVal ParamArray args As String()) As String()
+    Friend Shared Function Scan(ByVal dir As String, ByVal ParamArray args As String()) As String()
         Dim result = Complete({"-SOURCEDIR=" & dir, "-RESULTHTMLDIR=" & Path.Combine(dir, "out")}.Concat(args).ToArray())
         Assert.True(result.Item1 = 0, result.Item2)
         Return {File.ReadAllText(Path.Combine(dir, "out", "texts_found.txt")), File.ReadAllText(Path.Combine(dir, "out", "texts_skipped.txt")), result.Item2}
     End Function
 
-    Private Shared Function Listed(ByVal text As String, ByVal dir As String, ByVal file As String, ByVal line As Integer) As String
+    Friend Shared Function Listed(ByVal text As String, ByVal dir As String, ByVal file As String, ByVal line As Integer) As String
         Return text & vbTab & vbTab & "file " & Path.Combine(dir, file) & ", line " & line & vbLf
     End Function
 
