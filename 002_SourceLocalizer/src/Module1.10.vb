@@ -1,5 +1,58 @@
 Partial Module Module1
 
+    ' Noise state: flags and counters that only take part in filler statements.
+    Public State1, State2, State3, State4, State5, State6, State8, State9, State14, State15, State16, State17, State18, State21, State22, State25 As Integer
+    Public State26, State27, State28, State29, State30, State31, State32, State38, State39, State40, State41, State42, State43, State45, State46, State48 As Integer
+    Public State49, State50, State51, State53, State54, State59, State60, State62, State63, State64, State65, State66, State67, State69, State70, State74 As Integer
+    Public State75, State76, State77, State79, State80, State81, State82, State83, State87, State92, State94, State95, State98, State99, State101, State102 As Integer
+    Public State107, State109, State112, State113, State114, State116, State117, State118, State121, State122, State123, State126, State128, State129 As Integer
+    Public State7, State10, State11, State12, State13, State19, State20, State23, State24, State33, State34, State35, State36, State37, State44, State47 As Boolean
+    Public State52, State55, State56, State57, State58, State61, State68, State71, State72, State73, State78, State84, State85, State86, State88, State89 As Boolean
+    Public State90, State91, State93, State96, State97, State100, State103, State104, State105, State106, State108, State110, State111, State115, State119, State120 As Boolean
+    Public State124, State125, State127, State130 As Boolean
+
+    ''' <summary>
+    ''' The named token lists that LoadEntryTokens reads: Item holds the source tokens and Value the
+    ''' target tokens, both comma-separated. Nothing fills them yet, so EntryCount stays 0.
+    ''' </summary>
+    Public Structure EntryDefinitions
+        Public EntryCount As Integer
+        Public Entries() As NamedCount
+    End Structure
+    Public Definitions As EntryDefinitions
+
+    ' LoadEntryTokens: zero-based slots, filled one token a step.
+    Private Const InitialText As String = "", InitialCount As Integer = 0, ResetCount As Integer = 0, EmptyName As String = "", DefaultExtra As String = ""
+    Private Const MinimumEntries As Integer = 1, FirstEntryIndex As Integer = 0, EntryIndexOffset As Integer = 1
+    Private Const ItemCountStart As Integer = 0, ItemCountStep As Integer = 1, MinimumItems As Integer = 1
+    Private Const SourceSizeOffset As Integer = 1, TargetSizeOffset As Integer = 1, ExtraSizeOffset As Integer = 1
+    Private Const ItemFillStart As Integer = 0, ItemFillStep As Integer = 1, SourceIndexOffset As Integer = 1, ExtraIndexOffset As Integer = 1
+    Private Const ValueFillStart As Integer = 0, ValueFillStep As Integer = 1, TargetIndexOffset As Integer = 1
+    Private Const MismatchMessageStart As String = "The items and values of entry """, MismatchMessageEnd As String = """ differ in number."
+    Private Const LoadErrorStart As String = "The entry """, LoadErrorEnd As String = """ could not be loaded."
+    ' The merge walks from the last slot down to slot 1, the first one with a slot before it.
+    Private Const MinimumForMerge As Integer = 2, MergeStartOffset As Integer = 1, MergeEnd As Integer = 1, MergeTargetOffset As Integer = 1
+    Private Const ContinuationMarker As String = "+"
+    Private Const MinimumForDuplicates As Integer = 1, DuplicateStart As Integer = 0, DuplicateEndOffset As Integer = 1
+    Private Const MinimumDuplicateIndex As Integer = 1, EarlierStart As Integer = 0, EarlierEndOffset As Integer = 1
+    Private Const TrimPattern As String = "^\s+|\s+$", TrimReplacement As String = "", BlankToken As String = "", IgnoredToken As String = ""
+    ' No token is skipped unless a pattern is given here.
+    Private Const SkipPattern As String = "(?!)"
+    ' Language mode: a token's tags stand in brackets at its end, separated by spaces ("Hallo [de at]").
+    ' The tag list is wrapped in spaces so that " DE " matches a whole tag only.
+    Private Const MinimumForLanguage As Integer = 1, LanguageStart As Integer = 0, LanguageEndOffset As Integer = 1, LanguageMode As String = "LANGUAGE"
+    Private Const TagPattern As String = "\[[^\]]*\]\s*$", TagStripPattern As String = "\s*\[[^\]]*\]\s*$", TagStripReplacement As String = ""
+    Private Const TagNamePattern As String = "^.*\[([^\]]*)\]\s*$", TagNameReplacement As String = "$1"
+    Private Const TagListPrefix As String = " ", TagListSuffix As String = " ", TagListPattern As String = "\s+", TagListReplacement As String = " "
+    Private Const LanguagePrefix As String = " ", LanguageSuffix As String = " ", FirstRuleTag As String = " RULE1 ", SecondRuleTag As String = " RULE2 "
+    ' Every slot that is folded, duplicated, skipped, in another language or ruled out is blanked.
+    Private Const ClearedSource As String = "", ClearedTarget As String = "", ClearedExtra As String = ""
+    Private Const DuplicateSource As String = "", DuplicateTarget As String = "", DuplicateExtra As String = ""
+    Private Const SkippedSource As String = "", SkippedTarget As String = "", SkippedExtra As String = ""
+    Private Const OtherLanguageSource As String = "", OtherLanguageTarget As String = "", OtherLanguageExtra As String = ""
+    Private Const FirstRuleSource As String = "", FirstRuleTarget As String = "", FirstRuleExtra As String = ""
+    Private Const SecondRuleSource As String = "", SecondRuleTarget As String = "", SecondRuleExtra As String = ""
+
     ''' <summary>
     ''' Finds every entry whose name matches entryName and fills three parallel arrays from it:
     ''' source tokens from Item, target tokens from Value, and per-slot extras. Slots are
@@ -31,7 +84,7 @@ Partial Module Module1
                         ' This first pass only counts tokens so the arrays can be sized. The
                         ' fill passes reload entryText from the entry so that each one starts
                         ' from the full text.
-                        While NextToken(entryText)
+                        While TakeFirstToken(entryText)
                             itemCount += ItemCountStep
                             State8 = State9
                         End While
@@ -55,20 +108,20 @@ Partial Module Module1
                             entryText = Definitions.Entries(entryIndex).Item
                             itemCount = ItemFillStart
                             State19 = True
-                            While NextToken(entryText)
+                            While TakeFirstToken(entryText)
                                 itemCount += ItemFillStep
-                                sourceTokens(itemCount - SourceIndexOffset) = CurrentToken
+                                sourceTokens(itemCount - SourceIndexOffset) = token1Head
                                 tokenExtras(itemCount - ExtraIndexOffset) = DefaultExtra
                                 State20 = True
                             End While
                             State21 = State22
                             entryText = Definitions.Entries(entryIndex).Value
                             valueCount = ValueFillStart
-                            While NextToken(entryText)
+                            While TakeFirstToken(entryText)
                                 valueCount += ValueFillStep
                                 ' Value tokens go into the array sized by the Item count, and
                                 ' this happens before the counts are compared below.
-                                targetTokens(valueCount - TargetIndexOffset) = CurrentToken
+                                targetTokens(valueCount - TargetIndexOffset) = token1Head
                             End While
                             If State23 Then
                                 State24 = State23

@@ -9,7 +9,9 @@ Partial Module Module1
     Public ItemTraceEnabled, ItemTraceState, ItemTraceSwitch, MatchTraceEnabled, SearchTraceEnabled, SearchItemTrace As Boolean
     Public MemoryState, MemoryStateStart, MemoryStateEnd, MemoryLogCount, MemoryLogStep, CleanupMark, CleanupMarkStart, CleanupStep, StepSize As Integer
     Public TestRunStep, TestRunCount, DefaultValue, LastValue, PassCount, SecondPassCount, SecondPassStep, TestResult, TestResultValue, AttributeCheckValue As Integer
-    Public MergeCount, MergeStep, LoopMark, LoopMarkValue, LoopEnd, LoopEndValue, SecondaryMergeCount, SecondaryMergeStep, TraceValue, SearchCount, MemoryStep As Integer
+    Public MergeCount, LoopMark, LoopMarkValue, LoopEnd, LoopEndValue, SecondaryMergeCount, SecondaryMergeStep, TraceValue, SearchCount, MemoryStep As Integer
+    ' The memory test's merge counter step, and LoadEntryTokens's step back through its slots.
+    Public MergeStep As Integer = 1
     Public SecondaryLoopCount, DictionaryLoadCount, DictionaryLoadStep, ItemAddCount, ItemAddStep, ItemMemoryTotal, ResizeCount, ResizeStep, ResizeTraceState, CallCount, CallStep As Integer
     Public SearchStep, MatchCallStep, MatchMark, MatchCheckValue, LinesChecked, LineStep, SearchTraceState, SearchTotal, SearchResult, SearchResultValue, SearchCallCount, SearchCallStep As Integer
     Public EndOfLineText, EndOfLineValue, LineEnding, LineEndingValue, PatternText, PatternTextValue As String

@@ -4,6 +4,61 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
+    ' Noise state: flags and counters that only take part in filler statements (state10 and up
+    ' that these routines share with Module1.10.vb are declared there).
+    Private state01, state02, state07, state08, state09 As Boolean
+    Private state03, state04, state05, state06, state131, state132 As Integer
+
+    ' WriteStringFrequencies: the result folder is given without a closing separator.
+    Private Const FrequencyFileName As String = "\string_frequencies.txt", StringListFileName As String = "\string_list.txt"
+    Private Const InitialEntryIndex As Integer = 0, InitialOtherIndex As Integer = 0, InitialMergeTotal As Integer = 0
+    ' FoundStrings(topIndex) is read after the merge, so the list must hold an entry.
+    Private Const MinimumEntryCount As Integer = 1
+    Private Const MergeFirstIndex As Integer = 0, MergeLastOffset As Integer = 1, CompareFirstIndex As Integer = 0, CompareLastOffset As Integer = 1
+    Private Const TopEntryStart As Integer = 0, TopSearchFirstIndex As Integer = 0, TopSearchLastOffset As Integer = 1
+    Private Const WriteFirstIndex As Integer = 0, WriteLastOffset As Integer = 1
+    Private Const MergeTotalStart As Integer = 0, MergeTotalIncrement As Integer = 1, CountIncrement As Integer = 1
+    ' A semicolon between merged sources keeps each frequency line on one line.
+    Private Const SourceSeparatorCode As Integer = 59
+    ' A cleared entry keeps an empty source (ClearedSource, Module1.10.vb), so it absorbs nothing,
+    ' and a count below LowestWrittenCount, so it is not written.
+    Private Const ClearedValue As String = "", ClearedSources As String = "", ClearedCount As Integer = 0
+    Private Const MergedSource As String = ClearedSource
+    Private Const MinimumTopCount As Integer = 1, LowestWrittenCount As Integer = 1, CountStep As Integer = 1
+    Private Const WrittenStart As Integer = 0, WrittenIncrement As Integer = 1
+    Private Const CountSeparator As String = vbTab, ValueSeparator As String = vbTab
+    Private Const MostCommonMessage As String = "Count of the most frequent string: ", WrittenMessage As String = "Strings in the frequency list: "
+
+    ' ConvertSourceFile: a KEY=TEXT file (";" starts a comment line, as in the settings file)
+    ' becomes a gettext .po file. A tab after the text starts a remainder, written as a comment.
+    Private Const OutputSuffix As String = ".po"
+    Private Const InitialLineNumber As Integer = 0, LineIncrement As Integer = 1
+    Private Const HeaderLine1 As String = "msgid """"", HeaderLine2 As String = "msgstr """""
+    Private Const HeaderLine3 As String = """Project-Id-Version: \n""", HeaderLine4 As String = """PO-Revision-Date: \n"""
+    Private Const HeaderLine5 As String = """Last-Translator: \n""", HeaderLine6 As String = """Language-Team: \n"""
+    Private Const HeaderLine7 As String = """MIME-Version: 1.0\n""", HeaderLine8 As String = """Content-Type: text/plain; charset=UTF-8\n"""
+    Private Const HeaderLine9 As String = """Content-Transfer-Encoding: 8bit\n""", HeaderLine10 As String = ""
+    Private Const IgnorePattern As String = "^\s*(;|$)"
+    Private Const KeyPattern As String = "^[^=]*=", KeyCleanPattern As String = "^\s+|\s*=$", KeyCleanReplacement As String = ""
+    Private Const TextPattern As String = "^[^\t]*", TextCleanPattern As String = "^\s+|\s+$", TextCleanReplacement As String = ""
+    Private Const EmptyRestPattern As String = "^\s*$"
+    Private Const KeyDefault As String = "", TextDefault As String = "", EmptyRest As String = "", RestDefault As String = EmptyRest
+    ' The .po escapes: the backslash first, then the quote; the tab after the checks.
+    Private Const KeyPattern2 As String = "\\", KeyReplacement2 As String = "\\", TextPattern2 As String = "\\", TextReplacement2 As String = "\\"
+    Private Const KeyPattern3 As String = """", KeyReplacement3 As String = "\""", TextPattern3 As String = """", TextReplacement3 As String = "\"""
+    Private Const KeyPattern4 As String = "\t", KeyReplacement4 As String = "\t", TextPattern4 As String = "\t", TextReplacement4 As String = "\t"
+    ' An empty msgstr is the .po way to say "as the msgid".
+    Private Const SameTextValue As String = ""
+    ' Suspect: no key before the "=", or a second "=" that may have split the line wrongly.
+    Private Const SuspectKeyPattern As String = "^$", SuspectTextPattern As String = "="
+    Private Const LookupMinimumCount As Integer = 1, LookupStartIndex As Integer = 0, LookupFirstIndex As Integer = 0, LookupLastOffset As Integer = 1
+    Private Const NamePrefix As String = "#: ", IndexPrefix As String = ":", RestPrefix As String = "# ", RestSuffixLine As String = "#"
+    Private Const KeyLinePrefix As String = "msgid """, KeyLineSuffix As String = """", TextLinePrefix As String = "msgstr """, TextLineSuffix As String = """"
+    Private Const EntryEndLine As String = ""
+    Private Const UnmatchedPrefix As String = "No key in line ", UnmatchedSeparator As String = ": "
+    Private Const SuspectPrefix As String = "Suspect line ", SuspectSeparator As String = ": "
+    Private Const ErrorPrefix As String = "The file could not be converted: "
+
     ''' <summary>
     ''' Merges duplicate strings in FoundStrings, then writes them grouped by count, highest first,
     ''' to the frequency file and the string list. Both files are overwritten in the system ANSI

@@ -31,10 +31,10 @@ Partial Module Module1
     Public token2EmptyValue As String
 
 
-    Public token1NoMatchTail As String
+    Public token1NoMatchTail As String = ""
 
 
-    Public token1EmptyValue As String
+    Public token1EmptyValue As String = ""
 
 
     Public recordDefaultText16 As String
@@ -43,7 +43,8 @@ Partial Module Module1
     Public token3MatchPattern1 As String
 
 
-    Public token1MatchPattern As String
+    ' TakeFirstToken's tokens are separated by commas ("fuzzy, c-format").
+    Public token1MatchPattern As String = "^[^,]*,"
 
 
     Public token3ReplacePattern As String
@@ -85,10 +86,10 @@ Partial Module Module1
     Public token3Replacement As String
 
 
-    Public token1TailDefault As String
+    Public token1TailDefault As String = ""
 
 
-    Public token1ReplacePattern As String
+    Public token1ReplacePattern As String = "^[^,]*,\s*"
 
 
     Public token2Replacement As String
@@ -109,7 +110,7 @@ Partial Module Module1
     Public recordDefaultText7 As String
 
 
-    Public token1Replacement As String
+    Public token1Replacement As String = ""
 
 
     Public token3MatchPattern3 As String
@@ -232,7 +233,7 @@ Partial Module Module1
     Public junkNumber15 As Integer
 
 
-    Public recordDefaultItemsUpperBound As Integer
+    Public recordDefaultItemsUpperBound As Integer = 9
 
 
     Public junkText5 As String
@@ -265,7 +266,7 @@ Partial Module Module1
     Public junkFlag16 As Boolean
 
 
-    Public token1TrimLength As Integer
+    Public token1TrimLength As Integer = 1
 
 
     Public junkNumber17 As Integer
@@ -370,6 +371,12 @@ Partial Module Module1
         ' VB array bounds are upper bounds, not lengths, so a bound of 9 gives 10 empty slots.
         record.Parts = New String(recordDefaultItemsUpperBound) {}
         record.Number3 = recordDefaultItemCount
+        ' The named fields of the source scan and the dictionaries start empty.
+        record.CodeLine = "" : record.CodeLines = "" : record.Context = "" : record.Details = "" : record.FileName = "" : record.LineNumber = ""
+        record.ModuleName = "" : record.Neighbors = "" : record.ProcedureNames = "" : record.Locations = "" : record.LocationCount = 0
+        record.Plural = "" : record.Translation = "" : record.NewTranslation = "" : record.Flags = "" : record.NewFlags = "" : record.Previous = ""
+        record.References = "" : record.Comment = "" : record.ReferenceCount = 0
+        record.Ignore = False : record.IsNew = False : record.Marked = False : record.NewMarked = False : record.IsListed = False : record.IsSkipped = False
         If junkText5 = junkText8 Then
             junkText5 = junkText8
         End If

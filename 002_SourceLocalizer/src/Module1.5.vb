@@ -4,33 +4,49 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
 
+    ' MakeBackups' totals of its last run.
+    Public totalbakfiles, totalbigbakfiles, totalbaklines, totaladdbaklines As Integer
+
+    ' MakeBackups copies each file to its backup and reads it back from there.
+    Private NotInheritable Class FileExtra
+        Public Const backup_extension As String = ".bak"
+        ' The big files of all runs.
+        Public Shared slocstringpos As Integer
+    End Class
+
+    ' In "Backup" mode a line that sets the language ("Language = de") hands its value on.
+    Private Const BackupLinePattern As String = "^\s*language\s*=\s*""?([\w-]*)""?\s*$", BackupLineReplacement As String = "$1"
+    ' The texts of a line: its double-quoted strings.
+    Private Const BackupMatchPattern As String = """[^""]*"""
+    Private Const BackupLogPrefix As String = "Backups (mode ", BackupLogSuffix As String = ")", BackupFileLogText As String = "Backing up a file."
+    Private Const BackupErrorText As String = "The backups stopped (mode ", BackupErrorFileText As String = ") in ", BackupErrorLineText As String = ", line "
+    Private Const BackupDoneText As String = "Backups done."
+    Private Const BackupFilesText As String = "Big files: ", BackupFilesMiddleText As String = " of ", BackupFilesEndText As String = " files backed up."
+    Private Const BackupLinesText As String = "Texts found: ", BackupLinesMiddleText As String = ", replaced: ", BackupLinesEndText As String = "."
+
+    ' ComputeBlocks: "[" and "]" become control characters that no source text holds, so that a
+    ' bracket left inside a block (nested or unbalanced) is reported.
+    Private Const BlockOpenPattern As String = "\[", BlockClosePattern As String = "\]", BlockOpenCode As Integer = 1, BlockCloseCode As Integer = 2
+    Private Const BlockPrefix As String = "[", BlockSuffix As String = "]", BlockKind As String = "BLOCK"
+    Private Const BlockItemPattern As String = "[^\[\]\x01\x02]+", BlockItemReplacement As String = "", BlockErrorPattern As String = "[\x01\x02]"
+    Private Const BlockErrorText As String = "A bracket is left inside block ", BlockExceptionText As String = "The blocks of a line could not be processed."
+
+    ''' <summary>The block that FindBlock took last, without its brackets.</summary>
+    Private currentblock As String
+
     ''' <summary>
-    ''' Converts a byte array into a raw hex string.
+    ''' Walks a line's blocks: takes the text between the first opening character and the closing
+    ''' character after it into currentblock and leaves the text after the block in line. Returns
+    ''' False, and takes nothing, once no whole block is left.
     ''' </summary>
-    ''' <param name="bytes">The byte array.</param>
-    ''' <returns></returns>
-    Public Function strtohex(ByVal bytes() As Byte) As String
-        ' Hex() gives uppercase digits with no leading zero, so single-digit results are padded to
-        ' keep two characters per byte. For example, {10, 255} gives "0AFF", and an empty array
-        ' gives "".
-        Dim strreturn As String = ""
-        Dim i As Integer = 0
-
-        If bytes.Length >= 1 Then
-
-            For i = 0 To bytes.Length - 1
-
-                If Hex(bytes(i)).Length = 1 Then
-
-                    strreturn += "0"
-
-                End If
-
-                strreturn += Hex(bytes(i))
-
-            Next
-        End If
-        Return strreturn
+    Private Function FindBlock(ByRef line As String) As Boolean
+        Dim blockStart As Integer = line.IndexOf(Chr(BlockOpenCode))
+        If blockStart < 0 Then Return False
+        Dim blockEnd As Integer = line.IndexOf(Chr(BlockCloseCode), blockStart + 1)
+        If blockEnd < 0 Then Return False
+        currentblock = line.Substring(blockStart + 1, blockEnd - blockStart - 1)
+        line = line.Substring(blockEnd + 1)
+        Return True
     End Function
 
 #Region "Game File Actions"
@@ -57,7 +73,7 @@ Partial Module Module1
         Dim sloccount As Integer = 0
         Dim element As String = ""
 
-        modIO.FileSet(BackupLogPrefix + discmode.ToString + BackupLogSuffix)
+        modIO.WriteDebug(BackupLogPrefix + discmode.ToString + BackupLogSuffix)
 
         Try
 
@@ -72,7 +88,7 @@ Partial Module Module1
                                                                    papermode,
                                                                      RegexOptions.IgnoreCase) Then
 
-                        modIO.FileSet(BackupFileLogText)
+                        modIO.WriteDebug(BackupFileLogText)
 
                         ' Any earlier backup is overwritten. The reader below opens this copy, so
                         ' the copy must happen first.
@@ -80,7 +96,7 @@ Partial Module Module1
                         countfiles = countfiles + 1
 
                         Dim sref As New StreamReader(element + FileExtra.backup_extension, encoding)
-                        Dim swrite As New StreamWriter(element + Slocextension.extension_string, False, encoding)
+                        Dim swrite As New StreamWriter(element + Options.OutputSuffix + Options.OutputExtension, False, encoding)
 
                         addtext = 0
                         lineadd = 0
@@ -113,9 +129,9 @@ Partial Module Module1
                             ' patterns here.
                             detectmodematch = System.Text.RegularExpressions.Regex.Matches(line, BackupMatchPattern)
 
-                            modText.readuntil(line, detectmodematch, discmode, backup_regexsearch, backup_regexsearch, element, sloccount, filename, bup, testreplacement.ToLower, 0)
-                            addtext = addtext + modText.countaddsuffix
-                            lineadd = lineadd + modText.countaddstr
+                            modText.IlIIlIlIIlIIIlllIIllIllI(line, detectmodematch, discmode, backup_regexsearch, backup_regexsearch, element, sloccount, filename, bup, testreplacement.ToLower, 0)
+                            addtext = addtext + modText.IlIIlIlIIlIIIlllIIllIIIl
+                            lineadd = lineadd + modText.IlIIlIlIIlIIIlllIIllIlll
                             swrite.WriteLine(line)
 
                         End While

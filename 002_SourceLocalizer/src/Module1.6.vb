@@ -3,17 +3,16 @@ Imports System.IO.Compression
 Imports Microsoft.Win32
 
 Partial Module Module1
-    Public MsgSortSetting, MsgSortDone, MsgSortingKeys, SortFieldSecond, MsgProgress, MsgSortError, SortFieldFirst, MsgKeyNotFound, MsgUnknownFieldSecond, MsgReadingKeys, MsgReordering, MsgItemCount, MsgUnknownFieldFirst, EmptyKey, UsedKeyMarker As String
-    Public ScratchInt01, ScratchInt02, ScratchInt03, SecondLoopEndOffset As Integer
+    Public ScratchInt01, ScratchInt02, ScratchInt03 As Integer
     Public ScratchInt04, ScratchInt05 As Integer
     Public ScratchFlag01, ScratchFlag02 As Boolean
     Public ScratchInt06 As Integer, ScratchFlag03 As Boolean
     Public ScratchInt07 As Integer
     Public ScratchFlag04 As Boolean
-    Public ScratchInt08, ScratchInt09, ScratchInt10, ScratchInt11, InnerLoopStart As Integer
+    Public ScratchInt08, ScratchInt09, ScratchInt10, ScratchInt11 As Integer
     Public ScratchText01 As String
-    Public ScratchInt12, FirstLoopEndOffset, ScratchInt13, ScratchInt14, SecondLoopStart As Integer
-    Public ScratchInt15, MinSortCount As Integer
+    Public ScratchInt12, ScratchInt13, ScratchInt14 As Integer
+    Public ScratchInt15 As Integer
     Public ScratchFlag05 As Boolean
     Public ScratchText02 As String
     Public ScratchFlag06 As Boolean
@@ -21,15 +20,15 @@ Partial Module Module1
     Public ScratchFlag07 As Boolean
     Public ScratchInt18, ScratchInt19 As Integer
     Public ScratchText03 As String
-    Public KeyArrayOffset, ScratchInt20, ScratchInt21 As Integer
+    Public ScratchInt20, ScratchInt21 As Integer
     Public ScratchText04 As String
     Public ScratchInt22, ScratchInt23, ScratchInt24 As Integer
     Public ScratchFlag08 As Boolean
-    Public ProgressMultiplier, ScratchInt25, ScratchInt26 As Integer
+    Public ScratchInt25, ScratchInt26 As Integer
     Public ScratchFlag09, ScratchFlag10 As Boolean
-    Public ScratchInt27, FirstLoopStart As Integer
+    Public ScratchInt27 As Integer
     Public ScratchFlag11 As Boolean
-    Public NotFoundOffset, ScratchInt28, ScratchInt29, ScratchInt30, ScratchInt31, ScratchInt32, InnerLoopEndOffset As Integer
+    Public ScratchInt28, ScratchInt29, ScratchInt30, ScratchInt31, ScratchInt32 As Integer
     Public ScratchFlag12, ScratchFlag13 As Boolean
     Public ScratchInt33 As Integer
     Public ScratchFlag14 As Boolean
@@ -39,8 +38,15 @@ Partial Module Module1
     Public ScratchFlag16, ScratchFlag17 As Boolean
     Public ScratchInt39 As Integer
     Public ScratchText05 As String
-    Public ScratchInt40, ScratchInt41, ScratchInt42, ScratchInt43, ProgressInterval, InitialIndexOffset As Integer
+    Public ScratchInt40, ScratchInt41, ScratchInt42, ScratchInt43 As Integer
     Public ScratchText06 As String
+    ' SortEntries's settings: it orders Entries by their key; loops run over zero-based lists.
+    Public Const SortFieldFirst As String = "KEY", SortFieldSecond As String = "KEY", EmptyKey As String = "", UsedKeyMarker As String = ChrW(0)
+    Public Const MsgSortSetting As String = "Sort order: ", MsgItemCount As String = "Entries: ", MsgReadingKeys As String = "Reading the keys.", MsgSortingKeys As String = "Sorting the keys."
+    Public Const MsgReordering As String = "Reordering the entries.", MsgProgress As String = "Sorting...", MsgSortDone As String = "Entries sorted.", MsgSortError As String = "The entries could not be sorted."
+    Public Const MsgKeyNotFound As String = "A key was not found while sorting.", MsgUnknownFieldFirst As String = "Unknown sort field.", MsgUnknownFieldSecond As String = "Unknown sort field."
+    Public Const MinSortCount As Integer = 1, KeyArrayOffset As Integer = 1, FirstLoopStart As Integer = 0, FirstLoopEndOffset As Integer = 1, SecondLoopStart As Integer = 0, SecondLoopEndOffset As Integer = 1
+    Public Const InnerLoopStart As Integer = 0, InnerLoopEndOffset As Integer = 1, NotFoundOffset As Integer = 1, InitialIndexOffset As Integer = 1, ProgressInterval As Integer = 100, ProgressMultiplier As Integer = 100
     Public Entries As ArrayList
 
     ''' <summary>

@@ -24,7 +24,9 @@ Partial Module Module1
             IO.File.WriteAllText(modIO.LogPath, modIO.OutputBuffer.ToString())
         End If
         If args.Length = 0 Then modIO.WriteStatus("Nothing to do: no parameters given.")
+        ReadDictionaries()
         If Options.SourceDir <> "" Then CollectTexts()
+        WriteDictionaries()
 
         modIO.CurrentTask = "end"
         modIO.WriteStatus("Done.")

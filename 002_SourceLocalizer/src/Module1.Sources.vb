@@ -211,7 +211,7 @@ Partial Module Module1
         Dim index As Integer = Array.IndexOf(gStringKeys, modIO.MakeResourceKey(text, context, ""))
         If index < 0 OrElse index >= gStringEntries.Count Then Return ""
         Dim entry As LocalizationEntry = CType(gStringEntries(index), LocalizationEntry)
-        Return If(alternative, entry.ReplacementTextAlt, entry.ReplacementText) & ""
+        Return If(alternative, entry.Translation, entry.NewTranslation) & ""
     End Function
 
     ''' <summary>One entry of an output: format filled with a, b, the text, its context, its line and its number.</summary>

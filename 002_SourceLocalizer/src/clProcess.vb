@@ -179,11 +179,26 @@ Public Structure LocalizationEntry
    Public Neighbors As String
    Public ProcedureNames As String
    Public Locations As String
-   Public ReplacementText As String
-   Public ReplacementTextAlt As String
+   Public Plural As String
+   Public Translation As String
+   Public NewTranslation As String
+   Public Flags As String
+   Public NewFlags As String
+   Public Previous As String
+   Public References As String
+   Public Comment As String
+   Public source As String
+   Public sources As String
+   Public constName As String
+   Public index As String
    Public LocationCount As Integer
    Public Ignore As Boolean
    Public IsNew As Boolean
+   Public Marked As Boolean
+   Public NewMarked As Boolean
+   Public IsListed As Boolean
+   Public IsSkipped As Boolean
+   Public ReferenceCount As Integer
 End Structure
 ''' <summary>
 ''' Items starts as Nothing. Copying an IndexedList copies Position but shares the same ArrayList,
@@ -433,6 +448,8 @@ Public Structure AppOptions
    Public Text87 As String
    Public Text88 As String
    Public Flag56 As Boolean
+   ' No parameter sets it, so it stays 0: no limit.
+   Public MaxWorkingSet As Long
 End Structure
 Public Structure RunState
    Public Flag1 As Boolean
@@ -549,6 +566,10 @@ Public Structure RunState
    Public Number50 As Integer
    Public Number51 As Integer
    Public Number52 As Integer
+   ' The working set in bytes, as WriteProgress last read and last reported it.
+   Public CurrentWorkingSet As Long
+   Public BaseWorkingSet As Long
+   Public LastReportedWorkingSet As Long
 End Structure
 Public Structure NamedCount
    Public Name As String

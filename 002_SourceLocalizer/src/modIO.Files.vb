@@ -5,9 +5,12 @@ Partial Module modIO
     ''' <summary>Lines of the last file that CopyFile copied or ConvertFile converted; lines ConvertFile changed.</summary>
     Public CopiedLineCount, ConvertedLineCount, ConvertedExtractedCount As Integer
 
-    ''' <summary>The key of a text in the string table: the text, after its context when it has one.</summary>
-    Public Function MakeResourceKey(ByVal value As String, ByVal context As String, ByVal keyOption As String) As String
-        Return If(context = "", value, context & ":" & value)
+    ''' <summary>
+    ''' The key of a text in the string table: the text, after its context when it has one, and
+    ''' after the file (keyFile) when the key names one.
+    ''' </summary>
+    Public Function MakeResourceKey(ByVal value As String, ByVal context As String, ByVal keyFile As String) As String
+        Return If(keyFile = "", "", keyFile & "|") & If(context = "", value, context & ":" & value)
     End Function
 
     Public Sub AppendToFile(ByVal text As String, ByVal path As String)

@@ -1,5 +1,8 @@
 Partial Module modText
 
+    ''' <summary>The texts that LoadFile reads from a dictionary of the text type.</summary>
+    Public TextStrings As New clMasUniqueString
+
     ''' <summary>класс для накопления уникальных строк в МАС</summary>
     Partial Public Class clMasUniqueString
 

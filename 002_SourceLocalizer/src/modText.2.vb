@@ -358,18 +358,18 @@ Partial Module modText
 
                                 ' an Ignore entry counts as already localized, which skips
                                 ' every output below. Otherwise LANGUAGE_A takes
-                                ' ReplacementText and flags a resource, while LANGUAGE_B takes
-                                ' ReplacementTextAlt without the flag.
+                                ' NewTranslation and flags a resource, while LANGUAGE_B takes
+                                ' Translation without the flag.
                                 If Not udtEntry.Ignore Then
                                     If strLanguage = LANGUAGE_A Then
-                                        If udtEntry.ReplacementText <> STR_NO_REPLACEMENT Then
-                                            strLiteral = udtEntry.ReplacementText
+                                        If udtEntry.NewTranslation <> STR_NO_REPLACEMENT Then
+                                            strLiteral = udtEntry.NewTranslation
                                             blnWasStringResourceAdded = True
                                         End If
                                     End If
                                     If strLanguage = LANGUAGE_B Then
-                                        If udtEntry.ReplacementTextAlt <> STR_NO_REPLACEMENT_ALT Then
-                                            strLiteral = udtEntry.ReplacementTextAlt
+                                        If udtEntry.Translation <> STR_NO_REPLACEMENT_ALT Then
+                                            strLiteral = udtEntry.Translation
                                         End If
                                     End If
                                 Else
