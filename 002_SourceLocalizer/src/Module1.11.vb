@@ -1,6 +1,23 @@
 Imports System.Text.RegularExpressions
 Partial Module Module1
 
+    ' sTranslate: a plain lookup in the named list, with no language filter and no rule mode.
+    Private Const TRANSLATE_DEFAULT As String = "", TRANSLATE_SPLIT_FIRST As String = "", TRANSLATE_SPLIT_SECOND As String = ""
+    Private Const TRANSLATE_MIN_COUNT As Integer = 1, TRANSLATE_FIRST_INDEX As Integer = 0, TRANSLATE_INDEX_OFFSET As Integer = 1
+    Private Const LOC_TRANSLATE_FAILED As String = "The translation lookup failed."
+    Private Const LOC_TRANSLATE_SOURCE As String = "Translate: list ", LOC_TRANSLATE_KEY As String = ", key ", LOC_TRANSLATE_RESULT As String = ", result "
+
+    ' sDeTranslate: in replace mode an empty translation leaves the original in place, so the
+    ' original is cleared and no rule compares it.
+    Private Const CHECK_MODE_REPLACE As String = "REPLACE", CHECK_EMPTY_LINE As String = ""
+    Private Const CHECK_REPLACE_PATTERN As String = "[\s\S]+", CHECK_REPLACE_WITH As String = ""
+    Private Const CHECK_MIN_COUNT As Integer = 1, CHECK_FIRST_INDEX As Integer = 0, CHECK_INDEX_OFFSET As Integer = 1
+    Private Const CHECK_MIN_MATCHES As Integer = 1, CHECK_MATCH_FIRST As Integer = 0, CHECK_MATCH_OFFSET As Integer = 1
+    Private Const RULE_REQUIRED As String = "^REQUIRED$", RULE_PRESENCE As String = "^PRESENCE$", RULE_VALUES As String = "^VALUES$"
+    Private Const RULE_COUNT As String = "^COUNT$", RULE_LENGTH As String = "^LENGTH$"
+    Private Const CHECK_NO_RESULT As String = "", CHECK_RESULT_SEPARATOR As String = "; ", CHECK_NO_MESSAGE As String = ""
+    Private Const LOC_CHECK_FAILED As String = "The check of """, LOC_CHECK_AFTER As String = """ against """, LOC_CHECK_ERROR As String = """ failed: ", LOC_CHECK_END As String = ""
+
     Public Function sTranslate(ByVal beforeText As String, ByVal ignore As String) As String
         Dim afterText As String = TRANSLATE_DEFAULT
         Dim beforeLineCount As Integer
@@ -9,7 +26,7 @@ Partial Module Module1
         Dim ignoreString() As String = Nothing
         Try
             '--Split up the file we are translating
-            Call ReadyFileExtension(beforeText, beforeLineCount, beforestring, afterString, ignoreString, TRANSLATE_SPLIT_FIRST, TRANSLATE_SPLIT_SECOND)
+            Call LoadEntryTokens(beforeText, beforeLineCount, beforestring, afterString, ignoreString, TRANSLATE_SPLIT_FIRST, TRANSLATE_SPLIT_SECOND)
             '--
             If beforeLineCount >= TRANSLATE_MIN_COUNT Then
                 For x As Integer = TRANSLATE_FIRST_INDEX To beforeLineCount - TRANSLATE_INDEX_OFFSET
@@ -25,7 +42,7 @@ Partial Module Module1
             ' found so far.
             WriteLog(LOC_TRANSLATE_FAILED)
         End Try
-        LogEntry(LOC_TRANSLATE_SOURCE & beforeText & LOC_TRANSLATE_KEY & ignore & LOC_TRANSLATE_RESULT & afterText, LOG_TRANSLATE_LEVEL)
+        WriteDebug(LOC_TRANSLATE_SOURCE & beforeText & LOC_TRANSLATE_KEY & ignore & LOC_TRANSLATE_RESULT & afterText)
         Return afterText
     End Function
 
@@ -99,7 +116,7 @@ Partial Module Module1
                         Else
                             beforeText = beforeText & afterstring(x)
                         End If
-                        modText.ResultLog.AddEntry(ignoreString(x))
+                        modText.ResultLog.addWord(ignoreString(x))
                     End If
                 Next
             End If
@@ -110,4 +127,9 @@ Partial Module Module1
         End Try
     End Sub
 
+End Module
+
+Partial Module modText
+    ' The messages of the check rules that sDeTranslate flags, counted per message.
+    Public ResultLog As New clStatCheckRule
 End Module

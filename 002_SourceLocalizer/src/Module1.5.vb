@@ -129,7 +129,7 @@ Partial Module Module1
                             ' patterns here.
                             detectmodematch = System.Text.RegularExpressions.Regex.Matches(line, BackupMatchPattern)
 
-                            modText.IlIIlIlIIlIIIlllIIllIllI(line, detectmodematch, discmode, backup_regexsearch, backup_regexsearch, element, sloccount, filename, bup, testreplacement.ToLower, 0)
+                            modText.IlIIlIlIIlIIIlllIIllIllI(line, detectmodematch, discmode, backup_regexsearch, filename, element, sloccount, filename, bup, testreplacement.ToLower, 0)
                             addtext = addtext + modText.IlIIlIlIIlIIIlllIIllIIIl
                             lineadd = lineadd + modText.IlIIlIlIIlIIIlllIIllIlll
                             swrite.WriteLine(line)
@@ -181,6 +181,14 @@ Partial Module Module1
 
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' One item of a bracket block, as ComputeBlocks hands it on. Nothing in the program says what
+    ''' an item is for (nothing calls ComputeBlocks), so it is only written to the debug log.
+    ''' </summary>
+    Private Sub ComputeBlock(ByVal item As String, ByVal flag As Boolean, ByVal kind As String, ByVal colormode As Boolean)
+        modIO.WriteDebug(kind & ": " & item)
     End Sub
 
     Private Sub ComputeBlocks(ByVal line As String, ByVal colormode As Boolean)

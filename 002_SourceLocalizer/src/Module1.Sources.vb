@@ -139,12 +139,17 @@ Partial Module Module1
     ''' Finds the texts of one file: each line is searched with the pattern, and SearchCodePart hands
     ''' every text found to ProcessCodeLine, with the file and the line number. Above level NO of
     ''' -SOURCEOPTIMIZELEVEL the text is first readied by PrepareSource, which drops the comments.
+    ''' With -SOURCEWRITE the texts that ProcessCodeLine gave back changed are put into the source's
+    ''' own lines, and with -REMARKTOTRANSLIT the comments that the remarks pattern finds (its
+    ''' second group) are transliterated; then the file is written (see WriteSource).
     ''' </summary>
-    Private Sub ScanFile(ByVal path As String, ByVal pattern As String, ByVal quote As String, ByVal escapedQuote As String, ByVal fileEncoding As System.Text.Encoding)
+    Private Sub ScanFile(ByVal path As String, ByVal pattern As String, ByVal quote As String, ByVal escapedQuote As String, ByVal fileEncoding As System.Text.Encoding, ByVal remarks As String)
         ScanLineCount = 0 : ScanCodeCount = 0
         modText.ResetPartCounts()
         Try
-            Dim text As String = IO.File.ReadAllText(path, fileEncoding).Replace(vbCrLf, vbLf)
+            Dim original As String = IO.File.ReadAllText(path, fileEncoding)
+            Dim text As String = original.Replace(vbCrLf, vbLf)
+            Dim sourceLines() As String = text.Split(ChrW(10))
             If Options.Level <> ProcessingLevel.NO Then text = PrepareSource(text, IO.Path.GetExtension(path).TrimStart("."c))
             Dim lines() As String = text.TrimEnd(ChrW(10)).Split(ChrW(10))
             modText.CurrentFile = path
@@ -154,16 +159,69 @@ Partial Module Module1
                 If lines(index).Trim() <> "" Then ScanCodeCount += 1
                 If pattern = "" Then Continue For
                 modText.CurrentLine = index + 1
+                modText.LineChanges.Clear()
                 Dim matches As MatchCollection = Regex.Matches(lines(index), pattern)
                 If matches.Count > 0 Then modText.SearchCodePart(lines(index), matches, quote, quote, escapedQuote, quote, 0, "", True, "", "")
+                ' Each changed text replaces its first place after the one before, in the line as
+                ' the file has it.
+                Dim at As Integer = 0
+                For Each change As KeyValuePair(Of String, String) In modText.LineChanges
+                    at = sourceLines(index).IndexOf(change.Key, at)
+                    If at < 0 Then Exit For
+                    sourceLines(index) = sourceLines(index).Substring(0, at) & change.Value & sourceLines(index).Substring(at + change.Key.Length)
+                    at += change.Value.Length
+                Next
             Next
+            If Options.RemarkToTranslit And remarks <> "" Then
+                For index As Integer = 0 To sourceLines.Length - 1
+                    sourceLines(index) = Regex.Replace(sourceLines(index), remarks, Function(m As Match) If(m.Groups(2).Success, m.Value.Substring(0, m.Groups(2).Index - m.Index) & Transliterated(m.Groups(2).Value), m.Value))
+                Next
+            End If
+            If Options.WriteOutput Or Options.RemarkToTranslit Then WriteSource(path, original, String.Join(If(original.Contains(vbCrLf), vbCrLf, vbLf), sourceLines), fileEncoding)
         Catch ex As Exception
             LogError("Cannot read " & path & ": " & ex.Message)
         End Try
     End Sub
 
+    Private Function Transliterated(ByVal text As String) As String
+        modText.ApplyLiteralStyleDefault(text)
+        Return text
+    End Function
+
+    ''' <summary>
+    ''' Writes a source with its changes. With -SOURCEWRITE it goes to its own name with the
+    ''' suffix of -FILEWRITE=ONLYTEMP; written in place, MakeBackups keeps a copy first. With only
+    ''' -REMARKTOTRANSLIT it goes to the result folder (the same path below it as below
+    ''' -SOURCEDIR), or beside the source with ".tmp" added. The encoding stays the file's, a
+    ''' UTF-8 byte order mark as it was.
+    ''' </summary>
+    Private Sub WriteSource(ByVal path As String, ByVal original As String, ByVal text As String, ByVal fileEncoding As System.Text.Encoding)
+        If text = original Then Return
+        Dim target As String = path & Options.OutputSuffix & Options.OutputExtension
+        If Not Options.WriteOutput Then
+            target = If(Options.OutputFolder <> "", IO.Path.Combine(Options.OutputFolder, path.Substring(Options.SourceDir.Length).TrimStart("/"c, "\"c)), path & ".tmp")
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(target))
+        ElseIf target = path Then
+            MakeBackups({path}, "Backup", ".", "", IO.Path.GetFileName(path), False, fileEncoding)
+        End If
+        If fileEncoding.CodePage = 65001 Then
+            Dim bytes() As Byte = IO.File.ReadAllBytes(path)
+            fileEncoding = New System.Text.UTF8Encoding(bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF)
+        End If
+        IO.File.WriteAllText(target, text, fileEncoding)
+        modIO.WriteLog("Written: " & target)
+    End Sub
+
+    ''' <summary>The value of a section's key, or "".</summary>
+    Private Function SectionValue(ByVal key As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String) As String
+        SectionValue = ""
+        For i As Integer = 0 To keyCount - 1
+            If keys(i).ToUpper = key Then SectionValue = values(i)
+        Next
+    End Function
+
     Private Sub ProcessSourceFile(ByVal path As String, ByVal displayName As String, ByVal matchedNames As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String, ByVal escapedQuote As String, ByVal quote As String, ByVal isMarked As Boolean, ByVal label As String, ByVal fileEncoding As System.Text.Encoding, ByVal progress As clProcess, ByVal fileSize As Long, ByVal secureMode As Boolean)
-        ScanFile(path, SectionPatterns(matchedNames, keyCount, keys, values), quote, escapedQuote, fileEncoding)
+        ScanFile(path, SectionPatterns(matchedNames, keyCount, keys, values), quote, escapedQuote, fileEncoding, SectionValue("COMMENT", keyCount, keys, values))
         SourceLineCount = ScanLineCount : SourceCodeCount = ScanCodeCount
         SourceExtractedCount = modText.PartCount : SourceFoundCount = modText.PartFoundCount : SourceMatchedCount = modText.PartMatchedCount
         SourceReportA = modText.PartMatchedCount : SourceReportB = modText.PartWordCount : SourceReportC = modText.PartCharCount
@@ -171,12 +229,7 @@ Partial Module Module1
 
     ''' <summary>A text file (INI): the section's TEXT patterns find its texts, quoted with its QUOTE key or not.</summary>
     Private Sub ProcessTextFile(ByVal path As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String, ByVal label As String, ByVal fileEncoding As System.Text.Encoding, ByVal linkName As String, ByVal title As String)
-        Dim quote As String = "", escapedQuote As String = ""
-        For i As Integer = 0 To keyCount - 1
-            If keys(i).ToUpper = LitCCB7 Then quote = values(i)
-            If keys(i).ToUpper = LitCCBD Then escapedQuote = values(i)
-        Next
-        ScanFile(path, SectionPatterns(LitCB8E & "TEXT" & LitCB5D, keyCount, keys, values), quote, escapedQuote, fileEncoding)
+        ScanFile(path, SectionPatterns(LitCB8E & "TEXT" & LitCB5D, keyCount, keys, values), SectionValue(LitCCB7, keyCount, keys, values), SectionValue(LitCCBD, keyCount, keys, values), fileEncoding, SectionValue("COMMENT", keyCount, keys, values))
         TextLineCount = ScanLineCount : TextCodeCount = ScanCodeCount
         TextExtractedCount = modText.PartCount : TextFoundCount = modText.PartFoundCount : TextMatchedCount = modText.PartMatchedCount
         TextReportA = modText.PartMatchedCount : TextReportB = modText.PartWordCount : TextReportC = modText.PartCharCount

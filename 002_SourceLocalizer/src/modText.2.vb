@@ -76,7 +76,8 @@ Partial Module modText
     ' (Cyrillic), ALLSYMBOL every letter
     Private Const MODE_1 As String = "TRANSLIT", MODE_2 As String = "TRANSLITSHORT", MODE_3 As String = "DEFAULT", MODE_4 As String = "SYMBOL", MODE_5 As String = "ALLSYMBOL", MODE_6 As String = "TRANSLATE"
     Private Const MODE_1_STYLE As String = "FULL", MODE_2_STYLE As String = "SHORT", MODE_4_REGEX As String = "[\u0410-\u044F\u0401\u0451]", MODE_5_REGEX As String = "\p{L}"
-    Private Const LANGUAGE_A As String = "ru", LANGUAGE_B As String = "en"
+    ' The language a text is written back in: its translation's, or the main dictionary's.
+    Private Const LANGUAGE_A As String = "TRANSLATION", LANGUAGE_B As String = "MAIN"
 
     ' a report line: a line end, the line number right-aligned in 6 columns, a tab, the literal
     Private Const STR_OUTPUT_LINE_START As String = "", STR_LINE_PAD As String = "      ", STR_OUTPUT_SEPARATOR As String = vbTab, STR_OUTPUT_LITERAL_START As String = ""

@@ -55,6 +55,9 @@ Partial Module modText
         Return result.ToString()
     End Function
 
+    ''' <summary>The parts of the current line that ProcessStringPart changed: as they were, and as they are.</summary>
+    Public LineChanges As New List(Of KeyValuePair(Of String, String))
+
     Public Sub ResetPartCounts()
         PartCount = 0 : PartFoundCount = 0 : PartMatchedCount = 0 : PartWordCount = 0 : PartCharCount = 0
     End Sub
@@ -78,7 +81,9 @@ Partial Module modText
             Dim owner As Match = Regex.Match(doc.Substring(0, at), "(?:\bMe\.)?([\w.]+?)\.\w+\s*:?=\s*$")
             context = IO.Path.GetFileNameWithoutExtension(CurrentFile) & If(owner.Success, "." & owner.Groups(1).Value, "")
         End If
-        ProcessCodeLine(literal, doc, doc.Substring(0, at), doc.Substring(Math.Min(at + part.Length, doc.Length)), CurrentFile, CurrentLine, "", IO.Path.GetFileNameWithoutExtension(CurrentFile), "", checkTextBefore, context)
+        ' Texts are given back in their translation's language: with -TRANSLATE's default mode a
+        ' text that the dictionaries translate comes back translated.
+        ProcessCodeLine(literal, doc, doc.Substring(0, at), doc.Substring(Math.Min(at + part.Length, doc.Length)), CurrentFile, CurrentLine, LANGUAGE_A, IO.Path.GetFileNameWithoutExtension(CurrentFile), "", checkTextBefore, context)
         PartCount += 1
         If blnWasStringFound Then
             PartFoundCount += 1
@@ -86,9 +91,14 @@ Partial Module modText
             PartCharCount += original.Length
         End If
         If blnWasTranslationFound Then PartMatchedCount += 1
+        If blnWasStringFound And Not blnWasTranslationFound And Module1.Options.WriteOutput And Module1.Options.LiteralMode = MODE_6 Then
+            modIO.AddWarning("No translation, the text stays as it is: " & original & " (" & CurrentFile & ", line " & CurrentLine & ")")
+        End If
         If literal <> original Then
             If quoteReplacerOpen <> "" Then literal = literal.Replace(quoteReplacerClose, quoteReplacerOpen)
+            Dim before As String = part
             part = If(quoted, closingQuote & literal & closingQuote, literal)
+            LineChanges.Add(New KeyValuePair(Of String, String)(before, part))
         End If
     End Sub
 
