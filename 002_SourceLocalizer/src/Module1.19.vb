@@ -1,9 +1,110 @@
 Partial Module Module1
 
+    ' BuildRangeReport: slots 1 to ItemCount are text lengths in characters; a longer text counts
+    ' in the last slot. 100 in ranges of 25 passes the input check.
+    Private Const ItemCount As Integer = 100, MinItemCount As Integer = 1, MinRangeSize As Integer = 1
+    Private Const FirstIndex As Integer = 1, RangeEndOffset As Integer = 1, FirstOffset As Integer = 0, LastOffsetGap As Integer = 1
+    Private Const EmptyChartScript As String = "", ReportInitial As String = "", ChartScriptStart As String = ""
+    Private Const ReportTitle As String = "Texts by length (characters)", ReportTitleCode As Integer = 10
+    Private Const ReportColumns As String = "    Length | Texts", ReportColumnsCode As Integer = 10
+    ' A row: the label right-aligned in RangeLabelWidth columns, the bar, the range's texts.
+    Private Const RangeSeparator As String = "-", LabelPadding As String = "          ", RangeLabelWidth As Integer = 10, LabelSuffix As String = " | "
+    Private Const LabelQuoteOpen As String = """", LabelQuoteClose As String = """"
+    Private Const InitialBarLength As Integer = 0, MinTotalForBar As Integer = 1, BarScale As Integer = 40, BarDigits As Integer = 0
+    Private Const MinBarLength As Integer = 1, FirstBarIndex As Integer = 1, BarChar As String = "#", BarSuffix As String = " ", LineEndCode As Integer = 10
+    Private Const InitialRangeSumA1 As Integer = 0, InitialRangeSumB1 As Integer = 0, InitialRangeSumC1 As Integer = 0, InitialRangeSumD1 As Integer = 0
+    Private Const InitialRangeSumA2 As Integer = 0, InitialRangeSumC2 As Integer = 0, InitialRangeSumD2 As Integer = 0
+    Private Const InitialSumA1 As Integer = 0, InitialSumB1 As Integer = 0, InitialSumC1 As Integer = 0, InitialSumD1 As Integer = 0, ResetSumB1 As Integer = 0
+    Private Const InitialSumA2 As Integer = 0, InitialSumB2 As Integer = 0, InitialSumC2 As Integer = 0, InitialSumD2 As Integer = 0
+    Private Const InitialSumA3 As Integer = 0, InitialSumC3 As Integer = 0, InitialSumD3 As Integer = 0, InitialSumA4 As Integer = 0, InitialSumC4 As Integer = 0, InitialSumD4 As Integer = 0
+    Private Const InitialExtraSumA As Integer = 0, InitialExtraSumB As Integer = 0
+    ' The chart series: values separated by spaces, a skipped ratio shown as "-".
+    Private Const LabelsStart As String = "", LabelsSepCode As Integer = 32, LabelsEnd As String = "", LabelsEndCode As Integer = 32
+    Private Const PositionsStart As String = "", PositionsSepCode As Integer = 32, PositionsEnd As String = "", PositionsEndCode As Integer = 32
+    Private Const PositionGap As Integer = 1, PositionDivisor As Integer = 2, PositionDigits As Integer = 1
+    Private Const AverageAStart As String = "", AverageADigits As Integer = 2, AverageASepCode As Integer = 32, RestAverageADigits As Integer = 2, RestAverageACode As Integer = 32
+    Private Const AverageBStart As String = "", AverageBDigits As Integer = 2, AverageBSepCode As Integer = 32, RestAverageBDigits As Integer = 2, RestAverageBCode As Integer = 32
+    Private Const AverageCStart As String = "", AverageCDigits As Integer = 2, AverageCSepCode As Integer = 32
+    Private Const AverageC2Start As String = "", AverageC2Digits As Integer = 2, AverageC2SepCode As Integer = 32
+    Private Const AverageA3Start As String = "", AverageA3Digits As Integer = 2, AverageA3SepCode As Integer = 32
+    Private Const AverageA4Start As String = "", AverageA4Digits As Integer = 2, AverageA4SepCode As Integer = 32
+    Private Const AverageC3Start As String = "", AverageC3Digits As Integer = 2, AverageC3SepCode As Integer = 32
+    Private Const AverageC4Start As String = "", AverageC4Digits As Integer = 2, AverageC4SepCode As Integer = 32
+    Private Const ExtraAverageAStart As String = "", ExtraAverageADigits As Integer = 2, ExtraAverageASepCode As Integer = 32
+    Private Const ExtraAverageBStart As String = "", ExtraAverageBDigits As Integer = 2, ExtraAverageBSepCode As Integer = 32
+    Private Const DifferenceBAStart As String = "", DifferenceBADigits As Integer = 2, DifferenceBASepCode As Integer = 32
+    Private Const DifferenceDCStart As String = "", DifferenceDCDigits As Integer = 2, DifferenceDCSepCode As Integer = 32
+    Private Const TotalCStart As String = "", TotalCSepCode As Integer = 32, TotalC2Start As String = "", TotalC2SepCode As Integer = 32
+    Private Const TotalDStart As String = "", TotalDSepCode As Integer = 32, TotalD2Start As String = "", TotalD2SepCode As Integer = 32
+    Private Const RatioBAStart As String = "", RatioBADigits As Integer = 3, RatioBASepCode As Integer = 32, MinSumForRatioBA As Integer = 1, RatioBAEmpty As String = "-", RatioBAEmptyCode As Integer = 32
+    Private Const RatioCA2Start As String = "", RatioCA2Digits As Integer = 3, RatioCA2SepCode As Integer = 32, MinSumForRatioCA2 As Integer = 1, RatioCA2Empty As String = "-", RatioCA2EmptyCode As Integer = 32
+    Private Const RatioCA4Start As String = "", RatioCA4Digits As Integer = 3, RatioCA4SepCode As Integer = 32, MinSumForRatioCA4 As Integer = 1, RatioCA4Empty As String = "-", RatioCA4EmptyCode As Integer = 32
+    ' The summary in front of the table, one line each.
+    Private Const SummaryCode1 As Integer = 10, SummaryText1 As String = "Statistics by text length", SummaryCode2 As Integer = 10
+    Private Const SummaryText2 As String = "Lengths 1 to ", SummaryText3 As String = ", in ranges of ", SummaryCode3 As Integer = 10
+    Private Const SummaryText4 As String = "Texts: ", SummaryText5 As String = " of texts found: ", SummaryCode4 As Integer = 10
+    Private Const SummaryText6 As String = "Texts in the ranges: ", SummaryText7 As String = " of ", SummaryCode5 As Integer = 10
+    Private Const SummaryText8 As String = "Translated texts in the ranges: ", SummaryText9 As String = " of ", SummaryText10 As String = " in all", SummaryCode6 As Integer = 10
+    Private Const SummaryText11 As String = "Characters of translated texts in the ranges: ", SummaryText12 As String = " of ", SummaryCode7 As Integer = 10, SummaryCode8 As Integer = 10
+    Private Const MinGrandTotal As Integer = 1, MinTotalA As Integer = 1, MinTotalC As Integer = 1, MinTotalC2 As Integer = 1
+    Private Const PercentScale1 As Integer = 100, PercentScale2 As Integer = 100, PercentScale3 As Integer = 100, PercentScale4 As Integer = 100
+    Private Const PercentDigits1 As Integer = 1, PercentDigits2 As Integer = 1, PercentDigits3 As Integer = 1, PercentDigits4 As Integer = 1
+    Private Const SharePrefix1 As String = " (", SharePrefix2 As String = " (", SharePrefix3 As String = " (", SharePrefix4 As String = " ("
+    Private Const ShareSuffix1 As String = " %)", ShareSuffix2 As String = " %)", ShareSuffix3 As String = " %)", ShareSuffix4 As String = " %)"
+    ' ChartScript is a plain data listing, one "name = values" line each: the codes are spaces and line ends.
+    Private Const ChartCode0 As Integer = 49, ChartCode1 As Integer = 46, ChartCode2 As Integer = 46, ChartCode4 As Integer = 47, ChartCode6 As Integer = 32, ChartCode8 As Integer = 32, ChartCode9 As Integer = 32, ChartCode10 As Integer = 32, ChartCode11 As Integer = 32, ChartCode13 As Integer = 10
+    Private Const ChartCode15 As Integer = 32, ChartCode16 As Integer = 32, ChartCode17 As Integer = 32, ChartCode18 As Integer = 32, ChartCode20 As Integer = 32, ChartCode22 As Integer = 10, ChartCode24 As Integer = 32, ChartCode25 As Integer = 32, ChartCode26 As Integer = 32, ChartCode27 As Integer = 32
+    Private Const ChartCode29 As Integer = 32, ChartCode31 As Integer = 10, ChartCode33 As Integer = 32, ChartCode34 As Integer = 32, ChartCode35 As Integer = 32, ChartCode36 As Integer = 32, ChartCode38 As Integer = 32, ChartCode40 As Integer = 10, ChartCode42 As Integer = 32, ChartCode43 As Integer = 32
+    Private Const ChartCode44 As Integer = 32, ChartCode45 As Integer = 32, ChartCode47 As Integer = 32, ChartCode49 As Integer = 10, ChartCode51 As Integer = 32, ChartCode52 As Integer = 32, ChartCode53 As Integer = 32, ChartCode54 As Integer = 32, ChartCode55 As Integer = 32, ChartCode57 As Integer = 32
+    Private Const ChartCode59 As Integer = 10, ChartCode61 As Integer = 32, ChartCode62 As Integer = 32, ChartCode63 As Integer = 32, ChartCode65 As Integer = 32, ChartCode67 As Integer = 10, ChartCode69 As Integer = 32, ChartCode70 As Integer = 32, ChartCode71 As Integer = 32, ChartCode73 As Integer = 32
+    Private Const ChartCode75 As Integer = 32, ChartCode76 As Integer = 32, ChartCode77 As Integer = 32, ChartCode78 As Integer = 10, ChartCode80 As Integer = 32, ChartCode82 As Integer = 10, ChartCode84 As Integer = 32, ChartCode85 As Integer = 32, ChartCode86 As Integer = 32, ChartCode88 As Integer = 32
+    Private Const ChartCode90 As Integer = 32, ChartCode91 As Integer = 32, ChartCode92 As Integer = 32, ChartCode93 As Integer = 10, ChartCode95 As Integer = 32, ChartCode97 As Integer = 10, ChartCode99 As Integer = 32, ChartCode100 As Integer = 32, ChartCode101 As Integer = 32, ChartCode103 As Integer = 32
+    Private Const ChartCode105 As Integer = 32, ChartCode106 As Integer = 32, ChartCode107 As Integer = 32, ChartCode108 As Integer = 10, ChartCode110 As Integer = 32, ChartCode112 As Integer = 10, ChartCode114 As Integer = 32, ChartCode115 As Integer = 32, ChartCode116 As Integer = 32, ChartCode118 As Integer = 32
+    Private Const ChartCode120 As Integer = 10, ChartCode122 As Integer = 32, ChartCode123 As Integer = 32, ChartCode124 As Integer = 32, ChartCode126 As Integer = 32, ChartCode128 As Integer = 10, ChartCode130 As Integer = 32, ChartCode131 As Integer = 32, ChartCode132 As Integer = 32, ChartCode134 As Integer = 32
+    Private Const ChartCode136 As Integer = 10, ChartCode138 As Integer = 32, ChartCode139 As Integer = 32, ChartCode140 As Integer = 32, ChartCode142 As Integer = 32, ChartCode144 As Integer = 10, ChartCode146 As Integer = 32, ChartCode147 As Integer = 32, ChartCode148 As Integer = 32, ChartCode150 As Integer = 32
+    Private Const ChartCode152 As Integer = 10, ChartCode154 As Integer = 32, ChartCode155 As Integer = 32, ChartCode156 As Integer = 32, ChartCode158 As Integer = 32, ChartCode160 As Integer = 10, ChartCode162 As Integer = 32, ChartCode163 As Integer = 32, ChartCode164 As Integer = 32, ChartCode166 As Integer = 32
+    Private Const ChartCode168 As Integer = 10, ChartCode170 As Integer = 32, ChartCode171 As Integer = 32, ChartCode172 As Integer = 32, ChartCode174 As Integer = 32, ChartCode176 As Integer = 10, ChartCode178 As Integer = 32, ChartCode179 As Integer = 32, ChartCode180 As Integer = 32, ChartCode182 As Integer = 32
+    Private Const ChartCode184 As Integer = 10, ChartCode186 As Integer = 32, ChartCode187 As Integer = 32, ChartCode188 As Integer = 32, ChartCode190 As Integer = 32, ChartCode192 As Integer = 10, ChartCode194 As Integer = 32, ChartCode195 As Integer = 32, ChartCode196 As Integer = 32, ChartCode198 As Integer = 32
+    Private Const ChartCode200 As Integer = 10, ChartCode202 As Integer = 32, ChartCode203 As Integer = 32, ChartCode204 As Integer = 32, ChartCode206 As Integer = 32, ChartCode208 As Integer = 10, ChartCode210 As Integer = 32, ChartCode211 As Integer = 32, ChartCode212 As Integer = 32, ChartCode214 As Integer = 32
+    Private Const ChartCode216 As Integer = 32, ChartCode217 As Integer = 32, ChartCode218 As Integer = 10
+    Private Const ChartText7 As String = "(lengths/range size)" & vbLf & "entries =", ChartText14 As String = "texts, other texts found ="
+    Private Const ChartText23 As String = "texts in the ranges, outside =", ChartText32 As String = "translated texts in the ranges, outside ="
+    Private Const ChartText41 As String = "chars of translated texts in the ranges, outside =", ChartText50 As String = "ranges", ChartText56 As String = "="
+    Private Const ChartText60 As String = "midpoints", ChartText64 As String = "=", ChartText68 As String = "texts per length (last: outside the ranges)"
+    Private Const ChartText72 As String = "=", ChartText79 As String = "digits per length =", ChartText83 As String = "translated share of chars"
+    Private Const ChartText87 As String = "=", ChartText94 As String = "digits of translated texts per length =", ChartText98 As String = "words per length (last: outside the ranges)"
+    Private Const ChartText102 As String = "=", ChartText109 As String = "words per text / range size =", ChartText113 As String = "translated texts per length"
+    Private Const ChartText117 As String = "=", ChartText121 As String = "chars of translated texts per length", ChartText125 As String = "="
+    Private Const ChartText129 As String = "translated texts", ChartText133 As String = "=", ChartText137 As String = "chars of translated texts"
+    Private Const ChartText141 As String = "=", ChartText145 As String = "words of translated texts", ChartText149 As String = "="
+    Private Const ChartText153 As String = "letters of translated texts", ChartText157 As String = "=", ChartText161 As String = "(words - texts) per length"
+    Private Const ChartText165 As String = "=", ChartText169 As String = "(words - texts) of translated texts per length", ChartText173 As String = "="
+    Private Const ChartText177 As String = "untranslated texts per length", ChartText181 As String = "=", ChartText185 As String = "chars of untranslated texts per length"
+    Private Const ChartText189 As String = "=", ChartText193 As String = "words of untranslated texts per length", ChartText197 As String = "="
+    Private Const ChartText201 As String = "letters of untranslated texts per length", ChartText205 As String = "=", ChartText209 As String = "letters per char of untranslated texts / range size"
+    Private Const ChartText213 As String = "="
+    ' FillFromTexts: a word is a run of letters, digits or underscores.
+    Private Const WordPattern As String = "\w+"
+
     Partial Private Class clStatWords
 
+        ''' <summary>
+        ''' One record of BuildRangeReport: values per text length, the sums of one range, the sums
+        ''' over all ranges and the totals of the run.
+        ''' </summary>
+        Public Structure RangeStats
+            Public SumA, SumB, SumC, SumD As Integer
+            Public RangeSumA, RangeSumB, RangeSumC, RangeSumD As Integer
+            Public TotalA, TotalB, TotalC As Integer
+            Public ValuesA(), ValuesB(), ValuesC(), ValuesD(), ExtraValuesA(), ExtraValuesB() As Integer
+        End Structure
+
+        Public Stats1, Stats2, Stats3, Stats4 As RangeStats
+        Public ChartScript As String
+        Public GrandTotal, EntryCount As Integer
+
         'Builds the range-by-range statistics table and fills the chart script
-        Private Function BuildRangeReport(totalItems As Integer, rangeSize As Integer) As String
+        Public Function BuildRangeReport(totalItems As Integer, rangeSize As Integer) As String
             ' Stats1 to Stats4 value arrays and totals must be filled before this call. The
             ' function writes ChartScript as a side effect as well as returning the report
             ' text.
@@ -66,7 +167,7 @@ Partial Module Module1
                     rangeLabel = rangeStart.ToString() & RangeSeparator & (rangeStart + rangeSize - RangeEndOffset).ToString()
                     ' Right pads the label into a fixed-width column. A label longer than
                     ' LabelWidth loses its leading characters.
-                    report = report & Right(LabelPadding & rangeLabel, LabelWidth) & LabelSuffix
+                    report = report & Right(LabelPadding & rangeLabel, RangeLabelWidth) & LabelSuffix
                     ' The table uses the bare label, and only the chart list gets the quoted
                     ' form.
                     rangeLabel = LabelQuoteOpen & rangeLabel & LabelQuoteClose
@@ -225,7 +326,7 @@ Partial Module Module1
                     ' Each position is offset from the range start. For example, with
                     ' rangeStart 26 and (rangeSize - PositionGap) / PositionDivisor equal to
                     ' 12, the point sits at 38.
-                    positions &= Math.Round(rangeStart + (rangeSize - PositionGap) / PositionDivisor, PositionDigits).ToString() & Chr(PositionsSepCode)
+                    positions &= NormalizeNumber(Math.Round(rangeStart + (rangeSize - PositionGap) / PositionDivisor, PositionDigits).ToString()) & Chr(PositionsSepCode)
                 Next
 
                 ' The lists are closed only after the loop, so no end marker appears between
@@ -236,8 +337,8 @@ Partial Module Module1
                 ' outside the covered ranges. For example, TotalA 500 and RangeSumA 420 with
                 ' rangeSize 25 give 3.2. These two series therefore hold one entry more than
                 ' labels.
-                averageA &= Math.Round((Stats1.TotalA - Stats1.RangeSumA) / rangeSize, RestAverageADigits).ToString() & Chr(RestAverageACode)
-                averageB &= Math.Round((Stats1.TotalB - Stats1.RangeSumB) / rangeSize, RestAverageBDigits).ToString() & Chr(RestAverageBCode)
+                averageA &= NormalizeNumber(Math.Round((Stats1.TotalA - Stats1.RangeSumA) / rangeSize, RestAverageADigits).ToString()) & Chr(RestAverageACode)
+                averageB &= NormalizeNumber(Math.Round((Stats1.TotalB - Stats1.RangeSumB) / rangeSize, RestAverageBDigits).ToString()) & Chr(RestAverageBCode)
 
                 ' The table built so far is set aside and the report restarts with the
                 ' summary. The table is appended again at the end, so the summary always comes
@@ -367,6 +468,58 @@ Partial Module Module1
             ChartScript = chart
             State70 += State34
             Return report
+        End Function
+
+        ''' <summary>
+        ''' Fills Stats1 to Stats4 for BuildRangeReport from the run's texts and their translated
+        ''' flags. A text's slot is its length in characters, at most ItemCount. Stats1: texts,
+        ''' their words, translated texts, their words. Stats2: characters, letters, characters and
+        ''' letters of the translated texts; digits of all and of the translated texts. Stats3:
+        ''' untranslated texts and their words. Stats4: characters and letters of the untranslated
+        ''' texts. GrandTotal is the texts found in the sources, EntryCount the texts given.
+        ''' </summary>
+        Public Sub FillFromTexts(texts As IEnumerable(Of String), translated As IEnumerable(Of Boolean))
+            Stats1 = New RangeStats With {.ValuesA = New Integer(ItemCount) {}, .ValuesB = New Integer(ItemCount) {}, .ValuesC = New Integer(ItemCount) {}, .ValuesD = New Integer(ItemCount) {}}
+            Stats2 = New RangeStats With {.ValuesA = New Integer(ItemCount) {}, .ValuesB = New Integer(ItemCount) {}, .ValuesC = New Integer(ItemCount) {}, .ValuesD = New Integer(ItemCount) {},
+                .ExtraValuesA = New Integer(ItemCount) {}, .ExtraValuesB = New Integer(ItemCount) {}}
+            Stats3 = New RangeStats With {.ValuesA = New Integer(ItemCount) {}, .ValuesC = New Integer(ItemCount) {}}
+            Stats4 = New RangeStats With {.ValuesA = New Integer(ItemCount) {}, .ValuesC = New Integer(ItemCount) {}}
+            Dim flags As List(Of Boolean) = translated.ToList()
+            EntryCount = 0
+            For Each value As String In texts
+                Dim index As Integer = Math.Min(Len(value), ItemCount)
+                Dim words As Integer = System.Text.RegularExpressions.Regex.Matches(value, WordPattern).Count
+                Dim letters As Integer = value.Count(Function(c) Char.IsLetter(c))
+                Dim digits As Integer = value.Count(Function(c) Char.IsDigit(c))
+                Stats1.ValuesA(index) += 1
+                Stats1.ValuesB(index) += words
+                Stats2.ValuesA(index) += Len(value)
+                Stats2.ValuesB(index) += letters
+                Stats2.ExtraValuesA(index) += digits
+                If flags(EntryCount) Then
+                    Stats1.ValuesC(index) += 1
+                    Stats1.ValuesD(index) += words
+                    Stats2.ValuesC(index) += Len(value)
+                    Stats2.ValuesD(index) += letters
+                    Stats2.ExtraValuesB(index) += digits
+                    Stats1.TotalC += 1
+                    Stats2.TotalC += Len(value)
+                Else
+                    Stats3.ValuesA(index) += 1
+                    Stats3.ValuesC(index) += words
+                    Stats4.ValuesA(index) += Len(value)
+                    Stats4.ValuesC(index) += letters
+                End If
+                Stats1.TotalA += 1
+                Stats1.TotalB += words
+                EntryCount += 1
+            Next
+            GrandTotal = gintFoundCount
+        End Sub
+
+        ''' <summary>A number's text in the current culture, rewritten with "." as its decimal separator.</summary>
+        Private Function NormalizeNumber(s As String) As String
+            Return Double.Parse(s, Globalization.CultureInfo.CurrentCulture).ToString(Globalization.CultureInfo.InvariantCulture)
         End Function
 
     End Class

@@ -1,4 +1,98 @@
 Partial Module Module1
+    ' Hidden values and state of the parts below: declared only so that their code compiles.
+    Public IllIIIllIlIllIlIIlIIlIIl As String
+    Public IllIIIllIlIllIlIIllIlIIl As String
+    Public IllIIIllIlIllIlIIllIIlIl As String
+    Public IllIIIllIlIllIlIIIllIlll As Integer
+    Public IllIIIllIlIllIlIIIIlIllI As String
+    Public IllIIIllIlIllIlIIIIlIIll As Integer
+    Public IllIIIllIlIllIlIIIIlIlll As String
+    Public IllIIIllIlIllIlIIIIllIlI As Integer
+    Public IllIIIllIlIllIlIIlllIllI As String
+    Public IllIIIllIlIllIlIlIlIIlII As Integer
+    Public IllIIIllIlIllIlIlIIIlIIl As String
+    Public IllIIIllIlIllIlIlIIIIIll As Integer
+    Public IllIIIllIlIllIlIlIIIIlll As String
+    Public IllIIIllIlIllIlIlIIIIlIl As Integer
+    Public IllIIIllIlIllIlIIlIllIIl As Integer
+    Public IllIIIllIlIllIlIIIlIlIIl As String
+    Public IllIIIllIlIllIlIIIlIIIIl As String
+    Public IllIIIllIlIllIlIIIlIlIII As Integer
+    Public IllIIIllIlIllIIIlIIlIIll As String
+    Public IllIIIllIlIllIIIIlIIIllI As String
+    Public IllIIIllIlIllIIIIlIIIlIl As Integer
+    Public IllIIIllIlIllIIIIllIlIlI As String
+    Public IllIIIllIlIllIIIIllIlIII As String
+    Public IllIIIllIlIllIIIIllIIlIl As Integer
+    Public IllIIIllIlIllIIIIIllIlIl As String
+    Public IllIIIllIlIllIIIIIIlIIll As String
+    Public IllIIIllIlIllIIIIlllIlII As Integer
+    Public IllIIIllIlIllIIIIlllIlll As String
+    Public IllIIIllIlIllIIIlIlIIllI As String
+    Public IllIIIllIlIllIIIlIIIlIIl As Integer
+    Public IllIIIllIlIllIIIlIIIlIlI As String
+    Public IllIIIllIlIllIIIlIIIlIII As String
+    Public IllIIIllIlIllIIIIlIlIIIl As String
+    Public IllIIIllIlIllIIIIlIllIII As String
+    Public IllIIIllIlIllIIIIIlIlIII As Integer
+    Public IllIIIllIlIlIlIllIIllIlI As String
+    Public IllIIIllIlIlIlIllIIlIlIl As String
+    Public IllIIIllIlIlIlIlIlIIIIIl As String
+    Public IllIIIllIlIlIlIlIllIIllI As String
+    Public IllIIIllIlIlIlIlIllIlIlI As String
+    Public IllIIIllIlIlIlIlIIllIlII As String
+    Public IllIIIllIlIlIlIlIIIlIlII As String
+    Public IllIIIllIlIlIlIlIIIlIlll As String
+    Public IllIIIllIlIlIlIlIlllIIIl As String
+    Public IllIIIllIlIlIlIlIllllIlI As String
+    Public IllIIIllIlIlIlIllIlIIIIl As String
+    Public IllIIIllIlIlIlIllIlIlIII As String
+    Public IllIIIllIlIlIlIllIIIlIII As String
+    Public IllIIIllIlIlIlIlIlIllIII As String
+    Public IllIIIllIlIlIlIlIIlIlIII As String
+    Public IllIIIllIlIlIIlIlIlIIlII As String
+    Public IllIIIllIlIlIIlIlIlIIIlI As String
+    Public IllIIIllIlIlIIlIlIIIIIlI As String
+    Public IllIIIllIlIlIIlIIlIlIlII As String
+    Public IllIIIllIlIlIIlIIlIlIlll As String
+    Public IllIIIllIlIlIIlIIlIllIII As String
+    Public IllIIIllIlIlIIlIIIlIIllI As String
+    Public IllIIIllIlIlIIlIIIlIlIlI As String
+    Public IllIIIllIlIlIIlIIIlIIIll As String
+    Public IllIIIllIIlIlIIllIIlIIIl As String
+    Public IllIIIllIIlIlIIllIIllIII As String
+    Public IllIIIllIIlIlIIlIlIIlIlI As String
+    Public IllIIIllIIlIlIIlIllIIIIl As String
+    Public IllIIIllIIlIlIIlIllIIlII As String
+    Public IllIIIllIIlIlIIlIllIIIlI As String
+    Public IllIIIllIIlIlIIlIIllIlll As String
+    Public IllIIIIlIllIIIIlIIlIIIll As Integer
+    Public IllIIIIlIllIIIllIllIIIlI As Integer
+    Public IllIIIIlIllIIIlllIIIlIIl As Integer
+    Public IllIIIIlIllIIllIIIllIIll As Integer
+    Public IllIIIIlIllIIIIlIlllIlII As Integer
+    Public IllIIIIlIllIIlllIIIlIlIl As Integer
+    Public IllIIIIlIllIIIIlIIllIIlI As Integer
+    Public IllIIIIlIllIIIIlIIllIlIl As Integer
+    Public IllIIIIlIIlllIIllIIlIIlI As Boolean
+    Public IllIIIIlIllIIllIIlIIIlII As Boolean
+    Public IllIIIIlIllIIIlIIIlIIIlI As Boolean
+    Public IllIIIIlIIlllIIlIlllIIIl As Boolean
+    Public IllIIIIlIllIIIlIlIlIlIlI As Boolean
+    Public IllIIIIlIllIlIIIIIllIlIl As Boolean
+    Public IllIIIIlIIlllIIlIlIIlIlI As Boolean
+    Public IllIIIIlIllIIllIIllIIIll As Boolean
+    Public IllIIIIlIllIIllllIIlIlll As Boolean
+    Public IllIIIIlIllIIlIlIlllIlll As Boolean
+    Public IllIIIIlIIlllIIllIIIlIII As Boolean
+    Public IllIIIIlIlIIlIlIIllIlIlI As String
+    Public IllIIIIlIlIIIlIllIlIlIIl As String
+    Public IllIIIIlIlIIlIlIIIlIlIIl As String
+    Public IllIIIIlIlIIIIIlIlIllIIl As String
+    Public IllIIIIlIlIIIlIllIIlIIlI As String
+    Public IllIIIIlIlIIIIlIIllIIIIl As String
+    Public IllIIIIlIlIIIlllIIlIlIIl As String
+    Public IllIIIIlIlIIIlllIllIlIII As String
 
 
     Partial Private Class clStatWords
@@ -9,6 +103,11 @@ Partial Module Module1
 #End Region
 
 #Region " Custom Functions "
+
+        ' Hidden routine: declared only so its callers compile; its code is not rewritten.
+        Private Function IlIIlIlIlIIlIIlIIlllIlll(ByVal first As String, ByVal second As String) As String
+            Return Nothing
+        End Function
 
         Public Function IlIIlIlIlIIlIIlIIlllIIll() As String
             ' Returns whatever the helper gives for this fixed pair of module values, with no
@@ -299,7 +398,7 @@ Partial Module Module1
 
             ' The element is stored only while this flag is True. Otherwise the call keeps none of
             ' the counts it was given.
-            If modSecurity.IlIIlIlIIlIIIIlllIIlIIlI.IlIIlIlIlIIllIlIlIlIIlIl Then
+            If modSecurity.LicenseDetails.IlIIlIlIlIIllIlIlIlIIlIl Then
                 IllIIIIlIllIIllIIllIIllI = IllIIIIlIllIIllIIIllIIlI
                 IlIIlIlIIlIIIllIlIlIIlIl.Add(element)
             End If

@@ -35,6 +35,14 @@ Partial Module Module1
 			Public len As Integer = graphInitLen
 			Public sectionBegin As Integer = graphInitSectionBegin
 			Public sectionLen As Integer = graphInitSectionLen
+			Public IlIIlIlIlIIlIIlIIIlIlIII As String
+			Public IlIIlIlIlIIlIIlIIIlIIlIl As String
+			Public IlIIlIlIlIIllIIIIIllIlIl As Integer
+			Public IlIIlIlIlIIllIIIIllIlIlI As Integer
+			Public IlIIlIlIlIIlIlIlIlIlIIll As Integer
+			Public IlIIlIlIlIIlIlIlIIlIlIlI As String
+			Public IlIIlIlIlIIllIIIIIlllIII As Integer
+			Public IlIIlIlIlIIllIIIIllIIIll As Integer
 			Public Sub New()
 				If checkTextA = checkTextARef Then checkTextA = checkTextARef
 			End Sub

@@ -24,9 +24,19 @@ Partial Module Module1
             IO.File.WriteAllText(modIO.LogPath, modIO.OutputBuffer.ToString())
         End If
         If args.Length = 0 Then modIO.WriteStatus("Nothing to do: no parameters given.")
+        Globals.StartTime = GetElapsedMilliseconds(0)
+        Globals.LastStepTime = Globals.StartTime
+        Globals.LastProfileTime = Globals.StartTime
+        Globals.TimingLogPath = IO.Path.Combine(Options.OutputFolder & "", "sourcelocalizer.timing.log")
+        TimeStep("parameters")
         ReadDictionaries()
+        TimeStep("dictionaries read")
         If Options.SourceDir <> "" Then CollectTexts()
+        TimeStep("sources")
         WriteDictionaries()
+        TimeStep("dictionaries written")
+        WriteReports()
+        TimeStep("reports")
 
         modIO.CurrentTask = "end"
         modIO.WriteStatus("Done.")

@@ -209,6 +209,7 @@ Partial Module Module1
             fileEncoding = New System.Text.UTF8Encoding(bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF)
         End If
         IO.File.WriteAllText(target, text, fileEncoding)
+        WrittenSources.Add(target)
         modIO.WriteLog("Written: " & target)
     End Sub
 

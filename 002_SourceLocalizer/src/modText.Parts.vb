@@ -87,6 +87,7 @@ Partial Module modText
         PartCount += 1
         If blnWasStringFound Then
             PartFoundCount += 1
+            FoundStrings.Add(New Module1.LocalizationEntry With {.value = original, .source = CurrentFile, .count = 1})
             PartWordCount += Regex.Matches(original, "\p{L}+").Count
             PartCharCount += original.Length
         End If
