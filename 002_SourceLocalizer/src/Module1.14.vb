@@ -753,7 +753,7 @@ Partial Module Module1
     ''' quote inside is one quote) and #NNN character codes, blanks between them ignored. Anything
     ''' else is returned as it is.
     ''' </summary>
-    Private Function NormalizeText(s As String) As String
+    Friend Function NormalizeText(s As String) As String
         If Not Regex.IsMatch(s, PatStringExpression) Then
             Return s
         End If

@@ -8,6 +8,7 @@ Partial Module Module1
     Public Class RunStats
         Public Mode As String
         Public Duplicates As Integer
+        Public AlternateSpellingHits As Integer
     End Class
 
     Public Stats As New RunStats

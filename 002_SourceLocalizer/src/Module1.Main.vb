@@ -32,9 +32,11 @@ Partial Module Module1
         ReadDictionaries()
         TimeStep("dictionaries read")
         If Options.SourceDir <> "" Then CollectTexts()
+        If Options.SpellChecker <> "" Then modText.SpellCheckTexts(gStringEntries.Cast(Of LocalizationEntry)().Select(Function(e) e.value).ToList())
         TimeStep("sources")
         WriteDictionaries()
         TimeStep("dictionaries written")
+        If Options.Update Then CheckForUpdate()
         WriteReports()
         TimeStep("reports")
 

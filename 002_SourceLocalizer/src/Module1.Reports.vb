@@ -3,6 +3,18 @@ Partial Module Module1
     ''' <summary>The sources that the run wrote, for the RemarkTranslit report.</summary>
     Public WrittenSources As New List(Of String)
 
+    ''' <summary>-UPDATE: asks the update server (the UPDATEURL setting) and shows the answer's first line.</summary>
+    Private Sub CheckForUpdate()
+        modIO.CurrentTask = "update"
+        If UpdateServerUrl = "" Then
+            modIO.AddWarning("No update server is set (UPDATEURL in sourcelocalizer.ini).")
+            Return
+        End If
+        FetchUpdateFromUrl()
+        Dim answer As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(AppInfo.UpdateMessage & "", "<p>(.*?)</p>")
+        If answer.Success Then modIO.WriteStatus("Update: " & System.Net.WebUtility.HtmlDecode(Text.RegularExpressions.Regex.Replace(answer.Groups(1).Value, "<[^>]*>", "")))
+    End Sub
+
     ''' <summary>With -DEBUG:TIME: the time of a step (LogTiming) and the progress line (WriteProgress).</summary>
     Private Sub TimeStep(ByVal stepName As String)
         If Not Options.WriteTimingLog Then Return
@@ -22,12 +34,20 @@ Partial Module Module1
         If Options.OutputFolder = "" Then Return
         Try
             WriteHtmlReport("DeveloperSimple", DeveloperReport(texts))
+            If Options.SpellChecker <> "" Then
+                Dim words As New Text.StringBuilder(Html("p", "Unknown words: " & modText.MisspeltWords.Count) & "<table>" & vbLf & "<tr><th>Word</th><th>Suggestions</th></tr>" & vbLf)
+                For Each word As KeyValuePair(Of String, String) In modText.MisspeltWords
+                    words.Append("<tr><td>" & EncodeXmlText(word.Key) & "</td><td>" & EncodeXmlText(word.Value) & "</td></tr>" & vbLf)
+                Next
+                WriteHtmlReport("SpellChecker", words.ToString() & "</table>" & vbLf)
+            End If
             If Options.OpenReport <> "" Then
                 Select Case Options.OpenReport
                     Case "Developer" : WriteHtmlReport("Developer", DeveloperReport(texts))
                     Case "TextElements", "Tran" : WriteHtmlReport(Options.OpenReport, TextsReport(texts, Options.OpenReport = "Tran"))
                     Case "RemarkTranslit", "RemarkTranslitFilterGoodNoGood" : WriteHtmlReport(Options.OpenReport, Html("p", "Sources written with their comments transliterated: " & WrittenSources.Count) & Html("pre", String.Join(vbLf, WrittenSources)))
                     Case "Debug" : WriteHtmlReport("Debug", Html("pre", modIO.OutputBuffer.ToString() & Globals.DebugLogText))
+                    Case "Update" : If AppInfo.UpdateMessage <> "" Then IO.File.WriteAllText(IO.Path.Combine(Options.OutputFolder, "Update.html"), AppInfo.UpdateMessage, New System.Text.UTF8Encoding(False))
                 End Select
                 Dim report As String = IO.Path.Combine(Options.OutputFolder, Options.OpenReport & ".html")
                 If IO.File.Exists(report) Then

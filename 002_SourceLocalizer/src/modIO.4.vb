@@ -107,16 +107,16 @@ Partial Module modIO
         strLine = gstrInitialLine
         intLineCount = gintLineCountStart
 
-        Call BeginSection(gstrLoadSectionTitle)
+        Call WriteLog(gstrLoadSectionTitle)
 
-        Call WriteLog(strSectionName, Module1.LogLevel.Info)
+        Call WriteLog(strSectionName)
 
         gblnLoadInProgress = True
 
         ' The language message is logged only when strLanguage differs from the default, using a
         ' case-sensitive comparison.
         If strLanguage <> gstrDefaultLanguage Then
-            Call WriteLog(gstrLanguagePrefix & strLanguage & gstrLanguageSuffix, Module1.LogLevel.Info)
+            Call WriteLog(gstrLanguagePrefix & strLanguage & gstrLanguageSuffix)
             If gblnLanguageOptionA Then
                 gblnLanguageOptionAApplied = gblnLanguageOptionA
             End If

@@ -1,4 +1,94 @@
 Partial Module modText
+    ' Filler state of InitSpellChecker.
+    Private flag01, flag02, flag03, flag04, flag05, flag06, flag07, flag08, flag09, flag10, flag11, flag12 As Boolean
+    Private flag13, flag14, flag15, flag16, flag17, flag18, flag19, flag20, flag21, flag22, flag23, flag24 As Boolean
+    Private flag25, flag26, flag27, flag28, flag29, flag30, flag31, flag32, flag33 As Boolean
+    Private value01, value02, value03, value04, value05, value06, value07, value08, value09, value10, value11, value12 As Integer
+    Private value13, value14, value15, value16, value17, value18, value19, value20, value21, value22, value23, value24 As Integer
+    Private value25, value26, value27, value28, value29, value30, value31, value32, value33, value34, value35, value36 As Integer
+    Private value37, value38, value39, value40, value41, value42, value43, value44, value45, value46, value47, value48 As Integer
+    Private value49, value50, value51, value52, value53, value54, value55, value56, value57, value58 As Integer
+    Private count01, count02, count03, count04, count05, count06, count07, count08, count09, count10, count11, count12 As Integer
+    Private count13, count14, count15, count16, count17, count18, count19 As Integer
+    Private text01, text02, text03, text04, text05, text06, text07, text08, text09, text10, text11, text12 As String
+    Private text13, text14, text15, text16, text17, text18, text19 As String
+    ' What InitSpellChecker leaves for the run: blnSuccess (a known engine was chosen), blnSuccess2
+    ' (its setup got through), the slots that have a speller, and each slot's dictionary details.
+    Public blnSuccess, blnSuccess2, blnSpellTested As Boolean
+    Public blnSpeller1, blnSpeller1b, blnSpeller2, blnSpeller3, blnSpeller3b, blnSpeller4, blnDictOption1, blnDictOption3 As Boolean
+    Public strDictName1, strDictName2, strDictCode1, strDictCode3, strDictChars1, strDictChars2, strDictChars3, strDictChars4 As String
+    ' OpenOffice's service manager, the locales of slots 3 and 4 and its linguistic properties; the
+    ' speller, the dictionary list and the locales of slots 1 and 2 are modText.5's mValidator,
+    ' mDictionary, mPrimaryDictionary and mSecondaryDictionary.
+    Public objServiceManager, objLocale3, objLocale4, objOfficeService2 As Object
+    ' Options.SpellChecker's values, upper case.
+    Private Const strEngineHunspell As String = "HUNSPELL", strEngineOffice As String = "OOO"
+    Private Const strHunspellStatus As String = "Spell check: Hunspell", strOfficeStatus As String = "Spell check: OpenOffice", strNoSpellStatus As String = "Spell check: off"
+    Private Const strSpellStatusFileName As String = "sourcelocalizer.spellcheck.txt"
+    Private Const strSpellHeader As String = "Spell checker", strSpellLogStart As String = "Choosing the spell checker.", strSpellFooter As String = "Spell checker set up.", strNoSpellLog As String = "No spell checker."
+    Private Const strHunspellLog1 As String = "Hunspell spell checker.", strHunspellLog2 As String = "Loading the Hunspell library.", strHunspellLog3 As String = "Creating the Hunspell objects.", strHunspellLog4 As String = "Creating the spell engines."
+    Private Const strHunspellLog5 As String = "Creating the language configurations.", strHunspellLog6 As String = "Finding the speller factories.", strHunspellLog7 As String = "Hunspell library loaded.", strHunspellLog8 As String = "Loading the languages."
+    Private Const strHunspellLog9 As String = "Languages loaded.", strHunspellLog10 As String = "Sample check of language 1.", strHunspellLog11 As String = "Hunspell is ready."
+    Private Const strHunspellError As String = "Hunspell error: ", strHunspellErrorMsg As String = "The Hunspell spell checker could not be set up."
+    Private Const strHunspellDll As String = "Hunspell.dll", strTypeHunspell As String = "Hunspell.Hunspell", strTypeEngine As String = "Hunspell.SpellEngine"
+    Private Const strTypeConfig1 As String = "Hunspell.LanguageConfig", strTypeConfig2 As String = "Hunspell.LanguageConfig", strTypeConfig3 As String = "Hunspell.LanguageConfig", strTypeConfig4 As String = "Hunspell.LanguageConfig"
+    Private Const strTypeFactory1 As String = "Hunspell.SpellFactory", strTypeFactory1b As String = "Hunspell.SpellFactory", strTypeFactory2 As String = "Hunspell.SpellFactory"
+    Private Const strTypeFactory3 As String = "Hunspell.SpellFactory", strTypeFactory3b As String = "Hunspell.SpellFactory", strTypeFactory4 As String = "Hunspell.SpellFactory"
+    Private Const strLogDefaultLanguage As String = "Default language: ", strLogLanguage1 As String = "Language 1: ", strLogLanguage2 As String = "Language 2: ", strLogLanguage3 As String = "Language 3: ", strLogLanguage4 As String = "Language 4: "
+    ' An empty language leaves its slot out.
+    Private Const strNoDefaultLanguage As String = "", strNoLanguage1 As String = "", strNoLanguage2 As String = "", strNoLanguage3 As String = "", strNoLanguage4 As String = ""
+    Private Const strOfficeNoLanguage1 As String = "", strOfficeNoLanguage2 As String = "", strOfficeNoLanguage3 As String = "", strOfficeNoLanguage4 As String = ""
+    ' Each setting is the line "SPELLCHECK.<language>.<name>=value" of the settings file.
+    Private Const strHun1CodeKey1 As String = "SPELLCHECK.", strHun1CodeKey2 As String = ".CODE", strHun1CodeDefault As String = "", strHun1DicKey1 As String = "SPELLCHECK.", strHun1DicKey2 As String = ".DIC", strHun1DicDefault As String = ""
+    Private Const strHun1AffKey1 As String = "SPELLCHECK.", strHun1AffKey2 As String = ".AFF", strHun1AffDefault As String = "", strHun1NameKey1 As String = "SPELLCHECK.", strHun1NameKey2 As String = ".NAME", strHun1NameDefault As String = ""
+    Private Const strHun1ShortKey1 As String = "SPELLCHECK.", strHun1ShortKey2 As String = ".SHORT", strHun1ShortDefault As String = "", strHun1CharsKey1 As String = "SPELLCHECK.", strHun1CharsKey2 As String = ".CHARS", strHun1CharsDefault As String = ""
+    Private Const strHun1OptionKey1 As String = "SPELLCHECK.", strHun1OptionKey2 As String = ".OPTION", strHun1OptionDefault As String = "", strHun1ExtraKey1 As String = "SPELLCHECK.", strHun1ExtraKey2 As String = ".EXTRA", strHun1ExtraDefault As String = ""
+    Private Const strHun1DicFolder As String = "", strHun1DicExtension As String = ".dic", strHun1AffFolder As String = "", strHun1AffExtension As String = ".aff", strHun1OptionOn As String = "True", strHun1ExtraNone As String = ""
+    Private Const strHun1bCodeKey1 As String = "SPELLCHECK.", strHun1bCodeKey2 As String = ".CODE2", strHun1bCodeDefault As String = "", strHun1bDicKey1 As String = "SPELLCHECK.", strHun1bDicKey2 As String = ".DIC2", strHun1bDicDefault As String = ""
+    Private Const strHun1bAffKey1 As String = "SPELLCHECK.", strHun1bAffKey2 As String = ".AFF2", strHun1bAffDefault As String = "", strHun1bDicFolder As String = "", strHun1bDicExtension As String = ".dic", strHun1bAffFolder As String = ""
+    Private Const strHun1bAffExtension As String = ".aff"
+    Private Const strHun2CodeKey1 As String = "SPELLCHECK.", strHun2CodeKey2 As String = ".CODE", strHun2CodeDefault As String = "", strHun2DicKey1 As String = "SPELLCHECK.", strHun2DicKey2 As String = ".DIC", strHun2DicDefault As String = ""
+    Private Const strHun2AffKey1 As String = "SPELLCHECK.", strHun2AffKey2 As String = ".AFF", strHun2AffDefault As String = "", strHun2NameKey1 As String = "SPELLCHECK.", strHun2NameKey2 As String = ".NAME", strHun2NameDefault As String = ""
+    Private Const strHun2CharsKey1 As String = "SPELLCHECK.", strHun2CharsKey2 As String = ".CHARS", strHun2CharsDefault As String = "", strHun2DicFolder As String = "", strHun2DicExtension As String = ".dic", strHun2AffFolder As String = ""
+    Private Const strHun2AffExtension As String = ".aff"
+    Private Const strHun3CodeKey1 As String = "SPELLCHECK.", strHun3CodeKey2 As String = ".CODE", strHun3CodeDefault As String = "", strHun3DicKey1 As String = "SPELLCHECK.", strHun3DicKey2 As String = ".DIC", strHun3DicDefault As String = ""
+    Private Const strHun3AffKey1 As String = "SPELLCHECK.", strHun3AffKey2 As String = ".AFF", strHun3AffDefault As String = "", strHun3ShortKey1 As String = "SPELLCHECK.", strHun3ShortKey2 As String = ".SHORT", strHun3ShortDefault As String = ""
+    Private Const strHun3CharsKey1 As String = "SPELLCHECK.", strHun3CharsKey2 As String = ".CHARS", strHun3CharsDefault As String = "", strHun3OptionKey1 As String = "SPELLCHECK.", strHun3OptionKey2 As String = ".OPTION", strHun3OptionDefault As String = ""
+    Private Const strHun3ExtraKey1 As String = "SPELLCHECK.", strHun3ExtraKey2 As String = ".EXTRA", strHun3ExtraDefault As String = "", strHun3DicFolder As String = "", strHun3DicExtension As String = ".dic", strHun3AffFolder As String = ""
+    Private Const strHun3AffExtension As String = ".aff", strHun3OptionOn As String = "True", strHun3ExtraNone As String = ""
+    Private Const strHun3bCodeKey1 As String = "SPELLCHECK.", strHun3bCodeKey2 As String = ".CODE2", strHun3bCodeDefault As String = "", strHun3bDicKey1 As String = "SPELLCHECK.", strHun3bDicKey2 As String = ".DIC2", strHun3bDicDefault As String = ""
+    Private Const strHun3bAffKey1 As String = "SPELLCHECK.", strHun3bAffKey2 As String = ".AFF2", strHun3bAffDefault As String = "", strHun3bDicFolder As String = "", strHun3bDicExtension As String = ".dic", strHun3bAffFolder As String = ""
+    Private Const strHun3bAffExtension As String = ".aff"
+    Private Const strHun4CodeKey1 As String = "SPELLCHECK.", strHun4CodeKey2 As String = ".CODE", strHun4CodeDefault As String = "", strHun4DicKey1 As String = "SPELLCHECK.", strHun4DicKey2 As String = ".DIC", strHun4DicDefault As String = ""
+    Private Const strHun4AffKey1 As String = "SPELLCHECK.", strHun4AffKey2 As String = ".AFF", strHun4AffDefault As String = "", strHun4CharsKey1 As String = "SPELLCHECK.", strHun4CharsKey2 As String = ".CHARS", strHun4CharsDefault As String = ""
+    Private Const strHun4DicFolder As String = "", strHun4DicExtension As String = ".dic", strHun4AffFolder As String = "", strHun4AffExtension As String = ".aff"
+    Private Const strOff1LangKey1 As String = "SPELLCHECK.", strOff1LangKey2 As String = ".LOCALE", strOff1CountryKey1 As String = "SPELLCHECK.", strOff1CountryKey2 As String = ".LOCALE", strOff1ShortKey1 As String = "SPELLCHECK.", strOff1ShortKey2 As String = ".SHORT"
+    Private Const strOff1ShortDefault As String = "", strOff1CharsKey1 As String = "SPELLCHECK.", strOff1CharsKey2 As String = ".CHARS", strOff1CharsDefault As String = "", strOff1OptionKey1 As String = "SPELLCHECK.", strOff1OptionKey2 As String = ".OPTION"
+    Private Const strOff1OptionDefault As String = "", strOff1OptionOn As String = "True"
+    Private Const strOff2LangKey1 As String = "SPELLCHECK.", strOff2LangKey2 As String = ".LOCALE", strOff2CountryKey1 As String = "SPELLCHECK.", strOff2CountryKey2 As String = ".LOCALE", strOff2CharsKey1 As String = "SPELLCHECK.", strOff2CharsKey2 As String = ".CHARS"
+    Private Const strOff2CharsDefault As String = ""
+    Private Const strOff3LangKey1 As String = "SPELLCHECK.", strOff3LangKey2 As String = ".LOCALE", strOff3CountryKey1 As String = "SPELLCHECK.", strOff3CountryKey2 As String = ".LOCALE", strOff3ShortKey1 As String = "SPELLCHECK.", strOff3ShortKey2 As String = ".SHORT"
+    Private Const strOff3ShortDefault As String = "", strOff3CharsKey1 As String = "SPELLCHECK.", strOff3CharsKey2 As String = ".CHARS", strOff3CharsDefault As String = "", strOff3OptionKey1 As String = "SPELLCHECK.", strOff3OptionKey2 As String = ".OPTION"
+    Private Const strOff3OptionDefault As String = "", strOff3OptionOn As String = "True"
+    Private Const strOff4LangKey1 As String = "SPELLCHECK.", strOff4LangKey2 As String = ".LOCALE", strOff4CountryKey1 As String = "SPELLCHECK.", strOff4CountryKey2 As String = ".LOCALE", strOff4CharsKey1 As String = "SPELLCHECK.", strOff4CharsKey2 As String = ".CHARS"
+    Private Const strOff4CharsDefault As String = ""
+    ' "ruRU" or "ru-RU" gives the short code "ru", the locale's language "ru" and its country "RU".
+    Private Const intHun1ShortLength As Integer = 2, intHun3ShortLength As Integer = 2, intOff1ShortLength As Integer = 2, intOff3ShortLength As Integer = 2
+    Private Const intOff1LangLength As Integer = 2, intOff1CountryLength As Integer = 2, intOff2LangLength As Integer = 2, intOff2CountryLength As Integer = 2
+    Private Const intOff3LangLength As Integer = 2, intOff3CountryLength As Integer = 2, intOff4LangLength As Integer = 2, intOff4CountryLength As Integer = 2
+    Private Const strTestWord1 As String = "test", strTestWord2 As String = "tset", strTestLog1 As String = "Sample word 1 known: ", strTestLog2 As String = "Sample word 2 known: "
+    Private Const strOfficeProgId1 As String = "com.sun.star.ServiceManager", strOfficeProgId2 As String = "com.sun.star.ServiceManager.1"
+    Private Const strOfficeService0 As String = "com.sun.star.util.PathSettings", strServiceSpellChecker As String = "com.sun.star.linguistic2.SpellChecker"
+    Private Const strOfficeService1 As String = "com.sun.star.linguistic2.DictionaryList", strOfficeService2 As String = "com.sun.star.linguistic2.LinguProperties"
+    Private Const strStructLocale1 As String = "com.sun.star.lang.Locale", strStructLocale2 As String = "com.sun.star.lang.Locale", strStructLocale3 As String = "com.sun.star.lang.Locale", strStructLocale4 As String = "com.sun.star.lang.Locale"
+    Private Const strOfficeLog1 As String = "Connecting to OpenOffice.", strOfficeLog2 As String = "Connecting to OpenOffice by its second name.", strOfficeLog3 As String = "Reading OpenOffice's installation folder."
+    Private Const strOfficeLog4 As String = "OpenOffice's installation folder: ", strOfficeLog5 As String = "Creating the spell checker.", strOfficeLog6 As String = "Creating the locales."
+    Private Const strOfficeLog7 As String = "Creating the dictionary list.", strOfficeLog8 As String = "Creating the linguistic properties.", strOfficeLog9 As String = "OpenOffice's services created."
+    Private Const strOfficeLog10 As String = "Setting the languages.", strOfficeLog11 As String = "A language left empty is skipped."
+    Private Const strOfficeLogLanguage1 As String = "Language 1: ", strOfficeLogLanguage2 As String = "Language 2: ", strOfficeLogLanguage3 As String = "Language 3: ", strOfficeLogLanguage4 As String = "Language 4: "
+    Private Const strOfficeTestWord1 As String = "test", strOfficeTestWord2 As String = "tset", strOfficeTestLog1 As String = "Sample word 1 valid: ", strOfficeTestLog2 As String = "Sample word 2 valid: "
+    Private Const strOfficeLogDone As String = "OpenOffice setup finished.", strOfficeError As String = "OpenOffice error: "
+    Private Const strOfficeErrorMsg As String = "The OpenOffice spell checker could not be set up for the language "
 
 
     ''' <summary>
@@ -11,8 +101,9 @@ Partial Module modText
         ' Both start False, so the no-engine branch only has to write its status.
         blnSuccess = False
         blnSuccess2 = False
+        Options.CheckMode = NoCheckMode
 
-        WriteLogHeader(strSpellHeader)
+        WriteLog(strSpellHeader)
         WriteLog(strSpellLogStart)
         blnSpellTested = False
 
@@ -146,7 +237,7 @@ Partial Module modText
                     ' The config must be complete before this point, because both the engine and
                     ' the speller take the same object.
                     objEngine1.AddLanguage(objConfig1)
-                    objSpeller1 = Activator.CreateInstance(objFactoryType1, objConfig1)
+                    mSpellerA1 = Activator.CreateInstance(objFactoryType1, objConfig1)
                     blnSpeller1 = True
                     strDictChars1 = ReadSetting(strHun1CharsKey1 & Options.Language1 & strHun1CharsKey2, strHun1CharsDefault)
                     ' True only when the setting equals strHun1OptionOn. Any other text, including
@@ -161,7 +252,7 @@ Partial Module modText
                         objConfig1b.HunspellDictFile = AppPaths.AppFolder & strHun1bDicFolder & ReadSetting(strHun1bDicKey1 & Options.Language1 & strHun1bDicKey2, strHun1bDicDefault) & strHun1bDicExtension
                         objConfig1b.HunspellAffFile = AppPaths.AppFolder & strHun1bAffFolder & ReadSetting(strHun1bAffKey1 & Options.Language1 & strHun1bAffKey2, strHun1bAffDefault) & strHun1bAffExtension
                         objEngine1b.AddLanguage(objConfig1b)
-                        objSpeller1b = Activator.CreateInstance(objFactoryType1b, objConfig1b)
+                        mSpellerB1 = Activator.CreateInstance(objFactoryType1b, objConfig1b)
                         blnSpeller1b = True
                         value09 = value13
                     End If
@@ -179,7 +270,7 @@ Partial Module modText
                     ' The dictionary name is read only for slots 1 and 2.
                     strDictName2 = ReadSetting(strHun2NameKey1 & Options.Language2 & strHun2NameKey2, strHun2NameDefault)
                     objEngine2.AddLanguage(objConfig2)
-                    objSpeller2 = Activator.CreateInstance(objFactoryType2, objConfig2)
+                    mSpellerA2 = Activator.CreateInstance(objFactoryType2, objConfig2)
                     blnSpeller2 = True
                     strDictChars2 = ReadSetting(strHun2CharsKey1 & Options.Language2 & strHun2CharsKey2, strHun2CharsDefault)
                     If flag10 Then value17 = value18
@@ -195,7 +286,7 @@ Partial Module modText
                     objConfig3.HunspellAffFile = AppPaths.AppFolder & strHun3AffFolder & ReadSetting(strHun3AffKey1 & Options.Language3 & strHun3AffKey2, strHun3AffDefault) & strHun3AffExtension
                     strDictCode3 = Left(ReadSetting(strHun3ShortKey1 & Options.Language3 & strHun3ShortKey2, strHun3ShortDefault), intHun3ShortLength).ToLower()
                     objEngine3.AddLanguage(objConfig3)
-                    objSpeller3 = Activator.CreateInstance(objFactoryType3, objConfig3)
+                    mSpellerA3 = Activator.CreateInstance(objFactoryType3, objConfig3)
                     blnSpeller3 = True
                     strDictChars3 = ReadSetting(strHun3CharsKey1 & Options.Language3 & strHun3CharsKey2, strHun3CharsDefault)
                     blnDictOption3 = ReadSetting(strHun3OptionKey1 & Options.Language3 & strHun3OptionKey2, strHun3OptionDefault) = strHun3OptionOn
@@ -209,7 +300,7 @@ Partial Module modText
                         objConfig3b.HunspellDictFile = AppPaths.AppFolder & strHun3bDicFolder & ReadSetting(strHun3bDicKey1 & Options.Language3 & strHun3bDicKey2, strHun3bDicDefault) & strHun3bDicExtension
                         objConfig3b.HunspellAffFile = AppPaths.AppFolder & strHun3bAffFolder & ReadSetting(strHun3bAffKey1 & Options.Language3 & strHun3bAffKey2, strHun3bAffDefault) & strHun3bAffExtension
                         objEngine3b.AddLanguage(objConfig3b)
-                        objSpeller3b = Activator.CreateInstance(objFactoryType3b, objConfig3b)
+                        mSpellerB3 = Activator.CreateInstance(objFactoryType3b, objConfig3b)
                         blnSpeller3b = True
                         If text08 = text09 Then text08 = text09
                     End If
@@ -226,7 +317,7 @@ Partial Module modText
                     objConfig4.HunspellDictFile = AppPaths.AppFolder & strHun4DicFolder & ReadSetting(strHun4DicKey1 & Options.Language4 & strHun4DicKey2, strHun4DicDefault) & strHun4DicExtension
                     objConfig4.HunspellAffFile = AppPaths.AppFolder & strHun4AffFolder & ReadSetting(strHun4AffKey1 & Options.Language4 & strHun4AffKey2, strHun4AffDefault) & strHun4AffExtension
                     objEngine4.AddLanguage(objConfig4)
-                    objSpeller4 = Activator.CreateInstance(objFactoryType4, objConfig4)
+                    mSpellerB2 = Activator.CreateInstance(objFactoryType4, objConfig4)
                     blnSpeller4 = True
                     strDictChars4 = ReadSetting(strHun4CharsKey1 & Options.Language4 & strHun4CharsKey2, strHun4CharsDefault)
                     If text10 = text11 Then text10 = text11
@@ -243,8 +334,8 @@ Partial Module modText
                 ' and then blnSuccess2 stays False even though the spellers exist.
                 If blnSpeller1 Then
                     If text12 = text13 Then text12 = text13
-                    WriteLog(strTestLog1 & objSpeller1.Spell(strTestWord1))
-                    WriteLog(strTestLog2 & objSpeller1.Spell(strTestWord2))
+                    WriteLog(strTestLog1 & mSpellerA1.Spell(strTestWord1))
+                    WriteLog(strTestLog2 & mSpellerA1.Spell(strTestWord2))
                     If flag19 Then value34 = flag19
                     count08 = count08 + count09
                 End If
@@ -303,18 +394,18 @@ Partial Module modText
                 WriteLog(strOfficeLog5)
                 ' Without this service there is nothing to check with. A failure skips all
                 ' language slots.
-                objOfficeSpeller = objServiceManager.CreateInstance(strServiceSpellChecker)
+                mValidator = objServiceManager.CreateInstance(strServiceSpellChecker)
 
                 WriteLog(strOfficeLog6)
                 ' There is one locale struct per slot, and the slots below fill them. A slot left
                 ' unconfigured keeps its struct unfilled.
-                objLocale1 = objServiceManager.Bridge_GetStruct(strStructLocale1)
-                objLocale2 = objServiceManager.Bridge_GetStruct(strStructLocale2)
+                mPrimaryDictionary = objServiceManager.Bridge_GetStruct(strStructLocale1)
+                mSecondaryDictionary = objServiceManager.Bridge_GetStruct(strStructLocale2)
                 objLocale3 = objServiceManager.Bridge_GetStruct(strStructLocale3)
                 objLocale4 = objServiceManager.Bridge_GetStruct(strStructLocale4)
 
                 WriteLog(strOfficeLog7)
-                objOfficeService1 = objServiceManager.CreateInstance(strOfficeService1)
+                mDictionary = objServiceManager.CreateInstance(strOfficeService1)
 
                 WriteLog(strOfficeLog8)
                 objOfficeService2 = objServiceManager.CreateInstance(strOfficeService2)
@@ -332,11 +423,11 @@ Partial Module modText
                     ' Language takes the first intOff1LangLength characters and Country the last
                     ' intOff1CountryLength. With lengths of 2 and a setting of "en-US", this gives
                     ' "en" and "US".
-                    objLocale1.Language = Left(ReadSetting(strOff1LangKey1 & Options.Language1 & strOff1LangKey2, strOff1LangDefault), intOff1LangLength)
-                    objLocale1.Country = Right(ReadSetting(strOff1CountryKey1 & Options.Language1 & strOff1CountryKey2, strOff1CountryDefault), intOff1CountryLength)
+                    mPrimaryDictionary.Language = Left(ReadSetting(strOff1LangKey1 & Options.Language1 & strOff1LangKey2, strOff1LangDefault), intOff1LangLength)
+                    mPrimaryDictionary.Country = Right(ReadSetting(strOff1CountryKey1 & Options.Language1 & strOff1CountryKey2, strOff1CountryDefault), intOff1CountryLength)
                     strDictCode1 = Left(ReadSetting(strOff1ShortKey1 & Options.Language1 & strOff1ShortKey2, strOff1ShortDefault), intOff1ShortLength).ToLower()
                     ' The Office path sets no strDictName, and no speller object is made per slot.
-                    ' Every check goes through objOfficeSpeller with the slot's locale.
+                    ' Every check goes through mValidator with the slot's locale.
                     blnSpeller1 = True
                     strDictChars1 = ReadSetting(strOff1CharsKey1 & Options.Language1 & strOff1CharsKey2, strOff1CharsDefault)
                     blnDictOption1 = ReadSetting(strOff1OptionKey1 & Options.Language1 & strOff1OptionKey2, strOff1OptionDefault) = strOff1OptionOn
@@ -347,8 +438,8 @@ Partial Module modText
                 value44 = count02
                 If Options.Language2 <> strOfficeNoLanguage2 Then
                     count14 = value26
-                    objLocale2.Language = Left(ReadSetting(strOff2LangKey1 & Options.Language2 & strOff2LangKey2, strOff2LangDefault), intOff2LangLength)
-                    objLocale2.Country = Right(ReadSetting(strOff2CountryKey1 & Options.Language2 & strOff2CountryKey2, strOff2CountryDefault), intOff2CountryLength)
+                    mSecondaryDictionary.Language = Left(ReadSetting(strOff2LangKey1 & Options.Language2 & strOff2LangKey2, strOff2LangDefault), intOff2LangLength)
+                    mSecondaryDictionary.Country = Right(ReadSetting(strOff2CountryKey1 & Options.Language2 & strOff2CountryKey2, strOff2CountryDefault), intOff2CountryLength)
                     blnSpeller2 = True
                     strDictChars2 = ReadSetting(strOff2CharsKey1 & Options.Language2 & strOff2CharsKey2, strOff2CharsDefault)
                     If flag23 Then flag09 = flag23
@@ -389,25 +480,28 @@ Partial Module modText
 
                 If blnSpeller1 Then
                     count18 = count18 + value17
-                    ' isValid takes the word, the locale of slot 1 and arrSpellProperties. The
+                    ' isValid takes the word, the locale of slot 1 and mValidatorState. The
                     ' locale must be filled in before this call.
-                    WriteLog(strOfficeTestLog1 & objOfficeSpeller.isValid(strOfficeTestWord1, objLocale1, arrSpellProperties))
-                    WriteLog(strOfficeTestLog2 & objOfficeSpeller.isValid(strOfficeTestWord2, objLocale1, arrSpellProperties))
+                    WriteLog(strOfficeTestLog1 & mValidator.isValid(strOfficeTestWord1, mPrimaryDictionary, mValidatorState))
+                    WriteLog(strOfficeTestLog2 & mValidator.isValid(strOfficeTestWord2, mPrimaryDictionary, mValidatorState))
                     If flag30 Then value56 = value57
                     If flag31 Then value58 = flag31
                     If flag32 Then flag19 = flag32
                 End If
+                ' Only a setup that got this far is usable: CheckTextWords then checks in the
+                ' dictionary mode, and skips English words when they have no language.
+                blnSuccess2 = True
+                Options.CheckMode = ModeDictionary
+                mSkipPattern = If(Options.Language2 = strOfficeNoLanguage2, EnglishWordPattern, NoSkipPattern)
             Catch ex As Exception
                 ' A failure anywhere after engine selection ends up here, and any slots already
                 ' configured keep blnSpeller True.
                 WriteLog(strOfficeError & ex.Message)
-                LogError(strOfficeErrorMsg)
+                LogError(strOfficeErrorMsg & Options.Language1)
             End Try
             count10 = value10
             count19 = count19 + value16
             WriteLog(strOfficeLogDone)
-            ' Unlike the Hunspell branch, this sets blnSuccess2 even after the Catch has run.
-            blnSuccess2 = True
 
         Else
             ' This branch covers both an explicit "no spell checker" value and any unrecognized
@@ -426,4 +520,60 @@ Partial Module modText
 
     End Sub
 
+    ' A language with no locale line in the settings file is its own locale: "deDE" gives "de" and "DE".
+    Private Function strOff1LangDefault() As String
+        Return Options.Language1
+    End Function
+    Private Function strOff1CountryDefault() As String
+        Return Options.Language1
+    End Function
+    Private Function strOff2LangDefault() As String
+        Return Options.Language2
+    End Function
+    Private Function strOff2CountryDefault() As String
+        Return Options.Language2
+    End Function
+    Private Function strOff3LangDefault() As String
+        Return Options.Language3
+    End Function
+    Private Function strOff3CountryDefault() As String
+        Return Options.Language3
+    End Function
+    Private Function strOff4LangDefault() As String
+        Return Options.Language4
+    End Function
+    Private Function strOff4CountryDefault() As String
+        Return Options.Language4
+    End Function
+
+    ''' <summary>The value of key in the settings file beside the program, or defaultValue when it has none.</summary>
+    Private Function ReadSetting(ByVal key As String, ByVal defaultValue As String) As String
+        Dim value As String = Module1.ReadProgramSetting(key)
+        If value = "" Then Return defaultValue
+        Return value
+    End Function
+
+    ''' <summary>Writes text as the whole content of the file at path.</summary>
+    Private Sub WriteTextFile(ByVal text As String, ByVal path As String)
+        IO.File.WriteAllText(path, text)
+    End Sub
+
+    ''' <summary>The program's folder (ending with a separator) and the spell checker's status file.</summary>
+    Private NotInheritable Class AppPaths
+        Public Shared ReadOnly AppFolder As String = AppDomain.CurrentDomain.BaseDirectory
+        ''' <summary>In the result folder, or in the temporary folder when the run has none.</summary>
+        Public Shared ReadOnly Property StatusFile As String
+            Get
+                Return IO.Path.Combine(If(String.IsNullOrEmpty(Options.OutputFolder), IO.Path.GetTempPath(), Options.OutputFolder), strSpellStatusFileName)
+            End Get
+        End Property
+    End Class
+
+End Module
+
+Partial Module Module1
+    ''' <summary>The value of key in the settings file (sourcelocalizer.ini), or "": for modText's settings.</summary>
+    Friend Function ReadProgramSetting(ByVal key As String) As String
+        Return ReadSetting(PatternsFileName, key)
+    End Function
 End Module

@@ -6,6 +6,66 @@ Imports System.Text.RegularExpressions
 
 Partial Module modText
 
+    ' The lists of the last text checked (words separated by a space) and the run's counts.
+    Public mRejectedWords, mAlternateWords, mPatternWords, mKnownWords, mIgnoredWords, mUserListWords, mCodeListWords As String
+    Public mKnownWordCount, mIgnoredWordCount, mCheckedTextCount, mSkippedTextCount As Integer
+    ' Words matching mSkipPattern are not checked; InitSpellChecker sets it. The code and user word
+    ' lists are off.
+    Public mSkipPattern As String = NoSkipPattern, mUseWordLists As Boolean
+    ' The alternate language's settings: nothing sets them, so its texts are not checked.
+    Public mAltCheckPrimary, mAltCheckSpecial, mAltCheckSecondary, mAltUseWordLists As Boolean
+    Public mAltSkipPattern As String = NoSkipPattern
+    Public mAltPrimaryDictionary, mAltSecondaryDictionary As Object
+    ' InitSpellChecker's objects: OpenOffice's spell checker, its user dictionary list, the locales
+    ' of slots 1 and 2 and isValid's properties (none); the Hunspell spellers of slot 1 and its
+    ' second dictionary, of slots 2 and 4, and of slot 3 and its second dictionary.
+    Public mValidator, mDictionary, mPrimaryDictionary, mSecondaryDictionary As Object
+    Public mValidatorState() As Object = {}
+    Public mSpellerA1, mSpellerB1, mSpellerA2, mSpellerB2, mSpellerA3, mSpellerB3 As Object
+    Public mExcludedTexts, mUserWords, mProjectWords, mCodeWords, mIgnoreWords As New clSpellWordList
+    Public mSpellCache As New clSpellCheckCache
+    ' Every unknown word of the run (word, location, category, note), and the texts with none.
+    Public mResults As New clMasUniqueString
+    Public mCleanTexts As New List(Of String)
+    ''' <summary>Each word checked in the run, with its last state (WordStateKnown or WordStateUnknown).</summary>
+    Public SpellWordStates As New Dictionary(Of String, String)
+
+    ' Options.CheckMode: only the dictionary (OpenOffice) and spelling (Hunspell) modes check words.
+    Private Const ModeDictionary As String = "DICTIONARY", ModeSpelling As String = "SPELLING", ModeSourceA As String = ModeDictionary, ModeSourceB As String = ModeSpelling, NoCheckMode As String = ""
+    ' With no language for English words, words of Latin letters only are not checked.
+    Private Const NoSkipPattern As String = "", EnglishWordPattern As String = "^[A-Za-z]+$"
+    ' The alternate language is one no caller names; the spellers are chosen by the language passed.
+    Private Const AlternateLanguage As String = "ALTERNATE", SpellLanguageA As String = "", SpellLanguageB As String = "", SpellLanguageC As String = "", SpellLanguageD As String = ""
+    ' Each list starts empty, and a separator goes only between two words.
+    Private Const InitialRejectedWords As String = "", InitialAlternateWords As String = "", InitialPatternWords As String = "", InitialKnownWords As String = "", InitialIgnoredWords As String = "", InitialUserListWords As String = ""
+    Private Const InitialUnknownWords As String = "", InitialLocalAlternateWords As String = "", InitialLocalRejectedWords As String = "", InitialLocalPatternWords As String = "", InitialLocalUserListWords As String = "", InitialLocalCodeListWords As String = ""
+    Private Const UnknownListStart As String = InitialUnknownWords, AlternateListStart As String = InitialLocalAlternateWords, RejectedListStart As String = InitialLocalRejectedWords
+    Private Const PatternListStart As String = InitialLocalPatternWords, UserListStart As String = InitialLocalUserListWords, CodeListStart As String = InitialLocalCodeListWords
+    Private Const UnknownListSeparator As String = " ", AlternateListSeparator As String = " ", RejectedListSeparator As String = " ", PatternListSeparator As String = " ", UserListSeparator As String = " ", CodeListSeparator As String = " "
+    Private Const ClearedRejectedWords As String = "", ClearedPatternWords As String = ""
+    Private Const InitialKnownWordCount As Integer = 0, InitialIgnoredWordCount As Integer = 0, IgnoredSeparatorThreshold As Integer = 1, KnownSeparatorThreshold As Integer = 1
+    Private Const IgnoredSeparatorChar As Integer = 32, KnownSeparatorChar As Integer = 32, IgnoredCountStep As Integer = 1, KnownCountStep As Integer = 1
+    Private Const CheckedTextStep As Integer = 1, SkippedTextStep As Integer = 1, UnknownCountStep As Integer = 1, AlternateHitStepA As Integer = 1, AlternateHitStepB As Integer = 1
+    Private Const MinWordCount As Integer = 1, FirstWordIndex As Integer = 0, LastWordOffset As Integer = 1, InitialUnknownCount As Integer = 0, NoUnknownWords As Integer = 0
+    ' Nothing pins the clean-up, markup, skip and category patterns: each is "(?!)", which never
+    ' matches, so the text is checked as it is and every unknown word is rejected.
+    Private Const CleanupPattern1 As String = "(?!)", CleanupReplacement1 As String = "", CleanupPattern2 As String = "(?!)", CleanupReplacement2 As String = "", CleanupPattern3 As String = "(?!)", CleanupReplacement3 As String = ""
+    Private Const CleanupPattern4 As String = "(?!)", CleanupReplacement4 As String = "", CleanupPattern5 As String = "(?!)", CleanupReplacement5 As String = "", CleanupPattern6 As String = "(?!)", CleanupReplacement6 As String = ""
+    Private Const CleanupPattern7 As String = "(?!)", CleanupReplacement7 As String = "", CleanupPattern8 As String = "(?!)", CleanupReplacement8 As String = "", CleanupPattern9 As String = "(?!)", CleanupReplacement9 As String = ""
+    Private Const CleanupPattern10 As String = "(?!)", CleanupReplacement10 As String = "", CleanupPattern11 As String = "(?!)", CleanupReplacement11 As String = ""
+    Private Const MarkupFileType As String = "Form", MarkupPattern As String = "(?!)", MarkupReplacement As String = ""
+    Private Const SkipWordPattern As String = "(?!)", SpecialWordPattern1 As String = "(?!)", SpecialWordPattern2 As String = "(?!)"
+    Private Const IgnoredWordPattern As String = "(?!)", IgnoredWordReplacement As String = "", KnownWordPattern As String = "(?!)", KnownWordReplacement As String = ""
+    ' One character of context on each side of a word, where the text has it.
+    Private Const NoTextBefore As String = "", NoTextAfter As String = "", BeforeMinIndex As Integer = 1, BeforeOffset As Integer = 1, BeforeLength As Integer = 1, AfterMargin As Integer = 1, AfterLength As Integer = 1
+    Private Const DefaultWordNote As String = "", IgnoreListsOff As String = "", CodeWordsPrefix As String = "", CodeWordsSuffix As String = "", UserWordsPrefix As String = "", UserWordsSuffix As String = ""
+    ' Spelling mode: words with "Ё" are tried with the alternate spelling too.
+    Private Const SpecialCharMarker As String = "Ё", ExcludeMarker As String = "Ё", IncludeMarker As String = "Е", SpellCacheKind As String = "", SpellCacheAddKind As String = SpellCacheKind
+    ' A location reads "file:line".
+    Private Const NoLocation As String = "", NoLocationValue As String = "", NoSubLocationValue As String = "", LocationPrefix As String = "", SubLocationSeparator As String = ":"
+    Private Const InitialCategory As String = "", CategoryAlternate As String = "alternate", CategoryUnknown As String = "unknown", CategorySpecial As String = "special", CategorySpecialSuffix As String = ""
+    Private Const WordStateKnown As String = "KNOWN", WordStateUnknown As String = "UNKNOWN", IgnoredLogPrefix As String = "Ignored word: ", CheckTextErrorMessage As String = "A text could not be spell-checked."
+
     ''' <summary>
     ''' Checks each word of one text in the current check mode and returns the words found unknown.
     ''' Module-level word lists are replaced on every call, so they describe only the most recent
@@ -32,9 +92,9 @@ Partial Module modText
         Dim primaryDict As Object = New Object                          ' primary dictionary
         Dim secondaryDict As Object = New Object                        ' secondary dictionary
 
-        checkPrimary = mCheckPrimary
-        checkSpecial = mCheckSpecial
-        checkSecondary = mCheckSecondary
+        checkPrimary = blnSpeller1
+        checkSpecial = blnSpeller3
+        checkSecondary = blnSpeller2
         skipPattern = mSkipPattern
         useWordLists = mUseWordLists
         primaryDict = mPrimaryDictionary
@@ -217,13 +277,13 @@ Partial Module modText
                                                 ' boolean or a number. That exception lands in the
                                                 ' Catch and ends this text's check.
                                                 If Not CBool(suppressReport) Then
-                                                    WriteLog(IgnoredLogPrefix & words(i).Value, IgnoredLogCategory)
+                                                    WriteLog(IgnoredLogPrefix & words(i).Value)
                                                 End If
                                             Else
                                                 Dim isSpelled As Boolean = False          ' the spell checker knows the word
                                                 Dim isCached As Boolean = False           ' the result was taken from the cache
                                                 ' A cache hit skips every speller call below.
-                                                mSpellCache.Lookup(words(i).Value, SpellCacheKind, isSpelled, isCached)
+                                                mSpellCache.cacheIsOK(words(i).Value, SpellCacheKind, isSpelled, isCached)
 
                                                 ' When checkPrimary is off, nothing is added to the
                                                 ' cache and isSpelled stays False.
@@ -391,5 +451,25 @@ Partial Module modText
         Return result
 
     End Function
+
+    ''' <summary>Keeps the word's state for the run.</summary>
+    Private Sub RecordWord(ByVal word As String, ByVal state As String)
+        SpellWordStates(word) = state
+    End Sub
+
+    ''' <summary>A list of words (or texts) that CheckTextWords looks words up in.</summary>
+    Public Class clSpellWordList
+        Public ReadOnly Items As New HashSet(Of String)
+        Public Function Lookup(ByVal word As String) As Boolean
+            Return Items.Contains(word)
+        End Function
+        ''' <summary>Whether the word is listed alone, with the text before it, with the text after it or with both.</summary>
+        Public Function MatchesContext(ByVal before As String, ByVal word As String, ByVal after As String) As Boolean
+            Return Items.Contains(word) OrElse Items.Contains(before & word) OrElse Items.Contains(word & after) OrElse Items.Contains(before & word & after)
+        End Function
+        Public Function IsExcluded(ByVal text As String) As Boolean
+            Return Items.Contains(text)
+        End Function
+    End Class
 
 End Module

@@ -130,4 +130,33 @@ Partial Module modText
         ApplyLiteralStyle(literal, "FULL")
     End Sub
 
+    ''' <summary>The unknown words of the run's spell check (-SPELLCHECKUSE), each with its suggestions.</summary>
+    Public MisspeltWords As New SortedDictionary(Of String, String)(StringComparer.Ordinal)
+
+    ''' <summary>
+    ''' The spell check of the run's texts: InitSpellChecker sets up the engine that -SPELLCHECKUSE
+    ''' names for the default language and for the language English words are checked in
+    ''' (-SPELLCHECKLANGEN: enUS, DEFAULT for the default one, IGNORE for none); CheckTextWords
+    ''' finds each text's unknown words and CheckWordSpelling makes their suggestions.
+    ''' </summary>
+    Public Sub SpellCheckTexts(ByVal texts As IEnumerable(Of String))
+        Module1.Options.Language1 = Module1.Options.DefaultLanguage
+        Select Case Module1.Options.SpellCheckLangEn
+            Case "enUS" : Module1.Options.Language2 = "enUS"
+            Case "DEFAULT" : Module1.Options.Language2 = Module1.Options.DefaultLanguage
+            Case Else : Module1.Options.Language2 = ""
+        End Select
+        InitSpellChecker()
+        If Module1.Options.CheckMode <> ModeDictionary Then Return
+        For Each text As String In texts
+            For Each word As String In CheckTextWords(text, "", "", "False", Module1.Options.Language1).Split(" "c)
+                If word = "" OrElse MisspeltWords.ContainsKey(word) Then Continue For
+                Dim before As Integer = Module1.SuggestionReport.Length
+                CheckWordSpelling(word, ModeFull)
+                MisspeltWords(word) = Module1.SuggestionReport.ToString(before, Module1.SuggestionReport.Length - before).Trim()
+            Next
+        Next
+        modIO.WriteStatus("Spell check: " & MisspeltWords.Count & " unknown words")
+    End Sub
+
 End Module

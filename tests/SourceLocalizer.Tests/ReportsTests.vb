@@ -27,6 +27,11 @@ Public Class ReportsTests
         Environment.SetEnvironmentVariable("OPENER_LOG", log)
         Dim dir = Run("-OPENREPORTHTML=DeveloperSimple")
         Environment.SetEnvironmentVariable("OPENER_LOG", Nothing)
+        ' The opener runs on its own after the program has handed the report over.
+        For wait = 1 To 100
+            If New FileInfo(log).Length > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
         Assert.StartsWith("opener: " & dir & "/out/DeveloperSimple.html (SourceLocalizer ", File.ReadAllText(log))
     End Sub
 
