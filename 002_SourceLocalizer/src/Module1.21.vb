@@ -11,7 +11,76 @@ Imports System.Security.Cryptography
 
 Partial Module Module1
 
+    ' Filler state of BuildGraphFile: declared only so that its code compiles.
+    Private track5, track10, track11, track14, track19, track20, track23, track24, track28, track29, track30, track33, track43, track60, track63, track70 As Boolean
+    Private track71, track72, track73, track74, track77, track78, track81, track85, track90, track91, track92, track93, track97, track102, track105, track107 As Boolean
+    Private track108, track109, track112, track114, track115, track124, track127, track130, track132, track133, track134, track137, track138, track145, track152, track154 As Boolean
+    Private track157, track161, track164, track166, track168, track173, track177, track180, track181, track184, track188, track189, track192, track194, track197, track198 As Boolean
+    Private track200, track201, track205, track207, track208, track209, track210, track214, track215 As Boolean
+    Private track1, track2, track3, track4, track6, track7, track8, track9, track12, track13, track15, track16, track17, track18, track21, track22 As Integer
+    Private track25, track26, track27, track31, track32, track34, track35, track36, track37, track38, track39, track40, track41, track42, track44, track45 As Integer
+    Private track46, track47, track48, track49, track50, track51, track52, track53, track54, track55, track56, track57, track58, track59, track61, track62 As Integer
+    Private track64, track65, track66, track67, track68, track69, track75, track76, track79, track80, track82, track83, track84, track86, track87, track88 As Integer
+    Private track89, track94, track95, track96, track98, track99, track100, track101, track103, track104, track106, track110, track111, track113, track116, track117 As Integer
+    Private track118, track119, track120, track121, track122, track123, track125, track126, track128, track129, track131, track135, track136, track139, track140, track141 As Integer
+    Private track143, track144, track146, track147, track148, track149, track150, track151, track153, track155, track156, track158, track159, track160, track162, track163 As Integer
+    Private track165, track167, track169, track170, track171, track172, track174, track175, track176, track178, track179, track182, track183, track185, track186, track187 As Integer
+    Private track190, track191, track193, track195, track196, track199, track202, track203, track204, track206, track211, track212, track213, track216, track217, track218 As Integer
+
+    ' Graph selection and switches in Options.Options, compared upper-cased: GRAPH(NAME) selects a
+    ' graph; a switch is KEY(*) for every graph or KEY(NAME) for one, so no key is part of another.
+    Private Const selectOpen As String = "GRAPH(", selectClose As String = ")", modeTwoOpen As String = "MODE2(", modeTwoClose As String = ")", modeThreeOpen As String = "MODE3(", modeThreeClose As String = ")"
+    Private Const namedKey As String = "NAMED(*)", namedOpen As String = "NAMED(", namedClose As String = ")", modesKey As String = "MODES(*)", modesOpen As String = "MODES(", modesClose As String = ")"
+    Private Const framesKey As String = "FRAMES(*)", framesOpen As String = "FRAMES(", framesClose As String = ")", allKey As String = "ALL(*)", allOpen As String = "ALL(", allClose As String = ")"
+    Private Const firstKey As String = "TAGFIRST(*)", firstOpen As String = "TAGFIRST(", firstClose As String = ")", secondKey As String = "TAGSECOND(*)", secondOpen As String = "TAGSECOND(", secondClose As String = ")", thirdKey As String = "TAGTHIRD(*)", thirdOpen As String = "TAGTHIRD(", thirdClose As String = ")"
+    Private Const mergeKey As String = "MERGEINTRO(*)", mergeOpen As String = "MERGEINTRO(", mergeClose As String = ")", plainSkipKey As String = "SKIPPLAIN(*)", plainSkipOpen As String = "SKIPPLAIN(", plainSkipClose As String = ")", outroSkipKey As String = "SKIPOUTRO(*)", outroSkipOpen As String = "SKIPOUTRO(", outroSkipClose As String = ")"
+    ' Mode 2: the elements give their intro frames (checks A and D); mode 3: their loop frames (B and C).
+    Private Const modeDefault As String = "1", modeTwo As String = "2", modeThree As String = "3", modeCheckA As String = modeTwo, modeCheckB As String = modeThree, modeCheckC As String = modeThree, modeCheckD As String = modeTwo
+    Private Const remainA As Integer = 1, introExpected As Integer = 0, remainB As Integer = 2, introMinB As Integer = 1, remainC As Integer = 1, remainD As Integer = 2
+    Private Const animNameDefault As String = "", altNameDefault As String = "", animNameNamed As String = "anim", altNameNamed As String = "anim", animNamePlain As String = "anim", altNamePlain As String = "anim"
+    Private Const animNameA1 As String = "loop", altNameA1 As String = "loop", animNameA2 As String = "introloop", altNameA2 As String = "introloop", animNameB1 As String = "loop", altNameB1 As String = "loop", animNameB2 As String = "introloop", altNameB2 As String = "introloop"
+    Private Const frameAnimName As String = "frame", frameAltName As String = "frame", introAnimName As String = "intro", outroAnimName As String = "outro", introTagFirst As String = "1", introTagSecond As String = "2", introTagThird As String = "3"
+    Private Const minElements As Integer = 1, firstElement As Integer = 0, lastElementOffset As Integer = 1, minFrames As Integer = 1, minMatches As Integer = 1, firstMatch As Integer = 0, nextMatch As Integer = 1, lastMatchOffset As Integer = 1
+    Private Const firstFrame As Integer = 1, frameStart As Integer = firstFrame, introThreshold As Integer = 1, introStep As Integer = 1, outroThreshold As Integer = 1, outroStep As Integer = 1, introReset As Integer = 0
+    Private Const firstLine As Integer = 0, lastLineOffset As Integer = 1, previousLineOffset As Integer = 1, startLength As Integer = 0, clearLength As Integer = 0
+    Private Const lineInit As String = "", lineDefault As String = "", introTotalInit As Integer = 0, loopTotalInit As Integer = 0, outroTotalInit As Integer = 0, introFramesInit As Integer = 0, loopFramesInit As Integer = 0, outroFramesInit As Integer = 0
+    Private Const noIntro As Integer = introTotalInit, noLoop As Integer = loopTotalInit, noOutro As Integer = outroTotalInit, noFrameRate As String = ""
+    ' Backslashes become "/"; each folder of a source path is a segment followed by a separator.
+    Private Const pathPattern As String = "\\", pathReplacement As String = "/", folderPattern As String = "[^/\\]+(?=[/\\])", folderSeparator As String = "/", summaryPattern As String = "^.*/", summaryReplacement As String = ""
+    ' The definition file: "key=value" header and footer lines around the sorted entry lines.
+    ' Every line ends with Chr(10).
+    Private Const headerEnd1 As Integer = 10, headerEnd2 As Integer = 10, headerEnd3 As Integer = 10, headerEnd4 As Integer = 10, headerEnd5 As Integer = 10, headerEnd6 As Integer = 10, headerEnd7 As Integer = 10, headerEnd8 As Integer = 10
+    Private Const headerEnd9 As Integer = 10, headerEnd10 As Integer = 10, headerEnd11 As Integer = 10, headerEnd12 As Integer = 10, headerEnd13 As Integer = 10, headerEnd14 As Integer = 10, headerEnd15 As Integer = 10
+    Private Const listHeaderEnd As Integer = 10, folderLineEnd As Integer = 10, linkLineEnd As Integer = 10, entryLineEnd As Integer = 10, sourceLineEnd As Integer = 10, frameLineEnd As Integer = 10, frameSourceEnd As Integer = 10, tooManyEnd As Integer = 10
+    Private Const footerEnd1 As Integer = 10, footerEnd2 As Integer = 10, footerEnd3 As Integer = 10, closingEnd As Integer = 10
+    Private Const header1 As String = "[graph]", header2 As String = "version=1", header3 As String = "sorted=yes", header4 As String = "unique=yes", header5 As String = "separator=" & folderSeparator
+    Private Const header6a As String = "file=", header6b As String = "/", header6c As String = "", header6d As String = "/", header6e As String = "", header6f As String = ".graph", header7a As String = "name=", header7b As String = "", header7c As String = ""
+    Private Const header8 As String = "[list]", header9a As String = "path=", header9b As String = "/", header9c As String = "", header9d As String = "/", header9e As String = "", header9f As String = ".list", header10a As String = "title=", header10b As String = "", header10c As String = ""
+    Private Const header11 As String = "[options]", header12 As String = "firstframe=1", header13 As String = "tags=intro,loop,outro", header14a As String = "suffix=", header14b As String = "", header15a As String = "extension=.", header15b As String = ""
+    Private Const listHeader1 As String = "[entries]", listHeader2 As String = "", listHeader3 As String = "", listHeader4 As String = "", listHeader5 As String = ""
+    Private Const folderLine1 As String = "folder ", folderLine2 As String = folderSeparator, folderLine3 As String = " ", folderLine4 As String = "", linkLine1 As String = "link ", linkLine2 As String = " ", linkLine3 As String = folderSeparator, linkLine4 As String = ""
+    Private Const namedLine1 As String = "entry ", namedLine2 As String = " ", namedLine3 As String = " ", namedLine4 As String = "", plainLine1 As String = "entry ", plainLine2 As String = " ", plainLine3 As String = ""
+    Private Const sourceLine1 As String = "source ", sourceLine2 As String = " ", sourceLine3 As String = " ", sourceLine4 As String = "", frameLine1 As String = "frame ", frameLine2 As String = " ", frameLine3 As String = " ", frameLine4 As String = ""
+    Private Const frameSource1 As String = "framesource ", frameSource2 As String = " ", frameSource3 As String = "_", frameSource4 As String = " ", frameSource5 As String = "", skippedFrameLine As String = "", skippedOutroLine As String = ""
+    Private Const tooManyText1 As String = "error more than ", tooManyText2 As String = " lines"
+    ' The summary gives the rate halved, then the frame totals, then the rate itself.
+    Private Const footer1a As String = "framerate=", footer1b As String = "", footer2 As String = "[summary]", footer3a As String = "summary=", footer3b As String = "", closing As String = "[end]"
+    Private Const rateLabel As String = " halfrate=", rateDivisor As Integer = 2, introLabel As String = " intro=", loopLabel As String = " loop=", outroLabel As String = " outro=", totalTail As String = "", rateLabelB As String = " rate=", rateDivisorB As Integer = 1, summaryTail As String = ""
+    Private Const msgBuilding As String = "Building the graph file ", msgNotSelected As String = "The graph is not selected in the options.", msgFinished As String = "Graph file done."
+
+    ' The root folder named in a graph file's header; nothing sets it.
+    Private Structure GraphPaths
+        Public RootFolder As String
+    End Structure
+    Private paths As GraphPaths
+
     Partial Public Class clGraphFiles
+
+        ' What BuildGraphFile reads of an element; nothing fills these.
+        Partial Private Class clGraphFilesElement
+            Public Id, SourcePath As String
+            Public FrameCount, IntroFrames, LoopFrames, OutroFrames As Integer
+        End Class
 
         ''' <summary>
         ''' Returns the full definition text for one graph. A graph that is not selected in
@@ -21,7 +90,7 @@ Partial Module Module1
 
             ' The builder is shared between calls, so it is cut back before anything is
             ' written. If the graph is not selected, only this cut-back content is returned.
-            outputBuilder.Length = startLength
+            IlIIlIlIIlIIIllIIlllIIll.Length = startLength
             WriteStatus(msgBuilding & graphName)
 
             If track1 = track2 Then track1 = track2
@@ -30,12 +99,12 @@ Partial Module Module1
             ' Options are matched case-insensitively by upper-casing both sides. The name must
             ' appear between the open and close markers, so a name that is only part of
             ' another name's tag does not match.
-            If settings.Options.ToUpper().Contains(selectOpen & graphName.ToUpper() & selectClose) Then
+            If Options.Options.ToUpper().Contains(selectOpen & graphName.ToUpper() & selectClose) Then
                 Dim mode As String = modeDefault
                 If track5 = True Then track6 = track7
                 ' Mode three is checked after mode two, so if both are set for this graph,
                 ' mode three wins.
-                If settings.Options.ToUpper().Contains(modeTwoOpen & graphName.ToUpper() & modeTwoClose) Then
+                If Options.Options.ToUpper().Contains(modeTwoOpen & graphName.ToUpper() & modeTwoClose) Then
                     If track8 = track9 Then track8 = track9
                     mode = modeTwo
                     If track10 = True Then track11 = track10
@@ -43,7 +112,7 @@ Partial Module Module1
                 End If
 
                 If track14 = True Then track11 = track14
-                If settings.Options.ToUpper().Contains(modeThreeOpen & graphName.ToUpper() & modeThreeClose) Then
+                If Options.Options.ToUpper().Contains(modeThreeOpen & graphName.ToUpper() & modeThreeClose) Then
                     If track15 = track16 Then track15 = track16
                     mode = modeThree
                     If track17 = track18 Then track17 = track18
@@ -55,27 +124,27 @@ Partial Module Module1
                 graphPath = System.Text.RegularExpressions.Regex.Replace(graphPath, pathPattern, pathReplacement)
                 ' The entry lines and builder are reset again, so nothing from an earlier
                 ' graph ends up in this file.
-                outputLines.Clear() : outputBuilder.Length = clearLength
+                IlIIlIlIIlIIIllIlIIIlIlI.Clear() : IlIIlIlIIlIIIllIIlllIIll.Length = clearLength
 
-                outputBuilder.Append(header1 & Chr(headerEnd1))
-                outputBuilder.Append(header2 & Chr(headerEnd2))
-                outputBuilder.Append(header3 & Chr(headerEnd3))
-                outputBuilder.Append(header4 & Chr(headerEnd4))
-                outputBuilder.Append(header5 & Chr(headerEnd5))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header1 & Chr(headerEnd1))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header2 & Chr(headerEnd2))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header3 & Chr(headerEnd3))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header4 & Chr(headerEnd4))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header5 & Chr(headerEnd5))
 
-                outputBuilder.Append(header6a & paths.RootFolder & header6b & settings.Prefix & header6c & graphName & header6d & settings.Prefix & header6e & graphName & header6f & Chr(headerEnd6))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header6a & paths.RootFolder & header6b & Options.Prefix & header6c & graphName & header6d & Options.Prefix & header6e & graphName & header6f & Chr(headerEnd6))
 
-                outputBuilder.Append(header7a & settings.Prefix & header7b & graphName & header7c & Chr(headerEnd7))
-                outputBuilder.Append(header8 & Chr(headerEnd8))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header7a & Options.Prefix & header7b & graphName & header7c & Chr(headerEnd7))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header8 & Chr(headerEnd8))
 
-                outputBuilder.Append(header9a & paths.RootFolder & header9b & settings.Prefix & header9c & graphName & header9d & settings.Prefix & header9e & graphName & header9f & Chr(headerEnd9))
-                outputBuilder.Append(header10a & settings.Prefix & header10b & graphName & header10c & Chr(headerEnd10))
-                outputBuilder.Append(header11 & Chr(headerEnd11))
-                outputBuilder.Append(header12 & Chr(headerEnd12))
-                outputBuilder.Append(header13 & Chr(headerEnd13))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header9a & paths.RootFolder & header9b & Options.Prefix & header9c & graphName & header9d & Options.Prefix & header9e & graphName & header9f & Chr(headerEnd9))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header10a & Options.Prefix & header10b & graphName & header10c & Chr(headerEnd10))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header11 & Chr(headerEnd11))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header12 & Chr(headerEnd12))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header13 & Chr(headerEnd13))
 
-                outputBuilder.Append(header14a & settings.Suffix & header14b & Chr(headerEnd14))
-                outputBuilder.Append(header15a & settings.Suffix & header15b & Chr(headerEnd15))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header14a & Options.Suffix & header14b & Chr(headerEnd14))
+                IlIIlIlIIlIIIllIIlllIIll.Append(header15a & Options.Suffix & header15b & Chr(headerEnd15))
 
                 Dim namedEntries As Boolean = False
                 If track23 = True Then track24 = track23
@@ -83,7 +152,7 @@ Partial Module Module1
 
                 ' Each option here and below can be switched on for every graph with its own
                 ' key, or for this graph alone with the name between markers.
-                If settings.Options.ToUpper().Contains(namedKey) = True Or settings.Options.ToUpper().Contains(namedOpen & graphName.ToUpper() & namedClose) = True Then
+                If Options.Options.ToUpper().Contains(namedKey) = True Or Options.Options.ToUpper().Contains(namedOpen & graphName.ToUpper() & namedClose) = True Then
                     If track27 = track15 Then track27 = track15
                     namedEntries = True
                     If track28 = True Then track29 = track28
@@ -95,7 +164,7 @@ Partial Module Module1
                 Dim modeEntries As Boolean = False
                 If track33 = True Then track21 = track34
                 track7 = track35
-                If settings.Options.ToUpper().Contains(modesKey) = True Or settings.Options.ToUpper().Contains(modesOpen & graphName.ToUpper() & modesClose) Then
+                If Options.Options.ToUpper().Contains(modesKey) = True Or Options.Options.ToUpper().Contains(modesOpen & graphName.ToUpper() & modesClose) Then
                     If track36 = track37 Then track36 = track37
                     modeEntries = True
                     track38 = track39
@@ -109,7 +178,7 @@ Partial Module Module1
                 track13 += track42
                 track43 = True
 
-                If settings.Options.ToUpper().Contains(framesKey) = True Or settings.Options.ToUpper().Contains(framesOpen & graphName.ToUpper() & framesClose) Then
+                If Options.Options.ToUpper().Contains(framesKey) = True Or Options.Options.ToUpper().Contains(framesOpen & graphName.ToUpper() & framesClose) Then
                     track44 = track45
                     frameEntries = True
                     If track46 = track47 Then track46 = track47
@@ -119,7 +188,7 @@ Partial Module Module1
                 Dim includeAll As Boolean = False
                 track50 += track51
 
-                If settings.Options.ToUpper().Contains(allKey) = True Or settings.Options.ToUpper().Contains(allOpen & graphName.ToUpper() & allClose) Then
+                If Options.Options.ToUpper().Contains(allKey) = True Or Options.Options.ToUpper().Contains(allOpen & graphName.ToUpper() & allClose) Then
                     track52 += track53
                     includeAll = True
                     If track54 = track9 Then track54 = track9
@@ -128,7 +197,7 @@ Partial Module Module1
                 track55 += track21
 
                 Dim tagThird As Boolean = False
-                If settings.Options.ToUpper().Contains(thirdKey) = True Or settings.Options.ToUpper().Contains(thirdOpen & graphName.ToUpper() & thirdClose) Then
+                If Options.Options.ToUpper().Contains(thirdKey) = True Or Options.Options.ToUpper().Contains(thirdOpen & graphName.ToUpper() & thirdClose) Then
                     track56 += track57
                     tagThird = True
                 End If
@@ -137,7 +206,7 @@ Partial Module Module1
                 Dim tagSecond As Boolean = False
                 If track60 Then track25 = track38
 
-                If settings.Options.ToUpper().Contains(secondKey) = True Or settings.Options.ToUpper().Contains(secondOpen & graphName.ToUpper() & secondClose) Then
+                If Options.Options.ToUpper().Contains(secondKey) = True Or Options.Options.ToUpper().Contains(secondOpen & graphName.ToUpper() & secondClose) Then
                     tagSecond = True
                     If track61 = track62 Then track61 = track62
                     If track63 Then track57 = track58
@@ -147,7 +216,7 @@ Partial Module Module1
                 track64 += track65
 
                 Dim tagFirst As Boolean = False
-                If settings.Options.ToUpper().Contains(firstKey) = True Or settings.Options.ToUpper().Contains(firstOpen & graphName.ToUpper() & firstClose) Then
+                If Options.Options.ToUpper().Contains(firstKey) = True Or Options.Options.ToUpper().Contains(firstOpen & graphName.ToUpper() & firstClose) Then
                     track66 += track67
                     tagFirst = True
                     If track68 = track69 Then track68 = track69
@@ -160,7 +229,7 @@ Partial Module Module1
                 track75 = track76
                 track77 = True
 
-                If settings.Options.ToUpper().Contains(mergeKey) = True Or settings.Options.ToUpper().Contains(mergeOpen & graphName.ToUpper() & mergeClose) Then
+                If Options.Options.ToUpper().Contains(mergeKey) = True Or Options.Options.ToUpper().Contains(mergeOpen & graphName.ToUpper() & mergeClose) Then
                     mergeIntro = True
                     track78 = True
                 End If
@@ -171,7 +240,7 @@ Partial Module Module1
                 track84 += track56
                 track85 = True
 
-                If settings.Options.ToUpper().Contains(plainSkipKey) = True Or settings.Options.ToUpper().Contains(plainSkipOpen & graphName.ToUpper() & plainSkipClose) Then
+                If Options.Options.ToUpper().Contains(plainSkipKey) = True Or Options.Options.ToUpper().Contains(plainSkipOpen & graphName.ToUpper() & plainSkipClose) Then
                     track86 = track87
                     skipPlainFrames = True
                     If track88 = track89 Then track88 = track89
@@ -182,7 +251,7 @@ Partial Module Module1
                 If track92 Then track93 = track92
                 track67 += track94
 
-                If settings.Options.ToUpper().Contains(outroSkipKey) = True Or settings.Options.ToUpper().Contains(outroSkipOpen & graphName.ToUpper() & outroSkipClose) Then
+                If Options.Options.ToUpper().Contains(outroSkipKey) = True Or Options.Options.ToUpper().Contains(outroSkipOpen & graphName.ToUpper() & outroSkipClose) Then
                     skipOutroFrames = True
                     track95 = track96
                     track97 = True
@@ -206,13 +275,13 @@ Partial Module Module1
 
                 ' A list header line is added only when there are at least minElements
                 ' elements. Sorting moves it to its place among the other lines.
-                If elements.Count >= minElements Then
+                If IlIIlIlIIlIIIllIlIlIIlIl.Count >= minElements Then
                     track99 += track100
                     If track15 = track101 Then track15 = track101
                     line = listHeader1 & listHeader2 & listHeader3 & listHeader4 & listHeader5
-                    outputLines.Add(line & Chr(listHeaderEnd))
+                    IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(listHeaderEnd))
                     track102 = True
-                    For index = firstElement To elements.Count - lastElementOffset
+                    For index = firstElement To IlIIlIlIIlIIIllIlIlIIlIl.Count - lastElementOffset
                         If track103 = track104 Then track103 = track104
                         If track14 = True Then track73 = track14
                         track105 = True
@@ -220,9 +289,9 @@ Partial Module Module1
                         ' element can add many lines and push the count past MaxLines, which
                         ' is why the count is checked again after the loop. Once the limit is
                         ' passed, every remaining element is skipped and tooMany is set.
-                        If outputLines.Count <= settings.MaxLines Then
+                        If IlIIlIlIIlIIIllIlIIIlIlI.Count <= Options.MaxLines Then
                             track106 += track98
-                            element = elements(index)
+                            element = IlIIlIlIIlIIIllIlIlIIlIl(index)
                             If track5 = True Then track107 = track5
 
                             ' VB gives Not a higher precedence than And, and And a higher one
@@ -247,13 +316,13 @@ Partial Module Module1
                                     ' The path then grows by one level at 224.
                                     For matchIndex As Integer = nextMatch To matches.Count - lastMatchOffset
                                         line = folderLine1 & folder & folderLine2 & matches(matchIndex).Value & folderLine3 & matches(matchIndex).Value & folderLine4
-                                        outputLines.Add(line & Chr(folderLineEnd))
+                                        IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(folderLineEnd))
                                         ' This line is built before folder is extended at 224,
                                         ' so it refers to the parent, not to the new child
                                         ' folder.
                                         line = linkLine1 & folder & linkLine2 & folder & linkLine3 & matches(matchIndex).Value & linkLine4
                                         folder = folder & folderSeparator & matches(matchIndex).Value
-                                        outputLines.Add(line & Chr(linkLineEnd))
+                                        IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(linkLineEnd))
                                     Next
                                     track22 = track113 : If track114 = True Then track115 = track114
                                 End If
@@ -348,9 +417,9 @@ Partial Module Module1
                                 track94 = track6
                                 ' Each listed element always adds an entry line and a source
                                 ' line, whether or not frame entries are on.
-                                outputLines.Add(line & Chr(entryLineEnd))
+                                IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(entryLineEnd))
                                 line = sourceLine1 & element.SourcePath & sourceLine2 & element.Id & sourceLine3 & altName & sourceLine4
-                                outputLines.Add(line & Chr(sourceLineEnd))
+                                IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(sourceLineEnd))
                                 If track162 = track163 Then track162 = track163
                                 track51 += track67
                                 track164 = True
@@ -453,9 +522,9 @@ Partial Module Module1
                                             track181 = True
                                         Else
                                             If track182 = track183 Then track182 = track183
-                                            outputLines.Add(line & Chr(frameLineEnd))
+                                            IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(frameLineEnd))
                                             line = frameSource1 & element.Id & frameSource2 & element.Id & frameSource3 & frame.ToString() & frameSource4 & altName & frameSource5
-                                            outputLines.Add(line & Chr(frameSourceEnd))
+                                            IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(frameSourceEnd))
                                             track123 = track59
                                             track184 = True
                                         End If
@@ -483,15 +552,15 @@ Partial Module Module1
                 End If
                 ' This catches an overflow caused by the last element handled. The per-element
                 ' check above never sees that one.
-                If outputLines.Count > settings.MaxLines Then tooMany = True
+                If IlIIlIlIIlIIIllIlIIIlIlI.Count > Options.MaxLines Then tooMany = True
 
                 track35 += track199
 
                 ' On overflow, all collected entry lines are replaced by one message line that
                 ' states the limit. The header, footer and closing are still written.
                 If tooMany = True Then
-                    outputLines.Clear()
-                    outputLines.Add(tooManyText1 & settings.MaxLines.ToString() & tooManyText2 & Chr(tooManyEnd))
+                    IlIIlIlIIlIIIllIlIIIlIlI.Clear()
+                    IlIIlIlIIlIIIllIlIIIlIlI.Add(tooManyText1 & Options.MaxLines.ToString() & tooManyText2 & Chr(tooManyEnd))
                     If track200 Then track201 = track200
                     If track134 Then track152 = track134
 
@@ -503,22 +572,22 @@ Partial Module Module1
                 ' repeats by comparing each line with its neighbour. Folder and link lines
                 ' repeated for elements in the same folder are removed this way. The entry
                 ' lines come out in sorted order, not in the order they were added.
-                outputLines.Sort()
+                IlIIlIlIIlIIIllIlIIIlIlI.Sort()
 
-                If outputLines.Count >= minOutputLines Then
+                If IlIIlIlIIlIIIllIlIIIlIlI.Count >= minOutputLines Then
                     track49 = track155
                     track94 += track100
-                    For index = firstLine To outputLines.Count - lastLineOffset
+                    For index = firstLine To IlIIlIlIIlIIIllIlIIIlIlI.Count - lastLineOffset
                         ' The first line has no earlier neighbour to compare with, so it is
                         ' always written.
                         If index = firstLineIndex Then
                             track76 = track12
                             If track141 = track204 Then track141 = track204
 
-                            outputBuilder.Append(outputLines(index))
-                        ElseIf outputLines(index) <> outputLines(index - previousLineOffset) Then
+                            IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
+                        ElseIf IlIIlIlIIlIIIllIlIIIlIlI(index) <> IlIIlIlIIlIIIllIlIIIlIlI(index - previousLineOffset) Then
                             track117 = track202
-                            outputBuilder.Append(outputLines(index))
+                            IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
 
                             If track205 Then track206 = track65
                             If track207 Then track14 = track207
@@ -534,7 +603,7 @@ Partial Module Module1
 
                 ' The timing footer is written only when a frame rate is set. Otherwise the
                 ' file goes straight to the closing line.
-                If settings.FrameRate <> noFrameRate Then
+                If Options.FrameRate <> noFrameRate Then
                     Dim summary As String = System.Text.RegularExpressions.Regex.Replace(graphPath, summaryPattern, summaryReplacement)
 
                     If track10 Then track35 = track150
@@ -550,14 +619,14 @@ Partial Module Module1
                         ' VB's / operator returns a Double, so the rate is rounded. Math.Round
                         ' rounds halves to the even number by default, so 12.5 becomes 12.
                         ' Convert.ToInt32 throws if FrameRate cannot be read as an integer.
-                        summary = summary & rateLabel & Math.Round(Convert.ToInt32(settings.FrameRate) / rateDivisor).ToString() & introLabel & introTotal.ToString() & loopLabel & loopTotal.ToString() & outroLabel & outroTotal.ToString() & totalLabel & (introTotal + loopTotal + outroTotal).ToString() & totalTail & rateLabelB & Math.Round(Convert.ToInt32(settings.FrameRate) / rateDivisorB).ToString() & summaryTail
+                        summary = summary & rateLabel & Math.Round(System.Convert.ToInt32(Options.FrameRate) / rateDivisor).ToString() & introLabel & introTotal.ToString() & loopLabel & loopTotal.ToString() & outroLabel & outroTotal.ToString() & totalLabel & (introTotal + loopTotal + outroTotal).ToString() & totalTail & rateLabelB & Math.Round(System.Convert.ToInt32(Options.FrameRate) / rateDivisorB).ToString() & summaryTail
                         If track213 = track182 Then track213 = track182
                         If track214 Then track145 = track214
                     End If
 
-                    outputBuilder.Append(footer1a & settings.FrameRate & footer1b & Chr(footerEnd1))
-                    outputBuilder.Append(footer2 & Chr(footerEnd2))
-                    outputBuilder.Append(footer3a & summary & footer3b & Chr(footerEnd3))
+                    IlIIlIlIIlIIIllIIlllIIll.Append(footer1a & Options.FrameRate & footer1b & Chr(footerEnd1))
+                    IlIIlIlIIlIIIllIIlllIIll.Append(footer2 & Chr(footerEnd2))
+                    IlIIlIlIIlIIIllIIlllIIll.Append(footer3a & summary & footer3b & Chr(footerEnd3))
 
                     If track115 Then track149 = track149
                     If track215 Then track29 = track215
@@ -566,7 +635,7 @@ Partial Module Module1
 
                 ' The closing line is written for every selected graph, including one that hit
                 ' the line limit.
-                outputBuilder.Append(closing & Chr(closingEnd))
+                IlIIlIlIIlIIIllIIlllIIll.Append(closing & Chr(closingEnd))
                 track217 += track131
             Else
                 track125 += track64
@@ -577,7 +646,7 @@ Partial Module Module1
             track149 += track75
             WriteStatus(msgFinished)
 
-            Return outputBuilder.ToString()
+            Return IlIIlIlIIlIIIllIIlllIIll.ToString()
 
         End Function
 

@@ -2,9 +2,62 @@ Imports System.Text.RegularExpressions
 Imports System.IO
 Partial Module Module1
 
+    ' Noise state: flags, counters and texts that only take part in filler statements.
+    Public counter1, counter2, counter3, counter4, counter5, counter6, counter7, counter8, counter9, counter10, counter11, counter12, counter13, counter14, counter15 As Integer
+    Public counter16, counter17, counter18, counter19, counter20, counter21, counter22, counter23, counter25, counter26, counter27, counter28, counter29, counter30 As Integer
+    Public counter31, counter32, counter33, counter34, counter35, counter36, counter37, counter38, counter39, counter40, counter41, counter42, counter43, counter44, counter45 As Integer
+    Public guardFlag1, guardFlag2, guardFlag3, guardFlag4, guardFlag5, guardFlag6, guardFlag7, guardFlag8, guardFlag9, guardFlag10, guardFlag11, guardFlag12 As Boolean
+    Public guardFlag13, guardFlag14, guardFlag15, guardFlag16, guardFlag17, guardFlag18, guardFlag19, guardFlag20, guardFlag21, guardFlag22, guardFlag23 As Boolean
+    Public guardFlag24, guardFlag25, guardFlag26, guardFlag27, guardFlag28, guardFlag29, guardFlag30, guardFlag31, guardFlag32, guardFlag33, guardFlag34 As Boolean
+    Public text1, text2, text3, text4, text5, text6, text7, text8, text9 As String
+    Public triggterm, triggterm1, triggterm2, TermDefVal, TermDefVal1, TermDefVal2, TermDefVal3, eventNameTerm, EventNameDefVal, IdentTaggerStringKeepIntact, IdentTaggerDefault As String
+    Public nullarray, nullimput, disable, disable1, intracks, NopType As Boolean
+    Public foundevent, foundstart, foundname, foundquote, foundmethname, foundunhandled As Boolean
+    Public cutarray, CutArrayBase, cutindex, CutIndexBase, intmax, IntConstMax, linecount, LineCountBase As Integer
+    Public triggarray, ArrayBaseVal, arrayMark, matchCount, ArrayCounterIncCnt, ArrayCounterIncCnt1 As Integer
+
+    ' DoEventSearch reads a definition file: "[NAME]" starts a group, "+" before the name adds
+    ' to an existing group of that name instead of replacing it; "ITEM = source" lines fill it;
+    ' a trailing backslash continues a line; lines starting with ";" are comments.
+    Private ReadOnly EmptyEvent As NamedCount
+    Private Const InitialLineText As String = "", InitialTermText As String = "", InitialVarName As String = "", InitialSource As String = ""
+    Private Const InitialCounter As Integer = 0, InitialIndex As Integer = 0, VarNameMax As String = "", SourceNameMax As String = ""
+    Private Const LogFileStream As String = "eventsearch.log", SWLogFile As String = "eventsearch.log", streamin1 As String = "eventsearch.log", lineDisplayLogFile As String = "eventsearch.log"
+    Private Const PrefixLogTag As String = "Event search in ", TaggerCategory As String = ", first line: ", MessageTooLong As String = "...", ByteLimitLogTaggerType As Integer = 80
+    Private Const SubjectLogTag As String = "Event search in ", SubjectCategory As String = ", subject: ", SubjectTaggerString As String = "", SubjectMessageEnd As String = ""
+    ' A subject is a file path; 260 is the classic Windows path limit.
+    Private Const TaggerSubjectLimit As Integer = 260
+    ' "&lt;" and "&gt;" become "<" (60) and ">" (62).
+    Private Const Notatedtagger As String = "&lt;", ProgOutputTagChar As Integer = 60, NotatedTaggerEvt As String = "&gt;", AltProgOutputTagChar As Integer = 62
+    ' Every non-empty line is one match; all of them are scanned, with a progress tick every 100.
+    Private Const EvFunctionStart As String = "[^\r\n]+", FwdSearchStartIndex As Integer = 0, MinProgMatches As Integer = 1, MinDeclMatches As Integer = 1
+    Private Const FwdCutOff As Integer = 100, FwdProgChunks As Integer = 100, LoopIncrement As Integer = 1
+    Private Const LineContinuePattern As String = "\\\s*$", FwdSearchIndexIncCnt As Integer = 1, FwdSearchIndexIncCntBase As Integer = 1, IndexIncrement As Integer = 1
+    Private Const CleanupString As String = "\s*\\\s*$", NullStr As String = "", CleanupString1 As String = "^\s*", LineBreakStr As String = " "
+    Private Const PatternMatchExpr As String = "^\s*([\w.]+)\s*=\s*(.*)$", NamePatternIndex As Integer = 1, SourcePatternIndex As Integer = 2
+    ' The table's tokens are comma-separated (44), so a source may hold no comma of its own.
+    Private Const ReplacePattern As String = "^\s+|\s+$", ReplaceTermStr As String = "", ReplaceIml As String = ",", ReplaceImlCmp As String = ";"
+    Private Const ArrayDefConvThru As Integer = 44, ArrayDefConvThruVal As Integer = 44, IncUnitCount As Integer = 1
+    Private Const RegExIsHtmlPattern0 As String = "[\uFEFF\u200B]", RegExIsValPattern As String = "\S"
+    Private Const RegExIsByteOrderMark As String = "\uFEFF", RegExReplaceIsByOrderMark As String = "", RegExIsZeroWidthSpace As String = "\u200B", RegExReplaceIsZeroSpace As String = ""
+    ' Item names: a plain name or a dotted one.
+    Private Const rStructParseHandler As String = "^\w+$", CmplrTaggers As String = "^\w+(\.\w+)+$"
+    Private Const UserEventMatch As String = "^\s*\[[^\]]*\]\s*$", Notatedfunccomp As String = "^\s*\[\s*([^\]]*?)\s*\]\s*$", UserNotatedStr As String = "$1"
+    ' Recognised lines become "", so they are not logged as unhandled.
+    Private Const DefaultReturnStr As String = "", NopStr As String = "", CmpNmSpace As String = "", NullValPosConv As String = "", NopCompareStr As String = ""
+    Private Const CmpNmTerm As String = "^\s*(;|$)", RegDblQuote As String = """"
+    Private Const DefaultTermStr As String = "", UserDefinedTermApos As String = "", DefaultIncrement1 As Integer = 1, DefaultDelegateEvt As String = "", ArrayCntDefVal As Integer = 1
+    Private Const EmptyNameStr As String = "", NamePrefixPattern As String = "^\+", NamePrefixReplacement As String = "", MergePattern As String = "^\+"
+    ' "]" cannot stand in a group name, so it marks a name that was merged.
+    Private Const MergedNameStr As String = "]", MergedNameCompare As String = "]"
+    Private Const MinEventCount As Integer = 1, FirstEventIndex As Integer = 0, LastEventOffset As Integer = 1, EventCountIncrement As Integer = 1, EventIndexOffset As Integer = 1
+    Private Const MinEventCountWarn As Integer = 1000, NewEventLogTag As String = "Many entries; another from ", NewEventLogIndex As String = " at match "
+    Private Const UnhandledLineLogTag As String = "Line not recognised in ", UnhandledLineLogIndex As String = " at match "
+    Private Const TagsFoundText As String = "Event search finished.", TagsFoundStr As String = "Matches scanned: ", PrefixLogCall As String = "Event search failed in "
+
     ''' <summary>
     ''' Reads srcfile as UTF-8, joins continued declarations and gathers handler names and sources
-    ''' into triggevent, then merges each named group into modmain.Events or appends it. srcfile2
+    ''' into triggevent, then merges each named group into Definitions.Entries or appends it. srcfile2
     ''' appears only in the subject log line and partialsearch is not read.
     ''' </summary>
     Private Sub DoEventSearch(ByVal srcfile As String, ByVal srcfile2 As String, ByVal partialsearch As Boolean)
@@ -15,10 +68,10 @@ Partial Module Module1
         Dim rVarName As String = InitialVarName
         Dim rSource As String = InitialSource
         modIO.OpenFileWrite(LogFileStream)
-        modIO.InitLogFile(SWLogFile, modmain.gApplicationStartupPath)
+        modIO.InitLogFile(SWLogFile, AppDomain.CurrentDomain.BaseDirectory)
         modIO.WriteStatus(srcfile)
             Try
-                Dim triggevent As eventstruct = EmptyEvent
+                Dim triggevent As NamedCount = EmptyEvent
                 modIO.OpenFileWrite(streamin1)
                 Dim sr1 As StreamReader = New StreamReader(srcfile, System.Text.Encoding.UTF8)
                 index = InitialIndex
@@ -138,13 +191,13 @@ Partial Module Module1
                                 rVarName = triggevent.Name
                                 rVarName = Regex.Replace(rVarName, NamePrefixPattern, NamePrefixReplacement)
                                 foundname = True
-                                If modmain.EventCount >= MinEventCount Then
+                                If Definitions.EntryCount >= MinEventCount Then
                                     ' The search has no early exit, so every existing entry with
                                     ' this name is updated, not only the first.
-                                    For n = FirstEventIndex To modmain.EventCount - LastEventOffset
+                                    For n = FirstEventIndex To Definitions.EntryCount - LastEventOffset
                                         If guardFlag16 Then counter19 = counter20
                                         cutarray = counter12
-                                        If modmain.Events(n).Name = rVarName Then
+                                        If Definitions.Entries(n).Name = rVarName Then
                                             text1 = text2
                                             If triggterm = TermDefVal2 Then triggterm = TermDefVal2
                                             If guardFlag17 Then IntConstMax = counter21
@@ -152,11 +205,11 @@ Partial Module Module1
                                             ' entry and replacing it outright.
                                             If Regex.IsMatch(triggevent.Name, MergePattern) Then
                                                 counter22 = counter22 + counter2
-                                                modmain.Events(n).Count = modmain.Events(n).Count + triggevent.Count
-                                                modmain.Events(n).Item = modmain.Events(n).Item & triggevent.Item
-                                                modmain.Events(n).Value = modmain.Events(n).Value & triggevent.Value
+                                                Definitions.Entries(n).Count = Definitions.Entries(n).Count + triggevent.Count
+                                                Definitions.Entries(n).Item = Definitions.Entries(n).Item & triggevent.Item
+                                                Definitions.Entries(n).Value = Definitions.Entries(n).Value & triggevent.Value
                                             Else
-                                                modmain.Events(n) = triggevent
+                                                Definitions.Entries(n) = triggevent
                                                 ArrayCounterIncCnt1 = LineCountBase
                                             End If
                                             ' This marker tells the check below that a match was
@@ -180,15 +233,15 @@ Partial Module Module1
                                     counter35 = arrayMark
                                     ' Reaching MinEventCountWarn only logs a warning. The event is
                                     ' still appended.
-                                    If modmain.EventCount >= MinEventCountWarn Then
+                                    If Definitions.EntryCount >= MinEventCountWarn Then
                                         counter36 = counter36 + counter37
                                         AddWarning(NewEventLogTag & srcfile & NewEventLogIndex & index.ToString)
                                     End If
                                     ' The count is raised before the store, so the new event lands
                                     ' at EventCount - EventIndexOffset. Nothing here checks the
-                                    ' size of Events.
-                                    modmain.EventCount = modmain.EventCount + EventCountIncrement
-                                    modmain.Events(modmain.EventCount - EventIndexOffset) = triggevent
+                                    ' size of Definitions.Entries.
+                                    Definitions.EntryCount = Definitions.EntryCount + EventCountIncrement
+                                    Definitions.Entries(Definitions.EntryCount - EventIndexOffset) = triggevent
                                     If text3 = text4 Then text3 = text4
                                 End If
                                 If guardFlag21 Then guardFlag22 = guardFlag21
@@ -250,4 +303,21 @@ Partial Module Module1
             If guardFlag4 Then guardFlag34 = guardFlag4
     End Sub
 
+    ''' <summary>The first line of text, the head that DoEventSearch logs.</summary>
+    Private Function TaggerTypeHead(ByVal text As String) As String
+        Return text.Split({vbCr, vbLf}, 2, StringSplitOptions.None)(0)
+    End Function
+
+End Module
+
+Partial Module modIO
+    ''' <summary>Opens path for writing, creating it when missing; what it holds stays.</summary>
+    Public Sub OpenFileWrite(ByVal path As String)
+        System.IO.File.AppendAllText(path, "")
+    End Sub
+
+    ''' <summary>Starts the log file fileName in folder, empty.</summary>
+    Public Sub InitLogFile(ByVal fileName As String, ByVal folder As String)
+        System.IO.File.WriteAllText(System.IO.Path.Combine(folder, fileName), "")
+    End Sub
 End Module

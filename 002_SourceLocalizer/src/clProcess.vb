@@ -450,6 +450,12 @@ Public Structure AppOptions
    Public Flag56 As Boolean
    ' No parameter sets it, so it stays 0: no limit.
    Public MaxWorkingSet As Long
+   ' Read by clGraphFiles.BuildGraphFile; no parameter sets them.
+   Public Options As String
+   Public Prefix As String
+   Public Suffix As String
+   Public MaxLines As Integer
+   Public FrameRate As String
 End Structure
 Public Structure RunState
    Public Flag1 As Boolean

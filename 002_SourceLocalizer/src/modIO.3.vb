@@ -1,5 +1,112 @@
 Partial Module modIO
 
+    ' CreateCommentedSourceFileList: messages.
+    Private Const sListFileText As String = "Listing the source lines for "
+    Private Const sListFileEnd As String = "..."
+    Private Const sStatusReading As String = "Reading the source file..."
+    Private Const sPullingFunctions As String = "Pulling functions..."
+    Private Const sCommentFilePrefix As String = "Comment: "
+    Private Const sCommentFileSuffix As String = ""
+    Private Const sOpeningFile As String = "Opening "
+    Private Const sLinesAddedText As String = "Lines added: "
+    Private Const sFileErrorText As String = "The source file could not be read: "
+    Private Const sListDoneText As String = "The source list is done."
+
+    ' CreateCommentedSourceFileList: the modes that FunctionKeyWordStr names, and the text a
+    ' skipped header or footer line becomes (empty, so that it is dropped as sEmptyLine).
+    Private Const sModeSkipHeader As String = "SKIPHEADER"
+    Private Const sModeSkipFooter As String = "SKIPFOOTER"
+    Private Const sModeEndMarker As String = "ENDMARKER"
+    Private Const sModeBracket As String = "BRACKET"
+    Private Const sModeUpperCase As String = "UPPERCASE"
+    Private Const iHeaderLines As Integer = 1
+    Private Const sHeaderReplacement As String = ""
+    Private Const sFooterReplacement As String = ""
+    Private Const sEndMarkerReplacement As String = "END"
+    Private Const sOpenBracket As String = "\{"
+    Private Const sOpenBracketReplacement As String = ""
+    Private Const sUpperPattern As String = "\s+"
+    Private Const sUpperReplacement As String = " "
+
+    ' CreateCommentedSourceFileList: line cleanup. Function definitions are left out; doubled
+    ' quotes become single ones, and comment slashes at the start or end go.
+    Private Const sfunctionPreserveLine As String = "^\s*function\b"
+    Private Const sDoubleQuoteGood As String = """"""
+    Private Const sDoubleQuoteReplacementGood As String = """"
+    Private Const sStartEndSlashesDoubleGood As String = "^//|//$"
+    Private Const sStartEndReplacement As String = ""
+    Private Const sStartEndSlashesSingleGood As String = "^/|/$"
+    Private Const sStartEndReplacementSingle As String = ""
+    Private Const sBodyPatternA As String = "^\s+"
+    Private Const sBodyReplacementA As String = ""
+    Private Const sBodyPatternB As String = "\s+$"
+    Private Const sBodyReplacementB As String = ""
+    ' With "comment" in sCommentLine, comment lines are emptied (and so dropped); doc comments
+    ' (''') stay.
+    Private Const sCommentMarker As String = "COMMENT"
+    Private Const sCommentLinePattern As String = "^\s*'"
+    Private Const sCommentSkipPattern As String = "^\s*'''"
+    Private Const sCommentLineReplacement As String = ""
+    ' A line continued with " _" is added, then trimmed of the continuation until none is left.
+    Private Const sLineBreakPattern As String = "\s_$"
+    Private Const sLineBreakRemove As String = sLineBreakPattern
+    Private Const sLineBreakReplacement As String = ""
+
+    ' CreateCommentedSourceFileList: sentinels, counts and separators (character codes: 10 line
+    ' feed, 58 colon). The block reads "prefix:", then one line each, then an empty line.
+    Private Const sNoComment As String = ""
+    Private Const sNoPrefix As String = ""
+    Private Const sEmptyLine As String = ""
+    Private Const sSSBlankString As String = ""
+    Private Const giStringBuilderableSize As Integer = 0
+    Private Const iInitialLineCount As Integer = 0
+    Private Const iLineNumberStart As Integer = 0
+    Private Const iLineStep As Integer = 1
+    Private Const iLineStepA As Integer = 1
+    Private Const iLineStepB As Integer = 1
+    Private Const iMinimumTextLength As Integer = 0
+    Private Const iLineBreakChar As Integer = 10
+    Private Const iLineEndChar As Integer = 10
+    Private Const iPrefixChar1 As Integer = 58
+    Private Const iPrefixChar2 As Integer = 10
+    Private Const iTextEndChar As Integer = 10
+
+    ' CreateCommentedSourceFileList: filler state. These take part only in statements whose
+    ' results nothing reads.
+    Private gbAddTrace, gbAddTraceCopy, gbAppendFlag, gbAppendFlagCopy, gbAppendTrace As Boolean
+    Private gbAppendTraceCopy, gbBodyTrace, gbBodyTraceCopy, gbBracketTrace As Boolean
+    Private gbCommentColor, gbCommentColorDefault, gbCommentColorSet, gbCommentFlag As Boolean
+    Private gbCommentFlagCopy, gbCommentTrace, gbCommentTraceCopy, gbFileDone As Boolean
+    Private gbFileStateReset, gbFooterModeUsed, gbFooterTrace, gbHeaderCountReset As Boolean
+    Private gbHeaderDefault, gbHeaderFlag, gbHeaderFlagCopy, gbHeaderFlagReset As Boolean
+    Private gbHeaderMode, gbHeaderModeUsed, gbHeaderState, gbLineRead, gbListStarted As Boolean
+    Private gbLoopFlag, gbLoopFlagCopy, gbLoopMarkReload, gbLoopMarkReset, gbMatchTrace As Boolean
+    Private gbMatchTraceCopy, gbReadFlag, gbReadFlagCopy, gbReadTrace, gbSkipTrace As Boolean
+    Private gbSkipTraceCopy, gbSkipTraceMirror, gbSortTrace, gbSortTraceCopy As Boolean
+    Private gbUpperModeUsed, gbUpperState, gbUpperStateDefault, gbUpperTrace As Boolean
+    Private giAppendLoopTotal, giAppendTotal, giBodyCount, giBodyState, giBodyStateValue As Integer
+    Private giBodyStep, giBodyValue, giBracketState, giBracketStateValue, giBracketTotal As Integer
+    Private giCommentBodyStep, giCommentFileCount, giCommentFileStep, giCommentState As Integer
+    Private giCommentStateSource, giCommentStateValue, giEndCount, giEndModeCount As Integer
+    Private giEndModeStep, giEndState, giEndStateValue, giEndStep, giEndStepIncrement As Integer
+    Private giFileState, giFileStateAlt, giFileStateValue, giFileTotal, giFooterCount As Integer
+    Private giHeaderModeCount, giHeaderModeStep, giHeaderPassCount, giHeaderPassStep As Integer
+    Private giHeaderTotal, giHeaderTotalSeed, giLastStep, giLineState, giLineStateValue As Integer
+    Private giLoopMark, giLoopMarkAlt, giLoopMarkCopy, giLoopMarkSeed, giLoopMarkValue As Integer
+    Private giLoopTotal, giLoopValue, giLoopValueSource, giMatchCount, giMatchMark As Integer
+    Private giMatchMarkDefault, giMatchMarkValue, giMatchState, giMatchStateValue As Integer
+    Private giMatchStep, giMatchTotal, giMatchTotalStep, giPassStepValue, giPassTotal As Integer
+    Private giProcessedCount, giProcessedReset, giProcessedStep, giReadMark As Integer
+    Private giReadMarkDefault, giSkipState, giSkipStateValue, giStep, giStepReset As Integer
+    Private giStepSnapshot, giStepTotal, giTextStep, giUpperStep As Integer
+    Private gsBracketNote, gsBracketNoteDefault, gsCommentLabel, gsCommentMark As String
+    Private gsCommentNote, gsCommentNoteDefault, gsCommentText, gsCommentTextDefault As String
+    Private gsEndLabel, gsEndLabelDefault, gsEndNote, gsEndText, gsEndTextDefault As String
+    Private gsLastToken, gsLastTokenDefault, gsLastTokenMatch, gsLineMark, gsLoopNote As String
+    Private gsLoopNoteDefault, gsMatchNote, gsMatchNoteDefault, gsSortNote As String
+    Private gsSortNoteDefault, gsUpperLabel, gsUpperLabelDefault, gsUpperNote As String
+    Private gsUpperNoteDefault As String
+
     ''' <summary>
     ''' Reads SourceFileAddressin as UTF-8 and reworks each line for the mode in FunctionKeyWordStr.
     ''' Kept lines go into SourceFileContentarg and into a text block. The list is sorted when
@@ -35,16 +142,16 @@ Partial Module modIO
             End If
         End If
         giLastStep = giStep
-        Call SetStatusMessage(sStatusReading)
-        Call AddColoredDebugLine(sPullingFunctions, Module1.DebugColor.Highlight)
+        Call WriteStatus(sStatusReading)
+        Call WriteDebug(sPullingFunctions)
         If CommentString <> sNoComment Then
             giCommentState = giCommentStateSource
-            Call AddColoredDebugLine(sCommentFilePrefix & CommentString & sCommentFileSuffix, Module1.DebugColor.Highlight)
+            Call WriteDebug(sCommentFilePrefix & CommentString & sCommentFileSuffix)
             If gbCommentColor Then
                 gbCommentColorSet = gbCommentColorDefault
             End If
         End If
-        Call AddToDebugArea(sOpeningFile & SourceFileAddressin)
+        Call WriteDebug(sOpeningFile & SourceFileAddressin)
         Try
             If gbReadTrace Then
                 giReadMark = giReadMarkDefault
@@ -280,7 +387,7 @@ Partial Module modIO
                     gbSortTraceCopy = gbSortTrace
                 End If
             End If
-            Call AddToDebugArea(sLinesAddedText & LinesAdded.ToString)
+            Call WriteDebug(sLinesAddedText & LinesAdded.ToString)
             giLoopMarkAlt += giCommentFileCount
             If CommentPrefix <> sNoPrefix Then
                 ' The prefix and two separator characters come before the collected text.
@@ -314,4 +421,9 @@ Partial Module modIO
         End If
     End Sub
 
+End Module
+
+Partial Module Module1
+    ''' <summary>The text blocks that CreateCommentedSourceFileList collects, one after another.</summary>
+    Public sCommentString As New System.Text.StringBuilder
 End Module

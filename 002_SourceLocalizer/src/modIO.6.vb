@@ -1,6 +1,156 @@
 Imports System.Text.RegularExpressions
 
 Partial Module modIO
+    ' SignExcel: the spreadsheet's settings, one key each per document (key & path) in the settings
+    ' file. With no source or data file nothing loads; with no target the document is filled but
+    ' not stored, so the source file stays as it was.
+    Private Const KEY_SOURCE As String = "SPREADSHEET.SOURCE."
+    Private Const KEY_TARGET As String = "SPREADSHEET.TARGET."
+    Private Const KEY_SHEET As String = "SPREADSHEET.SHEET."
+    Private Const KEY_RANGE As String = "SPREADSHEET.RANGE."
+    Private Const KEY_OPTIONS As String = "SPREADSHEET.OPTIONS."
+    Private Const KEY_HIDE_SHEET1 As String = "SPREADSHEET.HIDESHEET1."
+    Private Const KEY_HIDE_SHEET2 As String = "SPREADSHEET.HIDESHEET2."
+    Private Const KEY_HIDE_SHEET3 As String = "SPREADSHEET.HIDESHEET3."
+    Private Const KEY_HIDE_SHEET4 As String = "SPREADSHEET.HIDESHEET4."
+    Private Const KEY_DATA_FILE As String = "SPREADSHEET.DATAFILE."
+    Private Const NO_FILE As String = ""
+    Private Const NO_TARGET As String = ""
+    Private Const NO_TARGET2 As String = NO_TARGET
+    Private Const NO_HIDE_SHEET1 As String = ""
+    Private Const NO_HIDE_SHEET2 As String = ""
+    Private Const NO_HIDE_SHEET3 As String = ""
+    Private Const NO_HIDE_SHEET4 As String = ""
+    Private Const DEF_SOURCE As String = NO_FILE
+    Private Const DEF_TARGET As String = NO_TARGET
+    Private Const DEF_SHEET As String = "Sheet1"
+    Private Const DEF_RANGE As String = "A1"
+    Private Const DEF_OPTIONS As String = ""
+    Private Const DEF_HIDE_SHEET1 As String = NO_HIDE_SHEET1
+    Private Const DEF_HIDE_SHEET2 As String = NO_HIDE_SHEET2
+    Private Const DEF_HIDE_SHEET3 As String = NO_HIDE_SHEET3
+    Private Const DEF_HIDE_SHEET4 As String = NO_HIDE_SHEET4
+    Private Const DEF_DATA_FILE As String = NO_FILE
+    ' Relative paths in the settings resolve against the current folder.
+    Private Const WORK_FOLDER As String = "."
+    ' Office URLs take forward slashes only.
+    Private Const PAT_SOURCE_FIND As String = "\\"
+    Private Const PAT_SOURCE_REPLACE As String = "/"
+    Private Const PAT_TARGET_FIND As String = PAT_SOURCE_FIND
+    Private Const PAT_TARGET_REPLACE As String = PAT_SOURCE_REPLACE
+
+    ' SignExcel: the office program's automation names and the load and store arguments (a
+    ' PropertyValue each): Hidden and ReadOnly when loading, Overwrite when storing.
+    Private Const SERVICE_MANAGER As String = "com.sun.star.ServiceManager"
+    Private Const DESKTOP_SERVICE As String = "com.sun.star.frame.Desktop"
+    Private Const PROPERTY_VALUE_TYPE As String = "com.sun.star.beans.PropertyValue"
+    Private Const PROPERTY_VALUE_TYPE2 As String = PROPERTY_VALUE_TYPE
+    Private Const PROPERTY_VALUE_TYPE3 As String = PROPERTY_VALUE_TYPE
+    Private Const TARGET_FRAME As String = "_blank"
+    Private Const SEARCH_FLAGS As Integer = 0
+    Private Const ARGS_UPPER As Integer = 1
+    Private Const IDX_HIDDEN As Integer = 0
+    Private Const IDX_HIDDEN_NAME As Integer = IDX_HIDDEN
+    Private Const IDX_HIDDEN_VALUE As Integer = IDX_HIDDEN
+    Private Const PROP_HIDDEN As String = "Hidden"
+    Private Const IDX_SECOND As Integer = 1
+    Private Const IDX_SECOND_NAME As Integer = IDX_SECOND
+    Private Const IDX_SECOND_VALUE As Integer = IDX_SECOND
+    Private Const PROP_SECOND As String = "ReadOnly"
+    Private Const PROP_SECOND_VALUE As Boolean = False
+    Private Const SAVE_ARGS_UPPER As Integer = 0
+    Private Const IDX_OVERWRITE As Integer = 0
+    Private Const IDX_OVERWRITE_NAME As Integer = IDX_OVERWRITE
+    Private Const IDX_OVERWRITE_VALUE As Integer = IDX_OVERWRITE
+    Private Const PROP_OVERWRITE As String = "Overwrite"
+    Private oServiceManager As Object
+    Private oDesktop As Object
+
+    ' SignExcel: the data file holds one row a line and one cell a tab-separated field; a cell
+    ' starting with "=" is a formula, one with digits, an optional sign and point a number.
+    Private Const PAT_ROW As String = "[^\r\n]+"
+    Private Const PAT_CELL As String = "(?<=^|\t)[^\t]*"
+    Private Const PAT_FORMULA As String = "^\s*="
+    Private Const PAT_FORMULA_FIND As String = "^\s+"
+    Private Const PAT_FORMULA_REPLACE As String = ""
+    Private Const PAT_NUMBER1 As String = "^[+-]?\d*\.?\d*$"
+    Private Const PAT_NUMBER2 As String = "\d"
+    Private Const ROW_UPPER As Integer = 0
+    Private Const EMPTY_CELL As String = ""
+    Private Const CLEARED_CELL As String = ""
+    Private Const MIN_ROWS As Integer = 1
+    Private Const MIN_CELLS As Integer = 1
+    Private Const ROW_FIRST As Integer = 0
+    Private Const ROW_OFFSET As Integer = 1
+    Private Const COL_FIRST As Integer = 0
+    Private Const COL_OFFSET As Integer = 1
+    Private Const CLEAR_ROW_FIRST As Integer = 0
+    Private Const CLEAR_ROW_OFFSET As Integer = 1
+    Private Const CLEAR_COL_FIRST As Integer = 0
+    Private Const CLEAR_COL_OFFSET As Integer = 1
+    Private Const COUNT_START_CELLS As Integer = 0
+    Private Const COUNT_START_FORMULAS As Integer = 0
+    Private Const COUNT_START_NUMBERS As Integer = 0
+    Private Const COUNT_START_TEXTS As Integer = 0
+    Private Const STEP_CELLS As Integer = 1
+    Private Const STEP_FORMULAS As Integer = 1
+    Private Const STEP_NUMBERS As Integer = 1
+    Private Const STEP_TEXTS As Integer = 1
+    Private Const PROGRESS_REMAINDER As Integer = 0
+
+    ' SignExcel: messages.
+    Private Const MSG_OPEN_VISIBLE As String = "Opening the spreadsheet to show it..."
+    Private Const MSG_OPEN_HIDDEN As String = "Filling the spreadsheet in the background..."
+    Private Const MSG_CHECK_FOLDER As String = "Checking the work folder..."
+    Private Const MSG_CHECK_FILE As String = "Checking the spreadsheet's file..."
+    Private Const MSG_READ_CONFIG As String = "Reading the spreadsheet's settings..."
+    Private Const MSG_SAVE_AS As String = "Saving the spreadsheet under its target name..."
+    Private Const MSG_TRANSLATING As String = "Filling the range..."
+    Private Const MSG_TRANSLATE_ERROR As String = "The data does not fit the range: the range is cleared."
+    Private Const MSG_ERROR As String = "The spreadsheet could not be filled."
+    Private Const MSG_NOT_FOUND As String = "Not found: "
+    Private Const LOG_READ_CONFIG As String = "Spreadsheet: reading the settings"
+    Private Const LOG_SOURCE As String = "Source: "
+    Private Const LOG_TARGET As String = "Target: "
+    Private Const LOG_CONNECT As String = "Connecting to the office program"
+    Private Const LOG_CONNECTED As String = "Connected to the office program"
+    Private Const LOG_LOADING As String = "Loading the document"
+    Private Const LOG_SAVE_AS As String = "Storing the document at the target"
+    Private Const LOG_READ_DATA As String = "Reading the data file"
+    Private Const LOG_READ_RANGE As String = "Reading the range"
+    Private Const LOG_TRANSLATING As String = "Filling the range"
+    Private Const LOG_CELLS As String = "Cells: "
+    Private Const LOG_FORMULAS As String = "Formulas: "
+    Private Const LOG_NUMBERS As String = "Numbers: "
+    Private Const LOG_TEXTS As String = "Texts: "
+    Private Const LOG_WRITE_RANGE As String = "Writing the range"
+    Private Const LOG_SHEET As String = "Sheet: "
+    Private Const LOG_RANGE As String = "Range: "
+    Private Const LOG_LENGTH As String = "Rows: "
+    Private Const LOG_RANGE_WRITTEN As String = "The range is written"
+    Private Const LOG_TRANSLATE_ERROR As String = "The data does not fit the range"
+    Private Const LOG_CLEARING As String = "Clearing the range"
+    Private Const LOG_CLEARED As String = "The range is cleared"
+    Private Const LOG_HIDING As String = "Hiding sheets"
+    Private Const LOG_CALCULATE As String = "Recalculating"
+    Private Const LOG_SAVING As String = "Saving"
+    Private Const LOG_SAVED As String = "Saved"
+    Private Const LOG_DONE As String = "Spreadsheet done"
+    Private Const TRACE_CONNECTED As String = "Office desktop and load arguments ready"
+    Private Const TRACE_NO_OFFICE As String = "No office program answered: the spreadsheet is not filled"
+    Private Const TRACE_CALCULATED As String = "Recalculated"
+    Private Const TRACE_SAVING As String = "Storing: "
+    Private Const TRACE_ERROR As String = "Spreadsheet error: "
+
+    ''' <summary>Warns when path is not an existing folder or file, as mode says.</summary>
+    Public Sub CheckFile(ByVal path As String, ByVal mode As Module1.CheckMode)
+        If Not If(mode = Module1.CheckMode.Folder, IO.Directory.Exists(path), IO.File.Exists(path)) Then AddWarning(MSG_NOT_FOUND & path)
+    End Sub
+
+    Public Sub CheckFolder(ByVal path As String, ByVal mode As Module1.CheckMode)
+        CheckFile(path, mode)
+    End Sub
+
     ''' <summary>
     ''' Fills the configured range of one spreadsheet from its data file and saves it. When
     ''' bLoad is True the document is opened visibly and left open; otherwise it is loaded
@@ -221,4 +371,26 @@ Partial Module modIO
             WriteLog(LOG_DONE)
         End If
     End Sub
+End Module
+
+Partial Module Module1
+    Public Enum CheckMode
+        Folder
+        File
+    End Enum
+
+    ''' <summary>The value of key in the settings file (sourcelocalizer.ini), or defaultValue when it has none.</summary>
+    Public Function GetConfig(ByVal key As String, ByVal defaultValue As String) As String
+        Dim value As String = ReadProgramSetting(key)
+        Return If(value = "", defaultValue, value)
+    End Function
+
+    ''' <summary>A file path made the file URL that an office program loads from; "" stays "".</summary>
+    Public Sub ConvertToUrl(ByRef path As String)
+        If path <> "" Then path = New Uri(IO.Path.GetFullPath(path)).AbsoluteUri
+    End Sub
+
+    Public Function ReadTextFile(ByVal path As String) As String
+        Return IO.File.ReadAllText(path)
+    End Function
 End Module

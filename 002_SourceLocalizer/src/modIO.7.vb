@@ -116,3 +116,17 @@ Partial Module modIO
     End Function
 
 End Module
+
+Partial Module Module1
+    ' Hidden routines: declared only so their callers compile; their code is not rewritten.
+    Public Function IlIIlIlIlIIlIIlIIllIlIII(ByVal bytes() As Byte) As String
+        Return Nothing
+    End Function
+    Public Sub IlIIlIlIIlIIIIllIlIIlIII(ByVal message As String, ByVal level As Integer)
+    End Sub
+End Module
+
+Partial Module modText
+    Public IlIIlIlIIlIIIIIlIlIIIllI As String
+    Public IlIIlIlIIlIIIIIlIllIIlII As String
+End Module

@@ -2,6 +2,127 @@ Option Strict Off
 Imports System.Text
 
 Partial Module modText
+    Public IlIIIIlIIlIIIlIIIIIlIIIl As String
+    Public IlIIIIlIIlIIIlIIIIIlIlIl As String
+    Public IlIIIIlIIlIIIlIIIIlIIlIl As String
+    Public IlIIIIlIIlIIIlIIIIlIIlll As String
+    Public IlIIIIlIIlIIIlIIIIlllIII As String
+    Public IlIIIIlIIlIIIlIIIlIIIIlI As String
+    Public IlIIIIlIIlIIIlIIIlIIlIlI As String
+    Public IlIIIIlIIlIIIlIIIlIlIlII As String
+    Public IlIIIIlIIlIIIlIIIllIlIII As String
+    Public IlIIIIlIIlIIIlIIIlllIlIl As String
+    Public IlIIIIlIIlIIIlIIIllllIlI As String
+    Public IlIIIIlIIlIIIlIIlIIIIlII As String
+    Public IlIIIIlIIlIIIlIIlIIIIlIl As String
+    Public IlIIIIlIIlIIIlIIlIlIlIlI As String
+    Public IlIIIIlIIlIIIllIIIllIlIl As String
+    Public IlIIIIlIIlIIIllIIllIIlII As String
+    Public IlIIIIlIIlIIIllIIllIlIIl As String
+    Public IlIIIIlIIlIIIllIlIIlIIIl As String
+    Public IlIIIIlIIlIIIllIlIIlIIlI As String
+    Public IlIIIIlIIlIIlIIlIIIlIllI As String
+    Public IlIIIIlIIlIIlIIlIIIllIlI As String
+    Public IlIIIIlIIlIIlIIlIIlIlIlI As String
+    Public IlIIIIlIIlIIlIIlIIllIlII As String
+    Public IlIIIIlIIlIIlIIlIIllIllI As String
+    Public IlIIIIlIIlIIlIIlIlIIIlIl As String
+    Public IlIIIIlIIlIIlIIlIlIIlIIl As String
+    Public IlIIIIlIIlIIlIIlIlIllIIl As String
+    Public IlIIIIlIIlIIlIIlIlIllIlI As String
+    Public IlIIIIlIIlIIlIIlIllIIIll As String
+    Public IlIIIIlIIlIIlIIlIlllIlll As String
+    Public IlIIIIlIIlIIlIIlIllllIII As String
+    Public IlIIIIlIIlIIlIIlIllllIlI As String
+    Public IlIIIIlIIlIIlIIllIIIIllI As String
+    Public IlIIIIlIIlIIlIIllIlIIIlI As String
+    Public IlIIIIlIlIIlIIlIIIIlIlll As String
+    Public IlIIIIlIlIIlIIlIIIlIIIIl As String
+    Public IlIIIIlIlIIlIIlIIIlIIIlI As String
+    Public IlIIIIlIlIIlIIlIIIlllIlI As String
+    Public IlIIIIlIlIIlIIlIIlIIIllI As String
+    Public IlIIIIlIlIIlIIlIIlllIIll As String
+    Public IlIIIIlIlIIlIIlIlIIIIIlI As String
+    Public IlIIIIlIlIIlIIlIlIIIIlII As String
+    Public IlIIIIlIlIIlIIlIlIIIIlll As String
+    Public IlIIIIlIlIIlIIlIlIlIIIIl As String
+    Public IlIIIIlIlIIlIIlIlIlIIIll As String
+    Public IlIIIIlIlIIlIlIlIIlIIIll As String
+    Public IlIIIIlIlIIlIlIlIlIlIIll As String
+    Public IlIIIIlIlIIlIlIllIlIIlII As String
+    Public IlIIIIlIlIIlIlIllIlIlIII As String
+    Public IlIIIIlIIlIIIlIIIIIlIlll As Integer
+    Public IlIIIIlIIlIIIlIIIIlIlIIl As Integer
+    Public IlIIIIlIIlIIIlIIIllIIlII As Integer
+    Public IlIIIIlIIlIIIlIIlIIIIIIl As Integer
+    Public IlIIIIlIIlIIIlIIlIIllIlI As Integer
+    Public IlIIIIlIIlIIIlIIlIlIIlII As Integer
+    Public IlIIIIlIIlIIIllIIlIIIlIl As Integer
+    Public IlIIIIlIIlIIIllIIllIIlIl As Integer
+    Public IlIIIIlIIlIIIllIlIIlIlII As Integer
+    Public IlIIIIlIIlIIlIIlIIIlIlIl As Integer
+    Public IlIIIIlIIlIIlIIlIIllIlll As Integer
+    Public IlIIIIlIIlIIlIIlIIlllIlI As Integer
+    Public IlIIIIlIIlIIlIIlIlIlIIll As Integer
+    Public IlIIIIlIIlIIlIIlIllIlIlI As Integer
+    Public IlIIIIlIIlIIlIIllIIlIIIl As Integer
+    Public IlIIIIlIIlIIlIIllIlIlIIl As Integer
+    Public IlIIIIlIlIIlIIlIIIllIIll As Integer
+    Public IlIIIIlIlIIlIIlIIlIIIlIl As Integer
+    Public IlIIIIlIlIIlIIlIIlIllIII As Integer
+    Public IlIIIIlIlIIlIIlIIllIIlII As Integer
+    Public IlIIIIlIlIIlIIlIIllIlIII As Integer
+    Public IlIIIIlIlIIlIIlIIlllIIIl As Integer
+    Public IlIIIIlIlIIlIIlIlIIIIIll As Integer
+    Public IlIIIIlIlIIlIIlIlIIlIIll As Integer
+    Public IlIIIIlIlIIlIlIlIIlIIllI As Integer
+    Public IlIIIIlIlIIlIlIllIIIIlll As Integer
+    Public IlIIIIlIIIIlIIIllIIIIIlI As Boolean
+    Public IlIIIIlIIIIlIIllIIlIIlII As Boolean
+    Public IlIIIIlIIIIlIllIlIIlIIIl As Boolean
+    Public IlIIIIlIIIIllIIlIIlIlIIl As Boolean
+    Public IlIIIIlIIlIIIlIlIIlIlIIl As Boolean
+    Public IlIIIIlIIlIIIlIlIlIllIIl As Boolean
+    Public IlIIIIlIIllIIIllIIlIIllI As Boolean
+    Public IlIIIIlIIllIIlIIIlIIIlII As Boolean
+    Public IlIIIIlIIllIIlIlIIlIIIll As Boolean
+    Public IlIIIIlIIllIIlIlIIllIIll As Boolean
+    Public IlIIIIlIIllIIlIlIIllIlll As Boolean
+    Public IlIIIIlIIllIIlIlIlIlIlII As Boolean
+    Public IlIIIIlIIllIIlIllIIIlIII As Boolean
+    Public IlIIIIlIIllIIllIIlIlIllI As Boolean
+    Public IlIIIIlIIllIIllIlIIlIIll As Boolean
+    Public IlIIIIlIIllIlIIIIIIllIlI As Boolean
+    Public IlIIIIlIIllIlIIIIllIIlIl As Boolean
+    Public IlIIIIlIIllIlIIlIIllIlII As Boolean
+    Public IlIIIIlIIlIIIIIlIIIllIlI As Integer
+    Public IlIIIIlIIlIIIIllIIllIlll As Integer
+    Public IlIIIIlIIlIIIIllIlIIlIII As Integer
+    Public IlIIIIlIIlIIIIllIlIlIlll As Integer
+    Public IlIIIIlIIlIIIIllIllIIIIl As Integer
+    Public IlIIIIlIIlIIIlIlIlIIlIIl As Integer
+    Public IlIIIIlIIlIIIlIlIlllIlll As Integer
+    Public IlIIIIlIIlIIIllIIlllIIll As Integer
+    Public IlIIIIlIIlIIIllIlIIIIllI As Integer
+    Public IlIIIIlIIlIIIlllIIllIIll As Integer
+    Public IlIIIIlIIlIIIlllIlIIIIIl As Integer
+    Public IlIIIIlIIlIIIlllIlIIIlII As Integer
+    Public IlIIIIlIIlIIlIIIIlIllIII As Integer
+    Public IlIIIIlIIlIIlIlIlIlIIllI As Integer
+    Public IlIIIIlIIllIIIIlIIlIIlll As Integer
+    Public IlIIIIlIIllIIIllIllllIIl As Integer
+    Public IlIIIIlIIllIIllIIllIlIlI As Integer
+    Public IlIIIIlIIllIIlllIlIlIIlI As Integer
+    Public IlIIIIlIIllIIlllIlIllIIl As Integer
+    Public IlIIIIlIIllIlIlIIIIlIIlI As Integer
+
+    ' Hidden routines: declared only so their callers compile; their code is not rewritten.
+    Public Sub IlIIlIlIIlIIIIllIIlllIII(ByRef entry As String, ByRef isNew As Boolean, ByVal kind As Integer)
+    End Sub
+    Public Function IlIIlIlIIlIIIIllIIllIlll() As Object
+        Return Nothing
+    End Function
+
     ''' <summary>
     ''' Rewrites a pair of lines in place. For each numbered marker found in either line, it
     ''' replaces the marker in both lines and adds an entry to clEntries when the entry is new.
@@ -488,4 +609,16 @@ Partial Module modText
         stTranslated = stTrans
 
     End Sub
+End Module
+
+Partial Module Module1
+    ' Hidden routine: declared only so its caller compiles; its code is not rewritten.
+    Public Function IlIIlIlIIlIIIIllIIIlIlll(ByVal kind As String, ByVal fileName As String, ByVal line As Integer, _
+    ByVal language As String, ByVal entry As String, ByVal prefix As String) As String
+        Return Nothing
+    End Function
+
+    Partial Class clHiddenReport
+        Public IlIIlIlIIlIIIIIllIlIlIII As Integer
+    End Class
 End Module

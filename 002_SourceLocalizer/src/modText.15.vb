@@ -3,7 +3,84 @@ Imports System.Text.RegularExpressions
 
 Partial Module modText
 
+    ' Noise state: flags and counters that only take part in filler statements (State1 to State130
+    ' are Module1's, declared in Module1.10.vb).
+    Private State131, State139, State140, State141, State144, State145, State146, State148, State149, State151, State153, State154 As Integer
+    Private State157, State158, State159, State161, State162, State163, State165, State168, State170 As Integer
+    Private State132, State133, State134, State135, State136, State137, State142, State143, State147, State150, State152 As Boolean
+    Private State155, State156, State166, State167, State169 As Boolean
+
     Partial Public Class clMasString
+
+        ' SurroundAndSplit: indices run from 0 to the used count - 1. Empty slots (filler or
+        ' cleared entries) are skipped. Each block's record in the buffer is framed by STX/ETX.
+        Private Const TraceEnterText As String = "SurroundAndSplit: ", TraceLeaveText As String = "SurroundAndSplit: done", ErrorText As String = "SurroundAndSplit failed."
+        Private Const LineHeadText As String = "", LineTailText As String = "", LineEndCode1 As Integer = 13, LineEndCode2 As Integer = 10
+        Private Const SourceOpenCode As Integer = 2, SourceHead As String = "SOURCE ", SourceTail As String = "", SourceCloseCode As Integer = 3
+        ' Keywords: upper case, and none holds another, so each runs only its own block.
+        Private Const KeyToggle1 As String = "COUNT", KeyToggle2 As String = "MATCH", KeyToggle3 As String = "CHECK", KeyToggle4 As String = "VARIANTS", KeyToggle5 As String = "INDENTSUM"
+        Private Const KeyToggle6 As String = "INDENTFILTER", KeyToggle7 As String = "POSITIONS", KeyToggle8 As String = "REPEATS", KeyToggle9 As String = "DEDUPE"
+        ' The second pass compares each line with the one before it, so it needs two.
+        Private Const MinLinesFirstPass As Integer = 1, MinLinesSecondPass As Integer = 2
+        ' CheckTextWords gets no location and the default language; an empty result (no unknown
+        ' words) means the text passes.
+        Private Const CheckLocation As String = "", CheckSubLocation As String = "", CheckLanguage As String = "", CheckPassed As String = ""
+        ' Spell-check forms: letters only; camel case split into words; "&" hot-key markers removed.
+        Private Const LettersFind As String = "[^\p{L}\s]", LettersReplace As String = " ", SpacesFind As String = "\s+", SpacesReplace As String = " "
+        Private Const CamelFind As String = "(\p{Ll})(\p{Lu})", CamelReplace As String = "$1 $2", HotKeyFind As String = "&", HotKeyReplace As String = ""
+        Private Const LineBreakFind As String = "\r?\n", LineBreakReplace As String = " ", TextPattern As String = "\p{L}"
+
+        Private Const Toggle1CountStart As Integer = 0, Toggle1First As Integer = 0, Toggle1LastOffset As Integer = 1, Toggle1Skip As String = "", Toggle1Step As Integer = 1
+        Private Const Toggle1ResultHead As String = "Lines: ", Toggle1ResultTail As String = vbCrLf, Toggle1OpenCode As Integer = 2, Toggle1BufferHead As String = "COUNT ", Toggle1CloseCode As Integer = 3
+
+        Private Const Toggle2CountStart As Integer = 0, Toggle2First As Integer = 0, Toggle2LastOffset As Integer = 1, Toggle2Pattern As String = TextPattern, Toggle2Step As Integer = 1, Toggle2LineCode As Integer = 10
+        Private Const Toggle2ResultHead As String = "Lines with text: ", Toggle2ResultTail As String = vbCrLf, Toggle2OpenCode As Integer = 2, Toggle2BufferHead As String = "MATCH ", Toggle2CloseCode As Integer = 3
+
+        Private Const Toggle3CountStart As Integer = 0, Toggle3First As Integer = 0, Toggle3LastOffset As Integer = 1, Toggle3Pattern As String = TextPattern, Toggle3Step As Integer = 1, Toggle3LineCode As Integer = 10
+        Private Const Toggle3FindA As String = LettersFind, Toggle3ReplaceA As String = LettersReplace, Toggle3FindB As String = SpacesFind, Toggle3ReplaceB As String = SpacesReplace
+        Private Const Toggle3ResultHead As String = "Lines spelt right: ", Toggle3ResultTail As String = vbCrLf, Toggle3OpenCode As Integer = 2, Toggle3BufferHead As String = "CHECK ", Toggle3CloseCode As Integer = 3
+
+        ' Each matching line is written as: the letters-only form, its line if it passes, the
+        ' camel-split form, its line if it passes, its line if the hot-key-free form passes.
+        Private Const Toggle4CountStart As Integer = 0, Toggle4MatchStart As Integer = 0, Toggle4First As Integer = 0, Toggle4LastOffset As Integer = 1, Toggle4Pattern As String = TextPattern
+        Private Const Toggle4Step As Integer = 1, Toggle4MatchStep As Integer = 1, Toggle4ThirdStep As Integer = 1, Toggle4FourthStep As Integer = 1
+        Private Const Toggle4FindA As String = LettersFind, Toggle4ReplaceA As String = LettersReplace, Toggle4FindB As String = SpacesFind, Toggle4ReplaceB As String = SpacesReplace, Toggle4LineTail As String = vbTab
+        Private Const Toggle4CheckFindA As String = LettersFind, Toggle4CheckReplaceA As String = LettersReplace, Toggle4CheckFindB As String = SpacesFind, Toggle4CheckReplaceB As String = SpacesReplace
+        Private Const Toggle4MatchHead As String = "letters ok: ", Toggle4MatchTail As String = vbTab
+        Private Const Toggle4SecondFindA As String = CamelFind, Toggle4SecondReplaceA As String = CamelReplace, Toggle4SecondFindB As String = LettersFind, Toggle4SecondReplaceB As String = LettersReplace, Toggle4SecondTail As String = vbTab
+        Private Const Toggle4ThirdFindA As String = CamelFind, Toggle4ThirdReplaceA As String = CamelReplace, Toggle4ThirdFindB As String = LettersFind, Toggle4ThirdReplaceB As String = LettersReplace
+        Private Const Toggle4ThirdHead As String = "words ok: ", Toggle4ThirdTail As String = vbTab
+        Private Const Toggle4FourthFindA As String = HotKeyFind, Toggle4FourthReplaceA As String = HotKeyReplace, Toggle4FourthFindB As String = LettersFind, Toggle4FourthReplaceB As String = LettersReplace
+        Private Const Toggle4FourthHead As String = "hot key ok: ", Toggle4FourthTail As String = "", Toggle4FourthCode As Integer = 9, Toggle4EndCode As Integer = 10
+        Private Const Toggle4ResultHead As String = "Lines with text: ", Toggle4ResultTail As String = vbCrLf, Toggle4MatchResultHead As String = "Forms spelt right: ", Toggle4MatchResultTail As String = vbCrLf
+        Private Const Toggle4OpenCode As Integer = 2, Toggle4BufferHead As String = "VARIANTS ", Toggle4CloseCode As Integer = 3, Toggle4MatchOpenCode As Integer = 2, Toggle4MatchBufferHead As String = "PASSED ", Toggle4MatchCloseCode As Integer = 3
+
+        ' Each kept line is written as: line, tab, indent, line feed.
+        Private Const Toggle5CountStart As Integer = 0, Toggle5First As Integer = 0, Toggle5LastOffset As Integer = 1, Toggle5Skip As String = "", Toggle5IndentOpenCode As Integer = 9, Toggle5IndentCloseCode As Integer = 10
+        Private Const Toggle5ResultHead As String = "Indent total: ", Toggle5ResultTail As String = vbCrLf, Toggle5OpenCode As Integer = 2, Toggle5BufferHead As String = "INDENTSUM ", Toggle5CloseCode As Integer = 3
+
+        Private Const Toggle6CountStart As Integer = 0, Toggle6First As Integer = 0, Toggle6LastOffset As Integer = 1, Toggle6Skip As String = "", Toggle6SkipIndent As Integer = 0, Toggle6IndentOpenCode As Integer = 9, Toggle6IndentCloseCode As Integer = 10
+        Private Const Toggle6ResultHead As String = "Indent total, zero indents left out: ", Toggle6ResultTail As String = vbCrLf, Toggle6OpenCode As Integer = 2, Toggle6BufferHead As String = "INDENTFILTER ", Toggle6CloseCode As Integer = 3
+
+        Private Const Toggle7ResultText As String = "Positions written to the buffer." & vbCrLf, Toggle7OpenCode As Integer = 2, Toggle7StartHead As String = "POSITIONS start ", Toggle7MidCode As Integer = 9, Toggle7EndHead As String = "end ", Toggle7CloseCode As Integer = 3
+
+        ' The first line compared is 1, so s - Toggle8PreviousOffset never falls below index 0.
+        Private Const Toggle8CountStart As Integer = 0, Toggle8MatchStart As Integer = 0, Toggle8FirstBase As Integer = 0, Toggle8FirstOffset As Integer = 1, Toggle8LastOffset As Integer = 1, Toggle8PreviousOffset As Integer = 1
+        Private Const Toggle8Skip As String = "", Toggle8Step As Integer = 1, Toggle8MatchStep As Integer = 1, Toggle8Pattern As String = TextPattern, Toggle8LineCode As Integer = 10, Toggle8DefaultText As String = "", Toggle8DefaultMatch As String = ""
+        ' A reported line is kept on one line of the summary and of the buffer.
+        Private Const Toggle8ResultHead As String = "Repeated lines: ", Toggle8ResultTextHead As String = ", last: ", Toggle8ResultFind As String = LineBreakFind, Toggle8ResultReplace As String = LineBreakReplace
+        Private Const Toggle8ResultMatchHead As String = "; with text: ", Toggle8ResultMatchTextHead As String = ", last: ", Toggle8ResultMatchFind As String = LineBreakFind, Toggle8ResultMatchReplace As String = LineBreakReplace, Toggle8ResultTail As String = vbCrLf
+        Private Const Toggle8OpenCode As Integer = 2, Toggle8BufferHead As String = "REPEATS ", Toggle8BufferTextHead As String = " ", Toggle8BufferFind As String = LineBreakFind, Toggle8BufferReplace As String = LineBreakReplace
+        Private Const Toggle8BufferMatchHead As String = " MATCH ", Toggle8BufferMatchTextHead As String = " ", Toggle8BufferMatchFind As String = LineBreakFind, Toggle8BufferMatchReplace As String = LineBreakReplace, Toggle8BufferTail As String = "", Toggle8CloseCode As Integer = 3
+
+        ' The earlier copy of a repeat is written and cleared, as the duplicate filter does, so
+        ' the later copy is still there to compare with the next line.
+        Private Const Toggle9CountStart As Integer = 0, Toggle9FirstBase As Integer = 0, Toggle9FirstOffset As Integer = 1, Toggle9LastOffset As Integer = 1, Toggle9PreviousOffset As Integer = 1
+        Private Const Toggle9Skip As String = "", Toggle9LineOffset As Integer = 1, Toggle9ClearOffset As Integer = 1, Toggle9ClearedText As String = "", Toggle9Step As Integer = 1, Toggle9LineCode As Integer = 10
+        Private Const Toggle9ResultHead As String = "Repeats cleared: ", Toggle9ResultTail As String = vbCrLf, Toggle9OpenCode As Integer = 2, Toggle9BufferHead As String = "DEDUPE ", Toggle9CloseCode As Integer = 3
+
+        ' StartPosition and EndPosition: the range that the POSITIONS block reports.
+        Private StartPosition, EndPosition As Integer
 
         Public Function SurroundAndSplit(lineText As String) As Object
             ' The enter trace is written before the Try, but the leave trace is written only
@@ -124,7 +201,7 @@ Partial Module modText
                                 If State71 Then State72 = State71
                                 State49 = State14
 
-                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle3FindA, Toggle3ReplaceA), Toggle3FindB, Toggle3ReplaceB)) Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle3FindA, Toggle3ReplaceA), Toggle3FindB, Toggle3ReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     toggle3Count += Toggle3Step
                                     IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle3LineCode))
 
@@ -166,7 +243,7 @@ Partial Module modText
 
                                 IlIIlIlIIlIIIllIIlllIIll.Append(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FindA, Toggle4ReplaceA), Toggle4FindB, Toggle4ReplaceB) & Toggle4LineTail)
 
-                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB)) Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     State41 = State14
                                     State170 += State87
                                     toggle4Matches += Toggle4MatchStep
@@ -177,7 +254,7 @@ Partial Module modText
                                 IlIIlIlIIlIIIllIIlllIIll.Append(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4SecondFindA, Toggle4SecondReplaceA), Toggle4SecondFindB, Toggle4SecondReplaceB) & Toggle4SecondTail)
                                 If State88 Then State89 = State88
 
-                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4ThirdFindA, Toggle4ThirdReplaceA), Toggle4ThirdFindB, Toggle4ThirdReplaceB)) Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4ThirdFindA, Toggle4ThirdReplaceA), Toggle4ThirdFindB, Toggle4ThirdReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     toggle4Matches += Toggle4ThirdStep
                                     IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4ThirdHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4ThirdTail)
                                     If State90 = State91 Then State90 = State91
@@ -188,7 +265,7 @@ Partial Module modText
                                 If State96 Then State97 = State96
                                 State98 += State86
 
-                                If CheckText(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB)) Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     toggle4Matches += Toggle4FourthStep
                                     IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4FourthHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4FourthTail & Chr(Toggle4FourthCode))
                                     If State99 Then State100 = State99
@@ -239,11 +316,11 @@ Partial Module modText
                                 ' Integer addition is overflow-checked in Visual Basic. A
                                 ' large indent sum throws OverflowException, which the Catch
                                 ' only logs, so the total for this block is never written.
-                                toggle5Indent += Indents(s)
+                                toggle5Indent += IlIIlIlIIlIIIllIlIlIIIlI(s)
 
                                 ' Each kept line is appended with its own indent, and the
                                 ' block total is the sum of those indents.
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle5IndentOpenCode) & Indents(s).ToString() & Chr(Toggle5IndentCloseCode))
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle5IndentOpenCode) & IlIIlIlIIlIIIllIlIlIIIlI(s).ToString() & Chr(Toggle5IndentCloseCode))
                                 If State71 Then State116 = State71
                                 If State117 Then State118 = State117
                             End If
@@ -275,9 +352,9 @@ Partial Module modText
                             ' And does not short-circuit, so Indents(s) is read for every s,
                             ' including skipped lines. Indents must cover the whole loop
                             ' range.
-                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle6Skip And Not (Indents(s) = Toggle6SkipIndent) Then
-                                toggle6Indent += Indents(s)
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle6IndentOpenCode) & Indents(s).ToString() & Chr(Toggle6IndentCloseCode))
+                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle6Skip And Not (IlIIlIlIIlIIIllIlIlIIIlI(s) = Toggle6SkipIndent) Then
+                                toggle6Indent += IlIIlIlIIlIIIllIlIlIIIlI(s)
+                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle6IndentOpenCode) & IlIIlIlIIlIIIllIlIlIIIlI(s).ToString() & Chr(Toggle6IndentCloseCode))
                             End If
                             State119 += State130
                         Next

@@ -335,11 +335,11 @@ Partial Module modText
             Dim controlsNode As XmlNode = languageDocument.SelectSingleNode(ControlsNodePath)
             ' The language name goes through Module1.EncodeXmlText before it is placed in the
             ' output. A missing language node or attribute throws here, before xmlText is changed.
-            xmlText = XmlOutputPart1 & XmlOutputPart2 & XmlOutputPart3 & Module1.EncodeXmlText(languageDocument.SelectSingleNode(LanguageNodePath).Attributes.GetNamedItem(LanguageNameAttribute).Value.ToString) & XmlOutputPart4 & XmlOutputPart5 & BuildControlsXml(controlsNode, ControlsXmlLevel, includeDetails, buildMarker, extraXml) & XmlOutputPart6
+            xmlText = XmlOutputPart1 & XmlOutputPart2 & XmlOutputPart3 & Module1.EncodeXmlText(languageDocument.SelectSingleNode(LanguageNodePath).Attributes.GetNamedItem(LanguageNameAttribute).Value.ToString) & XmlOutputPart4 & XmlOutputPart5 & untranslateString(controlsNode, ControlsXmlLevel, includeDetails, buildMarker, extraXml) & XmlOutputPart6
             If TraceFlag21 Then TraceFlag15 = TraceFlag21
             TraceCount26 = TraceCount06
             TraceFlag22 = True
-            ' Tested after BuildControlsXml has run. The extra section is added only when
+            ' Tested after untranslateString has run. The extra section is added only when
             ' buildMarker then differs from EmptyBuildMarker.
             If buildMarker <> EmptyBuildMarker Then
                 If TraceText04 = TraceText03 Then TraceText04 = TraceText03

@@ -2,6 +2,53 @@ Imports System.Text.RegularExpressions
 Imports System.Xml
 
 Partial Module modText
+    ' untranslateString writes each child of a language XML node as an <entry> element (its
+    ' children nested inside it, an element a line), and adds the entries that have a text to
+    ' the context record (id, key and text, tab-separated, a line each) and to the export (a
+    ' table row each, its fields escaped for HTML).
+    Private Const emptyText As String = "", emptyKeyText As String = ""
+    Private Const loopStartIndex As Integer = 0, loopEndOffset As Integer = 1
+    Private Const topDepth As Integer = 0, depthStep As Integer = 1
+
+    Private Const annotOpenText As String = "<entry", annotCloseText As String = "</entry>", annotLineEndCode As Integer = 10
+    ' The optional parts: written only where the entry's attribute is not empty.
+    Private Const attr1Name As String = "type", attr1Default As String = "", attr1ValueName As String = "type", attr1Prefix As String = " type=""", attr1Suffix As String = """"
+    Private Const attr2Name As String = "tooltip", attr2Default As String = "", attr2ValueName As String = "tooltip", attr2Prefix As String = " tooltip=""", attr2Suffix As String = """"
+    Private Const attr3Name As String = "shortcut", attr3Default As String = "", attr3ValueName As String = "shortcut", attr3Prefix As String = " shortcut=""", attr3Suffix As String = """"
+    Private Const attr4Name As String = "comment", attr4Default As String = "", attr4ValueName As String = "comment", attr4Prefix As String = " comment=""", attr4Suffix As String = """"
+    Private Const topDepthText As String = " top=""True"""
+    Private Const idOpenText As String = " id=", idName As String = "id", idPrefix As String = """", idSuffix As String = """"
+    ' The key: file:form.control.property#index.
+    Private Const keyPrefix As String = "", keyPart1Name As String = "file", keySeparator1 As String = ":", keyPart2Name As String = "form", keySeparator2 As String = ".", keyPart3Name As String = "control", keySeparator3 As String = ".", keyPart4Name As String = "property", keySeparator4 As String = "#", keyPart5Name As String = "index", keySuffix As String = ""
+    ' The name's value stays open: the text's part or the status's opening closes it.
+    Private Const keyOutputPrefix As String = " key=""", keyOutputSeparator As String = """ name=""", keyOutputValueName As String = "name"
+    ' A text goes on one line: its line breaks become a space.
+    Private Const sourceCheckName As String = "text", sourceCheckDefault As String = "", sourcePrefix As String = """ text=""", sourceName As String = "text", sourcePattern As String = "\s*[\r\n]+\s*", sourceReplacement As String = " "
+    Private Const contextIdName As String = "id", contextSeparator As String = vbTab, contextKeySuffixName As String = "context", contextTextSeparator As String = vbTab, contextTextName As String = "text", contextPattern As String = sourcePattern, contextReplacement As String = sourceReplacement, contextLineEndCode As Integer = 10
+    ' The export row: id, key, name, four empty cells to fill in, and the text.
+    Private Const fromPrefix As String = "<tr><td>", fromIdName As String = "id", fromSeparator1 As String = "</td><td>", fromSeparator2 As String = "</td><td>", fromValueName As String = "name", fromSeparator3 As String = "</td><td>"
+    Private Const fromColumn1 As String = "</td><td>", fromColumn2 As String = "</td><td>", fromColumn3 As String = "</td><td>", fromColumn4 As String = "</td><td>"
+    Private Const fromTextName As String = "text", fromPattern As String = sourcePattern, fromReplacement As String = sourceReplacement, fromSuffix As String = "</td></tr>", fromLineEndCode As Integer = 10
+    Private Const statusOpenText As String = """", statusPrefix As String = " status=""", statusName As String = "status"
+    Private Const childCheckName As String = "type", childCheckDefault As String = "", withChildrenText As String = """ children=""True", withoutChildrenText As String = """ children=""False"
+    Private Const attrCloseText As String = """", tagCloseText As String = ">"
+    Private Const noteCheckName As String = "note", noteCheckDefault As String = "", notePrefix As String = "<note>", noteName As String = "note", noteSuffix As String = "</note>"
+    ' The children of a locked, hidden, not localizable or translated entry are not listed.
+    Private Const skip1Name As String = "locked", skip1Value As String = "True", skip2Name As String = "visible", skip2Value As String = "False", skip3Name As String = "localizable", skip3Value As String = "False", skip4Name As String = "translated", skip4Value As String = "True"
+    Private Const skippedChildText As String = "<skipped />"
+    Private Const errorMessageText As String = "The untranslated texts could not be listed: an entry of the language XML lacks an attribute."
+
+    ''' <summary>Gives the children of node the attributes of the context record that they lack, empty.</summary>
+    Private Sub prepareContextNode(ByVal node As XmlNode)
+        For Each child As XmlNode In node.ChildNodes
+            Dim entry As XmlElement = TryCast(child, XmlElement)
+            If entry Is Nothing Then Continue For
+            For Each attributeName As String In {contextIdName, contextKeySuffixName, contextTextName}
+                If Not entry.HasAttribute(attributeName) Then entry.SetAttribute(attributeName, "")
+            Next
+        Next
+    End Sub
+
     ''' <summary>
     ''' Get untranslated content
     ''' </summary>
@@ -58,9 +105,9 @@ Partial Module modText
                     If data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(sourceCheckName).Value <> sourceCheckDefault Then
                         untranslateString = untranslateString & sourcePrefix & Regex.Replace(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(sourceName).Value, sourcePattern, sourceReplacement)
                         contextValue = contextValue & data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(contextIdName).Value & contextSeparator & annotationKey & data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(contextKeySuffixName).Value & contextTextSeparator & Regex.Replace(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(contextTextName).Value, contextPattern, contextReplacement) & Chr(contextLineEndCode)
-                        ' Export fields go through EscapeText, but the context record above does
+                        ' Export fields go through EncodeXmlText, but the context record above does
                         ' not.
-                        contextFromValue = contextFromValue & fromPrefix & Module1.EscapeText(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(fromIdName).Value) & fromSeparator1 & Module1.EscapeText(annotationKey) & fromSeparator2 & Module1.EscapeText(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(fromValueName).Value) & fromSeparator3 & fromColumn1 & fromColumn2 & fromColumn3 & fromColumn4 & Module1.EscapeText(Regex.Replace(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(fromTextName).Value, fromPattern, fromReplacement)) & fromSuffix & Chr(fromLineEndCode)
+                        contextFromValue = contextFromValue & fromPrefix & Module1.EncodeXmlText(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(fromIdName).Value) & fromSeparator1 & Module1.EncodeXmlText(annotationKey) & fromSeparator2 & Module1.EncodeXmlText(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(fromValueName).Value) & fromSeparator3 & fromColumn1 & fromColumn2 & fromColumn3 & fromColumn4 & Module1.EncodeXmlText(Regex.Replace(data.ChildNodes.Item(nodeIterator).Attributes.GetNamedItem(fromTextName).Value, fromPattern, fromReplacement)) & fromSuffix & Chr(fromLineEndCode)
                     End If
 
                     untranslateString = untranslateString & statusOpenText

@@ -281,8 +281,8 @@ Partial Module modText
                     Dim strTempB As String = strMasDecodePhraseStart
 
                     ' The match is upper-cased in the current culture and stripped before lookup.
-                    ' ReplaceDefault therefore sees a normalized form, not the original casing.
-                    strTempB = objMasUniqueString.ReplaceDefault(Regex.Replace(regexResult(iBF).Value.ToUpper, strMasDecodeStripPattern, strMasDecodeStripReplace))
+                    ' GetLink therefore sees a normalized form, not the original casing.
+                    strTempB = objMasUniqueString.GetLink(Regex.Replace(regexResult(iBF).Value.ToUpper, strMasDecodeStripPattern, strMasDecodeStripReplace))
 
                     If blnState14 Then
                         intState13 = intState33
@@ -290,8 +290,8 @@ Partial Module modText
                     intState07 = intState16
                     blnState10 = True
 
-                    ' If ReplaceDefault returns the failure marker, the raw matched text is kept,
-                    ' so undecodable phrases pass through unchanged.
+                    ' If GetLink returns the failure marker (the empty link of an unknown phrase),
+                    ' the raw matched text is kept, so undecodable phrases pass through unchanged.
                     If strTempB <> strMasDecodeFailed Then
                         If strState13 = strState01 Then
                             strState13 = strState01

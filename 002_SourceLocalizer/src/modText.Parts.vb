@@ -46,17 +46,11 @@ Partial Module modText
         Return ""
     End Function
 
-    ''' <summary>The controls of a language XML below node, an element a line, indented by level.</summary>
-    Public Function BuildControlsXml(ByVal node As System.Xml.XmlNode, ByVal level As Integer, ByVal includeDetails As Boolean, ByRef buildMarker As String, ByRef extraXml As String) As String
-        Dim result As New System.Text.StringBuilder
-        For Each child As System.Xml.XmlNode In node.ChildNodes
-            result.Append(New String(" "c, 2 * level) & If(includeDetails, child.OuterXml, "<" & child.Name & " />") & vbLf)
-        Next
-        Return result.ToString()
-    End Function
-
     ''' <summary>The parts of the current line that ProcessStringPart changed: as they were, and as they are.</summary>
     Public LineChanges As New List(Of KeyValuePair(Of String, String))
+
+    ' TranslateContent turns it off while it records texts and sets it back after.
+    Public StrictMode As Boolean
 
     Public Sub ResetPartCounts()
         PartCount = 0 : PartFoundCount = 0 : PartMatchedCount = 0 : PartWordCount = 0 : PartCharCount = 0
