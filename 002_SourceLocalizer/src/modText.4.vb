@@ -548,9 +548,7 @@ Partial Module modText
 
     ''' <summary>The value of key in the settings file beside the program, or defaultValue when it has none.</summary>
     Private Function ReadSetting(ByVal key As String, ByVal defaultValue As String) As String
-        Dim value As String = Module1.ReadProgramSetting(key)
-        If value = "" Then Return defaultValue
-        Return value
+        Return Module1.GetConfig(key, defaultValue)
     End Function
 
     ''' <summary>Writes text as the whole content of the file at path.</summary>
