@@ -1,7 +1,8 @@
 ''' <summary>
-''' The result boxes: a RichTextBox whose SelectedText takes the colour set just before it and
-''' leaves the caret after the inserted text. Mono's box does neither on its own: it drops a
-''' colour set on an empty selection and can leave the caret inside the text just inserted.
+''' The result boxes: a RichTextBox whose SelectedText takes the colour set just before it,
+''' takes a CR as a line break and leaves the caret after the inserted text. Mono's box does none
+''' of these on its own: it drops a colour set on an empty selection, keeps a bare CR inside the
+''' line and can leave the caret inside the text just inserted.
 ''' </summary>
 Public Class ColorRichTextBox
     Inherits System.Windows.Forms.RichTextBox
@@ -23,6 +24,7 @@ Public Class ColorRichTextBox
             Return MyBase.SelectedText
         End Get
         Set(ByVal value As String)
+            value = value.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
             Dim start = SelectionStart
             MyBase.SelectedText = value
             If value.Length > 0 AndAlso Not pending.IsEmpty Then

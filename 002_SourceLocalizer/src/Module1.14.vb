@@ -134,7 +134,7 @@ Partial Module Module1
 
             WriteStatus(fileName)
 
-            Dim tmp As Encoding = enc
+            Dim tmp As Encoding = KeepByteOrderMark(fileName, enc)
 
             Dim sr As StreamReader
             Dim lines As ArrayList

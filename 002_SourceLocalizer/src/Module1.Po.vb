@@ -117,6 +117,7 @@ Partial Module Module1
             Using parser As New FileIO.TextFieldParser(path, Text.Encoding.UTF8)
                 parser.SetDelimiters(",")
                 parser.HasFieldsEnclosedInQuotes = True
+                parser.TrimWhiteSpace = False
                 While Not parser.EndOfData
                     Dim fields() As String
                     Try

@@ -106,13 +106,13 @@ Partial Module Module1
         IO.File.WriteAllText(IO.Path.Combine(Options.OutputFolder, name & ".html"), "<!DOCTYPE html>" & vbLf & "<html><head><meta charset=""utf-8""><title>" & EncodeXmlText(title) & "</title></head><body>" & vbLf & Html("h1", title) & body & "</body></html>" & vbLf, New System.Text.UTF8Encoding(False))
     End Sub
 
-    ''' <summary>Hands a report to the desktop's opener: the shell's own on Windows, xdg-open elsewhere.</summary>
+    ''' <summary>Hands a report to the desktop's opener: the shell's own on Windows, xdg-open elsewhere (with "/" in its path: MONO_IOMAP maps only the program's own file access).</summary>
     Private Sub OpenReport(ByVal path As String)
         Try
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 Process.Start(path)
             Else
-                Process.Start(New ProcessStartInfo("xdg-open", """" & path & """") With {.UseShellExecute = False})
+                Process.Start(New ProcessStartInfo("xdg-open", """" & path.Replace("\", "/") & """") With {.UseShellExecute = False})
             End If
             modIO.WriteStatus("Report opened: " & path)
         Catch ex As Exception

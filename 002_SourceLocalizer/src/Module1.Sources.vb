@@ -197,6 +197,7 @@ Partial Module Module1
     ''' </summary>
     Private Sub WriteSource(ByVal path As String, ByVal original As String, ByVal text As String, ByVal fileEncoding As System.Text.Encoding)
         If text = original Then Return
+        fileEncoding = KeepByteOrderMark(path, fileEncoding)
         Dim target As String = path & Options.OutputSuffix & Options.OutputExtension
         If Not Options.WriteOutput Then
             target = If(Options.OutputFolder <> "", IO.Path.Combine(Options.OutputFolder, path.Substring(Options.SourceDir.Length).TrimStart("/"c, "\"c)), path & ".tmp")
@@ -204,14 +205,17 @@ Partial Module Module1
         ElseIf target = path Then
             MakeBackups({path}, "Backup", ".", "", IO.Path.GetFileName(path), False, fileEncoding)
         End If
-        If fileEncoding.CodePage = 65001 Then
-            Dim bytes() As Byte = IO.File.ReadAllBytes(path)
-            fileEncoding = New System.Text.UTF8Encoding(bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF)
-        End If
         IO.File.WriteAllText(target, text, fileEncoding)
         WrittenSources.Add(target)
         modIO.WriteLog("Written: " & target)
     End Sub
+
+    ''' <summary>The file's encoding; UTF-8 with a byte order mark only where the file has one.</summary>
+    Private Function KeepByteOrderMark(ByVal path As String, ByVal fileEncoding As System.Text.Encoding) As System.Text.Encoding
+        If fileEncoding.CodePage <> 65001 Then Return fileEncoding
+        Dim bytes() As Byte = IO.File.ReadAllBytes(path)
+        Return New System.Text.UTF8Encoding(bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF)
+    End Function
 
     ''' <summary>The value of a section's key, or "".</summary>
     Private Function SectionValue(ByVal key As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String) As String

@@ -88,14 +88,15 @@ Partial Module modIO
     Private Const PAT_PLURAL_FORMS As String = "nplurals\s*=\s*\d+"
     Private Const PAT_PLURAL_FORMS_VALUE As String = "^[\s\S]*?nplurals\s*=\s*(\d+)[\s\S]*$"
     Private Const PAT_UNMATCHED_FLAGS As String = "\s*,\s*"
-    ' Escapes: \" and \\ give " and \; then \n gives a line feed.
+    ' Escapes: \n gives a line feed where its backslash is not itself escaped; then \" and \\
+    ' give " and \.
     Private Const PAT_VALUE_ESCAPES As String = "\\([""\\])"
     Private Const PAT_PLURAL_ID_ESCAPES As String = PAT_VALUE_ESCAPES
     Private Const PAT_TRANSLATION_ESCAPES As String = PAT_VALUE_ESCAPES
     Private Const PAT_PLURAL_ESCAPES As String = PAT_VALUE_ESCAPES
     Private Const PAT_COMMENT_ESCAPES As String = PAT_VALUE_ESCAPES
     Private Const PAT_CONTEXT_ESCAPES As String = PAT_VALUE_ESCAPES
-    Private Const PAT_VALUE_BREAKS As String = "\\n"
+    Private Const PAT_VALUE_BREAKS As String = "(?<!\\)((?:\\\\)*)\\n"
     Private Const PAT_PLURAL_ID_BREAKS As String = PAT_VALUE_BREAKS
     Private Const PAT_TRANSLATION_BREAKS As String = PAT_VALUE_BREAKS
     Private Const PAT_PLURAL_BREAKS As String = PAT_VALUE_BREAKS
@@ -126,12 +127,12 @@ Partial Module modIO
     Private Const REP_PLURAL_ESCAPES As String = "$1"
     Private Const REP_COMMENT_ESCAPES As String = "$1"
     Private Const REP_CONTEXT_ESCAPES As String = "$1"
-    Private Const REP_VALUE_BREAKS As String = vbLf
-    Private Const REP_PLURAL_ID_BREAKS As String = vbLf
-    Private Const REP_TRANSLATION_BREAKS As String = vbLf
-    Private Const REP_PLURAL_BREAKS As String = vbLf
-    Private Const REP_COMMENT_BREAKS As String = vbLf
-    Private Const REP_CONTEXT_BREAKS As String = vbLf
+    Private Const REP_VALUE_BREAKS As String = "$1" & vbLf
+    Private Const REP_PLURAL_ID_BREAKS As String = "$1" & vbLf
+    Private Const REP_TRANSLATION_BREAKS As String = "$1" & vbLf
+    Private Const REP_PLURAL_BREAKS As String = "$1" & vbLf
+    Private Const REP_COMMENT_BREAKS As String = "$1" & vbLf
+    Private Const REP_CONTEXT_BREAKS As String = "$1" & vbLf
 
     ' LoadFile: the reference file, lines "number<TAB>column<TAB>text" numbered from 1. Its first
     ' line holds the dictionary's byte size and SHA-512 hex digest, each later line the translation
@@ -617,13 +618,18 @@ Partial Module modIO
                     ' An entry with an empty value is not a string. It is read as the file header
                     ' in the Else branch.
                     If udtEntry.value <> EMPTY_VALUE Then
+                        udtEntry.value = Regex.Replace(udtEntry.value, PAT_VALUE_BREAKS, REP_VALUE_BREAKS)
+                        udtEntry.Plural = Regex.Replace(udtEntry.Plural, PAT_PLURAL_ID_BREAKS, REP_PLURAL_ID_BREAKS)
+                        strTranslation = Regex.Replace(strTranslation, PAT_TRANSLATION_BREAKS, REP_TRANSLATION_BREAKS)
+                        strComment = Regex.Replace(strComment, PAT_COMMENT_BREAKS, REP_COMMENT_BREAKS)
+                        strContext = Regex.Replace(strContext, PAT_CONTEXT_BREAKS, REP_CONTEXT_BREAKS)
                         udtEntry.value = Regex.Replace(udtEntry.value, PAT_VALUE_ESCAPES, REP_VALUE_ESCAPES)
                         udtEntry.Plural = Regex.Replace(udtEntry.Plural, PAT_PLURAL_ID_ESCAPES, REP_PLURAL_ID_ESCAPES)
                         strTranslation = Regex.Replace(strTranslation, PAT_TRANSLATION_ESCAPES, REP_TRANSLATION_ESCAPES)
                         If lngPluralCount >= MIN_PLURAL_TRANSLATIONS Then
                             For i As Integer = FIRST_PLURAL_TRANSLATION To lngPluralCount - LAST_PLURAL_TRANSLATION_OFFSET
-                                strPlurals(i) = Regex.Replace(strPlurals(i), PAT_PLURAL_ESCAPES, REP_PLURAL_ESCAPES)
                                 strPlurals(i) = Regex.Replace(strPlurals(i), PAT_PLURAL_BREAKS, REP_PLURAL_BREAKS)
+                                strPlurals(i) = Regex.Replace(strPlurals(i), PAT_PLURAL_ESCAPES, REP_PLURAL_ESCAPES)
                             Next
                         End If
                         ' And binds tighter than Or here, so this reads (no plural id And no
@@ -635,11 +641,6 @@ Partial Module modIO
                         End If
                         strComment = Regex.Replace(strComment, PAT_COMMENT_ESCAPES, REP_COMMENT_ESCAPES)
                         strContext = Regex.Replace(strContext, PAT_CONTEXT_ESCAPES, REP_CONTEXT_ESCAPES)
-                        udtEntry.value = Regex.Replace(udtEntry.value, PAT_VALUE_BREAKS, REP_VALUE_BREAKS)
-                        udtEntry.Plural = Regex.Replace(udtEntry.Plural, PAT_PLURAL_ID_BREAKS, REP_PLURAL_ID_BREAKS)
-                        strTranslation = Regex.Replace(strTranslation, PAT_TRANSLATION_BREAKS, REP_TRANSLATION_BREAKS)
-                        strComment = Regex.Replace(strComment, PAT_COMMENT_BREAKS, REP_COMMENT_BREAKS)
-                        strContext = Regex.Replace(strContext, PAT_CONTEXT_BREAKS, REP_CONTEXT_BREAKS)
                         ' This counts every entry that has a value, including skipped, duplicate
                         ' and over-limit ones. lngLoadedStrings therefore does not equal the
                         ' number of entries added to gStringEntries.

@@ -72,10 +72,10 @@ Partial Module modText
     Private Const INT_MIN_ENTRIES As Integer = 1, INT_FIRST_INDEX_INIT As Integer = 0, INT_FIRST_INDEX As Integer = 0, INT_LAST_INDEX_OFFSET As Integer = 1, INT_LAST_ENTRY_OFFSET As Integer = 1, INT_NEW_ENTRY_OFFSET As Integer = 1, INT_NEW_ENTRY_OFFSET_LICENSE As Integer = 1
     Private Const INT_KEYS_EXTRA As Integer = 100, INT_KEYS_FIRST As Integer = 0, INT_KEYS_LAST_OFFSET As Integer = 1, INT_NEW_KEY_OFFSET As Integer = 1, INT_NEW_ENTRY_KEY_OFFSET As Integer = 1
 
-    ' Options.LiteralMode as -TRANSLATE sets it; SYMBOL replaces the source language's letters
-    ' (Cyrillic), ALLSYMBOL every letter
+    ' Options.LiteralMode as -TRANSLATE sets it; SYMBOL replaces every letter and digit,
+    ' ALLSYMBOL every character
     Private Const MODE_1 As String = "TRANSLIT", MODE_2 As String = "TRANSLITSHORT", MODE_3 As String = "DEFAULT", MODE_4 As String = "SYMBOL", MODE_5 As String = "ALLSYMBOL", MODE_6 As String = "TRANSLATE"
-    Private Const MODE_1_STYLE As String = "FULL", MODE_2_STYLE As String = "SHORT", MODE_4_REGEX As String = "[\u0410-\u044F\u0401\u0451]", MODE_5_REGEX As String = "\p{L}"
+    Private Const MODE_1_STYLE As String = "FULL", MODE_2_STYLE As String = "SHORT", MODE_4_REGEX As String = "[\p{L}\d]", MODE_5_REGEX As String = "[\s\S]"
     ' The language a text is written back in: its translation's, or the main dictionary's.
     Private Const LANGUAGE_A As String = "TRANSLATION", LANGUAGE_B As String = "MAIN"
 

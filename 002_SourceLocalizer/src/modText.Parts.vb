@@ -81,7 +81,7 @@ Partial Module modText
         PartCount += 1
         If blnWasStringFound Then
             PartFoundCount += 1
-            FoundStrings.Add(New Module1.LocalizationEntry With {.value = original, .source = CurrentFile, .count = 1})
+            FoundStrings.Add(New Module1.LocalizationEntry With {.value = original, .source = CurrentFile, .sources = CurrentFile, .count = 1})
             PartWordCount += Regex.Matches(original, "\p{L}+").Count
             PartCharCount += original.Length
         End If
@@ -98,23 +98,34 @@ Partial Module modText
     End Sub
 
 
-    ' The Russian letters and their Latin forms: in full, and short (one letter or none each).
+    ' The Russian letters and their Latin forms: in full (ISO 9, system B; "cz" is "c" before
+    ' е, и, ы, й), and short (one letter or none each).
     Private ReadOnly CyrillicLetters As String = "абвгдеёжзийклмнопрстуфхцчшщъыьэюя"
-    Private ReadOnly LatinFull() As String = {"a", "b", "v", "g", "d", "e", "yo", "zh", "z", "i", "y", "k", "l", "m", "n", "o", "p", "r", "s", "t", "u", "f", "kh", "ts", "ch", "sh", "shch", "", "y", "", "e", "yu", "ya"}
+    Private ReadOnly LatinFull() As String = {"a", "b", "v", "g", "d", "e", "yo", "zh", "z", "i", "j", "k", "l", "m", "n", "o", "p", "r", "s", "t", "u", "f", "x", "cz", "ch", "sh", "shh", "``", "y`", "`", "e`", "yu", "ya"}
     Private ReadOnly LatinShort() As String = {"a", "b", "v", "g", "d", "e", "e", "j", "z", "i", "y", "k", "l", "m", "n", "o", "p", "r", "s", "t", "u", "f", "h", "c", "c", "s", "s", "", "y", "", "e", "u", "a"}
 
-    ''' <summary>Transliterates the Russian letters of literal into Latin ones: style FULL, or SHORT.</summary>
+    ''' <summary>
+    ''' Transliterates the Russian letters of literal into Latin ones: style FULL, or SHORT. A
+    ''' capital beside another capital (a word in capitals) gives all its letters in capitals.
+    ''' </summary>
     Public Sub ApplyLiteralStyle(ByRef literal As String, ByVal style As String)
         Dim forms() As String = If(style.ToUpper = "SHORT", LatinShort, LatinFull)
         Dim result As New System.Text.StringBuilder
-        For Each letter As Char In literal
+        For at As Integer = 0 To literal.Length - 1
+            Dim letter As Char = literal(at)
             Dim index As Integer = CyrillicLetters.IndexOf(Char.ToLower(letter))
             If index < 0 Then
                 result.Append(letter)
-            ElseIf Char.IsUpper(letter) AndAlso forms(index) <> "" Then
-                result.Append(Char.ToUpper(forms(index)(0)) & forms(index).Substring(1))
+                Continue For
+            End If
+            Dim form As String = forms(index)
+            If form = "cz" AndAlso at + 1 < literal.Length AndAlso "еиый".IndexOf(Char.ToLower(literal(at + 1))) >= 0 Then form = "c"
+            If Char.IsUpper(letter) AndAlso (at > 0 AndAlso Char.IsUpper(literal(at - 1)) OrElse at + 1 < literal.Length AndAlso Char.IsUpper(literal(at + 1))) Then
+                result.Append(form.ToUpper())
+            ElseIf Char.IsUpper(letter) AndAlso form <> "" Then
+                result.Append(Char.ToUpper(form(0)) & form.Substring(1))
             Else
-                result.Append(forms(index))
+                result.Append(form)
             End If
         Next
         literal = result.ToString()

@@ -28,7 +28,9 @@ Public Class GeneratorJobsTests
         f.dgDataSource.Item(0, 12).Value = True
         f.btnGenerate.PerformClick()
         Assert.Equal("     -PAUSE     -SOURCEDIR=""C:\work src""     -SOURCETYPETRANSLATE=VisualBasicNET.Code.All", f.rtbResultCmdLine.Text)
-        Assert.Contains("<arg line=""" & vbCr & "         -PAUSE" & vbCr & "         -SOURCEDIR=&quot;C:\work&#32;src&quot;" & vbCr, f.rtbResultANT.Text)
+        ' One line of the Ant box per line of the script.
+        Assert.Contains("<arg line=""" & vbLf & "         -PAUSE" & vbLf & "         -SOURCEDIR=&quot;C:\work&#32;src&quot;" & vbLf, f.rtbResultANT.Text)
+        Assert.Equal(16, f.rtbResultANT.Lines.Length)
         Assert.EndsWith("</project>", f.rtbResultANT.Text)
         f.rtbResultCmdLine.Select(6, 4)
         Assert.Equal(Color.Blue.ToArgb(), f.rtbResultCmdLine.SelectionColor.ToArgb())

@@ -27,24 +27,33 @@ Public Class DictionariesTests
 
     <Fact>
     Public Sub ASecondRun_ReadsThemBack_AndTheTextsCarryTheTypedTranslation()
-        Dim dir = Sources("src/a.vb", "x = `Привет` & `Пока`")
+        Dim dir = Sources("src/a.vb", "x = `Привет` & `Пока` & `Папка C:\new`")
         Dim written = {"-SOURCETYPETRANSLATE=VisualBasicNET.Code.All", "-FILELANGMAINWRITE=" & dir & "/ru.po", "-FILELANGTRANWRITE=" & dir & "/en.po"}
         Scan(dir, written)
-        File.WriteAllText(dir & "/en.po", File.ReadAllText(dir & "/en.po").Replace("msgid ""Привет""" & vbLf & "msgstr """"", "msgid ""Привет""" & vbLf & "msgstr ""Hello"""))
+        ' An escaped backslash before "n" stays a backslash when the .po is read back.
+        File.WriteAllText(dir & "/en.po", File.ReadAllText(dir & "/en.po").Replace("msgid ""Привет""" & vbLf & "msgstr """"", "msgid ""Привет""" & vbLf & "msgstr ""Hello""") _
+                                                                         .Replace("msgid ""Папка C:\\new""" & vbLf & "msgstr """"", "msgid ""Папка C:\\new""" & vbLf & "msgstr ""Folder C:\\new"""))
         Dim lists = Scan(dir, {"-FILELANGMAINREAD=" & dir & "/ru.po", "-FILELANGTRANREAD=" & dir & "/en.po", "-FILELANGCSVWRITE=" & dir & "/en.csv"}.Concat(written).ToArray())
         Assert.Contains("msgid ""Привет""" & vbLf & "msgstr ""Hello""", File.ReadAllText(dir & "/en.po"))
         Assert.Contains("msgid ""Пока""" & vbLf & "msgstr """"", File.ReadAllText(dir & "/en.po"))
+        Assert.Equal(3, Entries(dir & "/en.po").Length)
         Assert.Contains("""Привет"",""Hello""", File.ReadAllText(dir & "/en.csv"))
-        Assert.Contains("Texts: 2, found: 2, matched: 1", File.ReadAllText(Path.Combine(dir, "out", "sourcelocalizer.log")))
+        Assert.Contains("""Папка C:\new"",""Folder C:\new""", File.ReadAllText(dir & "/en.csv"))
+        Assert.Contains("Texts: 3, found: 3, matched: 2", File.ReadAllText(Path.Combine(dir, "out", "sourcelocalizer.log")))
     End Sub
 
     <Fact>
     Public Sub AMissingFileAndABadCsvLine_AreReported_TheRestIsRead()
-        Dim dir = Sources("src/a.vb", "x = `Привет` & `Пока`", "in.csv", "Context,Text,Translation" & vbLf & """,""Привет"",""Hi" & vbLf & ",Пока,Bye")
+        Dim dir = Sources("src/a.vb", "x = `Привет` & `Пока` & `Итого: ` & `  Отступ`", "in.csv", "Context,Text,Translation" & vbLf & """,""Привет"",""Hi" & vbLf & ",Пока,Bye" & vbLf &
+                          "``,`Итого: `,`Total: `" & vbLf & "``,`  Отступ`,`  Indent`")
         Dim lists = Scan(dir, "-SOURCETYPETRANSLATE=VisualBasicNET.Code.All", "-FILELANGMAINREAD=" & dir & "/none.po", "-FILELANGCSVREAD=" & dir & "/in.csv", "-FILELANGTRANWRITE=" & dir & "/en.po")
         Assert.Contains("Warning: The dictionary could not be read: " & dir & "/none.po", lists(2))
         Assert.Contains("Warning: The CSV dictionary's line 2 cannot be read: " & dir & "/in.csv", lists(2))
         Assert.Contains("msgid ""Пока""" & vbLf & "msgstr ""Bye""", File.ReadAllText(dir & "/en.po"))
+        ' A quoted field keeps its end spaces: the texts take their translations, and no trimmed entry is added.
+        Assert.Contains("msgid ""Итого: """ & vbLf & "msgstr ""Total: """, File.ReadAllText(dir & "/en.po"))
+        Assert.Contains("msgid ""  Отступ""" & vbLf & "msgstr ""  Indent""", File.ReadAllText(dir & "/en.po"))
+        Assert.Equal(4, Entries(dir & "/en.po").Length)
     End Sub
 
     <Fact>

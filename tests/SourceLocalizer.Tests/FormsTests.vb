@@ -33,8 +33,11 @@ Public Class FormsTests
 
     <Fact>
     Public Sub CreateFileDfmPasInclude_WritesTheIncludeFile()
-        Dim dir = Sources("Unit1.dfm", DelphiForm)
+        Dim dir = TempDir()
+        File.WriteAllText(Path.Combine(dir, "Unit1.dfm"), DelphiForm)
         Scan(dir, "-SOURCETYPETRANSLATE=Delphi2009.Form.All", "-SOURCEWRITE", "-FILEWRITE=ONLYTEMP", "-CREATEFILEDFMPASINCLUDE")
+        ' The form has no byte order mark, and neither have the files written from it.
+        Assert.Equal({Asc("o"), Asc(" ")}, {File.ReadAllBytes(Path.Combine(dir, "Unit1.dfm.tmp"))(0), File.ReadAllBytes(Path.Combine(dir, "Unit1.dfm-PASINCLUDE"))(0)})
         Assert.Equal({"  TForm1_Caption = 'Main form';", "  TForm1_Button1_Caption = 'OK';", "  TForm1_Button1_Hint = 'It's Кн more';",
                       "  TForm1_Memo1_Strings_0 = 'Line one';", "  TForm1_Memo1_Strings_1 = 'Line two';", "{ Controls }",
                       "  { TForm1, parent Form1 } Button1: TButton;", "  { TForm1, parent Form1 } Memo1: TMemo;"},

@@ -25,7 +25,8 @@ Public Class ReportsTests
     Public Sub OpenReportHtml_HandsTheReportToTheOpener()
         Dim log = Path.GetTempFileName()
         Environment.SetEnvironmentVariable("OPENER_LOG", log)
-        Dim dir = Run("-OPENREPORTHTML=DeveloperSimple")
+        ' A result folder given with backslashes, as the Generator's presets give it.
+        Dim dir = Run("-OPENREPORTHTML=DeveloperSimple", "-RESULTHTMLDIR=%DIR%\out")
         Environment.SetEnvironmentVariable("OPENER_LOG", Nothing)
         ' The opener runs on its own after the program has handed the report over.
         For wait = 1 To 100
@@ -37,7 +38,10 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub DisableSlowAdditionalReports_LeavesOutTheFrequencies()
-        Assert.Contains("<h2>String frequencies</h2>", File.ReadAllText(Run() & "/out/DeveloperSimple.html"))
+        Dim full = Run()
+        Dim source = full & "/src/a.vb"
+        ' Each text's line lists every file it is found in.
+        Assert.Contains("<h2>String frequencies</h2>" & vbLf & "<pre>2" & vbTab & "Привет" & vbTab & source & ";" & source & vbLf & "1" & vbTab & "Пока" & vbTab & source & vbLf, File.ReadAllText(full & "/out/DeveloperSimple.html"))
         Dim dir = Run("-DISABLESLOWADDITIONALREPORTS")
         Assert.DoesNotContain("String frequencies", File.ReadAllText(dir & "/out/DeveloperSimple.html"))
     End Sub

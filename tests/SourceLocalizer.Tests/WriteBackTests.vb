@@ -15,8 +15,11 @@ Public Class WriteBackTests
     <Fact>
     Public Sub TextsTranslatedFromAPo_AreWrittenBackInPlace_WithABackup()
         Dim dir = WithDictionary("src/a.vb", VbSource, "src/u.pas|1251", PasSource)
+        File.WriteAllText(dir & "/src/b.vb", VbSource.Replace("`", """"))
         Scan(dir, "-SOURCEDIR=" & dir & "/src", "-SOURCETYPETRANSLATE=VisualBasicNET.Code.All", "-SOURCETYPETRANSLATE=Delphi7.Code.All", "-FILELANGTRANREAD=" & dir & "/en.po", "-SOURCEWRITE")
         Assert.Equal(VbSource.Replace("`", """").Replace("Привет, мир", "Hello, world"), File.ReadAllText(dir & "/src/a.vb"))
+        ' A UTF-8 byte order mark stays as the file had it: a.vb has one, b.vb none.
+        Assert.Equal({&HEF, Asc("M")}, {File.ReadAllBytes(dir & "/src/a.vb")(0), File.ReadAllBytes(dir & "/src/b.vb")(0)})
         Assert.Equal(PasSource.Replace("Привет, мир", "Hello, world"), File.ReadAllText(dir & "/src/u.pas", Cp1251))
         Assert.Equal(VbSource.Replace("`", """"), File.ReadAllText(dir & "/src/a.vb.bak"))
     End Sub
@@ -34,11 +37,15 @@ Public Class WriteBackTests
 
     <Fact>
     Public Sub TranslitTranslitShortSymbolAndAllSymbol_RestyleTheTexts()
-        For Each mode In {"TRANSLIT|Privet, mir|Zhyoltyy yashchik OK", "TRANSLITSHORT|Privet, mir|Jeltyy asik OK", "SYMBOL=X|XXXXXX, XXX|XXXXXX XXXX OK", "ALLSYMBOL=Y|YYYYYY, YYY|YYYYYY YYYY YY"}
+        Dim texts = {"Щит, йод, хлеб, цапля, объём, был, конь, это", "ЧАЩА, цирк", "Цена 100 руб. OK"}
+        For Each mode In {"TRANSLIT|Shhit, jod, xleb, czaplya, ob``yom, by`l, kon`, e`to|CHASHHA, cirk|Cena 100 rub. OK",
+                          "TRANSLITSHORT|Sit, yod, hleb, capla, obem, byl, kon, eto|CASA, cirk|Cena 100 rub. OK",
+                          "SYMBOL=x|xxx, xxx, xxxx, xxxxx, xxxxx, xxx, xxxx, xxx|xxxx, xxxx|xxxx xxx xxx. xx",
+                          "ALLSYMBOL=Z|" & New String("Z"c, texts(0).Length) & "|ZZZZZZZZZZ|ZZZZZZZZZZZZZZZZ"}
             Dim expected = mode.Split("|"c)
-            Dim dir = Sources("a.vb", VbSource)
+            Dim dir = Sources("a.vb", String.Join(vbLf, texts.Select(Function(t) "Dim a = `" & t & "`")))
             Scan(dir, "-SOURCETYPETRANSLATE=VisualBasicNET.Code.All", "-TRANSLATE=" & expected(0), "-SOURCEWRITE")
-            Assert.Equal(VbSource.Replace("`", """").Replace("Привет, мир", expected(1)).Replace("Жёлтый ящик OK", expected(2)), File.ReadAllText(dir & "/a.vb"))
+            Assert.Equal(String.Join(vbLf, expected.Skip(1).Select(Function(t) "Dim a = """ & t & """")), File.ReadAllText(dir & "/a.vb"))
         Next
     End Sub
 
@@ -46,8 +53,8 @@ Public Class WriteBackTests
     Public Sub RemarkToTranslit_ChangesOnlyTheComments()
         Dim dir = Sources("src/a.vb", VbSource, "src/u.pas", PasSource)
         Scan(dir, "-SOURCEDIR=" & dir & "/src", "-SOURCETYPETRANSLATE=VisualBasicNET.Code.All", "-SOURCETYPETRANSLATE=Lazarus.Code.All", "-REMARKTOTRANSLIT")
-        Assert.Equal(VbSource.Replace("`", """").Replace("Комментарий", "Kommentariy").Replace("ещё", "eshchyo"), File.ReadAllText(dir & "/out/a.vb"))
-        Assert.Equal(PasSource.Replace("Комментарий", "Kommentariy").Replace("блок", "blok"), File.ReadAllText(dir & "/out/u.pas"))
+        Assert.Equal(VbSource.Replace("`", """").Replace("Комментарий", "Kommentarij").Replace("ещё", "eshhyo"), File.ReadAllText(dir & "/out/a.vb"))
+        Assert.Equal(PasSource.Replace("Комментарий", "Kommentarij").Replace("блок", "blok"), File.ReadAllText(dir & "/out/u.pas"))
         Assert.Equal(VbSource.Replace("`", """"), File.ReadAllText(dir & "/src/a.vb"))
     End Sub
 
