@@ -32,6 +32,11 @@ Public Class GeneratorJobsTests
         Assert.Contains("<arg line=""" & vbLf & "         -PAUSE" & vbLf & "         -SOURCEDIR=&quot;C:\work&#32;src&quot;" & vbLf, f.rtbResultANT.Text)
         Assert.Equal(16, f.rtbResultANT.Lines.Length)
         Assert.EndsWith("</project>", f.rtbResultANT.Text)
+        ' In the Ant box too, names are blue and the value's plain characters black.
+        f.rtbResultANT.Select(f.rtbResultANT.Text.IndexOf("-PAUSE"), 6)
+        Assert.Equal(Color.Blue.ToArgb(), f.rtbResultANT.SelectionColor.ToArgb())
+        f.rtbResultANT.Select(f.rtbResultANT.Text.IndexOf("work"), 4)
+        Assert.Equal(Color.Black.ToArgb(), f.rtbResultANT.SelectionColor.ToArgb())
         f.rtbResultCmdLine.Select(6, 4)
         Assert.Equal(Color.Blue.ToArgb(), f.rtbResultCmdLine.SelectionColor.ToArgb())
         Assert.True(f.rtbResultCmdLine.ReadOnly And f.rtbResultCmdLine.Enabled)
