@@ -120,8 +120,9 @@ Partial Module Module1
                             While TakeFirstToken(entryText)
                                 valueCount += ValueFillStep
                                 ' Value tokens go into the array sized by the Item count, and
-                                ' this happens before the counts are compared below.
-                                targetTokens(valueCount - TargetIndexOffset) = token1Head
+                                ' this happens before the counts are compared below. Tokens past
+                                ' the Item count are not stored.
+                                If valueCount - TargetIndexOffset <= UBound(targetTokens) Then targetTokens(valueCount - TargetIndexOffset) = token1Head
                             End While
                             If State23 Then
                                 State24 = State23
@@ -224,9 +225,9 @@ Partial Module Module1
                                                 End If
                                                 ' A slot counts as a duplicate only when both source
                                                 ' and target match. The source comparison is
-                                                ' case-sensitive and compares the stored earlier
+                                                ' case-sensitive and compares the trimmed earlier
                                                 ' token with the trimmed current one.
-                                                If sourceTokens(innerIndex) = normalized And targetTokens(innerIndex) = targetTokens(index) Then
+                                                If Text.RegularExpressions.Regex.Replace(sourceTokens(innerIndex), TrimPattern, TrimReplacement) = normalized And targetTokens(innerIndex) = targetTokens(index) Then
                                                     sourceTokens(innerIndex) = DuplicateSource
                                                     targetTokens(innerIndex) = DuplicateTarget
                                                     tokenExtras(innerIndex) = DuplicateExtra

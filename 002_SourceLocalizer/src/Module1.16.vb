@@ -173,6 +173,7 @@ Partial Module Module1
                 LogError(ErrManifestNotValid)
             End If
         Catch ex As Exception
+            AppInfo.UpdateMessage = Nothing
             LogError(ErrUpdateCheckFailed)
         End Try
         modIO.WriteDebug(FetchUpdateExitName)

@@ -75,7 +75,8 @@ Partial Module Module1
             state02 = state01
         End If
         state03 += state04
-        ' With fewer than MinimumEntryCount strings, nothing is merged, written or logged.
+        ' With fewer than MinimumEntryCount strings, nothing is merged, written or logged; the
+        ' two files are left empty.
         If FoundStrings.Count >= MinimumEntryCount Then
             Dim topIndex, writtenCount As Integer
             ' Each pair is compared, so the cost grows with the square of the list size.
@@ -193,9 +194,9 @@ Partial Module Module1
             state04 = state54
             Call modIO.WriteLog(MostCommonMessage & FoundStrings(topIndex).count.ToString())
             Call modIO.WriteLog(WrittenMessage & writtenCount.ToString)
-            frequencyWriter.Close()
-            listWriter.Close()
         End If
+        frequencyWriter.Close()
+        listWriter.Close()
         state21 += state55
         If state56 Then
             state57 = state39
@@ -207,11 +208,13 @@ Partial Module Module1
     ''' read in the system ANSI code page.
     ''' </summary>
     Private Sub ConvertSourceFile(ByVal fileName As String)
+        Dim reader As StreamReader = Nothing
+        Dim writer As StreamWriter = Nothing
 
         Try
 
-            Dim reader As New StreamReader(fileName, Encoding.Default)
-            Dim writer As New StreamWriter(fileName & OutputSuffix, False, Encoding.UTF8)
+            reader = New StreamReader(fileName, Encoding.Default)
+            writer = New StreamWriter(fileName & OutputSuffix, False, Encoding.UTF8)
             Dim lineNumber As Integer = InitialLineNumber
             writer.WriteLine(HeaderLine1)
             writer.WriteLine(HeaderLine2)
@@ -420,6 +423,8 @@ Partial Module Module1
         Catch ex As Exception
             ' One failure stops converting this file. Output already written is not removed, and
             ' other files are unaffected.
+            If writer IsNot Nothing Then writer.Close()
+            If reader IsNot Nothing Then reader.Close()
             LogError(ErrorPrefix & fileName)
         End Try
         If state62 = state132 Then

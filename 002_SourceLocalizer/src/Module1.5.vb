@@ -72,6 +72,8 @@ Partial Module Module1
         Dim addtext As Integer = 0
         Dim sloccount As Integer = 0
         Dim element As String = ""
+        Dim sref As StreamReader = Nothing
+        Dim swrite As StreamWriter = Nothing
 
         modIO.WriteDebug(BackupLogPrefix + discmode.ToString + BackupLogSuffix)
 
@@ -95,8 +97,8 @@ Partial Module Module1
                         System.IO.File.Copy(element, element + FileExtra.backup_extension, True)
                         countfiles = countfiles + 1
 
-                        Dim sref As New StreamReader(element + FileExtra.backup_extension, encoding)
-                        Dim swrite As New StreamWriter(element + Options.OutputSuffix + Options.OutputExtension, False, encoding)
+                        sref = New StreamReader(element + FileExtra.backup_extension, encoding)
+                        swrite = New StreamWriter(element + Options.OutputSuffix + Options.OutputExtension, False, encoding)
 
                         addtext = 0
                         lineadd = 0
@@ -156,6 +158,8 @@ Partial Module Module1
         Catch ex As Exception
             ' One exception stops the whole loop. element and sloccount name the file and the
             ' 1-based line where it stopped.
+            If sref IsNot Nothing Then sref.Close()
+            If swrite IsNot Nothing Then swrite.Close()
             LogError(BackupErrorText + discmode + BackupErrorFileText + element + BackupErrorLineText + sloccount.ToString)
         End Try
 

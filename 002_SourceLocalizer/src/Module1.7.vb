@@ -238,9 +238,11 @@ Partial Module Module1
                                         AddWarning(NewEventLogTag & srcfile & NewEventLogIndex & index.ToString)
                                     End If
                                     ' The count is raised before the store, so the new event lands
-                                    ' at EventCount - EventIndexOffset. Nothing here checks the
-                                    ' size of Definitions.Entries.
+                                    ' at EventCount - EventIndexOffset, under the name that the
+                                    ' search above compares. Nothing here checks the size of
+                                    ' Definitions.Entries.
                                     Definitions.EntryCount = Definitions.EntryCount + EventCountIncrement
+                                    triggevent.Name = rVarName
                                     Definitions.Entries(Definitions.EntryCount - EventIndexOffset) = triggevent
                                     If text3 = text4 Then text3 = text4
                                 End If

@@ -188,7 +188,7 @@ Partial Module Module1
                 Junk76A5 = True
                 While GetNextLine(buffer)
                     valueIndex += LitC986
-                    values(valueIndex - LitC989) = strCurrentLine
+                    If valueIndex - LitC989 <= UBound(values) Then values(valueIndex - LitC989) = strCurrentLine
                     Junk9678 = Junk986C
                     Junk7BBB = True
                 End While
@@ -196,7 +196,7 @@ Partial Module Module1
                 Junk98ED += Junk98EA
                 If Junk9A6A Then : Junk9AD6 = Junk9A6A : End If
                 ' A mismatch between the two counts is only logged. Processing goes on with
-                ' whatever pairs were filled in.
+                ' whatever pairs were filled in; values past the keys' slots are not stored.
                 If index <> valueIndex Then
                     LogError(LitC985)
                     If Junk9EC8 Then : Junk97DD = Junk9E65 : End If
@@ -433,9 +433,8 @@ Partial Module Module1
                                 Junk978A = Junk9879
                             Else
                                 Junk9697 = Junk95EA
-                                ' When FileInfo fails, the error is logged and fileSize keeps the
-                                ' value from the previous file. The source processor receives that
-                                ' value.
+                                ' When FileInfo fails, the error is logged and the file counts as
+                                ' size 0.
                                 Try
                                     ' Display progress
                                     ShowProgress(LitCE56 & entry.fileName, LitCE55)
@@ -443,6 +442,7 @@ Partial Module Module1
                                     fileSize = info.Length
                                     totalSize += fileSize
                                 Catch ex As Exception
+                                    fileSize = 0
                                     LogError(LitCE79)
                                 End Try
                                 If JunkB756 = JunkBED6 Then : JunkB756 = JunkBED6 : End If

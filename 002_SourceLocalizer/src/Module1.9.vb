@@ -364,9 +364,10 @@ Partial Module Module1
                                     IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIIl = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIIl & IllIIlIIIIIlIIIllIIIIIIl & sFilePath & IllIIlIIIIIlIIIllIIIlIlI & iLine.ToString & IllIIlIIIIIlIIIlIlIlIIll & Chr(IllIIlIIIIIlIIIlIIlIIIll) & IllIIlIIIIIlIllllIIllIIl & Chr(IllIIlIIIIIlIllllIIllIII) & Chr(IllIIlIIIIIlIlllIlIIIIIl)
                                 End If
 
-                                ' Hints, notes, context and text list are cleared so the next
-                                ' block starts empty.
+                                ' Translation, hints, notes, context and text list are cleared so
+                                ' the next block starts empty.
                                 bPending = False
+                                sTranslation = IllIIlIIIIIlIIlllIIIIIIl
                                 sTextList = IllIIlIIIIIlIlllIlIIlIlI
                                 sHints = IllIIlIIIIIlIlllIllIIllI
                                 sContext = IllIIlIIIIIlIlllIllIIIlI

@@ -405,6 +405,7 @@ Partial Module modIO
                     ' lngLine here is the next expected reference line number, not the physical
                     ' line in the file. A non-numeric number or column makes Convert.ToInt64
                     ' throw, which ends reading of the reference file at this point.
+                    If xRead IsNot Nothing Then xRead.Close()
                     AddWarning(MSG_REF_READ_ERROR & lngLine.ToString())
                 End Try
 
@@ -443,6 +444,7 @@ Partial Module modIO
         '
         ' Load the string file
         '
+        Dim xReadSource As IO.StreamReader = Nothing
         Try
             Dim strContext As String = INIT_CONTEXT
             Dim strComment As String = INIT_COMMENT
@@ -466,7 +468,7 @@ Partial Module modIO
             Dim lngValueLine As Integer = NO_VALUE_LINE
             Dim lngContextLine As Integer = NO_CONTEXT_LINE
             Dim lngCommentLine As Integer = NO_COMMENT_LINE
-            Dim xReadSource As New IO.StreamReader(strFilePath, System.Text.Encoding.UTF8)
+            xReadSource = New IO.StreamReader(strFilePath, System.Text.Encoding.UTF8)
             lngLine = READ_LINE_START
             Do While Not xReadSource.EndOfStream
                 If Math.Round(Math.Round(lngLine / PROGRESS_INTERVAL) * PROGRESS_FACTOR) = lngLine Then
@@ -863,6 +865,7 @@ Partial Module modIO
             xReadSource.Close()
         Catch ex As Exception
             ' Any exception ends the load. Strings already added stay in gStringEntries and gStringKeys.
+            If xReadSource IsNot Nothing Then xReadSource.Close()
             AddWarning(MSG_LOAD_ERROR & strFilePath)
         End Try
 

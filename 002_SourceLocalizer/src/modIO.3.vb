@@ -121,10 +121,9 @@ Partial Module modIO
 
         Call WriteLog(sListFileText & CommentString & sListFileEnd)
         mystr = New System.Text.StringBuilder
-        ' Setting Length on an empty StringBuilder pads it with null characters, so the text block
-        ' starts with giStringBuilderableSize of them. A negative size throws here, outside the
-        ' Try.
-        mystr.Length = giStringBuilderableSize
+        ' giStringBuilderableSize reserves room only; the text block starts empty. A negative size
+        ' throws here, outside the Try.
+        mystr.Capacity = giStringBuilderableSize
         Fileline = sSSBlankString
         LinesAdded = iInitialLineCount
         IsCommentBeforeFunctionDef = False
@@ -152,6 +151,7 @@ Partial Module modIO
             End If
         End If
         Call WriteDebug(sOpeningFile & SourceFileAddressin)
+        Dim fileReader As IO.StreamReader = Nothing
         Try
             If gbReadTrace Then
                 giReadMark = giReadMarkDefault
@@ -163,7 +163,7 @@ Partial Module modIO
             ' run on what is already held.
             If IO.File.Exists(SourceFileAddressin) Then
                 giFileState = giFileStateValue
-                Dim fileReader As New IO.StreamReader(SourceFileAddressin, System.Text.Encoding.UTF8)
+                fileReader = New IO.StreamReader(SourceFileAddressin, System.Text.Encoding.UTF8)
                 LineNumber = iLineNumberStart
                 Do Until fileReader.EndOfStream
                     LineNumber += iLineStep
@@ -411,6 +411,7 @@ Partial Module modIO
             End If
             giProcessedCount = giCommentFileCount
         Catch ex As Exception
+            If fileReader IsNot Nothing Then fileReader.Close()
             Call LogError(sFileErrorText & SourceFileAddressin)
         End Try
         ' This runs whether or not the read failed.

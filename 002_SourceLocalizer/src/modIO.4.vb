@@ -261,6 +261,7 @@ Partial Module modIO
         Catch ex As Exception
             ' Only the file name is logged. The exception and its message are discarded, and the
             ' load stops at the failing line.
+            If srReader IsNot Nothing Then srReader.Close()
             Call LogError(gstrReadErrorText & strFileName)
         End Try
 

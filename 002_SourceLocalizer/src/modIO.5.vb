@@ -108,6 +108,7 @@ Partial Module modIO
     Public Sub SaveBaseFile(ByVal fn As String)
 
         Dim exported As Integer = 0
+        Dim TextFile As StreamWriter = Nothing
 
         Try
             Dim lines As Integer
@@ -116,7 +117,7 @@ Partial Module modIO
 
             ' Passing False overwrites any existing file. Encoding.UTF8 makes StreamWriter write a
             ' byte order mark.
-            Dim TextFile As New StreamWriter(fn, False, System.Text.Encoding.UTF8)
+            TextFile = New StreamWriter(fn, False, System.Text.Encoding.UTF8)
 
             ' write Visual Studio file header
 
@@ -213,6 +214,7 @@ Partial Module modIO
         Catch ex As Exception
             ' Any failure is reported only with the file name. The exception details are
             ' discarded.
+            If TextFile IsNot Nothing Then TextFile.Close()
             LogError(CANT_GENERATE_FILE + fn)
         End Try
 
@@ -224,13 +226,14 @@ Partial Module modIO
 
         Dim J As Integer
         Dim ResEntry As GameResEntry = Nothing
+        Dim TextFile As StreamWriter = Nothing
 
         Try
             WriteStatus(FMT_STRING_PATH_CHANGE_TASK_BAR + fn)
 
             Call AllocateResGameData(ResEntry)
 
-            Dim TextFile As New StreamWriter(fn, False, System.Text.Encoding.UTF8)
+            TextFile = New StreamWriter(fn, False, System.Text.Encoding.UTF8)
 
             TextFile.WriteLine(RES_GAME_FILE_HEADER)
             TextFile.WriteLine(RES_TEXT_START)
@@ -274,6 +277,7 @@ Partial Module modIO
             WriteStatus(FMT_STRING_PATH_CHANGE_CLOSE + _BGameLanguageDataFile.Count.ToString())
 
         Catch ex As Exception
+            If TextFile IsNot Nothing Then TextFile.Close()
             LogError(CANT_GENERATE_FILE + fn)
         End Try
 

@@ -79,9 +79,10 @@ Partial Module modIO
             ' above. The language value is inserted as given.
             query = IlIIlIlIlIIIlIlIIIIlIIlI & language & IlIIlIlIlIIIlIlIIlllIlII & query & IlIIlIlIlIIIlIlIIlllIlIl & modText.IlIIlIlIIlIIIIIlIlIIIllI & IlIIlIlIlIIIlIlIlIlIIlll & modText.IlIIlIlIIlIIIIIlIllIIlII & IlIIlIlIlIIIlIlIlIIIlIIl
             Dim stream As Stream = WebRequest.Create(query).GetResponse().GetResponseStream()
-            Dim reader As New StreamReader(stream)
             Dim response As String = IlIIlIlIlIIIlIlIlIIIIlll
-            response = reader.ReadToEnd()
+            Using reader As New StreamReader(stream)
+                response = reader.ReadToEnd()
+            End Using
             Module1.IlIIlIlIIlIIIIllIlIIlIII(IlIIlIlIlIIIlIlIlIIIIlIl & response, IlIIlIlIlIIIlIlIIlIlIlII)
             ' These assignments are skipped when the request or the read throws, because the
             ' exception jumps straight to Catch.

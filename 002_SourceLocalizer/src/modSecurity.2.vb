@@ -394,9 +394,8 @@ Partial Module modSecurity
             If StateFlag13 Then StateFlag14 = StateFlag13
             StateValue13 = StateValue14
             If CompressedMatches.Count = ExpectedMatchCount Then
-                ' The second argument is a length. Substring throws when the first match is longer
-                ' than the match at SuffixMatchIndex, and that exception is caught below.
-                UncompressedValue = CompressedValue.Substring(CompressedMatches(PrefixMatchIndex).Value.Length, CompressedValue.Length - CompressedMatches(SuffixMatchIndex).Value.Length)
+                ' The value is what lies between the prefix match and the suffix match.
+                UncompressedValue = CompressedValue.Substring(CompressedMatches(PrefixMatchIndex).Value.Length, CompressedValue.Length - CompressedMatches(PrefixMatchIndex).Value.Length - CompressedMatches(SuffixMatchIndex).Value.Length)
                 ' DecryptedPattern grows on every successful call.
                 DecryptedPattern = Simplify(DecryptedPattern & PatternSeparator & Simplify(CompressedValue))
                 StateValue15 = StateStep02

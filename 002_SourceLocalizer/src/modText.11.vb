@@ -171,7 +171,7 @@ Partial Module modText
 
                 IlIIIIlIIllIlIlIIIIlIIlI += IlIIIIlIIlIIIIlIIIlIIIlI
 
-                ' Detection ignores case. The replacement calls that follow pass no options.
+                ' Detection ignores case, and so do the replacements that follow.
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                     Dim stEntry1 As String = IlIIIIlIlIIlIIlIIlllIIll
                     Dim booNew1 As Boolean = True
@@ -213,8 +213,8 @@ Partial Module modText
                         ' added to clEntries at most once. The entry and prefix are used as
                         ' Regex replacement text, so a "$" sequence in them is read as a
                         ' substitution.
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry1)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry1)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         IlIIIIlIIlIIIlIlIlIllIII = IlIIIIlIIllIIlIIlIIllIlI
                     Else
                         If IlIIIIlIIlIIIIIlIIIllIlI = IlIIIIlIIlIIIIllIIllIlll Then
@@ -235,8 +235,8 @@ Partial Module modText
                         ' The id prefix comes from the caller, and there is no check for an
                         ' empty prefix. With an empty prefix, the marker becomes the fixed
                         ' text followed by the entry.
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIIl & stEntry1)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIlI & stEntry1)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIIl & stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIlI & stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         IlIIIIlIIllIIlIIIlIllIlI += IlIIIIlIIlIIIIlIIllllIIl
                     End If
 
@@ -319,8 +319,8 @@ Partial Module modText
                         End If
                         IlIIIIlIIlIIIIlIlIIlIllI += IlIIIIlIIllIIlllIlIllIIl
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry2)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry2)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIlIIlIlllIIll += IlIIIIlIIllIlIlIIIIlIIlI
                         IlIIIIlIIIIlIIllIIlIIlII = True
@@ -343,8 +343,8 @@ Partial Module modText
                         ' In the other-language case, the marker is replaced by the id prefix,
                         ' a fixed text and the entry. As above, the original and translated
                         ' lines get separate fixed texts.
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIlIllI & stEntry2)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIllIlI & stEntry2)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIlIllI & stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIllIlI & stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIlIIlIIlIIllI += IlIIIIlIIllIIlIIIIlllIIl
                     End If
@@ -394,8 +394,8 @@ Partial Module modText
                             Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIlIlIIll
                         End If
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry3)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry3)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIlIIIIlIIIIlIIll += IlIIIIlIIllIlIlIlIIIIIll
                     Else
@@ -423,8 +423,8 @@ Partial Module modText
 
                         IlIIIIlIIllIIlIIIIlllIII += IlIIIIlIIllIIIllIllllIIl
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIlIlI & stEntry3)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIIIlI & stEntry3)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIlIlI & stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIIIlI & stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIIIIlIlIIIlll += IlIIIIlIIllIIIlllIIIlIIl
                     End If
@@ -492,8 +492,8 @@ Partial Module modText
                             IlIIIIlIIllIIlIIIIlllIIl += IlIIIIlIIllIIIllIllIIIll
                         End If
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry4)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry4)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                     Else
                         If IlIIIIlIIllIIIllIIlIIllI Then
                             IlIIIIlIIllIIlIIlIIIIIll = IlIIIIlIIlIIIlIlIIIlIIlI
@@ -513,8 +513,8 @@ Partial Module modText
                             IlIIIIlIIllIIlIIlIlIIlIl = IlIIIIlIIllIIllllIlIIIIl
                         End If
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIlIIIIlIl & stEntry4)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIlIlII & stEntry4)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIlIIIIlIl & stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIlIlII & stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIlIlIIlllIlII = IlIIIIlIIllIIIIllIIlIlll
                     End If
@@ -554,8 +554,8 @@ Partial Module modText
                     ' count records the match.
                     Dim stClean1 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
 
-                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean1)
-                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean1)
+                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                     intFound += IlIIIIlIIlIIIllIlIIlIlII
                     IlIIIIlIIllIIIllIIlIIIlI = IlIIIIlIIllIIIIlIlIlIIll
@@ -566,8 +566,8 @@ Partial Module modText
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                     Dim stClean2 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
 
-                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean2)
-                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean2)
+                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                     intFound += IlIIIIlIIlIIIllIIlIIIlIl
 
@@ -589,8 +589,8 @@ Partial Module modText
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                     Dim stClean3 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
 
-                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean3)
-                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean3)
+                    stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                     intFound += IlIIIIlIIlIIIllIIllIIlIl
                 End If

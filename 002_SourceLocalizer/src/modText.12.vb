@@ -124,6 +124,7 @@ Partial Module modText
                 Line.value = value
                 Line.IlIIlIlIIlIIIlllIIllIlIl = place
                 Line.tag = tag
+                Line.IlIIlIlIIlIIlIlIIIllIIlI = sv
                 Line.count = nStartCount
                 lstStrings.Add(Line)
                 If bCheckAdded Then sTmpEnc = sCheckAdded

@@ -155,7 +155,7 @@ Partial Module modText
         Private IlIIlIlIlIIllIlIIIlIlIIl As Integer
 
         Public Sub Sort()
-            Array.Sort(IlIIlIlIIlIIIllIlIlIIlIl)
+            Array.Sort(IlIIlIlIIlIIIllIlIlIIlIl, IlIIlIlIIlIIIllIlIlIIIlI)
             modText.IlIIIIlIIllIIIllIIlIIIlI = modText.IlIIIIlIIllIlIlIIlIIlIIl
             modText.IlIIIIlIIIIlIllIIlIIIIll = True
             ' Once the array reaches the threshold, the count is set to the full array length, so
@@ -274,9 +274,9 @@ Partial Module modText
                 ' growth is 200 and the array becomes 301 slots.
                 Dim growth As Integer = IlIIlIlIIlIIIllIlIlIIlIl.Length + Math.Min(Math.Max(modText.IlIIIlIllIlIIlIIlIIIIlII, IlIIlIlIIlIIIllIlIlIIlIl.Length), modText.IlIIIlIllIlIIlIIlIIIIIll)
                 ReDim IlIIlIlIIlIIIllIlIlIIlIl(IlIIlIlIIlIIIllIlIlIIlIl.Length + growth)
-                ' The count array is cleared as well. The loop below resets every count, so
-                ' earlier hit counts are lost whenever the list grows.
-                ReDim IlIIlIlIIlIIIllIlIlIIIlI(IlIIlIlIIlIIIllIlIlIIIlI.Length + growth)
+                ' The count array keeps its counts; the loop below resets only the slots past the
+                ' used count.
+                ReDim Preserve IlIIlIlIIlIIIllIlIlIIIlI(IlIIlIlIIlIIIllIlIlIIIlI.Length + growth)
                 ' Every slot first gets the filler value. Only the positions below the used count
                 ' then get their old word back from the holding copy.
                 For i As Integer = modText.IlIIIlIllIlIIlIIIlIllIIl To IlIIlIlIIlIIIllIlIlIIlIl.Length - modText.IlIIIlIllIlIIlIIIlIlIllI
@@ -291,8 +291,9 @@ Partial Module modText
                         If modText.IlIIIIlIIlIIIlIlIlIIIlII = modText.IlIIIIlIIlIIIIIlIlllIIIl Then
                             modText.IlIIIIlIIlIIIlIlIlIIIlII = modText.IlIIIIlIIlIIIIIlIlllIIIl
                         End If
+                    Else
+                        IlIIlIlIIlIIIllIlIlIIIlI(i) = modText.IlIIIlIllIlIIlIIIIlIlIII
                     End If
-                    IlIIlIlIIlIIIllIlIlIIIlI(i) = modText.IlIIIlIllIlIIlIIIIlIlIII
                 Next
                 ' The holding copy is resized to follow the new word array, so the next growth has
                 ' room to copy into it.

@@ -143,8 +143,8 @@ Partial Module modText
                         allReadyExists = False
 
                         elements(i).count += count
-                        elements(i).numOfFirstLine += numOfFirstLine
-                        elements(i).numOfLastLine += numOfLastLine
+                        elements(i).numOfFirstLine = Math.Min(elements(i).numOfFirstLine, numOfFirstLine)
+                        elements(i).numOfLastLine = Math.Max(elements(i).numOfLastLine, numOfLastLine)
 
                     End If
 

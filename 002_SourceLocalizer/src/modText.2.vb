@@ -135,7 +135,7 @@ Partial Module modText
         ' shorten to the same display path still count as different files.
         Dim strOriginalFileName As String = strFileName
 
-        Regex.Replace(strFileName, REGEX_FILE_NAME, REPLACE_FILE_NAME)
+        strFileName = Regex.Replace(strFileName, REGEX_FILE_NAME, REPLACE_FILE_NAME)
 
         ' shorten the file path as set in the options
         If Module1.Options.PathFind <> STR_NO_PATH_FIND Then

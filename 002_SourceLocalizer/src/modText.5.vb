@@ -340,10 +340,10 @@ Partial Module modText
                                                         ' alternate passes. hasAlternate is not cached.
                                                         mSpellCache.Add(words(i).Value, SpellCacheAddKind, isSpelled)
                                                     End If
+                                                End If
 
-                                                    If Not isSpelled Then
-                                                        isKnown = False
-                                                    End If
+                                                If Not isSpelled Then
+                                                    isKnown = False
                                                 End If
                                             End If
                                         End If

@@ -408,12 +408,11 @@ Partial Module modText
 
                                 If kinds(i) = IlIIIlIlIIIlIIllIllllIII Then
                                     IlIIIIlIIIIlIlIIIIllIIll = True
-                                    ' This loop and the two later inner loops do not test
-                                    ' included(j). Children skipped during reading therefore
-                                    ' take part with zero positions and an unset kind.
+                                    ' This loop and the two later inner loops pass over the
+                                    ' children skipped during reading (included(j) False).
                                     For j = IlIIIlIlIIIlIIlllIlIIIll To nodeCount - IlIIIlIlIIIlIIlllIIIlIIl
                                         IlIIIIlIIIIlIllIlIIIIlll = True
-                                        If kinds(j) <> IlIIIlIlIIIlIIllIlIllIIl Then
+                                        If included(j) And kinds(j) <> IlIIIlIlIIIlIIllIlIllIIl Then
                                             IlIIIIlIIllIIllIIIlIIllI = IlIIIIlIIllIIllIIIlIIllI + IlIIIIlIIllIIIllIlIIIlII
                                             If IlIIIIlIIlIIIIIlIllIlIIl = IlIIIIlIIlIIlIIIIIlIIlll Then
                                                 IlIIIIlIIlIIIIIlIllIlIIl = IlIIIIlIIlIIlIIIIIlIIlll
@@ -455,7 +454,7 @@ Partial Module modText
                                 If kinds(i) = IlIIIlIlIIIlIIIllIlIIlIl Then
                                     IlIIIIlIIIIlIIIlIllIIIIl = True
                                     For j = IlIIIlIlIIIlIIIllIIIIlll To nodeCount - IlIIIlIlIIIlIIIlIlIllIIl
-                                        If kinds(j) = IlIIIlIlIIIlIIIlIlIlIlIl Then
+                                        If included(j) And kinds(j) = IlIIIlIlIIIlIIIlIlIlIlIl Then
                                             If IlIIIIlIIlIIIlllIIlIIlll = IlIIIIlIIlIIIlllIIlIlIlI Then
                                                 IlIIIIlIIlIIIlllIIlIIlll = IlIIIIlIIlIIIlllIIlIlIlI
                                             End If
@@ -510,7 +509,7 @@ Partial Module modText
                                         IlIIIIlIIllIIlIIIlllIIll = IlIIIIlIIllIIIllIlIlIIll
                                     End If
                                     IlIIIIlIIIIlIIlllIIIlIII = True
-                                    If kinds(i) = kinds(j) Then
+                                    If included(j) And kinds(i) = kinds(j) Then
                                         IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIllIIlIIlIIllIlI
                                         first = heights(i)
                                         second = heights(j)
