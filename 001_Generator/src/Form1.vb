@@ -142,7 +142,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btnBrowseFILELANGCSVREAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        myOpenFileDialog(ParamstbFILELANGCSVREAD.Text, "CSV-файл|*.csv", False)
+        myOpenFileDialog(ParamstbFILELANGCSVREAD.Text, "CSV-файл|*.csv", True)
     End Sub
 
     Private Sub btnBrowseFILELANGCSVWRITE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
