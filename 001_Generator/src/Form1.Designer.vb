@@ -73,7 +73,7 @@ Partial Class Form1
     Friend WithEvents ParamrbTRANSLATETRANSLITSHORT As System.Windows.Forms.RadioButton
     Friend WithEvents ParamrbTRANSLATETRANSLIT As System.Windows.Forms.RadioButton
     Friend WithEvents ParamrbTRANSLATETRANSLATE As System.Windows.Forms.RadioButton
-    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents LabelParamtbTRANSLATESYMBOL As System.Windows.Forms.Label
     Friend WithEvents ParamtbTRANSLATESYMBOL As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
     Friend WithEvents ParamcbDEBUGTIME As System.Windows.Forms.CheckBox
@@ -92,9 +92,9 @@ Partial Class Form1
     Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents ParamstbFILELANGCSVREAD As System.Windows.Forms.TextBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnBrowseFILELANGCSVREAD As System.Windows.Forms.Button
     Friend WithEvents ParamstbFILELANGCSVWRITE As System.Windows.Forms.TextBox
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnBrowseFILELANGCSVWRITE As System.Windows.Forms.Button
     Friend WithEvents Label15 As System.Windows.Forms.Label
     Friend WithEvents MylinkHelpTypeTranslating As Generator.mylinkHelp
     Friend WithEvents MylinkHelpCSVREADWRITE As Generator.mylinkHelp
@@ -184,6 +184,6 @@ Partial Class Form1
     Friend WithEvents TabPageContext As System.Windows.Forms.TabPage
     Friend WithEvents ParamcbCONTEXT As System.Windows.Forms.CheckBox
     Friend WithEvents GroupBox19 As System.Windows.Forms.GroupBox
-    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents LabelParamscbCONTEXTFORMAT As System.Windows.Forms.Label
     Friend WithEvents ParamscbCONTEXTFORMAT As System.Windows.Forms.ComboBox
 End Class

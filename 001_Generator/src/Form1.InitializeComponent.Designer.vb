@@ -41,9 +41,9 @@ Partial Class Form1
         Me.MylinkHelpCSVREADWRITE = New Generator.mylinkHelp()
         Me.Label10 = New System.Windows.Forms.Label()
         Me.ParamstbFILELANGCSVREAD = New System.Windows.Forms.TextBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnBrowseFILELANGCSVREAD = New System.Windows.Forms.Button()
         Me.ParamstbFILELANGCSVWRITE = New System.Windows.Forms.TextBox()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnBrowseFILELANGCSVWRITE = New System.Windows.Forms.Button()
         Me.Label15 = New System.Windows.Forms.Label()
         Me.GroupBox14 = New System.Windows.Forms.GroupBox()
         Me.ParamcbUPDATE = New System.Windows.Forms.CheckBox()
@@ -61,7 +61,7 @@ Partial Class Form1
         Me.isMain = New System.Windows.Forms.DataGridViewCheckBoxColumn()
         Me.GroupBoxTypeTranslate = New System.Windows.Forms.GroupBox()
         Me.MylinkHelpTypeTranslating = New Generator.mylinkHelp()
-        Me.Label13 = New System.Windows.Forms.Label()
+        Me.LabelParamtbTRANSLATESYMBOL = New System.Windows.Forms.Label()
         Me.ParamtbTRANSLATESYMBOL = New System.Windows.Forms.TextBox()
         Me.ParamrbTRANSLATEALLSYMBOL = New System.Windows.Forms.RadioButton()
         Me.ParamrbTRANSLATESYMBOL = New System.Windows.Forms.RadioButton()
@@ -162,7 +162,7 @@ Partial Class Form1
         Me.Label26 = New System.Windows.Forms.Label()
         Me.TabPageContext = New System.Windows.Forms.TabPage()
         Me.GroupBox19 = New System.Windows.Forms.GroupBox()
-        Me.Label27 = New System.Windows.Forms.Label()
+        Me.LabelParamscbCONTEXTFORMAT = New System.Windows.Forms.Label()
         Me.ParamscbCONTEXTFORMAT = New System.Windows.Forms.ComboBox()
         Me.ParamcbCONTEXT = New System.Windows.Forms.CheckBox()
         Me.TabPageFilesPo = New System.Windows.Forms.TabPage()
@@ -507,9 +507,9 @@ Partial Class Form1
         Me.GroupBox16.Controls.Add(Me.MylinkHelpCSVREADWRITE)
         Me.GroupBox16.Controls.Add(Me.Label10)
         Me.GroupBox16.Controls.Add(Me.ParamstbFILELANGCSVREAD)
-        Me.GroupBox16.Controls.Add(Me.Button1)
+        Me.GroupBox16.Controls.Add(Me.btnBrowseFILELANGCSVREAD)
         Me.GroupBox16.Controls.Add(Me.ParamstbFILELANGCSVWRITE)
-        Me.GroupBox16.Controls.Add(Me.Button2)
+        Me.GroupBox16.Controls.Add(Me.btnBrowseFILELANGCSVWRITE)
         Me.GroupBox16.Controls.Add(Me.Label15)
         Me.GroupBox16.Location = New System.Drawing.Point(15, 255)
         Me.GroupBox16.Name = "GroupBox16"
@@ -541,14 +541,14 @@ Partial Class Form1
         Me.ParamstbFILELANGCSVREAD.Size = New System.Drawing.Size(818, 20)
         Me.ParamstbFILELANGCSVREAD.TabIndex = 9
         '
-        'Button1
+        'btnBrowseFILELANGCSVREAD
         '
-        Me.Button1.Location = New System.Drawing.Point(839, 35)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(74, 20)
-        Me.Button1.TabIndex = 10
-        Me.Button1.Text = "Обзор"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnBrowseFILELANGCSVREAD.Location = New System.Drawing.Point(839, 35)
+        Me.btnBrowseFILELANGCSVREAD.Name = "btnBrowseFILELANGCSVREAD"
+        Me.btnBrowseFILELANGCSVREAD.Size = New System.Drawing.Size(74, 20)
+        Me.btnBrowseFILELANGCSVREAD.TabIndex = 10
+        Me.btnBrowseFILELANGCSVREAD.Text = "Обзор"
+        Me.btnBrowseFILELANGCSVREAD.UseVisualStyleBackColor = True
         '
         'ParamstbFILELANGCSVWRITE
         '
@@ -557,14 +557,14 @@ Partial Class Form1
         Me.ParamstbFILELANGCSVWRITE.Size = New System.Drawing.Size(818, 20)
         Me.ParamstbFILELANGCSVWRITE.TabIndex = 12
         '
-        'Button2
+        'btnBrowseFILELANGCSVWRITE
         '
-        Me.Button2.Location = New System.Drawing.Point(839, 82)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(74, 20)
-        Me.Button2.TabIndex = 13
-        Me.Button2.Text = "Обзор"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnBrowseFILELANGCSVWRITE.Location = New System.Drawing.Point(839, 82)
+        Me.btnBrowseFILELANGCSVWRITE.Name = "btnBrowseFILELANGCSVWRITE"
+        Me.btnBrowseFILELANGCSVWRITE.Size = New System.Drawing.Size(74, 20)
+        Me.btnBrowseFILELANGCSVWRITE.TabIndex = 13
+        Me.btnBrowseFILELANGCSVWRITE.Text = "Обзор"
+        Me.btnBrowseFILELANGCSVWRITE.UseVisualStyleBackColor = True
         '
         'Label15
         '
@@ -710,7 +710,7 @@ Partial Class Form1
         'GroupBoxTypeTranslate
         '
         Me.GroupBoxTypeTranslate.Controls.Add(Me.MylinkHelpTypeTranslating)
-        Me.GroupBoxTypeTranslate.Controls.Add(Me.Label13)
+        Me.GroupBoxTypeTranslate.Controls.Add(Me.LabelParamtbTRANSLATESYMBOL)
         Me.GroupBoxTypeTranslate.Controls.Add(Me.ParamtbTRANSLATESYMBOL)
         Me.GroupBoxTypeTranslate.Controls.Add(Me.ParamrbTRANSLATEALLSYMBOL)
         Me.GroupBoxTypeTranslate.Controls.Add(Me.ParamrbTRANSLATESYMBOL)
@@ -731,14 +731,14 @@ Partial Class Form1
         Me.MylinkHelpTypeTranslating.Size = New System.Drawing.Size(12, 12)
         Me.MylinkHelpTypeTranslating.TabIndex = 5
         '
-        'Label13
+        'LabelParamtbTRANSLATESYMBOL
         '
-        Me.Label13.AutoSize = True
-        Me.Label13.Location = New System.Drawing.Point(11, 137)
-        Me.Label13.Name = "Label13"
-        Me.Label13.Size = New System.Drawing.Size(407, 13)
-        Me.Label13.TabIndex = 19
-        Me.Label13.Text = "Символ замены (A..Z a..z 0..9) (приставка к значению SYMBOL и ALLSYMBOL):"
+        Me.LabelParamtbTRANSLATESYMBOL.AutoSize = True
+        Me.LabelParamtbTRANSLATESYMBOL.Location = New System.Drawing.Point(11, 137)
+        Me.LabelParamtbTRANSLATESYMBOL.Name = "LabelParamtbTRANSLATESYMBOL"
+        Me.LabelParamtbTRANSLATESYMBOL.Size = New System.Drawing.Size(407, 13)
+        Me.LabelParamtbTRANSLATESYMBOL.TabIndex = 19
+        Me.LabelParamtbTRANSLATESYMBOL.Text = "Символ замены (A..Z a..z 0..9) (приставка к значению SYMBOL и ALLSYMBOL):"
         '
         'ParamtbTRANSLATESYMBOL
         '
@@ -1643,7 +1643,7 @@ Partial Class Form1
         '
         'GroupBox19
         '
-        Me.GroupBox19.Controls.Add(Me.Label27)
+        Me.GroupBox19.Controls.Add(Me.LabelParamscbCONTEXTFORMAT)
         Me.GroupBox19.Controls.Add(Me.ParamscbCONTEXTFORMAT)
         Me.GroupBox19.Controls.Add(Me.ParamcbCONTEXT)
         Me.GroupBox19.Location = New System.Drawing.Point(11, 20)
@@ -1653,15 +1653,15 @@ Partial Class Form1
         Me.GroupBox19.TabStop = False
         Me.GroupBox19.Text = "Контекст для словаря"
         '
-        'Label27
+        'LabelParamscbCONTEXTFORMAT
         '
-        Me.Label27.AutoSize = True
-        Me.Label27.Enabled = False
-        Me.Label27.Location = New System.Drawing.Point(67, 50)
-        Me.Label27.Name = "Label27"
-        Me.Label27.Size = New System.Drawing.Size(107, 13)
-        Me.Label27.TabIndex = 55
-        Me.Label27.Text = "Формат контекста:"
+        Me.LabelParamscbCONTEXTFORMAT.AutoSize = True
+        Me.LabelParamscbCONTEXTFORMAT.Enabled = False
+        Me.LabelParamscbCONTEXTFORMAT.Location = New System.Drawing.Point(67, 50)
+        Me.LabelParamscbCONTEXTFORMAT.Name = "LabelParamscbCONTEXTFORMAT"
+        Me.LabelParamscbCONTEXTFORMAT.Size = New System.Drawing.Size(107, 13)
+        Me.LabelParamscbCONTEXTFORMAT.TabIndex = 55
+        Me.LabelParamscbCONTEXTFORMAT.Text = "Формат контекста:"
         '
         'ParamscbCONTEXTFORMAT
         '

@@ -141,11 +141,11 @@ Partial Public Class Form1
         myExample("DELPHIPRIEMZAYAVOK")
     End Sub
 
-    Private Sub btnBrowseFILELANGCSVREAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnBrowseFILELANGCSVREAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseFILELANGCSVREAD.Click
         myOpenFileDialog(ParamstbFILELANGCSVREAD.Text, "CSV-файл|*.csv", True)
     End Sub
 
-    Private Sub btnBrowseFILELANGCSVWRITE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub btnBrowseFILELANGCSVWRITE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseFILELANGCSVWRITE.Click
         myOpenFileDialog(ParamstbFILELANGCSVWRITE.Text, "CSV-файл|*.csv", False)
     End Sub
 
@@ -174,7 +174,7 @@ Partial Public Class Form1
     Private Sub ParamcbCONTEXT_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParamcbCONTEXT.CheckedChanged
         ' The label and the format list follow the checkbox together, so the format can be set
         ' only when context is on.
-        Label27.Enabled = ParamcbCONTEXT.Checked
+        LabelParamscbCONTEXTFORMAT.Enabled = ParamcbCONTEXT.Checked
         ParamscbCONTEXTFORMAT.Enabled = ParamcbCONTEXT.Checked
     End Sub
 

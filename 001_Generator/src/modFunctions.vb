@@ -133,7 +133,7 @@ Module modFunctions
         ToolTip1.SetToolTip(Form1.ParamrbTRANSLATETRANSLITSHORT, "Пример параметра: -TRANSLATE=TRANSLITSHORT")
         ToolTip1.SetToolTip(Form1.ParamrbTRANSLATESYMBOL, "Зависит от значения ""Символ замены""." & vbCr & "Если символ замены = X, то пример параметра: -TRANSLATE=SYMBOLX" & vbCr & "Если символ замены = Y, то пример параметра: -TRANSLATE=SYMBOLY")
         ToolTip1.SetToolTip(Form1.ParamrbTRANSLATEALLSYMBOL, "Зависит от значения ""Символ замены""." & vbCr & "Если символ замены = X, то пример параметра: -TRANSLATE=ALLSYMBOLX" & vbCr & "Если символ замены = Y, то пример параметра: -TRANSLATE=ALLSYMBOLY")
-        ToolTip1.SetToolTip(Form1.Label13, "Определяет символ для использования в параметрах: " & vbCr & "-TRANSLATE=SYMBOL... и -TRANSLATE=ALLSYMBOL..., " & vbCr & "см. описание к этим параметрам")
+        ToolTip1.SetToolTip(Form1.LabelParamtbTRANSLATESYMBOL, "Определяет символ для использования в параметрах: " & vbCr & "-TRANSLATE=SYMBOL... и -TRANSLATE=ALLSYMBOL..., " & vbCr & "см. описание к этим параметрам")
         ToolTip1.SetToolTip(Form1.LabelParamstbSOURCEDIR, "Зависит от значения маски. Далее приведен пример при значении маски *.*" & vbCr & "Пример значения: C:\WORK\SOURCE" & vbCr & "Пример параметра: -SOURCEPATHMASKPATH=""C:\WORK\SOURCE=*.*""")
         ToolTip1.SetToolTip(Form1.MylinkHelpPAUSE.pb, "Контекстная справка")
 

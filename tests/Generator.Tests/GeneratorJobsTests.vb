@@ -131,9 +131,9 @@ Public Class GeneratorJobsTests
     <Fact>
     Public Sub ContextAndSpellCheck_EnableTheirDependentControls()
         Dim f = Shown()
-        Assert.False(f.ParamscbCONTEXTFORMAT.Enabled Or f.Label27.Enabled)
+        Assert.False(f.ParamscbCONTEXTFORMAT.Enabled Or f.LabelParamscbCONTEXTFORMAT.Enabled)
         f.ParamcbCONTEXT.Checked = True
-        Assert.True(f.ParamscbCONTEXTFORMAT.Enabled And f.Label27.Enabled)
+        Assert.True(f.ParamscbCONTEXTFORMAT.Enabled And f.LabelParamscbCONTEXTFORMAT.Enabled)
 
         Assert.False(f.GroupBoxSpellCheckSetup.Enabled)
         f.ParamrbSpellCheckuseOOO.Checked = True
