@@ -153,7 +153,7 @@ Partial Public Class Form1
         myExample("ORPHOTEXTEXAMPLEDELPHI")
     End Sub
 
-    Private Sub rbSpellCheckNone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParamrbSpellCheckuseNone.CheckedChanged
+    Private Sub ParamrbSpellCheckuseNone_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParamrbSpellCheckuseNone.CheckedChanged
         ' This runs on CheckedChanged, so it fires both when "none" is selected and when it is
         ' cleared. The setup group is enabled only while some checker is chosen.
         GroupBoxSpellCheckSetup.Enabled = Not ParamrbSpellCheckuseNone.Checked
@@ -163,7 +163,7 @@ Partial Public Class Form1
         myExample("ORPHOAUTOTEXTEXAMPLEDELPHI7")
     End Sub
 
-    Private Sub UpdateToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpdateToolStripMenuItem.Click
+    Private Sub UpdateToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpdateToolStripMenuItem.Click
         myExample("UPDATE")
     End Sub
 
