@@ -117,7 +117,7 @@ Partial Public Class Form1
         ' The executable path is wrapped in double quotes so an application folder with spaces
         ' still runs. The command-line text is appended unquoted, as built. Shell starts the
         ' process and returns at once without waiting for it.
-        Shell(CStr(Chr(34)) & myApp.AppDir & "\sourcelocalizer.exe" & CStr(Chr(34)) & " " & rtbResultCmdLine.Text.ToString() & " ", vbNormalFocus)
+        Shell(ControlChars.Quote & myApp.AppDir & "\sourcelocalizer.exe" & ControlChars.Quote & " " & rtbResultCmdLine.Text & " ", vbNormalFocus)
     End Sub
 
     Private Sub RunToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunToolStripMenuItem.Click
