@@ -1,15 +1,15 @@
 Partial Module Module1
 
     ' Noise state: flags and counters that only take part in filler statements.
-    Public State1, State2, State3, State4, State5, State6, State8, State9, State14, State15, State16, State17, State18, State21, State22, State25 As Integer
+    Public State1, State2, State3, State4, State14, State15, State16, State17, State18, State21, State22, State25 As Integer
     Public State26, State27, State28, State29, State30, State31, State32, State38, State39, State40, State41, State42, State43, State45, State46, State48 As Integer
-    Public State49, State50, State51, State53, State54, State59, State60, State62, State63, State64, State65, State66, State67, State69, State70, State74 As Integer
-    Public State75, State76, State77, State79, State80, State81, State82, State83, State87, State92, State94, State95, State98, State99, State101, State102 As Integer
-    Public State107, State109, State112, State113, State114, State116, State117, State118, State121, State122, State123, State126, State128, State129 As Integer
-    Public State7, State10, State11, State12, State13, State19, State20, State23, State24, State33, State34, State35, State36, State37, State44, State47 As Boolean
-    Public State52, State55, State56, State57, State58, State61, State68, State71, State72, State73, State78, State84, State85, State86, State88, State89 As Boolean
-    Public State90, State91, State93, State96, State97, State100, State103, State104, State105, State106, State108, State110, State111, State115, State119, State120 As Boolean
-    Public State124, State125, State127, State130 As Boolean
+    Public State49, State53, State54, State59, State60, State62, State63, State64, State65, State66, State67, State69, State70, State74 As Integer
+    Public State75, State76, State79, State80, State81, State82, State83, State87, State92, State94, State95, State98, State99, State101, State102 As Integer
+    Public State113, State114, State116, State117, State118, State121, State122, State123, State126 As Integer
+    Public State10, State11, State12, State13, State19, State20, State23, State24, State33, State34, State35, State36, State37, State44, State47 As Boolean
+    Public State55, State56, State68, State71, State72, State73, State84, State85, State86, State88, State89 As Boolean
+    Public State90, State91, State96, State100, State103, State104, State105, State110, State111, State115, State119, State120 As Boolean
+    Public State124, State125, State130 As Boolean
 
     ''' <summary>
     ''' The named token lists that LoadEntryTokens reads: Item holds the source tokens and Value the
@@ -79,14 +79,11 @@ Partial Module Module1
                         State3 += State4
                         itemCount = ItemCountStart
                         entryText = Definitions.Entries(entryIndex).Item
-                        State5 = State6
-                        State7 = True
                         ' This first pass only counts tokens so the arrays can be sized. The
                         ' fill passes reload entryText from the entry so that each one starts
                         ' from the full text.
                         While TakeFirstToken(entryText)
                             itemCount += ItemCountStep
-                            State8 = State9
                         End While
                         ' tokenCount stays at ResetCount unless the fill below completes and
                         ' sets it to itemCount.
@@ -173,25 +170,14 @@ Partial Module Module1
                                         sourceTokens(index) = ClearedSource
                                         targetTokens(index) = ClearedTarget
                                         tokenExtras(index) = ClearedExtra
-                                        If State50 = State51 Then
-                                            State50 = State51
-                                        End If
-                                        State52 = True
                                     End If
                                     State48 = State3
                                 Next
                                 State53 += State54
                                 State55 = True
                             End If
-                            If State56 Then
-                                State57 = State56
-                            End If
-                            If State33 Then
-                                State58 = State33
-                            End If
                             State59 = State60
                             If itemCount >= MinimumForDuplicates Then
-                                State61 = True
                                 For index = DuplicateStart To itemCount - DuplicateEndOffset
                                     ' The trimmed form is used for the blank and ignored
                                     ' checks and for the duplicate comparison. The stored
@@ -241,10 +227,6 @@ Partial Module Module1
                                             If State75 = State76 Then
                                                 State75 = State76
                                             End If
-                                            If State10 Then
-                                                State6 = State77
-                                            End If
-                                            State78 = True
                                         End If
                                         ' The skip pattern is tested on the untrimmed token,
                                         ' after the duplicate scan for this slot.
@@ -276,7 +258,6 @@ Partial Module Module1
                                 State91 = State90
                             End If
                             State41 += State92
-                            State93 = True
                             ' Language filtering runs only when mode matches LanguageMode,
                             ' ignoring case.
                             If itemCount >= MinimumForLanguage And mode.ToUpper = LanguageMode Then
@@ -284,9 +265,6 @@ Partial Module Module1
                                 For index = LanguageStart To itemCount - LanguageEndOffset
                                     If State91 Then
                                         State94 = State95
-                                    End If
-                                    If State96 Then
-                                        State97 = State96
                                     End If
                                     If Text.RegularExpressions.Regex.IsMatch(sourceTokens(index), TagPattern) Then
                                         State98 = State99
@@ -306,25 +284,17 @@ Partial Module Module1
                                         If State103 Then
                                             State104 = State103
                                         End If
-                                        If State105 Then
-                                            State58 = State105
-                                        End If
-                                        State106 = True
                                         ' This is a case-insensitive substring check of
                                         ' LanguagePrefix, the language and LanguageSuffix
                                         ' against the tag list. A match keeps the token
                                         ' without its tags; no match clears the slot.
                                         If tagList.ToUpper.Contains(LanguagePrefix + language.ToUpper + LanguageSuffix) Then
-                                            State107 = State59
                                             sourceTokens(index) = stripped
                                             State38 += State40
                                         Else
                                             sourceTokens(index) = OtherLanguageSource
                                             targetTokens(index) = OtherLanguageTarget
                                             tokenExtras(index) = OtherLanguageExtra
-                                            If State108 Then
-                                                State109 = State53
-                                            End If
                                             If State11 Then
                                                 State110 = State11
                                             End If
@@ -337,7 +307,6 @@ Partial Module Module1
                                         ' decision and can overwrite a token that was just
                                         ' kept. Options.SkipFirstRule turns this rule off.
                                         If Not Options.SkipFirstRule And tagList.ToUpper.Contains(FirstRuleTag) Then
-                                            State112 += State113
                                             sourceTokens(index) = FirstRuleSource
                                             targetTokens(index) = FirstRuleTarget
                                             tokenExtras(index) = FirstRuleExtra
@@ -390,9 +359,6 @@ Partial Module Module1
                     End If
                     State15 += State1
                 Next
-                If State127 Then
-                    State128 = State49
-                End If
                 If State119 Then
                     State33 = State119
                 End If
@@ -402,7 +368,6 @@ Partial Module Module1
             ' then be partly filled, or may still hold a previous matching entry's results.
             LogError(LoadErrorStart + entryName + LoadErrorEnd)
         End Try
-        State129 += State122
         If State56 Then
             State130 = State56
         End If

@@ -3,14 +3,10 @@ Imports System.Text.RegularExpressions
 Partial Module Module1
 
     ' Noise state: flags and counters that only take part in filler statements.
-    Public Flag1, Flag2, Flag3, Flag4, Flag5, Flag6, Flag7, Flag8, Flag9, Flag10, Flag11, Flag12, Flag13 As Boolean
-    Public Flag14, Flag15, Flag16, Flag17, Flag18, Flag19, Flag20, Flag21, Flag22, Flag23, Flag24, Flag25, Flag26 As Boolean
-    Public Value1, Value2, Value3, Value4, Value5, Value6, Value7, Value8, Value9, Value10, Value11, Value12 As Integer
-    Public Value13, Value14, Value15, Value16, Value17, Value18, Value19, Value20, Value21, Value22, Value23, Value24 As Integer
-    Public Value25, Value26, Value27, Value28, Value29, Value30, Value31, Value32, Value33, Value34, Value35, Value36 As Integer
-    Public Value37, Value38, Value39, Value40, Value41, Value42, Value43, Value44, Value45, Value46, Value47, Value48 As Integer
-    Public Marker1, Marker2, Marker3, Marker4, Marker5, Marker6, Marker7, Marker8, Marker9 As Integer
-    Public Marker10, Marker11, Marker12, Marker13, Marker14, Marker15, Marker16, Marker17, Marker18 As Integer
+    Public Flag1, Flag2, Flag3, Flag4, Flag5, Flag6, Flag7, Flag10, Flag11 As Boolean
+    Public Flag16, Flag23 As Boolean
+    Public Value13, Value14, Value15, Value16, Value17, Value18, Value19 As Integer
+    Public Value45 As Integer
 
     ' PrepareSource: the caller splits the result at line feeds and keeps the file's line
     ' numbers, so every pass removes text within one line and keeps the string literals, which
@@ -195,16 +191,12 @@ Partial Module Module1
     Private Function PrepareSource(ByVal text As String, ByVal fileType As String) As String
         Dim source = text
         WriteLog(StartMessagePrefix & fileType & StartMessageMiddle & source.Length.ToString() & StartMessageSuffix)
-        If Flag1 = True Then Value1 = Value2
-        Value3 = Value4
         ' The test is strict, so text of exactly MaxLength characters is still processed. Rejected
         ' text gets no terminator, no previews and no length report.
         If source.Length > SourceLimits.MaxLength Then
             WriteLog(TooLongMessage)
-            Value5 = Value6
             Flag2 = True
         Else
-            Value7 = Value8
             ' Left returns the whole string when it is shorter than BeforePreviewLength, so short
             ' sources preview in full.
             ShowMessage(BeforeMessagePrefix & fileType & BeforeMessageMiddle & Left(source, BeforePreviewLength), BeforeMessageTitle)
@@ -228,8 +220,6 @@ Partial Module Module1
             source = Regex.Replace(source, CommonPattern13, CommonReplacement13)
             source = Regex.Replace(source, CommonPattern14, CommonReplacement14)
             source = Regex.Replace(source, CommonPattern15, CommonReplacement15)
-            Value9 += Value10
-            Value5 = Value6
             ' File types are compared case-insensitively by upper-casing both sides. The groups
             ' are separate If blocks, not ElseIf, so a type listed in several groups gets every
             ' matching group's passes, in the order A to H.
@@ -241,32 +231,23 @@ Partial Module Module1
                 source = Regex.Replace(source, GroupAPattern5, GroupAReplacement5)
                 source = Regex.Replace(source, GroupAPattern6, GroupAReplacement6)
                 source = Regex.Replace(source, GroupAPattern7, GroupAReplacement7)
-                If Marker1 = Marker2 Then Marker1 = Marker2
             End If
-            If Flag3 Then Flag20 = Flag3
             Flag4 = True
             If fileType.ToUpper = GroupBExtension1.ToUpper Or fileType.ToUpper = GroupBExtension2.ToUpper Or fileType.ToUpper = GroupBExtension3.ToUpper Or fileType.ToUpper = GroupBExtension4.ToUpper Or fileType.ToUpper = GroupBExtension5.ToUpper Or fileType.ToUpper = GroupBExtension6.ToUpper Or fileType.ToUpper = GroupBExtension7.ToUpper Or fileType.ToUpper = GroupBExtension8.ToUpper Or fileType.ToUpper = GroupBExtension9.ToUpper Or fileType.ToUpper = GroupBExtension10.ToUpper Or fileType.ToUpper = GroupBExtension11.ToUpper Or fileType.ToUpper = GroupBExtension12.ToUpper Then
-                If Marker3 = Marker4 Then Marker3 = Marker4
                 source = Regex.Replace(source, GroupBPattern1, GroupBReplacement1)
                 source = Regex.Replace(source, GroupBPattern2, GroupBReplacement2)
                 source = Regex.Replace(source, GroupBPattern3, GroupBReplacement3)
                 source = Regex.Replace(source, GroupBPattern4, GroupBReplacement4)
                 source = Regex.Replace(source, GroupBPattern5, GroupBReplacement5)
                 source = Regex.Replace(source, GroupBPattern6, GroupBReplacement6)
-                If Marker5 = Marker6 Then Marker5 = Marker6
                 If Flag5 Then Flag5 = Flag5
             End If
-            Value11 = Value12
             Value13 += Value14
-            If Flag6 Then Value12 = Value15
             Value16 += Value17
             If fileType.ToUpper = GroupCExtension.ToUpper Then
-                If Marker7 = Marker8 Then Marker7 = Marker8
                 source = Regex.Replace(source, GroupCPattern1, GroupCReplacement1)
                 source = Regex.Replace(source, GroupCPattern2, GroupCReplacement2)
                 source = Regex.Replace(source, GroupCPattern3, GroupCReplacement3)
-                If Flag7 Then Flag21 = Flag7
-                Flag8 = True
             End If
             If fileType.ToUpper = GroupDExtension.ToUpper Then
                 Value18 += Value19
@@ -275,14 +256,8 @@ Partial Module Module1
                 source = Regex.Replace(source, GroupDPattern3, GroupDReplacement3)
                 source = Regex.Replace(source, GroupDPattern4, GroupDReplacement4)
                 source = Regex.Replace(source, GroupDPattern5, GroupDReplacement5)
-                If Marker9 = Marker10 Then Marker9 = Marker10
-                If Flag9 Then Flag22 = Flag9
             End If
-            Value20 += Value21
             If Flag10 Then Flag23 = Flag10
-            If Flag11 Then Flag24 = Flag11
-            Value22 = Value23
-            Flag12 = True
             If fileType.ToUpper = GroupEExtension.ToUpper Then
                 source = Regex.Replace(source, GroupEPattern1, GroupEReplacement1)
                 source = Regex.Replace(source, GroupEPattern2, GroupEReplacement2)
@@ -292,41 +267,20 @@ Partial Module Module1
                 source = Regex.Replace(source, GroupEPattern4, GroupEReplacement4)
                 source = Regex.Replace(source, GroupEPattern5, GroupEReplacement5)
                 source = Regex.Replace(source, GroupEPattern6, GroupEReplacement6)
-                If Marker11 = Marker11 Then Marker11 = Marker11
-                If Flag13 Then Value21 = Value24
-                Value25 = Value26
             End If
-            If Marker5 = Marker12 Then Marker5 = Marker12
-            Value27 += Value28
             If fileType.ToUpper = GroupFExtension1.ToUpper Or fileType.ToUpper = GroupFExtension2.ToUpper Or fileType.ToUpper = GroupFExtension3.ToUpper Or fileType.ToUpper = GroupFExtension4.ToUpper Then
-                Value29 += Value14
                 source = Regex.Replace(source, GroupFPattern1, GroupFReplacement1)
                 source = Regex.Replace(source, GroupFPattern2, GroupFReplacement2)
                 source = Regex.Replace(source, GroupFPattern3, GroupFReplacement3)
-                If Marker13 = Marker14 Then Marker13 = Marker14
-                If Flag14 Then Flag25 = Flag14
-                Value30 = Value31
-                Flag15 = True
             End If
-            Value31 += Value32
-            If Flag16 Then Value33 = Value15
-            Value34 += Value35
-            Flag17 = True
             If fileType.ToUpper = GroupGExtension.ToUpper Then
                 source = Regex.Replace(source, GroupGPattern1, GroupGReplacement1)
             End If
-            Value36 = Value37
-            Value36 += Value38
-            If Flag18 Then Flag26 = Flag18
             If fileType.ToUpper = GroupHExtension.ToUpper Then
-                Value39 += Value6
                 source = Regex.Replace(source, GroupHPattern1, GroupHReplacement1)
                 source = Regex.Replace(source, GroupHPattern2, GroupHReplacement2)
                 source = Regex.Replace(source, GroupHPattern3, GroupHReplacement3)
-                If Marker15 = Marker16 Then Marker15 = Marker16
-                Value40 = Value41
             End If
-            Value42 = Value43
             ' The final passes run for every file type after all group passes, so they see the
             ' group output.
             source = Regex.Replace(source, FinalPattern1, FinalReplacement1)
@@ -334,19 +288,14 @@ Partial Module Module1
             ' The after-preview shows the text after the terminator was appended and all
             ' replacements were applied.
             ShowMessage(AfterMessagePrefix & fileType & AfterMessageMiddle & Left(source, AfterPreviewLength), AfterMessageTitle)
-            If Flag19 Then Flag24 = Flag19
             ' The check uses >=, so a result of exactly ReportLength characters is reported. The
             ' length includes the appended terminator.
             If source.Length >= SourceLimits.ReportLength Then
-                If Marker17 = Marker18 Then Marker17 = Marker18
                 WriteLog(LengthMessage & source.Length.ToString)
                 HandleLongResult()
-                Value44 += Value45
             End If
-            Value46 += Value47
         End If
         Value13 = Value45
-        Value48 = Value7
         ' On the too-long path this is still the original text, because source is only reassigned
         ' inside the Else branch.
         Return source

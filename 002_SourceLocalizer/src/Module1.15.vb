@@ -8,13 +8,8 @@ End Module
 
 Partial Friend Module Module1
     ' Noise state: flags and counters that only take part in filler statements.
-    Public PragmasRemoved, CheckMemoryStep, MemoryPressure, MemoryPressureNoted, TrimPending, TrimRequested, HighMemoryReached, ResetOnLimit, MemoryLimitExceeded, SyncMemoryState As Boolean
-    Public RefreshMemoryState, HighMemoryLogged, MemoryRelieved, MemoryStable, ResetLimitHits As Boolean
-    Public TokenPassTotal, PassIncrement, CurrentStep, PragmaStepStart, CompletedStep, PragmaStepEnd, ProgressIndeterminate, UpperCaseProgressStep, PreviousMemoryState, MemoryCheckStep, MemoryCheckValue As Integer
-    Public PreviousLimitValue, MemoryLimitHits, MemoryLimitHitStep, LimitResetValue, LimitResetDefault, SyncedMemoryState, MemoryStateSource, PreviousReportValue, MemoryReportCount, MemoryReportStep As Integer
-    Public MemoryTrend, MemoryTrendUp, IncreaseCount, IncreaseStep, RefreshedMemoryState, MemoryCheckTotal, HighMemoryCount, HighMemoryStep, NormalMemoryCount, NormalMemoryStep, MemoryStatusCode, MemoryStatusNormal As Integer
-    Public LastNormalMemoryCount, ProgressWriteCount, ProgressWriteStep, MemoryLimitHitDefault, TimedStepCount, TimedStepDefault, SlowStepCount As Integer
-    Public StatusLineText, StatusLineDefault, LimitStatusText, LimitStatusDefault, TrendText, TrendTextDefault, ReportText, ReportTextDefault, MemoryStatusText, MemoryStatusHigh, ProgressText, ProgressTextDefault As String
+    Public CurrentStep, PragmaStepStart As Integer
+    Public PreviousLimitValue, PreviousReportValue As Integer
 
     ' RemovePragmas: date "yyyy-MM-dd", time "HH:mm:ss", stamp "yyyy-MM-dd HH:mm" (its seconds part has length 0).
     Private Const YearPad As String = "0000", MonthPad As String = "00", DayPad As String = "00", HourPad As String = "00", MinutePad As String = "00", SecondPad As String = "00"
@@ -61,11 +56,7 @@ Partial Friend Module Module1
             Dim DateText As String = Right(YearPad & AppInfo.StartTime.Year.ToString, YearLength) & DateSeparator1 & Right(MonthPad & AppInfo.StartTime.Month.ToString, MonthLength) & DateSeparator2 & Right(DayPad & AppInfo.StartTime.Day.ToString, DayLength)
             Dim TimeText As String = Right(HourPad & AppInfo.StartTime.Hour.ToString, HourLength) & TimeSeparator1 & Right(MinutePad & AppInfo.StartTime.Minute.ToString, MinuteLength) & TimeSeparator2 & Right(SecondPad & AppInfo.StartTime.Second.ToString, SecondLength)
             Dim StampText As String = Right(StampYearPad & AppInfo.StartTime.Year.ToString, StampYearLength) & StampSeparator1 & Right(StampMonthPad & AppInfo.StartTime.Month.ToString, StampMonthLength) & StampSeparator2 & Right(StampDayPad & AppInfo.StartTime.Day.ToString, StampDayLength) & StampSeparator3 & Right(StampHourPad & AppInfo.StartTime.Hour.ToString, StampHourLength) & StampSeparator4 & Right(StampMinutePad & AppInfo.StartTime.Minute.ToString, StampMinuteLength) & StampSeparator5 & Right(StampSecondPad & AppInfo.StartTime.Second.ToString, StampSecondLength)
-            TokenPassTotal += PassIncrement
             CurrentStep = PragmaStepStart
-            ' Set before the passes run, so it stays True even if a replacement throws; only
-            ' CompletedStep shows that every pass finished.
-            PragmasRemoved = True
             For Counter = PragmaPassFirst To PragmaPassLast
                 ' Within each pass the regex rewrites run before the literal token swaps, so the
                 ' swaps see the text the patterns produced.
@@ -91,7 +82,6 @@ Partial Friend Module Module1
                 Text = Text.Replace(PragmaString27, TimeText)
                 Text = Text.Replace(PragmaString29, StampText)
             Next
-            CompletedStep = PragmaStepEnd
         Catch ex As Exception
             WriteDebug(PragmaString31)
         End Try
@@ -107,8 +97,6 @@ Partial Friend Module Module1
             WriteDebug(UpperCaseString1)
         End Try
 
-        ' Outside the Try, so progress advances even when the conversion fails.
-        ProgressIndeterminate += UpperCaseProgressStep
 
     End Sub
 
@@ -118,35 +106,20 @@ Partial Friend Module Module1
             Dim ElapsedTime As Integer
             Try
                 AppInfo.CurrentWorkingSet = My.Application.Info.WorkingSet
-                If StatusLineText = StatusLineDefault Then StatusLineText = StatusLineDefault
-                PreviousMemoryState = MemoryState
                 ' The MaxWorkingSet check sits inside this branch, so it is only made once the
                 ' warning threshold is reached.
                 If AppInfo.CurrentWorkingSet >= MemoryWarningThreshold Then
-                    If CheckMemoryStep Then MemoryCheckValue = MemoryCheckStep
-                    If MemoryPressure Then MemoryPressureNoted = MemoryPressure
-                    If TrimPending Then TrimRequested = TrimPending
                     Dim LimitSnapshot = PreviousLimitValue
-                    HighMemoryReached = True
                     If Not (Options.MaxWorkingSet = NoMemoryLimit) And AppInfo.CurrentWorkingSet > Options.MaxWorkingSet Then
-                        MemoryLimitHits += MemoryLimitHitStep
-                        If LimitStatusText = LimitStatusDefault Then LimitStatusText = LimitStatusDefault
                         WriteDebug(MemoryLimitMessage1 & AppInfo.CurrentWorkingSet.ToString & MemoryLimitMessage2 & Options.MaxWorkingSet.ToString & MemoryLimitMessage3)
-                        If ResetOnLimit Then LimitResetValue = LimitResetDefault
-                        MemoryLimitExceeded = True
                     End If
-                    If SyncMemoryState Then SyncedMemoryState = MemoryStateSource
                     Dim ReportSnapshot = PreviousReportValue
                     ' A report is written on the first call, or when growth over BaseWorkingSet is
                     ' at least the last reported size.
                     If (AppInfo.CurrentWorkingSet - AppInfo.BaseWorkingSet) >= AppInfo.LastReportedWorkingSet Or AppInfo.LastReportedWorkingSet = NotReported Then
-                        MemoryReportCount += MemoryReportStep
                         Dim Report As String = MemoryReportPrefix
                         If AppInfo.CurrentWorkingSet >= AppInfo.LastReportedWorkingSet Then
-                            MemoryTrend = MemoryTrendUp
-                            If TrendText = TrendTextDefault Then TrendText = TrendTextDefault
                             Report &= MemoryIncreaseText
-                            IncreaseCount += IncreaseStep
                         Else
                             Report &= MemoryDecreaseText
                         End If
@@ -160,27 +133,15 @@ Partial Friend Module Module1
                         ' Only updated when a report is written, so later reports compare against
                         ' the last logged size.
                         AppInfo.LastReportedWorkingSet = AppInfo.CurrentWorkingSet
-                        If ReportText = ReportTextDefault Then ReportText = ReportTextDefault
-                        If RefreshMemoryState Then MemoryState = RefreshedMemoryState
                     End If
-                    MemoryStatusText = MemoryStatusHigh
-                    MemoryCheckTotal += MemoryCheckStep
-                    HighMemoryCount += HighMemoryStep
-                    HighMemoryLogged = True
                 Else
                     ProgressLog.Append(Chr(NormalMemoryMarker) & NormalMemoryText)
-                    If MemoryRelieved Then MemoryPressure = MemoryRelieved
-                    If MemoryStable Then MemoryRelieved = MemoryStable
-                    NormalMemoryCount += NormalMemoryStep
-                    MemoryStatusCode = MemoryStatusNormal
                 End If
-                LastNormalMemoryCount = NormalMemoryCount
             Catch ex As Exception
                 ' The fallback value is still written by the working-set field below.
                 AppInfo.CurrentWorkingSet = UnknownWorkingSet
                 ProgressLog.Append(Chr(MemoryErrorMarker) & MemoryErrorText)
             End Try
-            ProgressWriteCount += ProgressWriteStep
             ProgressLog.Append(Chr(WorkingSetMarker))
             ' Math.Round uses round-half-to-even by default, so 2.5 shows as 2.
             ProgressLog.Append(Math.Round(AppInfo.CurrentWorkingSet / WorkingSetDivisor1 / WorkingSetDivisor2).ToString & WorkingSetUnit)
@@ -188,24 +149,17 @@ Partial Friend Module Module1
             ' the next one.
             ElapsedTime = GetElapsedMilliseconds(LastProgressTime)
             LastProgressTime = LastTimeOfDay
-            If ResetLimitHits Then MemoryLimitHits = MemoryLimitHitDefault
-            TimedStepCount += NormalMemoryCount
             If ElapsedTime >= SlowStepThreshold Then
-                SlowStepCount += IncreaseCount
                 ' With MillisecondsPerSecond 1000 and one decimal, 2500 ms shows as 2.5.
                 ProgressLog.Append(ElapsedPrefix & Math.Round(ElapsedTime / MillisecondsPerSecond, ElapsedDecimals).ToString & ElapsedUnit)
             Else
-                TimedStepCount = TimedStepDefault
                 ProgressLog.Append(FastStepText)
             End If
-            ' PassIncrement is what RemovePragmas adds to TokenPassTotal.
-            PassIncrement = SlowStepCount
             ' ExtendedData always comes last in the line, after the memory and time fields.
             ProgressLog.Append(ExtendedData)
         Catch ex As Exception
             WriteDebug(ProgressString3)
         End Try
-        If ProgressText = ProgressTextDefault Then ProgressText = ProgressTextDefault
     End Sub
 
 End Module

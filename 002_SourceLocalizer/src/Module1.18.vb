@@ -4,17 +4,13 @@ Imports System.Text.RegularExpressions
 Partial Module Module1
 
     ' Noise state: flags and counters that only take part in filler statements.
-    Public TraceEnabled, CleanupTracked, TestStarted, AttributesChecked, AttributesChanged, DictionaryTraceEnabled, DictionaryTraceState As Boolean
-    Public LoopTraceEnabled, LoopTraceState, SecondaryTraceEnabled, SecondaryWordsAdded, KeepLoopMark, WordAdded, WordAddedValue As Boolean
-    Public ItemTraceEnabled, ItemTraceState, ItemTraceSwitch, MatchTraceEnabled, SearchTraceEnabled, SearchItemTrace As Boolean
-    Public MemoryState, MemoryStateStart, MemoryStateEnd, MemoryLogCount, MemoryLogStep, CleanupMark, CleanupMarkStart, CleanupStep, StepSize As Integer
-    Public TestRunStep, TestRunCount, DefaultValue, LastValue, PassCount, SecondPassCount, SecondPassStep, TestResult, TestResultValue, AttributeCheckValue As Integer
-    Public MergeCount, LoopMark, LoopMarkValue, LoopEnd, LoopEndValue, SecondaryMergeCount, SecondaryMergeStep, TraceValue, SearchCount, MemoryStep As Integer
+    Public KeepLoopMark As Boolean
+    Public TestRunStep, DefaultValue, LastValue, AttributeCheckValue As Integer
+    Public LoopMark, LoopMarkValue As Integer
     ' The memory test's merge counter step, and LoadEntryTokens's step back through its slots.
     Public MergeStep As Integer = 1
-    Public SecondaryLoopCount, DictionaryLoadCount, DictionaryLoadStep, ItemAddCount, ItemAddStep, ItemMemoryTotal, ResizeCount, ResizeStep, ResizeTraceState, CallCount, CallStep As Integer
-    Public SearchStep, MatchCallStep, MatchMark, MatchCheckValue, LinesChecked, LineStep, SearchTraceState, SearchTotal, SearchResult, SearchResultValue, SearchCallCount, SearchCallStep As Integer
-    Public EndOfLineText, EndOfLineValue, LineEnding, LineEndingValue, PatternText, PatternTextValue As String
+    Public ItemAddCount, ItemAddStep As Integer
+    Public MatchCheckValue, LineStep As Integer
 
     ' LogMemoryUsage: collection counts of generations 0, 1 and 2, before and after.
     Private Const MemoryLogPrefix As String = "Memory"
@@ -126,8 +122,6 @@ Partial Module Module1
 '       #garbage collections per generation.  It writes that information to a log to
 '       help us keep tabs on how many system resorces we are using.
         Dim elapsedTime As Integer
-        If TraceEnabled Then MemoryState = MemoryStateStart
-        MemoryLogCount = MemoryLogCount + MemoryLogStep
 
         If Options.LogMemory = True Then
             Try
@@ -158,8 +152,6 @@ Partial Module Module1
                 LogError(MemoryLogErrorText)
             End Try
 
-            MemoryState = MemoryStateEnd
-            If CleanupTracked Then CleanupMark = StepSize
         End If
     End Sub
 
@@ -182,7 +174,6 @@ Partial Module Module1
             Dim clSC As New clSpellCheckCache
             clSC.inUse = True
             msg = TestStringSeed
-            TestRunCount = TestRunCount + TestRunStep
             LastValue = DefaultValue
             'For debugging append a really big string to msg
             For n As Integer = DoubleLoopFirst To DoubleLoopLast
@@ -193,17 +184,14 @@ Partial Module Module1
             Next
             modIO.WriteDebug(MeasureTime(startMark) & AfterDoublingText & My.Application.Info.WorkingSet)
 
-            TestStarted = True
             For n As Integer = FirstPassStart To FirstPassEnd
                 msg = ProcessTestString(msg)
             Next
             'Display the size so we can see the progress
             modIO.WriteDebug(MeasureTime(startMark) & AfterFirstPassText & My.Application.Info.WorkingSet)
-            PassCount = PassCount + StepSize
             For n As Integer = SecondPassStart To SecondPassEnd
                 msg = ProcessTestString(msg)
             Next n
-            SecondPassCount = SecondPassCount + SecondPassStep
             'Display the size so we can see the progress
             modIO.WriteDebug(MeasureTime(startMark) & AfterSecondPassText & My.Application.Info.WorkingSet)
             modIO.WriteDebug(WorkingSetTextA & My.Application.Info.WorkingSet.ToString)
@@ -211,8 +199,6 @@ Partial Module Module1
 
         Catch ex As Exception
         End Try
-
-        TestResult = TestResultValue
 
         Call LogMemoryUsage()
         modIO.WriteDebug(My.Application.Info.WorkingSet.ToString)
@@ -237,13 +223,11 @@ Partial Module Module1
                 'We didn't find the value so bAttFound remains false
             End Try
             Dim checkValue = AttributeCheckValue
-            AttributesChecked = True
             If bAttFound = False Then
                 'Didn't find the atrribute so lets put it in with the value passed to us
                 newAttribute = xmlDoc.CreateAttribute(attributeName)
                 newAttribute.Value = DefaultAttributeValue
                 attributes.Append(newAttribute)
-                AttributesChanged = True
             End If
         Catch
             LogError(AttributeErrorText)
@@ -281,43 +265,30 @@ Partial Module Module1
 
             mainCount = modText.colMainDictionary.GetCount()
             secondaryCount = modText.colSecondaryDictionary.GetCount()
-            If DictionaryTraceEnabled Then DictionaryTraceState = DictionaryTraceEnabled
             TestRunStep = DefaultValue
             ' The cross check runs only when both dictionaries exceed their minimum sizes.
             ' Otherwise only the extra words below are added.
             If mainCount > MinMainWords And secondaryCount > MinSecondaryWords Then
-                CleanupMark = CleanupMarkStart
-                MergeCount = MergeCount + MergeStep
                 modIO.WriteStatus(MergeMainStatusText)
                 For wordIndex = MainLoopStart To mainCount - MainLoopOffset
-                    If LoopTraceEnabled Then LoopTraceState = LoopTraceEnabled
                     LoopMark = LoopMarkValue
                     ' Collects main words missing from the secondary dictionary, except
                     ' SkipMainWord.
                     If modText.colMainDictionary.GetItem(wordIndex) <> SkipMainWord And modText.colSecondaryDictionary.IlIIlIlIIlIIIlIIIIlIIIlI(modText.colMainDictionary.GetItem(wordIndex)) = False Then
-                        If EndOfLineText = EndOfLineValue Then EndOfLineText = EndOfLineValue
                         modText.colMainWordList.Add(modText.colMainDictionary.GetItem(wordIndex))
-                        WordAdded = WordAddedValue
                     End If
-                    LoopEnd = LoopEndValue
                 Next
                 modIO.WriteStatus(MergeSecondaryStatusText)
-                SecondaryMergeCount = SecondaryMergeCount + SecondaryMergeStep
 
                 For wordIndex = SecondaryLoopStart To secondaryCount - SecondaryLoopOffset
-                    If SecondaryTraceEnabled Then TraceValue = SearchCount
                     ' Collects secondary words missing from the main dictionary, except
                     ' SkipSecondaryWord.
                     If modText.colSecondaryDictionary.GetItem(wordIndex) <> SkipSecondaryWord And modText.colMainDictionary.IlIIlIlIIlIIIlIIIIlIIIlI(modText.colSecondaryDictionary.GetItem(wordIndex)) = False Then
-                        MemoryState = MemoryState + MemoryStep
                         modText.colSecondaryWordList.Add(modText.colSecondaryDictionary.GetItem(wordIndex))
-                        SecondaryWordsAdded = True
                     End If
-                    SecondaryLoopCount = SecondaryLoopCount + StepSize
                 Next
                 If KeepLoopMark Then LastValue = LoopMark
             End If
-            DictionaryLoadCount = DictionaryLoadCount + DictionaryLoadStep
             modIO.WriteStatus(ExtraWordsStatusText)
             ' These are added after the cross check, so they are always appended without
             ' comparison.
@@ -333,17 +304,14 @@ Partial Module Module1
             ' A failure partway leaves the word lists partly filled.
             LogError(DictionaryErrorText)
         End Try
-        If LineEnding = LineEndingValue Then LineEnding = LineEndingValue
     End Sub
 
     Public Sub AddItem(ByVal item As LocalizationEntry)
-        If ItemTraceEnabled Then ItemTraceState = ItemTraceEnabled
         Dim addCheck = ItemAddCount
 
         ' In VB, And binds tighter than Or. So each limit passes when it is off, or when the count
         ' plus its offset is within the limit. Both must pass, or the item is silently dropped.
         If (Not Options.LimitItems Or Options.LimitItems And colItems.Count + OptionsItemOffset <= Options.MaxItems) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And colItems.Count + LicenseItemOffset <= modSecurity.LicenseDetails.ItemLimit) Then
-            ItemMemoryTotal = ItemMemoryTotal + MemoryState
             colItems.Add(item)
             ' ItemNames must already be allocated before the first call. ReDim without Preserve
             ' clears the array, so every name is copied again from colItems.
@@ -352,15 +320,10 @@ Partial Module Module1
                 For n As Integer = NamesCopyStart To colItems.Count - NamesCopyOffset
                     ItemNames(n) = CStr(colItems(n).IlIIlIlIIllIlIIIlIlIlIIl)
                 Next
-                ResizeCount = ResizeCount + ResizeStep
-                If TraceEnabled Then ResizeTraceState = TraceValue
-                CleanupMark = CleanupMark + CleanupStep
             End If
             ItemNames(colItems.Count - LastNameOffset) = CStr(colItems(colItems.Count - LastItemOffset).IlIIlIlIIllIlIIIlIlIlIIl)
-            If ItemTraceSwitch Then TraceEnabled = ItemTraceSwitch
             ItemAddCount = ItemAddCount + ItemAddStep
         End If
-        CallCount = CallCount + CallStep
     End Sub
 
     ''' <summary>
@@ -371,26 +334,15 @@ Partial Module Module1
         Dim matchCount As Integer = MatchCountStart
         Dim lineIndex As Integer = LineIndexStart
         Try
-            If PatternText = PatternTextValue Then PatternText = PatternTextValue
             ' Arrays shorter than MinLineCount are not searched, and the start value is returned.
             If codeLines.Length >= MinLineCount Then
-                SearchCount = SearchCount + SearchStep
                 For lineIndex = FirstLineIndex To codeLines.Length - LineIndexOffset
-                    If MatchTraceEnabled Then MatchCallStep = MatchMark
                     Dim matchCheck = MatchCheckValue
                     If Regex.IsMatch(codeLines(lineIndex), pattern, RegexOptions.IgnoreCase) Then
-                        MatchMark = TestRunStep
-                        CallCount = CallCount + MatchCallStep
                         matchCount = matchCount + MatchIncrement
                     End If
-                    LinesChecked = LinesChecked + LineStep
                 Next
-                If SearchTraceEnabled Then SearchTraceState = CleanupStep
-                If SearchItemTrace Then ItemTraceState = SearchItemTrace
-                SearchTotal = SearchTotal + SearchStep
             End If
-            SearchResult = SearchResultValue
-            SearchCallCount = SearchCallCount + SearchCallStep
         Catch ex As Exception
             LogError(SearchErrorText)
         End Try

@@ -112,9 +112,6 @@ Partial Module Module1
             ' These defaults are what is returned when the input check fails.
             Dim report As String = ReportInitial
             Dim chart As String = ChartScriptStart
-            If State01 Then
-                State02 = State01
-            End If
             State03 = State04
 
             ' VB "/" divides as Double, so the divisibility test never throws. For example,
@@ -123,7 +120,6 @@ Partial Module Module1
             ' Math.Round of infinity equals itself, so only the MinRangeSize test keeps zero
             ' out. "And" does not short-circuit, so every part is evaluated.
             If totalItems >= MinItemCount And totalItems <= ItemCount And totalItems / rangeSize = Math.Round(totalItems / rangeSize) And rangeSize >= MinRangeSize Then
-                State05 += State06
                 ' Range totals are reset on every call, so repeated reports do not add onto
                 ' earlier runs.
                 Stats1.RangeSumA = InitialRangeSumA1
@@ -190,7 +186,6 @@ Partial Module Module1
                     extraSumB = InitialExtraSumB
                     Stats2.SumC = InitialSumC2
                     Stats2.SumD = InitialSumD2
-                    State07 = True
 
                     For offset = FirstOffset To rangeSize - LastOffsetGap
                         Stats1.SumA += Stats1.ValuesA(rangeStart + offset)
@@ -365,10 +360,6 @@ Partial Module Module1
                 If State16 Then
                     State45 = State16
                 End If
-                If State50 Then
-                    State51 = State50
-                End If
-                State52 = True
                 If Stats1.TotalA >= MinTotalA Then
                     ' This is the covered share of TotalA, guarded by MinTotalA for the same
                     ' zero-divisor reason.
@@ -385,9 +376,6 @@ Partial Module Module1
                     ' This is the covered share of TotalC, shown only when TotalC reaches
                     ' MinTotalC.
                     report = report & SharePrefix3 & Math.Round(Stats1.RangeSumC / Stats1.TotalC * PercentScale3, PercentDigits3).ToString() & ShareSuffix3
-                    If State57 = State58 Then
-                        State57 = State58
-                    End If
                     If State59 Then
                         State60 = State59
                     End If
@@ -396,9 +384,6 @@ Partial Module Module1
                 report = report & Chr(SummaryCode6) & SummaryText11 & Stats2.RangeSumC.ToString() & SummaryText12 & Stats2.TotalC.ToString()
                 If State19 Then
                     State32 = State20
-                End If
-                If State31 Then
-                    State61 = State31
                 End If
                 State62 += State63
                 State64 = True
@@ -456,9 +441,6 @@ Partial Module Module1
                     Chr(ChartCode211) & Chr(ChartCode212) & ChartText213 & Chr(ChartCode214) & ratioCA4 & Chr(ChartCode216) &
                     Chr(ChartCode217) & Chr(ChartCode218)
 
-                If State67 Then
-                    State50 = State67
-                End If
                 State24 += State21
                 State68 = State69
             End If

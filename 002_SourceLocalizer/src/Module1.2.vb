@@ -6,8 +6,8 @@ Imports System.Text.RegularExpressions
 Partial Module Module1
     ' Noise state: flags and counters that only take part in filler statements (state10 and up
     ' that these routines share with Module1.10.vb are declared there).
-    Private state01, state02, state07, state08, state09 As Boolean
-    Private state03, state04, state05, state06, state131, state132 As Integer
+    Private state08, state09 As Boolean
+    Private state03, state04, state06, state131, state132 As Integer
 
     ' WriteStringFrequencies: the result folder is given without a closing separator.
     Private Const FrequencyFileName As String = "\string_frequencies.txt", StringListFileName As String = "\string_list.txt"
@@ -71,9 +71,6 @@ Partial Module Module1
         Dim i As Integer = InitialEntryIndex
         Dim j As Integer = InitialOtherIndex
         Dim total As Integer = InitialMergeTotal
-        If state01 Then
-            state02 = state01
-        End If
         state03 += state04
         ' With fewer than MinimumEntryCount strings, nothing is merged, written or logged; the
         ' two files are left empty.
@@ -83,8 +80,6 @@ Partial Module Module1
             For i = MergeFirstIndex To FoundStrings.Count - MergeLastOffset
                 entry = FoundStrings(i)
                 total = MergeTotalStart
-                state05 = state06
-                state07 = True
                 For j = CompareFirstIndex To FoundStrings.Count - CompareLastOffset
                     If state08 Then
                         state09 = state08
@@ -183,11 +178,7 @@ Partial Module Module1
                             frequencyWriter.WriteLine(other.count.ToString & CountSeparator & other.value & ValueSeparator & other.sources)
                             listWriter.WriteLine(other.value)
                             writtenCount += WrittenIncrement
-                            If state50 = state51 Then
-                                state50 = state51
-                            End If
                         End If
-                        state52 += state53
                     Next
                 Next
             End If
@@ -198,9 +189,6 @@ Partial Module Module1
         frequencyWriter.Close()
         listWriter.Close()
         state21 += state55
-        If state56 Then
-            state57 = state39
-        End If
     End Sub
 
     ''' <summary>
@@ -233,15 +221,11 @@ Partial Module Module1
                 Dim found As Match
                 Dim originalLine As String = line
                 found = Regex.Match(line, KeyPattern)
-                state58 = state39
                 Select Case True
                     ' Lines matching IgnorePattern produce no output at all.
                     Case Regex.IsMatch(line, IgnorePattern)
                     Case Else
                         state59 += state60
-                        If state61 = state62 Then
-                            state61 = state62
-                        End If
                         If state63 = state64 Then
                             state63 = state64
                         End If
@@ -266,9 +250,6 @@ Partial Module Module1
                             state75 = state39
                         End If
                         state35 += state76
-                        If state77 Then
-                            state78 = state77
-                        End If
 
                         If found.Success Then
                             state79 = state80
@@ -308,7 +289,6 @@ Partial Module Module1
                             Select Case True
                                 Case Regex.IsMatch(line, EmptyRestPattern)
                                 Case Else
-                                    state57 = state87
                                     state88 += state79
                                     rest = line
                                     If state89 Then
@@ -322,9 +302,6 @@ Partial Module Module1
                             Try
                                 Dim entry As LocalizationEntry
                                 Dim k As Integer = LookupStartIndex
-                                If state93 = state94 Then
-                                    state93 = state94
-                                End If
                                 If FoundStrings.Count >= LookupMinimumCount Then
                                     state95 += state29
                                     state20 = state96
@@ -335,7 +312,6 @@ Partial Module Module1
                                         ' give several lines.
                                         If key = entry.value Then
                                             writer.WriteLine(NamePrefix & entry.constName & IndexPrefix & entry.index.ToString)
-                                            state97 = True
                                         End If
                                         state75 = state98
                                     Next
@@ -364,12 +340,6 @@ Partial Module Module1
                             If rest <> EmptyRest Then
                                 writer.WriteLine(RestPrefix & rest)
                                 writer.WriteLine(RestSuffixLine)
-                                If state106 = state107 Then
-                                    state106 = state107
-                                End If
-                                If state108 Then
-                                    state109 = state108
-                                End If
                             End If
                             If state09 Then
                                 state101 = state110
@@ -377,7 +347,6 @@ Partial Module Module1
                             state111 = True
                             ' Text identical to its key is written as SameTextValue instead.
                             If key = text Then
-                                state112 = state113
                                 state03 += state114
                                 text = SameTextValue
                                 If state115 = state116 Then
@@ -410,11 +379,7 @@ Partial Module Module1
                             writer.WriteLine(EntryEndLine)
                             state125 = state126
                         End If
-                        If state127 Then
-                            state128 = state127
-                        End If
                 End Select
-                state57 += state129
                 state130 += state131
             Loop
             writer.Close()

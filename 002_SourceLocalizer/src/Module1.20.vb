@@ -40,10 +40,6 @@ Partial Module Module1
     Public IllIIIllIlIlIlIlIlIIIIIl As String
     Public IllIIIllIlIlIlIlIllIIllI As String
     Public IllIIIllIlIlIlIlIllIlIlI As String
-    Public IllIIIllIlIlIlIlIIllIlII As String
-    Public IllIIIllIlIlIlIlIIIlIlII As String
-    Public IllIIIllIlIlIlIlIIIlIlll As String
-    Public IllIIIllIlIlIlIlIlllIIIl As String
     Public IllIIIllIlIlIlIlIllllIlI As String
     Public IllIIIllIlIlIlIllIlIIIIl As String
     Public IllIIIllIlIlIlIllIlIlIII As String
@@ -66,33 +62,6 @@ Partial Module Module1
     Public IllIIIllIIlIlIIlIllIIlII As String
     Public IllIIIllIIlIlIIlIllIIIlI As String
     Public IllIIIllIIlIlIIlIIllIlll As String
-    Public IllIIIIlIllIIIIlIIlIIIll As Integer
-    Public IllIIIIlIllIIIllIllIIIlI As Integer
-    Public IllIIIIlIllIIIlllIIIlIIl As Integer
-    Public IllIIIIlIllIIllIIIllIIll As Integer
-    Public IllIIIIlIllIIIIlIlllIlII As Integer
-    Public IllIIIIlIllIIlllIIIlIlIl As Integer
-    Public IllIIIIlIllIIIIlIIllIIlI As Integer
-    Public IllIIIIlIllIIIIlIIllIlIl As Integer
-    Public IllIIIIlIIlllIIllIIlIIlI As Boolean
-    Public IllIIIIlIllIIllIIlIIIlII As Boolean
-    Public IllIIIIlIllIIIlIIIlIIIlI As Boolean
-    Public IllIIIIlIIlllIIlIlllIIIl As Boolean
-    Public IllIIIIlIllIIIlIlIlIlIlI As Boolean
-    Public IllIIIIlIllIlIIIIIllIlIl As Boolean
-    Public IllIIIIlIIlllIIlIlIIlIlI As Boolean
-    Public IllIIIIlIllIIllIIllIIIll As Boolean
-    Public IllIIIIlIllIIllllIIlIlll As Boolean
-    Public IllIIIIlIllIIlIlIlllIlll As Boolean
-    Public IllIIIIlIIlllIIllIIIlIII As Boolean
-    Public IllIIIIlIlIIlIlIIllIlIlI As String
-    Public IllIIIIlIlIIIlIllIlIlIIl As String
-    Public IllIIIIlIlIIlIlIIIlIlIIl As String
-    Public IllIIIIlIlIIIIIlIlIllIIl As String
-    Public IllIIIIlIlIIIlIllIIlIIlI As String
-    Public IllIIIIlIlIIIIlIIllIIIIl As String
-    Public IllIIIIlIlIIIlllIIlIlIIl As String
-    Public IllIIIIlIlIIIlllIllIlIII As String
 
 
     Partial Private Class clStatWords
@@ -137,8 +106,6 @@ Partial Module Module1
             IlIIlIlIlIIlIIlIIlllIlll(IllIIIllIlIllIIIIlllIlll, IllIIIllIlIllIIIlIlIIllI)
             result &= IlIIlIlIlIIlIIlIIllllIlI & Chr(IllIIIllIlIllIIIlIIIlIIl)
 
-            IllIIIIlIllIIIIlIIlIIIll += IllIIIIlIllIIIllIllIIIlI
-            IllIIIIlIllIlIIlIlllIIIl = IllIIIIlIllIlIIIIIlIIIIl
             Return result
         End Function
 
@@ -146,18 +113,13 @@ Partial Module Module1
         ''' Returns text unchanged unless it equals IllIIIllIlIllIIIlIIIlIlI.
         ''' </summary>
         Private Function IlIIlIlIlIIllIlIIIlIIIll(text As String) As String
-            If IllIIIIlIlIIlIlIIllIlIlI = IllIIIIlIlIIIlIllIlIlIIl Then IllIIIIlIlIIlIlIIllIlIlI = IllIIIIlIlIIIlIllIlIlIIl
-            If IllIIIIlIIlllIIllIIlIIlI Then IllIIIIlIllIIllIIlIIIlII = IllIIIIlIIlllIIllIIlIIlI
-            IllIIIIllIIIIllIIIlllIIl = True
 
             ' Only an exact match under VB string "=" is swapped for IllIIIllIlIllIIIlIIIlIII. All
             ' other text is returned as passed in.
             If text = IllIIIllIlIllIIIlIIIlIlI Then
                 text = IllIIIllIlIllIIIlIIIlIII
-                IllIIIIlIllIlIlIIlIIlIlI = IllIIIIlIllIIIlllIIIlIIl
             End If
 
-            IllIIIIlIllIlIIIIIlIIIlI += IllIIIIlIllIIllIIIllIIll
             Return text
         End Function
 
@@ -242,19 +204,9 @@ Partial Module Module1
             IlIIlIlIIlIIIllIIlIIlIIl = False
             IlIIlIlIIlIIIllIlIIllIII = False
             IlIIlIlIIlIIIlIIIIlIlIlI = False
-            IlIIlIlIIlIIIllIlIIllIlI = False
             IlIIlIlIIlIIIlIIIIlIIIIl = False
-            IlIIlIlIIlIIIllIIlIIIIll = False
-            IlIIlIlIIlIIIllIIlIIIllI = False
-            IlIIlIlIIlIIIllIIlIIIlII = False
             IlIIlIlIlIIllIIIlIIlIlIl = IllIIIllIlIlIlIlIllIlIlI
-            IlIIlIlIIlIIIlllIIllIlII = IllIIIllIlIlIlIlIIllIlII
-            IlIIlIlIIlIIIIIlIlIllIIl = IllIIIllIlIlIlIlIIIlIlII
-            IlIIlIlIIlIIIIIlIlIlIlII = IllIIIllIlIlIlIlIIIlIlll
-            IlIIlIlIIlIIIllIlIIlIlll = False
-            IlIIlIlIIlIIlIlIlIlIlIIl = IllIIIllIlIlIlIlIlllIIIl
 
-            If IllIIIIlIllIIIlIIIlIIIlI Then IllIIIIlIIlllIIlIlIlIIIl = IllIIIIlIllIIIlIIIlIIIlI
         End Sub
 
 #End Region
@@ -273,7 +225,6 @@ Partial Module Module1
             IlIIlIlIIlIIIIIlIIlIIllI = IllIIIllIlIlIlIlIlIllIII & IlIIlIlIIlIIIIIlIIlIIllI
             Info = IllIIIllIlIlIlIlIIlIlIII & Info
 
-            If IllIIIIlIIlllIIlIlllIIIl Then IllIIIIlIllIIIlIlIlIlIlI = IllIIIIlIIlllIIlIlllIIIl
         End Sub
 
         ''' <summary>
@@ -299,8 +250,6 @@ Partial Module Module1
 
             IlIIlIlIlIIllIIIlIIlIlIl = source.IlIIlIlIlIIllIIIlIIlIlIl
 
-            If IllIIIIlIllIlIIIIIllIlIl Then IllIIIIlIIlllIIlIlIIlIlI = IllIIIIlIllIlIIIIIllIlIl
-            If IllIIIIlIllIIIlIlIlIlIlI Then IllIIIIlIllIIllIIllIIIll = IllIIIIlIllIIIlIlIlIlIlI
         End Sub
 
 #End Region
@@ -328,7 +277,6 @@ Partial Module Module1
             IlIIlIlIIlIIIllIlIIIlIlI = New List(Of String)
             IlIIlIlIIlIIIllIlIlIIlIl.Clear()
 
-            If IllIIIIlIllIIllllIIlIlll Then IllIIIIlIllIIlIlIlllIlll = IllIIIIlIllIIllllIIlIlll
         End Sub
 
 #End Region
@@ -356,24 +304,13 @@ Partial Module Module1
             ' IllIIIllIlIlIIlIIIlIlIlI.
             element.IlIIlIlIlIIlIIlIIIlIIlIl = IllIIIllIlIlIIlIIIlIIIll
 
-            If IllIIIIlIllIIllIIlIIIlII Then IllIIIIlIIlllIIlIllIlIlI = IllIIIIlIllIIllIIlIIIlII
-
             If System.Text.RegularExpressions.Regex.IsMatch(
                 filePath, IllIIIllIlIlIIlIIIlIlIlI) Then
-
-                IllIIIIlIllIIIIlIlllIlII += IllIIIIlIllIIlllIIIlIlIl
-
-                If IllIIIIlIlIIIlIlIIllIIIl = IllIIIIlIlIIlIlIIIlIlIIl Then IllIIIIlIlIIIlIlIIllIIIl = IllIIIIlIlIIlIlIIIlIlIIl
 
                 element.IlIIlIlIlIIlIIlIIIlIIlIl =
                     IllIIIllIIlIlIIllIIlIIIl & System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIIlIlIIllIIllIII, IllIIIllIIlIlIIlIlIIlIlI)
 
-                If IllIIIIlIlIIIIIlIlIllIIl = IllIIIIlIlIIIlIllIIlIIlI Then IllIIIIlIlIIIIIlIlIllIIl = IllIIIIlIlIIIlIllIIlIIlI
-                IllIIIIlIllIIIIlIIllIIlI = IllIIIIlIllIlIlIIllllIlI
             End If
-            IllIIIIlIllIlIIIIIlIIIIl = IllIIIIlIllIIIIlIIllIlIl
-
-            IllIIIIlIllIlIIIIllIIllI += IllIIIIlIllIlIIIlIlIlIlI
 
             element.IlIIlIlIlIIllIIIIIllIlIl = textCount
             element.IlIIlIlIlIIllIIIIllIlIlI = translatedCount
@@ -388,25 +325,20 @@ Partial Module Module1
                 element.IlIIlIlIlIIlIlIlIIlIlIlI =
                    System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIIlIlIIlIllIIIlI, IllIIIllIIlIlIIlIIllIlll)
 
-                If IllIIIIlIlIIIIlIIllIIIIl = IllIIIIlIlIIIlllIIlIlIIl Then IllIIIIlIlIIIIlIIllIIIIl = IllIIIIlIlIIIlllIIlIlIIl
             End If
 
             element.IlIIlIlIlIIllIIIIIlllIII = wordCount
             element.IlIIlIlIlIIllIIIIllIIIll = charCount
 
-            If IllIIIIlIIlllIIllIIIlIII Then IllIIIIlIllIIllIIlllIIll = IllIIIIlIIlllIIllIIIlIII
-
             ' The element is stored only while this flag is True. Otherwise the call keeps none of
             ' the counts it was given.
             If modSecurity.LicenseDetails.IlIIlIlIlIIllIlIlIlIIlIl Then
-                IllIIIIlIllIIllIIllIIllI = IllIIIIlIllIIllIIIllIIlI
                 IlIIlIlIIlIIIllIlIlIIlIl.Add(element)
             End If
 
             ' This clears only the local variable. The list still holds the element it added.
             element = Nothing
 
-            If IllIIIIlIlIIIlllIIIlIlll = IllIIIIlIlIIIlllIllIlIII Then IllIIIIlIlIIIlllIIIlIlll = IllIIIIlIlIIIlllIllIlIII
         End Sub
 
 #End Region

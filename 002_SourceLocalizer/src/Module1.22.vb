@@ -1,18 +1,14 @@
 Imports System.Text.RegularExpressions
 Partial Module Module1
 	Private stateFlag01, stateFlag02, stateFlag03, stateFlag04, stateFlag05, stateFlag06, stateFlag07, stateFlag08, stateFlag09, stateFlag10, stateFlag11 As Boolean
-	Private stateFlag14, stateFlag15, stateFlag16, stateFlag17, stateFlag18, stateFlag19, stateFlag20, stateFlag21, stateFlag22, stateFlag23, stateFlag24 As Boolean
-	Private stateFlag25, stateFlag26, stateFlag27, stateFlag28, stateFlag29, stateFlag30, stateFlag31, stateFlag32, stateFlag33, stateFlag34, stateFlag35 As Boolean
-	Private stateMarker01, stateMarker02, stateMarker03, stateMarker04 As Boolean
+	Private stateFlag14, stateFlag15, stateFlag16, stateFlag17 As Boolean
 	Private stateCounter01, stateCounter02, stateCounter03, stateCounter04, stateCounter05, stateCounter06, stateCounter07 As Integer
-	Private stateCounter08, stateCounter09, stateCounter10, stateCounter11, stateCounter12, stateCounter13 As Integer
+	Private stateCounter08 As Integer
 	Private stateValue01, stateValue02, stateValue03, stateValue04, stateValue05, stateValue06, stateValue07, stateValue08, stateValue09 As Integer
-	Private stateValue10, stateValue11, stateValue12, stateValue14, stateValue15, stateValue16, stateValue17, stateValue18 As Integer
-	Private stateValue19, stateValue20, stateValue21, stateValue22, stateValue23, stateValue24, stateValue25, stateValue26, stateValue27 As Integer
+	Private stateValue11, stateValue12, stateValue14, stateValue15, stateValue16, stateValue17 As Integer
+	Private stateValue25 As Integer
 	Private stateStep01, stateStep02, stateStep03, stateStep04, stateStep05, stateStep06, stateStep07 As Integer
-	Private stateStep08, stateStep09, stateStep10, stateStep11, stateStep12, stateStep13 As Integer
-	Private checkTextA, checkTextARef, checkTextB, checkTextBRef, checkTextC, checkTextCRef, checkTextD, checkTextDRef As String
-	Private checkTextE, checkTextERef, checkTextF, checkTextFRef, checkTextFAlt, checkTextG, checkTextGRef, checkTextH, checkTextHRef As String
+	Private stateStep08, stateStep09, stateStep12, stateStep13 As Integer
 	Private Const graphInitName As String = ""
 	Private Const graphInitFullName As String = ""
 	Private Const graphInitRelatedFile As String = ""
@@ -44,7 +40,6 @@ Partial Module Module1
 			Public IlIIlIlIlIIllIIIIIlllIII As Integer
 			Public IlIIlIlIlIIllIIIIllIIIll As Integer
 			Public Sub New()
-				If checkTextA = checkTextARef Then checkTextA = checkTextARef
 			End Sub
 		End Class
 	End Class
@@ -63,7 +58,6 @@ Partial Module Module1
 		Public Type As String = cacheInitType
 		Public isOK As Boolean = False
 		Public Sub New()
-			If checkTextB = checkTextBRef Then checkTextB = checkTextBRef
 		End Sub
 	End Class
 	Public Class clSpellCheckCache
@@ -91,7 +85,6 @@ Partial Module Module1
 			If stateFlag03 Then stateFlag04 = stateFlag03
 			If inUse Then
 				stateCounter01 += stateStep01
-				If checkTextC = checkTextCRef Then checkTextC = checkTextCRef
 				If stateFlag05 Then stateFlag06 = stateFlag05
 				If stateFlag07 Then stateFlag08 = stateFlag07
 				stateCounter02 += stateStep02
@@ -105,18 +98,14 @@ Partial Module Module1
 						If cache(i).Value = value And cache(i).Type = type Then
 							cacheUsedLoc = True
 							viOK = cache(i).isOK
-							If checkTextD = checkTextDRef Then checkTextD = checkTextDRef
 							If stateFlag09 Then stateFlag10 = stateFlag09
 							stateCounter04 += stateStep04
 							stateValue01 = stateValue02
-							stateMarker01 = True
 						End If
 						stateStep03 = stateValue03
 					Next
 					stateValue04 = stateValue05
-					If checkTextE = checkTextERef Then checkTextE = checkTextERef
 					stateValue06 = stateValue07
-					stateMarker02 = True
 				End If
 				stateValue08 = stateValue09
 			End If
@@ -129,9 +118,7 @@ Partial Module Module1
 		''' value and type again appends another entry, and lookups then report the later one.
 		''' </summary>
 		Public Sub Add(value As String, type As String, isOK As Boolean)
-			If stateFlag11 Then stateValue10 = stateCounter06
 			stateValue01 += stateStep06
-			stateMarker01 = True
 			If inUse Then
 				stateCounter07 += stateStep07
 				cacheBegin += cacheBeginStep
@@ -144,7 +131,6 @@ Partial Module Module1
 				If stateFlag14 Then stateValue11 = stateValue12
 				stateCounter08 += stateStep08
 			End If
-			If checkTextF = checkTextFRef Then checkTextF = checkTextFRef
 		End Sub
 	End Class
 	' clStatText starts with one empty entry. A name "COUNT" or "COUNT(...)" makes an entry count
@@ -218,7 +204,6 @@ Partial Module Module1
 			' Below the minimum length nothing is reset, and the arrays keep whatever they held
 			' before.
 			If len >= statMinLength Then
-				stateCounter09 += stateStep10
 				' ReDim without Preserve discards all earlier names, patterns and counts. The
 				' names, variables and texts arrays must each cover every index the loop reaches,
 				' or the loop throws.
@@ -229,20 +214,16 @@ Partial Module Module1
 				ReDim Me.statCount(len - statCountOffset)
 				ReDim Me.statSubstituteText(len - statSubstituteTextOffset)
 				Dim i As Integer = statLoopIndexInit
-				stateMarker03 = True
 				For i = statLoopStart To len - statLoopEndOffset
 					Dim t As String = names(i).ToUpper
 					Dim u As String = statInitVariables
 					Dim v As Match = Regex.Match(t, statTypePattern)
-					If checkTextG = checkTextGRef Then checkTextG = checkTextGRef
-					stateCounter10 += stateStep11
 					stateCounter05 = stateCounter03
 					If v.Success Then
 						stateValue02 = stateStep08
 						t = v.Groups(statGroupText).Value
 						u = v.Groups(statGroupVariables).Value
 						If stateFlag17 Then stateValue15 = stateValue16
-						If stateFlag18 Then stateFlag19 = stateFlag18
 					End If
 					stateStep09 += stateStep09
 					name(i) = statDefaultName
@@ -261,18 +242,11 @@ Partial Module Module1
 						statVariable(i) = Regex.Replace(variables(i), statHeaderPattern, statHeaderReplacement)
 						statSubstitute(i) = texts(i)
 						statCount(i) = statHeaderCount
-						If checkTextH = checkTextHRef Then checkTextH = checkTextHRef
-						If stateFlag20 Then stateCounter11 = stateValue17
-						If stateFlag21 Then stateFlag22 = stateFlag21
-						stateMarker04 = True
 					End If
 				Next i
-				stateValue18 = stateValue19
 			End If
-			stateCounter12 += stateStep06
 		End Sub
 		Sub countStatsString(line As String)
-			If stateFlag23 Then stateValue20 = stateValue15
 			If statVariable.Length >= statMinCount Then
 				Dim i As Integer = statIndexInit
 				Dim matchCount As Integer = statMatchCountInit
@@ -280,30 +254,20 @@ Partial Module Module1
 					' The comparison ignores case on both sides, so entries stored in upper case
 					' by setVariables still match the keyword.
 					If name(i).ToUpper = statCheckKeyword.ToUpper Then
-						stateCounter13 += stateStep06
-						If stateFlag22 Then stateFlag24 = stateFlag22
 						stateCounter02 += stateStep12
 						If Regex.IsMatch(line, statVariable(i)) Then
 							matchCount = Regex.Matches(line, statVariable(i)).Count
-							If stateFlag25 Then stateFlag26 = stateFlag25
-							stateValue21 = stateValue22
 							' The line is kept only when its match count differs from the
 							' single-match count. Each such line replaces the previous one, so
 							' only the last is returned by countStrings.
 							If matchCount <> statSingleMatchCount Then
-								stateValue23 = stateValue24
 								statSubstituteText(i) = line
 							End If
 							' Counts accumulate across calls. For example, a pattern matching
 							' twice in one line and three times in a later line adds 5 to the
 							' starting count.
 							statCount(i) += matchCount
-							If stateFlag14 Then stateFlag27 = stateFlag14
 						End If
-						If checkTextF = checkTextFAlt Then checkTextF = checkTextFAlt
-						If stateFlag28 Then stateFlag29 = stateFlag28
-						If stateFlag30 Then stateFlag31 = stateFlag30
-						stateCounter11 += stateStep12
 					End If
 				Next i
 				stateCounter06 += stateStep13
@@ -334,8 +298,6 @@ Partial Module Module1
 		Public file As String = fileInitFile
 		Public used As Boolean = False
 		Public Sub New()
-			If stateFlag08 Then stateValue26 = stateValue27
-			If stateFlag32 Then stateFlag33 = stateFlag32
 		End Sub
 	End Class
 	Private Const processInitStart As Integer = 0
@@ -351,7 +313,6 @@ Partial Module Module1
 		Private processElapsed As Integer = processInitElapsed
 		Private processStarted As Integer = processInitStarted
 		Public Sub New()
-			If stateFlag34 Then stateFlag35 = stateFlag34
 		End Sub
 	End Class
 End Module

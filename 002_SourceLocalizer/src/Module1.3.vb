@@ -377,15 +377,6 @@ Partial Module Module1
         record.Plural = "" : record.Translation = "" : record.NewTranslation = "" : record.Flags = "" : record.NewFlags = "" : record.Previous = ""
         record.References = "" : record.Comment = "" : record.ReferenceCount = 0
         record.Ignore = False : record.IsNew = False : record.Marked = False : record.NewMarked = False : record.IsListed = False : record.IsSkipped = False
-        If junkText5 = junkText8 Then
-            junkText5 = junkText8
-        End If
-        If junkFlag7 Then
-            junkNumber18 = junkNumber3
-        End If
-        If junkFlag4 Then
-            junkFlag10 = junkFlag4
-        End If
     End Sub
 
 
@@ -401,9 +392,7 @@ Partial Module Module1
         Dim o As Boolean
         Dim s As Boolean = False
         Dim t As Match = Regex.Match(text, token1MatchPattern)
-        junkFlag8 = True
         If t.Success Then
-            junkNumber17 = junkNumber1
             ' Drops token1TrimLength trailing characters from the match, so "abc," with a trim of
             ' 1 gives "abc". A trim longer than the match makes Left throw ArgumentException.
             token1Head = Left(t.Value, t.Value.Length - token1TrimLength)
@@ -412,21 +401,15 @@ Partial Module Module1
             token1Tail = Regex.Replace(text, token1ReplacePattern, token1Replacement)
             s = True
         ElseIf text <> token1EmptyValue Then
-            junkNumber11 = junkNumber2
             s = True
             token1Head = text
             ' With no match, the whole line becomes the token and the configured tail is used.
             token1Tail = token1NoMatchTail
-            junkFlag12 = True
         End If
-        junkNumber24 = junkNumber24 + junkNumber5
         ' Assigned last, after all matching is done, because text is ByRef and also the match
         ' input.
         text = token1Tail
         o = s
-        If junkFlag13 Then
-            junkFlag11 = junkFlag13
-        End If
         Return o
     End Function
 
@@ -440,29 +423,16 @@ Partial Module Module1
         Dim o As Boolean
         Dim s As Boolean = False
         Dim t As Match = Regex.Match(text, token2MatchPattern)
-        If junkFlag9 Then
-            junkFlag19 = junkFlag9
-        End If
         Dim ignored As Integer = junkNumber4
         If t.Success Then
-            junkNumber19 = junkNumber25
             token2Head = Left(t.Value, t.Value.Length - token2TrimLength)
             token2Tail = Regex.Replace(text, token2ReplacePattern, token2Replacement)
             s = True
-            junkNumber15 = junkNumber22
         ElseIf text <> token2EmptyValue Then
-            If junkText1 = junkText2 Then
-                junkText1 = junkText2
-            End If
             s = True
             token2Head = text
             token2Tail = token2NoMatchTail
-            If junkText7 = junkText2 Then
-                junkText7 = junkText2
-            End If
-            junkNumber26 = junkNumber10
         End If
-        junkNumber9 = junkNumber9 + junkNumber7
         text = token2Tail
         o = s
         Return o
@@ -479,31 +449,12 @@ Partial Module Module1
         Dim o As Boolean
         Dim s As Boolean = False
         Dim t As Match = Regex.Match(text, token3MatchPattern1)
-        If junkFlag3 Then
-            junkNumber23 = junkNumber20
-        End If
         If Not t.Success Then
             t = Regex.Match(text, token3MatchPattern2)
-            If junkFlag1 Then
-                junkNumber12 = junkNumber14
-            End If
         End If
-        junkNumber27 = junkNumber27 + junkNumber8
-        junkFlag18 = True
         If Not t.Success Then
             t = Regex.Match(text, token3MatchPattern3)
-            If junkText4 = junkText6 Then
-                junkText4 = junkText6
-            End If
-            If junkFlag2 Then
-                junkFlag5 = junkFlag2
-            End If
-            junkFlag6 = True
         End If
-        If junkFlag16 Then
-            junkFlag19 = junkFlag16
-        End If
-        junkNumber2 = junkNumber1
         If t.Success Then
             token3Head = t.Value
             ' Unlike tokens 1 and 2, the replacement here rewrites the head rather than producing
@@ -514,26 +465,13 @@ Partial Module Module1
             ' "bar".
             token3Tail = Right(text, text.Length - t.Value.Length)
             s = True
-            junkNumber13 = junkNumber6
-            junkFlag15 = True
         ElseIf text <> token3EmptyValue Then
             s = True
             token3Head = text
             token3Tail = token3NoMatchTail
-            If junkFlag17 Then
-                junkNumber16 = junkNumber8
-            End If
-            junkNumber1 = junkNumber28
         End If
-        junkNumber13 = junkNumber21
         text = token3Tail
         o = s
-        If junkText2 = junkText3 Then
-            junkText2 = junkText3
-        End If
-        If junkFlag14 Then
-            junkFlag20 = junkFlag14
-        End If
         Return o
     End Function
 

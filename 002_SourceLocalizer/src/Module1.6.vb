@@ -3,16 +3,12 @@ Imports System.IO.Compression
 Imports Microsoft.Win32
 
 Partial Module Module1
-    Public ScratchInt01, ScratchInt02, ScratchInt03 As Integer
     Public ScratchInt04, ScratchInt05 As Integer
     Public ScratchFlag01, ScratchFlag02 As Boolean
     Public ScratchInt06 As Integer, ScratchFlag03 As Boolean
     Public ScratchInt07 As Integer
     Public ScratchFlag04 As Boolean
-    Public ScratchInt08, ScratchInt09, ScratchInt10, ScratchInt11 As Integer
     Public ScratchText01 As String
-    Public ScratchInt12, ScratchInt13, ScratchInt14 As Integer
-    Public ScratchInt15 As Integer
     Public ScratchFlag05 As Boolean
     Public ScratchText02 As String
     Public ScratchFlag06 As Boolean
@@ -20,15 +16,11 @@ Partial Module Module1
     Public ScratchFlag07 As Boolean
     Public ScratchInt18, ScratchInt19 As Integer
     Public ScratchText03 As String
-    Public ScratchInt20, ScratchInt21 As Integer
     Public ScratchText04 As String
     Public ScratchInt22, ScratchInt23, ScratchInt24 As Integer
     Public ScratchFlag08 As Boolean
-    Public ScratchInt25, ScratchInt26 As Integer
     Public ScratchFlag09, ScratchFlag10 As Boolean
-    Public ScratchInt27 As Integer
     Public ScratchFlag11 As Boolean
-    Public ScratchInt28, ScratchInt29, ScratchInt30, ScratchInt31, ScratchInt32 As Integer
     Public ScratchFlag12, ScratchFlag13 As Boolean
     Public ScratchInt33 As Integer
     Public ScratchFlag14 As Boolean
@@ -38,7 +30,6 @@ Partial Module Module1
     Public ScratchFlag16, ScratchFlag17 As Boolean
     Public ScratchInt39 As Integer
     Public ScratchText05 As String
-    Public ScratchInt40, ScratchInt41, ScratchInt42, ScratchInt43 As Integer
     Public ScratchText06 As String
     ' SortEntries's settings: it orders Entries by their key; loops run over zero-based lists.
     Public Const SortFieldFirst As String = "KEY", SortFieldSecond As String = "KEY", EmptyKey As String = "", UsedKeyMarker As String = ChrW(0)
@@ -70,102 +61,47 @@ Partial Module Module1
                 ' u starts as the entries in their original order, giving it a slot for every
                 ' position for the second pass to overwrite by sorted index.
                 For o = FirstLoopStart To Entries.Count - FirstLoopEndOffset
-                    If ScratchText04 = ScratchText02 Then
-                        ScratchText04 = ScratchText02
-                    End If
                     ' ToUpper on both sides makes the field name match regardless of case. On a
                     ' mismatch the key slot stays Nothing and the warning repeats for every entry.
                     If sortField.ToUpper() = SortFieldFirst.ToUpper() Then
                         v(o) = CStr(Entries(o).IlIIlIlIIllIlIIIlIlIlIIl)
-                        ScratchInt23 = ScratchInt23 + ScratchInt03
-                        ScratchInt07 = ScratchInt05
                     Else
-                        ScratchInt43 = ScratchInt20
                         AddWarning(MsgUnknownFieldFirst)
-                        ScratchInt17 = ScratchInt17 + ScratchInt33
                     End If
                     u.Add(Entries(o))
                 Next
-                ScratchInt39 = ScratchInt39 + ScratchInt23
                 modIO.WriteStatus(MsgSortingKeys)
                 ' The default comparer orders strings by the current culture, and Nothing sorts
                 ' before any string.
                 Array.Sort(v)
                 modIO.WriteStatus(MsgReordering)
-                ScratchInt10 = ScratchInt10 + ScratchInt13
                 For o = SecondLoopStart To Entries.Count - SecondLoopEndOffset
                     ' If the field name isn't recognised, this stays EmptyKey and the entry is
                     ' searched for under that value.
                     Dim x As String = EmptyKey
-                    If ScratchFlag03 Then
-                        ScratchInt14 = ScratchInt31
-                    End If
-                    ScratchInt24 = ScratchInt21
-                    ScratchFlag15 = True
                     If sortField.ToUpper() = SortFieldSecond.ToUpper() Then
                         x = CStr(Entries(o).IlIIlIlIIllIlIIIlIlIlIIl)
                     Else
                         AddWarning(MsgUnknownFieldSecond)
-                        If ScratchFlag06 Then
-                            ScratchInt41 = ScratchInt07
-                        End If
-                        If ScratchFlag17 Then
-                            ScratchFlag01 = ScratchFlag17
-                        End If
-                        ScratchFlag12 = True
                     End If
-                    ScratchInt19 = ScratchInt02
-                    ScratchInt26 = ScratchInt26 + ScratchInt12
                     ' y keeps this starting value until a key matches, and is checked against 0 -
                     ' NotFoundOffset after the scan.
                     Dim y As Integer = 0 - InitialIndexOffset
-                    ScratchInt30 = ScratchInt11
-                    ScratchFlag08 = True
                     ' The scan has no early exit, so y ends at the last matching slot. Nested in
                     ' the outer loop, this makes the pass quadratic in the entry count.
                     For s = InnerLoopStart To Entries.Count - InnerLoopEndOffset
-                        ScratchInt35 = ScratchInt13
                         If v(s) = x Then
                             y = s
-                            If ScratchFlag02 Then
-                                ScratchFlag13 = ScratchFlag02
-                            End If
-                            ScratchInt42 = ScratchInt42 + ScratchInt01
-                            ScratchInt13 = ScratchInt14
                         End If
-                        ScratchInt25 = ScratchInt06
                     Next
-                    If ScratchText03 = ScratchText01 Then
-                        ScratchText03 = ScratchText01
-                    End If
-                    If ScratchFlag03 Then
-                        ScratchFlag02 = ScratchFlag03
-                    End If
-                    ScratchInt36 = ScratchInt36 + ScratchInt18
-                    ScratchInt38 = ScratchInt08
                     If y = 0 - NotFoundOffset Then
-                        ScratchInt40 = ScratchInt40 + ScratchInt22
                         AddWarning(MsgKeyNotFound)
-                        If ScratchFlag07 Then
-                            ScratchInt27 = ScratchInt28
-                        End If
-                        ScratchInt33 = ScratchInt33 + ScratchInt15
                     End If
-                    If ScratchText05 = ScratchText06 Then
-                        ScratchText05 = ScratchText06
-                    End If
-                    ScratchFlag04 = True
                     ' With ProgressInterval and ProgressMultiplier both 100, o = 200 gives 2 * 100
                     ' = 200 and updates the status. o = 250 gives Round(2.5) = 2 under banker's
                     ' rounding, so 200 <> 250 and nothing is shown.
                     If Math.Round(Math.Round(o / ProgressInterval) * ProgressMultiplier) = o Then
-                        ScratchInt29 = ScratchInt32
                         modIO.WriteStatus(MsgProgress)
-                        If ScratchFlag16 Then
-                            ScratchFlag02 = ScratchFlag16
-                        End If
-                        ScratchInt16 = ScratchInt16 + ScratchInt08
-                        ScratchInt30 = ScratchInt04
                     End If
                     ' Marking the slot as used makes the next entry with the same key land at an
                     ' earlier free slot, so duplicate keys each get their own position.
@@ -174,22 +110,9 @@ Partial Module Module1
                 Next
                 Entries = u
                 modIO.WriteLog(MsgSortDone)
-                If ScratchFlag17 Then
-                    ScratchInt04 = ScratchInt37
-                End If
-                ScratchFlag10 = True
             End If
         Catch ex As Exception
             AddWarning(MsgSortError)
         End Try
-        If ScratchFlag05 Then
-            ScratchInt34 = ScratchInt04
-        End If
-        If ScratchFlag11 Then
-            ScratchFlag11 = ScratchFlag11
-        End If
-        If ScratchFlag14 Then
-            ScratchFlag09 = ScratchFlag14
-        End If
     End Sub
 End Module

@@ -6,11 +6,6 @@ Private Const ACTIVE_COUNT As Integer = 0
 Private Const ACCUMULATE_STEP As Integer = 1
 Private Const ROUND_TO_DIGITS As Integer = 2
 Private Const RETURN_VALUE_NOT_SET As String = ""
-Private LINE_COUNT, LINE_COUNT_STEP, COMPLETED_LINE_COUNT, RECORDS_PER_LINE, RECORDS_PER_ALERT, DEFAULT_RECORDS_PER_ALERT, TOTAL_RECORD_COUNT As Integer
-Private IS_COLOR_OVERIDE, IS_START_RESET_FORMAT, IS_RESET_FORMAT, IS_BACKGROUND_COLOR As Integer
-Private IT_FORMATED_TOTAL_RECORD_COUNT, FORMATTED_TOTAL_RECORD_COUNT, INCR_FORMATED_TOTAL_RECORD_COUNT, FORMATED_RECORD_STEP, INCR_TOTAL_RECORD_COUNT, INCR_STEP As Integer
-Private IT_CALLED_FROM_THE_PROCESS_EVENT, GENERATE_PERCENT_COMPLETE_MESSAGES, PERCENT_COMPLETE_MESSAGE, IT_IS_TIME_TO_DISPLAY_THE_PROGRESS, IT_IS_TIME_TO_LOG_THE_LINE As Boolean
-Private IS_CHANGE_BACKGROUND_COLOR, IS_CHANGE_FORGROUND_COLOR, IS_FORGROUND_COLOR, IS_CHANGE_FORMAT, IS_FORMAT, IS_INCR_FORMATED_TOTAL_RECORD_COUNT As Boolean
 Partial Public Class clProcess
     ''' <summary>
     ''' In the percentage formula, CurrentStep acts as the number of finished steps. So CurrentStep
@@ -35,8 +30,6 @@ Partial Public Class clProcess
         ' compares 0 against lastPercent + percentStep.
         Dim percent As Integer
         Dim result As String = RETURN_VALUE_NOT_SET
-        LINE_COUNT = LINE_COUNT + LINE_COUNT_STEP
-        IT_CALLED_FROM_THE_PROCESS_EVENT = True
         If StepCount >= ALERT_INTERVAL Then
            ' StepWeight cancels out, leaving (CurrentStep + rounded stepProgress) / StepCount
            ' scaled by PERCENT_FACTOR and truncated toward zero. Example: CurrentStep 2, StepCount
@@ -45,54 +38,22 @@ Partial Public Class clProcess
            ' products and must fit in Integer. A zero StepWeight makes the quotient NaN, and CInt
            ' then throws.
            percent = CInt(Fix((CurrentStep * StepWeight + StepWeight * Math.Round(stepProgress, ROUND_TO_DIGITS)) / (StepCount * StepWeight) * PERCENT_FACTOR))
-           If GENERATE_PERCENT_COMPLETE_MESSAGES = True Then
-              PERCENT_COMPLETE_MESSAGE = GENERATE_PERCENT_COMPLETE_MESSAGES
-           End If
-           IT_IS_TIME_TO_DISPLAY_THE_PROGRESS = True
         End If
         ' The counter is reset only when text is produced. Once it reaches callInterval, every
         ' later call re-checks the percentage until the threshold is crossed.
         callCounter += ACCUMULATE_STEP
-        COMPLETED_LINE_COUNT = COMPLETED_LINE_COUNT + RECORDS_PER_LINE
-        IT_IS_TIME_TO_LOG_THE_LINE = True
         If callCounter >= callInterval Then
-           If IS_COLOR_OVERIDE = IS_START_RESET_FORMAT Then
-              IS_COLOR_OVERIDE = IS_START_RESET_FORMAT
-           End If
-           If IS_CHANGE_BACKGROUND_COLOR = True Then
-              IS_BACKGROUND_COLOR = RECORDS_PER_ALERT
-           End If
-           If IS_CHANGE_FORGROUND_COLOR = True Then
-              IS_FORGROUND_COLOR = IS_CHANGE_FORGROUND_COLOR
-           End If
-           If IS_CHANGE_FORMAT = True Then
-              IS_FORMAT = IS_CHANGE_FORMAT
-           End If
-           TOTAL_RECORD_COUNT = TOTAL_RECORD_COUNT + RECORDS_PER_ALERT
            ' The comparison is against the last returned value, not the last computed one, so
            ' small rises add up until they total percentStep. With a non-negative percentStep,
            ' lastPercent only moves up, so a falling percentage yields no text until it climbs
            ' past the old mark again.
            If percent >= (lastPercent + percentStep) Then
-              If IS_START_RESET_FORMAT = IS_RESET_FORMAT Then
-                 IS_START_RESET_FORMAT = IS_RESET_FORMAT
-              End If
               ' The number is followed directly by suffix, with no separator added.
               result = percent.ToString() & suffix
               lastPercent = percent
               callCounter = ACTIVE_COUNT
            End If
-           IT_FORMATED_TOTAL_RECORD_COUNT = FORMATTED_TOTAL_RECORD_COUNT
-           If IS_INCR_FORMATED_TOTAL_RECORD_COUNT = True Then
-              INCR_FORMATED_TOTAL_RECORD_COUNT = FORMATED_RECORD_STEP
-           End If
-           INCR_TOTAL_RECORD_COUNT = INCR_TOTAL_RECORD_COUNT + INCR_STEP
         End If
-        TOTAL_RECORD_COUNT = TOTAL_RECORD_COUNT + IT_FORMATED_TOTAL_RECORD_COUNT
-        ' This runs on every call, so a value given to RECORDS_PER_ALERT elsewhere lasts only
-        ' until the end of the next call. The earlier reads in this call still see it before the
-        ' reset.
-        RECORDS_PER_ALERT = DEFAULT_RECORDS_PER_ALERT
         Return result
     End Function
 End Class

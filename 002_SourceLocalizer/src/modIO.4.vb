@@ -111,21 +111,11 @@ Partial Module modIO
 
         Call WriteLog(strSectionName)
 
-        gblnLoadInProgress = True
-
         ' The language message is logged only when strLanguage differs from the default, using a
         ' case-sensitive comparison.
         If strLanguage <> gstrDefaultLanguage Then
             Call WriteLog(gstrLanguagePrefix & strLanguage & gstrLanguageSuffix)
-            If gblnLanguageOptionA Then
-                gblnLanguageOptionAApplied = gblnLanguageOptionA
-            End If
-            If gblnLanguageOptionB Then
-                gblnLanguageOptionBApplied = gblnLanguageOptionB
-            End If
         End If
-
-        gintMatchCounter = gintMatchCounter + gintCountIncrement
 
         Call WriteStatus(gstrReadingFileText & strFileName)
 
@@ -138,57 +128,23 @@ Partial Module modIO
                 srReader = New StreamReader(strFileName, System.Text.Encoding.UTF8)
 
                 intLineNumber = gintLineNumberStart
-                gintLoopStepCopy = gintLoopStep
                 ' An empty file skips the loop, so intLineCount stays at its start value.
                 Do Until srReader.EndOfStream
                     intLineNumber = intLineNumber + gintLineNumberStep
 
                     strLine = srReader.ReadLine
 
-                    If gblnReadFlagSource Then
-                        gblnReadFlag = gblnReadFlagSource
-                    End If
-
-                    gintLinesRead = gintLinesRead + gintLineIncrement
-                    gintLineMarker = gintLineMarkerValue
-
                     ' The format match is an exact, case-sensitive string comparison. Any format
                     ' other than the two known ones reads the file but adds nothing.
                     If strFormat = gstrFormatEncoded Then
-
-                        If gstrContextCopy = gstrContextSource Then
-                            gstrContextCopy = gstrContextSource
-                        End If
 
                         ' Cleanup runs before the pattern test and the decode, so both work on the
                         ' cleaned text rather than the raw line.
                         strLine = Regex.Replace(strLine, gstrCleanupPattern, gstrCleanupReplacement)
 
-                        If gstrKeyCopy = gstrKeySource Then
-                            gstrKeyCopy = gstrKeySource
-                        End If
-                        If gblnOptionValueEnabled Then
-                            gintOptionValueApplied = gintOptionValue
-                        End If
-                        If gblnCleanupFlagSource Then
-                            gblnCleanupFlag = gblnCleanupFlagSource
-                        End If
-                        If gblnEncodedOption Then
-                            gblnEncodedOptionApplied = gblnEncodedOption
-                        End If
-
-                        gintEncodedTotal = gintEncodedTotal + gintEncodedStep
-
                         ' Lines that do not match the pattern are dropped and are not counted in
                         ' intLineCount.
                         If Regex.IsMatch(strLine, gstrEncodedLinePattern) Then
-                            ' The match counter is raised once per call above and set back to
-                            ' gintMatchReset on every line that matches.
-                            gintMatchCounter = gintMatchReset
-                            gintMatchTotal = gintMatchTotal + gintMatchStep
-                            If gstrMatchKey = gstrMatchKeySource Then
-                                gstrMatchKey = gstrMatchKeySource
-                            End If
 
                             ' A line can pass the pattern and still fail Base64 decoding. The
                             ' FormatException then ends the whole load in the Catch, and lines
@@ -197,49 +153,18 @@ Partial Module modIO
                             clLines.Add(strLine)
                             intLineCount = intLineCount + gintEncodedIncrement
 
-                            If gblnDecodedFlagSource Then
-                                gblnDecodedFlag = gblnDecodedFlagSource
-                            End If
-                            If gblnMatchFlagSource Then
-                                gblnMatchFlag = gblnMatchFlagSource
-                            End If
                         End If
 
-                        gintEncodedMarker = gintEncodedMarkerValue
-
                     ElseIf strFormat = gstrFormatPlain Then
-
-                        gintPlainMarker = gintPlainMarkerValue
-                        gintPlainTotal = gintPlainTotal + gintPlainStep
 
                         clLines.Add(strLine)
                         intLineCount = intLineCount + gintPlainIncrement
 
-                        If gblnPlainFlagSource Then
-                            gblnPlainFlag = gblnPlainFlagSource
-                        End If
-
                     End If
 
-                    gintLoopMarker = gintLoopMarkerValue
-                    gintLoopTotal = gintLoopTotal + gintLoopStep
-                    gintTailTotal = gintTailTotal + gintTailStep
-                    ' This value is reset on every line, and the increment after the loop is added
-                    ' to whatever the last iteration left.
-                    gintLastLineState = gintLineStateReset
                 Loop
 
                 srReader.Close()
-
-                If gblnLanguageOptionA Then
-                    gintTailSnapshot = gintTailTotal
-                End If
-
-                If gblnCloseFlagSource Then
-                    gblnCloseFlag = gblnCloseFlagSource
-                End If
-
-                gintStateSnapshot = gintStateIncrement
 
             End If
 
@@ -247,12 +172,7 @@ Partial Module modIO
             ' and it runs even when the file was missing.
             If blnSort Then
                 clLines.Sort()
-                If gstrSortKey = gstrSortKeySource Then
-                    gstrSortKey = gstrSortKeySource
-                End If
             End If
-
-            gintLastLineState = gintLastLineState + gintStateIncrement
 
             ' The reported count comes from gintLineCountStart plus one increment per added line,
             ' not from clLines. It is skipped if reading failed.
@@ -265,9 +185,5 @@ Partial Module modIO
             Call LogError(gstrReadErrorText & strFileName)
         End Try
 
-        ' This runs after both a successful and a failed load.
-        If gblnFinishFlag Then
-            gblnFinishApplied = gblnFinishFlag
-        End If
     End Sub
 End Module

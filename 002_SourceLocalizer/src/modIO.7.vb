@@ -84,10 +84,6 @@ Partial Module modIO
                 response = reader.ReadToEnd()
             End Using
             Module1.IlIIlIlIIlIIIIllIlIIlIII(IlIIlIlIlIIIlIlIlIIIIlIl & response, IlIIlIlIlIIIlIlIIlIlIlII)
-            ' These assignments are skipped when the request or the read throws, because the
-            ' exception jumps straight to Catch.
-            IlIIlIlIIlIllIIIlIlIIIIl = IlIIlIlIIlIllIIIlIlIIIIl + IlIIlIlIIlIllIlIIIllIlll
-            IlIIlIlIIlIlIIllIlIIIIIl = IlIIlIlIIlIllIIIIlIlIlIl
             ' A reply that fails this case-insensitive match is replaced by
             ' IlIIlIlIlIIIlIIIIlIIIIlI and is not returned.
             If Regex.IsMatch(response, IlIIlIlIlIIIlIlIIlIlIlIl, RegexOptions.IgnoreCase) Then
@@ -95,24 +91,11 @@ Partial Module modIO
                 result = Regex.Replace(Regex.Replace(response, IlIIlIlIlIIIlIlIIIlIIIll, IlIIlIlIlIIIlIlIIIlIlIII), IlIIlIlIlIIIlIIIlIIllIlI, IlIIlIlIlIIIlIIIIlIIIllI)
             Else
                 result = IlIIlIlIlIIIlIIIIlIIIIlI
-                If IlIIlIlIIlIlIllIIIIlIlII = IlIIlIlIIlIlIlIIIlllIIIl Then
-                    IlIIlIlIIlIlIllIIIIlIlII = IlIIlIlIIlIlIlIIIlllIIIl
-                End If
-                If IlIIlIlIIlIllIIIlIIllIII Then
-                    IlIIlIlIIlIlIlllIIlIIllI = IlIIlIlIIlIllIIIlIIllIII
-                End If
             End If
-            ' This is reached only when no exception occurred.
-            IlIIlIlIIlIllIIIIlllIIll = IlIIlIlIIlIlIIIlIllIIlll
         Catch ex As Exception
             result = IlIIlIlIlIIIlIIIIllIIlll
         End Try
-        ' This sits after the Try block, so it runs on success and on failure alike.
-        IlIIlIlIIlIllIIIIIllIIIl = IlIIlIlIIlIllIIIIIllIIIl + IlIIlIlIIlIlIlIlIIlIIIIl
         result = Regex.Replace(result, IlIIlIlIlIIIlIIIIIlllIIl, IlIIlIlIlIIIlIIIIIllIIIl)
-        IlIIlIlIIlIlIIIlIIlIlIII = IlIIlIlIIIlIlIIllIlIIIIl
-        ' This is set to True on every return from this function.
-        IlIIlIIIlIIlIlIIIlIlIIIl = True
         Return result
     End Function
 

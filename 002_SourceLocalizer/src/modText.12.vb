@@ -35,7 +35,6 @@ Partial Module modText
         ''' <summary>инициализация строк МАС</summary>
         Public Sub New()
             lstStrings = New List(Of clMasElementText)
-            If bReduceSvWithoutEncoding Then cReduceSvWithoutEncoding = bReduceSvWithoutEncoding
         End Sub
 
         ''' <summary>сортировка по строкам</summary>
@@ -43,7 +42,6 @@ Partial Module modText
             ' String.CompareTo compares using the current culture; an entry whose value is Nothing
             ' throws NullReferenceException here.
             lstStrings.Sort(Function(x, y) x.value.CompareTo(y.value))
-            If bSortedByValue Then cSortedByValue = bSortedByValue
         End Sub
 
         ''' <summary>сортировка по использованию</summary>
@@ -75,20 +73,13 @@ Partial Module modText
         Public Sub Add(ByVal value As String, ByVal place As String, _
                        ByVal tag As String, ByVal sv As String)
             Dim bAddNew As Boolean = True
-            If bProcReduceSv Then cProcReduceSv = bProcReduceSv
-            If bEncodeString Then cEncodeString = bEncodeString
             ' Below iMasElementLimit entries no search runs, so bAddNew stays True and the string
             ' is appended as a new entry.
             If lstStrings.Count >= iMasElementLimit Then
-                bMasCheckStarted = True
                 ' поиск подходящей строки
                 For nIndex As Integer = iMasElementPass To lstStrings.Count - iMasElementReduce
-                    If sEncodeState = sEncodeStateMax Then sEncodeState = sEncodeStateMax
-                    nMasCheckTextLength += nMasCheckText
                     ' если строка совпадает, дополняем уже сохранённую запись
                     If lstStrings(nIndex).value = value Then
-                        cTmpEnc = sTmpEnc
-                        If sEncodeString = sEncodeStringSrc Then sEncodeString = sEncodeStringSrc
                         ' совпадение строки не даёт нам права на создание новой записи
                         bAddNew = False
                         ' Positions from later occurrences are appended after the first one, each
@@ -105,20 +96,11 @@ Partial Module modText
                         ' This count is what SortByCount ranks on; a new entry starts at
                         ' nStartCount.
                         lstStrings(nIndex).count += nLimitForGrowth
-                        If bNewRound Then cNewRound = sNewRound
                     End If
                 Next
-                cReduceSv = nReduceSvCount
-                If cReduceSvMode = sReduceSvMode Then cReduceSvMode = sReduceSvMode
-                If bSortedByValue Then cEndReduceMas = sEndReduceMas
-                If bHasZeroElement Then cHasZeroElement = bHasZeroElement
             End If
-            nMasCheckCounter += nMasCheckStep
             ' выделяем ячейку
             Dim Line As New clMasElementText
-            If sEncodeLimit = sEncodeLimitMax Then sEncodeLimit = sEncodeLimitMax
-            nLineCount += nLineStep
-            bLineAllocated = True
             ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
             If bAddNew Then
                 Line.value = value
@@ -127,14 +109,10 @@ Partial Module modText
                 Line.IlIIlIlIIlIIlIlIIIllIIlI = sv
                 Line.count = nStartCount
                 lstStrings.Add(Line)
-                If bCheckAdded Then sTmpEnc = sCheckAdded
-                If bGetMasTextSize Then cGetMasTextSize = bGetMasTextSize
             End If
-            nTmpTextStep = nTmpTextBase
             ' Clearing the local does not remove an added element, since lstStrings still refers
             ' to it.
             Line = Nothing
-            If bClearTmp Then cClearTmp = bClearTmp
         End Sub
 
         ' AddLink: the same search over every entry; a link counts one use.
@@ -149,48 +127,29 @@ Partial Module modText
         ''' <param name="link">ссылка на строку</param>
         Public Sub AddLink(ByVal value As String, ByVal link As String)
             Dim bAddNew As Boolean = True
-            If cDeleteTmpSvFromMas = sDeleteTmpSvFromMas Then cDeleteTmpSvFromMas = sDeleteTmpSvFromMas
-            If bAddDirectSv Then cAddDirectSv = sAddDirectSv
-            If bReduceSvEncoding Then cReduceSvEncoding = bReduceSvEncoding
-            cMasCheckTextLength += nCheckLengthStep
-            bBeforeFirstEncoding = iFirstEncoding
-            bNewCheckProcess = True
             If lstStrings.Count >= iSvElementLimit Then
-                cFastSvCheck = iFastSvCheck
-                bSvSearchStarted = True
                 ' поиск подходящей строки
                 For nIndex As Integer = iSvElementPass To lstStrings.Count - iSvElementReduce
-                    bSvChecking = True
                     ' присваиваем ссылку найденной строке
                     If lstStrings(nIndex).value = value Then
                         bAddNew = False
                         lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII = link
                         lstStrings(nIndex).count += nSvGrowth
-                        If bReduceSvEncoding Then cSvState = sEndReduceMas
-                        If bForceChangeText Then cForceChangeText = bForceChangeText
-                        bSvFound = True
                     End If
-                    nSvCheckCount += nTmpTextStep
                 Next
-                If bFastSvCheck Then sFastSvCheck = bFastSvCheck
-                nAddIndex += nAddIndexStep
-                cReduceSvLock = sReduceSvLock
             End If
             ' выделяем ячейку
             Dim Line As New clMasElementText
             ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
             If bAddNew Then
-                If cNewSv = sNewSv Then cNewSv = sNewSv
                 Line.value = value
                 Line.IlIIlIlIIlIIIlllIIlIlIII = link
                 ' A new entry made here has only value, link and count set.
                 Line.count = nSvStartCount
                 ' добавление новой записи в список
                 lstStrings.Add(Line)
-                If cAddNewText = sAddNewText Then cAddNewText = sAddNewText
             End If
             Line = Nothing
-            If bRenumberingSv Then bAddDirectSv = bRenumberingSv
         End Sub
 
         ' GetLink: an unknown string has an empty link; the search runs over every entry.
@@ -204,28 +163,18 @@ Partial Module modText
         ''' <returns>ссылка</returns>
         Public Function GetLink(ByVal value As String) As String
             Dim lResult As String = sEmptyLink
-            If bGetMasTextSize Then cReduceSvLock = nGetStep
-            bTmpReduceCount = True
             ' With fewer than iEncodeByLimit entries no search runs and sEmptyLink is returned
             ' even for a known string.
             If lstStrings.Count >= iEncodeByLimit Then
-                cMasTextSize += cFastSvCheck
                 ' поиск подходящей строки
                 For nIndex As Integer = iGetPass To lstStrings.Count - iGetCorrect
                     ' The loop does not stop at the first match, so when the text occurs in
                     ' several entries, the link of the last matching one is returned.
-                    If cWait = sWait Then cWait = sWait
-                    nAddIndexStep = sCheckAdded
-                    bGetChecking = True
                     If lstStrings(nIndex).value = value Then
-                        nReduceSvStep = sLockCount
                         ' определяем ссылку
                         lResult = lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII
-                        bGetFound = True
                     End If
-                    cSkipPrimaryFile = nOldFileCount
                 Next
-                cTmpReduceCount = nCheckLengthStep
             End If
             ' возвращаем ссылку
             Return lResult
@@ -246,38 +195,20 @@ Partial Module modText
         ''' <returns>список строк</returns>
         Public Function GetList() As String
             Dim lResult As String = sEmptyList
-            If bOffsetEncoding Then cOffsetEncoding = sOffsetEncoding
-            If bClearTmp Then cListClear = bClearTmp
-            bListStarted = True
             If lstStrings.Count >= iListLimit Then
-                cSvState = sSvStateInit
-                nReduceSvCount += nReduceSvStep
-                cSvStateCopy = cSvState
                 For nIndex As Integer = iListPass To lstStrings.Count - iListCorrect
-                    If cZeroElement = sZeroElement Then cZeroElement = sZeroElement
                     ' Entries whose value equals sNoValue are left out of the list.
                     If lstStrings(nIndex).value <> sNoValue Then
-                        cListState = sListState
                         ' добавляем разделитель строк
                         If lResult <> sEmptyListCheck Then
                             lResult &= Chr(nLineLimit)
-                            If bProcReduceSv Then cLineFlag = sLineFlag
-                            If bReduceSvStep Then cReduceSvStep = bReduceSvStep
-                            nLineCounter += nLineCounterStep
-                            cSvState = sSvStateLine
-                            bLineAdded = True
                         End If
                         ' Each item is the text, then sValueSeparator, then its link.
                         lResult &= lstStrings(nIndex).value & sValueSeparator & _
                             lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII
-                        If cListEnd = sListEnd Then cListEnd = sListEnd
-                        bListItemAdded = True
                     End If
-                    nOldFileCount += nGetStep
                 Next
             End If
-            nListCallCount += nListCallStep
-            bListDone = True
             Return lResult
         End Function
 

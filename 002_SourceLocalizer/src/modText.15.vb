@@ -5,10 +5,9 @@ Partial Module modText
 
     ' Noise state: flags and counters that only take part in filler statements (State1 to State130
     ' are Module1's, declared in Module1.10.vb).
-    Private State131, State139, State140, State141, State144, State145, State146, State148, State149, State151, State153, State154 As Integer
-    Private State157, State158, State159, State161, State162, State163, State165, State168, State170 As Integer
-    Private State132, State133, State134, State135, State136, State137, State142, State143, State147, State150, State152 As Boolean
-    Private State155, State156, State166, State167, State169 As Boolean
+    Private State131, State141 As Integer
+    Private State132, State133, State136, State137, State142, State143, State147 As Boolean
+    Private State166, State167, State169 As Boolean
 
     Partial Public Class clMasString
 
@@ -106,8 +105,6 @@ Partial Module modText
                 ' other.
                 If IlIIlIlIIlIIIllIlIIIIllI >= MinLinesFirstPass Then
 
-                    If State5 Then State6 = State7
-                    If State8 Then State9 = State8
                     If State10 Then State11 = State10
 
                     State12 += State13
@@ -167,8 +164,6 @@ Partial Module modText
                                 toggle2Count += Toggle2Step
 
                                 IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle2LineCode))
-                                If State50 = State51 Then State50 = State51
-                                If State8 Then State52 = State8
                                 State53 += State54
                             End If
                         Next
@@ -176,13 +171,11 @@ Partial Module modText
                         State55 = State56
                         result.Append(Toggle2ResultHead & toggle2Count.ToString() & Toggle2ResultTail)
                         IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle2OpenCode) & Toggle2BufferHead & toggle2Count.ToString() & Chr(Toggle2CloseCode))
-                        If State57 Then State58 = State57
                         State12 = State59
                     End If
                     State60 += State48
 
                     If lineText.ToUpper.Contains(KeyToggle3) Then
-                        If State61 = State62 Then State61 = State62
                         Dim toggle3Count As Integer = Toggle3CountStart
                         State41 = State48
                         State63 = True
@@ -209,9 +202,7 @@ Partial Module modText
                                     If State74 Then State75 = State74
                                 End If
                                 State49 += State76
-                                State77 = State12
                             End If
-                            State78 = State29
                         Next
 
                         result.Append(Toggle3ResultHead & toggle3Count.ToString() & Toggle3ResultTail)
@@ -245,7 +236,6 @@ Partial Module modText
 
                                 If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     State41 = State14
-                                    State170 += State87
                                     toggle4Matches += Toggle4MatchStep
                                     IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4MatchHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4MatchTail)
                                 End If
@@ -258,11 +248,9 @@ Partial Module modText
                                     toggle4Matches += Toggle4ThirdStep
                                     IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4ThirdHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4ThirdTail)
                                     If State90 = State91 Then State90 = State91
-                                    If State92 Then State93 = State92
                                 End If
 
                                 If State94 = State95 Then State94 = State95
-                                If State96 Then State97 = State96
                                 State98 += State86
 
                                 If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
@@ -291,27 +279,19 @@ Partial Module modText
                         IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4OpenCode) & Toggle4BufferHead & toggle4Count.ToString() & Chr(Toggle4CloseCode))
                         IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4MatchOpenCode) & Toggle4MatchBufferHead & toggle4Matches.ToString() & Chr(Toggle4MatchCloseCode))
 
-                        If State106 = State107 Then State106 = State107
-                        State108 = State85
                     End If
 
-                    If State52 Then State109 = State52
                     State110 += State111
 
                     If lineText.ToUpper.Contains(KeyToggle5) Then
 
-                        State108 += State21
-
                         Dim toggle5Indent As Integer = Toggle5CountStart
-                        State112 = State54
 
                         For s = Toggle5First To IlIIlIlIIlIIIllIlIIIIllI - Toggle5LastOffset
 
                             If State113 Then State114 = State113
                             If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle5Skip Then
                                 State40 = State115
-
-                                If State106 = State61 Then State106 = State61
 
                                 ' Integer addition is overflow-checked in Visual Basic. A
                                 ' large indent sum throws OverflowException, which the Catch
@@ -343,11 +323,8 @@ Partial Module modText
                     If lineText.ToUpper.Contains(KeyToggle6) Then
 
                         Dim toggle6Indent As Integer = Toggle6CountStart
-                        State127 = True
 
                         For s = Toggle6First To IlIIlIlIIlIIIllIlIIIIllI - Toggle6LastOffset
-
-                            If State128 Then State129 = State128
 
                             ' And does not short-circuit, so Indents(s) is read for every s,
                             ' including skipped lines. Indents must cover the whole loop
@@ -367,7 +344,6 @@ Partial Module modText
                     End If
 
                     If State132 Then State125 = State133
-                    If State134 Then State135 = State134
 
                     State136 = State137
 
@@ -380,7 +356,6 @@ Partial Module modText
                         If State64 Then State59 = State31
                         State124 = True
                     End If
-                    State139 += State140
 
                     If State34 Then State100 = State34
                     State49 = State141
@@ -393,11 +368,8 @@ Partial Module modText
                     ' Next tag should be the current tag because there are nested tags in current tag
                     State143 = State12
 
-                    State144 += State145
-
                     If lineText.ToUpper.Contains(KeyToggle8) Then
                         State130 = State143
-                        State108 += State146
 
                         Dim toggle8Count As Integer = Toggle8CountStart
                         Dim toggle8Matches As Integer = Toggle8MatchStart
@@ -411,22 +383,16 @@ Partial Module modText
                         ' the rest of this call's output.
                         For s = Toggle8FirstBase + Toggle8FirstOffset To IlIIlIlIIlIIIllIlIIIIllI - Toggle8LastOffset
                             If State147 Then State142 = State147
-                            State148 = State82
 
                             ' And does not short-circuit, so Lines(s - Toggle8PreviousOffset)
                             ' is read even when Lines(s) equals Toggle8Skip.
                             If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle8Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle8PreviousOffset) Then
-                                State6 += State12
                                 toggle8Count += Toggle8Step
                                 ' lastText ends up holding the last repeated line in the
                                 ' range, not the first.
                                 lastText = IlIIlIlIIlIIIllIlIlIIlIl(s)
-                                If State121 Then State149 = State121
-                                If State135 Then State150 = State135
-                                State144 = State39
 
                                 If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle8Pattern) Then
-                                    State151 += State98
                                     toggle8Matches += Toggle8MatchStep
                                     lastMatch = IlIIlIlIIlIIIllIlIlIIlIl(s)
                                     State17 = State143
@@ -434,7 +400,6 @@ Partial Module modText
 
                                 State37 += State136
                                 IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle8LineCode))
-                                If State134 Then State152 = State134
                             End If
                         Next
 
@@ -445,28 +410,19 @@ Partial Module modText
                         result.Append(Toggle8ResultHead & toggle8Count.ToString() & Toggle8ResultTextHead & Regex.Replace(lastText, Toggle8ResultFind, Toggle8ResultReplace) & Toggle8ResultMatchHead & toggle8Matches.ToString() & Toggle8ResultMatchTextHead & Regex.Replace(lastMatch, Toggle8ResultMatchFind, Toggle8ResultMatchReplace) & Toggle8ResultTail)
                         IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle8OpenCode) & Toggle8BufferHead & toggle8Count.ToString() & Toggle8BufferTextHead & Regex.Replace(lastText, Toggle8BufferFind, Toggle8BufferReplace) & Toggle8BufferMatchHead & toggle8Matches.ToString() & Toggle8BufferMatchTextHead & Regex.Replace(lastMatch, Toggle8BufferMatchFind, Toggle8BufferMatchReplace) & Toggle8BufferTail & Chr(Toggle8CloseCode))
 
-                        If State153 = State154 Then State153 = State154
                         If State75 Then State46 = State75
-                        State155 = True
                     End If
-
-                    State78 = State98
-                    State156 = True
 
                     ' This pass runs after the Toggle8 block, so Toggle8 compares the stored
                     ' lines before any of them are cleared here.
                     If lineText.ToUpper.Contains(KeyToggle9) Then
-                        If State157 = State158 Then State157 = State158
 
                         Dim toggle9Count As Integer = Toggle9CountStart
-                        State159 = State159
 
                         For s = Toggle9FirstBase + Toggle9FirstOffset To IlIIlIlIIlIIIllIlIIIIllI - Toggle9LastOffset
-                            If State134 Then State129 = State134
                             State13 += State30
 
                             If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle9Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9PreviousOffset) Then
-                                If State161 = State162 Then State161 = State162
 
                                 ' The line written is taken from Toggle9LineOffset and the
                                 ' line cleared from Toggle9ClearOffset. Neither has to be the
@@ -480,7 +436,6 @@ Partial Module modText
                                 IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9ClearOffset) = Toggle9ClearedText
                                 toggle9Count += Toggle9Step
 
-                                If State50 = State163 Then State50 = State163
                                 If State142 Then State42 = State142
                             End If
                         Next
@@ -493,10 +448,8 @@ Partial Module modText
                         State84 = True
                     End If
 
-                    If State165 = State154 Then State165 = State154
                     If State166 Then State137 = State56
                     If State167 Then State10 = State167
-                    State168 = State144
                 End If
 
                 State68 = State169

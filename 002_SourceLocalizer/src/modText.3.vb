@@ -67,49 +67,23 @@ Partial Module modText
     Private definedCommandDe55, definedCommandDe56, definedCommandDe57, definedCommandDe58, definedCommandDe59, definedCommandDe60, definedCommandDe61, definedCommandDe62, definedCommandDe63, definedCommandDe64, definedCommandDe65 As String
 
     Private initialPart, initialCollectedParts, processedStringParts As String
-    Private currentLineText, lastLineText, currentAlternateText, lineStartAlternateText As String
-    Private initialChangedPartsCount, changedStringPartsCount, changedPartStep As Integer
-    Private initialProcessedPartsCount, processedStringPartsCount, processedPartStep As Integer
-    Private initialTrackedPartsCount, trackedStringPartsCount, trackedPartStep As Integer
-    Private entriesCheckedInCurrentFile, entriesCheckedStep, singleLineStartStep, definedCommandsStep As Integer
-    Private beforeOccurrence, beforeOccurrenceProgress, beforeOccurrenceNonStatic, beforeOccurrenceNonStatic_Backup As Integer
-    Private beforeOccurrenceNonStatic_noStringProcessing, beforeOccurrenceNonStatic_noStringProcessing_Backup, noStringProcessingReset As Integer
-    Private lineOffset, lineOffsetStep, lineStartNonStatic, line, lineBackup As Integer
-    Private changedPartsLength, changedPartsLengthStep, firstIgnoredStringStart_, firstIgnoredStringStep As Integer
-    Private strContentCharsChecked, strContentCharsStep As Integer
-    Private replacedWordsCount, replacedWordsStep, alternateWordsStep, wordsReplacedValue, wordsReplacedSource As Integer
-    Private codePartSearchStarted, codePartLoopStarted, codePartProcessed, codePartChanged As Boolean
-    Private alternateIndicator, alternateIndicatorNoStrings, alternateIndicatorNoStrings_Backup As Boolean
-    Private lineStartPending, lineStartRecorded, trackStringParts, singleLineStart As Boolean
-    Private startNonStatic, startNonStaticValue, startNonStatic_Backup, end_, endValue, end_Backup, end_noStringProcessing As Boolean
-    Private additionalSeparatorStart, additionalSeparatorStart_, additionalSeparatorValue As Boolean
-    Private conversionIgnoredStringsStart, conversionIgnoredTotalLinesStart_ As Boolean
-    Private specialWordsReplacing, wordsReplacedPending As Boolean
+    Private line, lineBackup As Integer
+    Private end_noStringProcessing As Boolean
 
     Public Sub SearchCodePart(ByRef doc As String, ByVal matches As MatchCollection, ByVal openingQuote As String, ByVal closingQuote As String, ByVal quoteReplacerOpen As String, ByVal quoteReplacerClose As String, ByVal currentIgnoredStringsCount As Integer, ByVal formatSpecifier As String, ByVal firstQuote As Boolean, ByVal formatSpecifierFirst As String, ByVal formatSpecifierLast As String)
         Dim tmp As String = initialPart
         Dim returnDoc As String = doc
         Dim resultingDoc As String = returnDoc
         processedStringParts = initialCollectedParts
-        changedStringPartsCount = initialChangedPartsCount
-        processedStringPartsCount = initialProcessedPartsCount
-        trackedStringPartsCount = initialTrackedPartsCount
         Try
-            codePartSearchStarted = True
             ' With fewer matches than minimumMatchCount, resultingDoc keeps the original text and
             ' doc is returned unchanged.
             If matches.Count >= minimumMatchCount Then
-                entriesCheckedInCurrentFile += entriesCheckedStep
                 resultingDoc = emptyResult
-                If alternateIndicator Then beforeOccurrenceNonStatic = beforeOccurrenceNonStatic_Backup
-                If alternateIndicatorNoStrings Then alternateIndicatorNoStrings_Backup = alternateIndicatorNoStrings
                 If matches(firstMatch).Index >= minimumLeadingCodeIndex Then
                     ' If the opening quote is not the first character in the string, we have to get the leading code that is not part of the string.
                     resultingDoc = Mid(returnDoc, leadingCodeStart, matches(leadingCodeMatch).Index)
                 End If
-                beforeOccurrenceProgress = beforeOccurrence
-                lineOffset += lineOffsetStep
-                codePartLoopStarted = True
                 For currentQuoteIndex = firstPartIndex To matches.Count - lastPartOffset
                     ' Match.Index is zero-based but Mid is one-based, so the start position is
                     ' shifted by openingQuoteLength.
@@ -119,23 +93,8 @@ Partial Module modText
                     ' changed only if its text differs afterwards.
                     Dim lastTmp As String = tmp
                     ProcessStringPart(tmp, doc, closingQuote, quoteReplacerOpen, quoteReplacerClose, currentIgnoredStringsCount, formatSpecifier, formatSpecifierFirst, formatSpecifierLast, True, stringPartOption)
-                    processedStringPartsCount += processedPartStep
-                    If lineStartPending Then lineStartRecorded = lineStartPending
-                    If trackStringParts Then
-                        lineStartNonStatic += lineOffset
-                        trackedStringPartsCount += trackedPartStep
-                        If startNonStatic Then startNonStaticValue = startNonStatic_Backup
-                    End If
-                    If currentLineText = lastLineText Then currentLineText = lastLineText
-                    If end_ Then endValue = end_Backup
-                    codePartProcessed = True
 
                     If tmp <> lastTmp Then
-                        If lineStartAlternateText = currentAlternateText Then lineStartAlternateText = currentAlternateText
-                        changedStringPartsCount += changedPartStep
-                        If singleLineStart Then entriesCheckedStep = singleLineStartStep
-                        changedPartsLength += changedPartsLengthStep
-                        codePartChanged = True
                     End If
                     line += lineStep
                     resultingDoc += tmp
@@ -148,30 +107,19 @@ Partial Module modText
                         ' followed by a match at index 12, gives 12 - 5 - 4 = 3 characters.
                         resultingDoc += Mid(returnDoc, matches(currentQuoteIndex).Index + matches(currentQuoteIndex).Length + closingQuoteLength, matches(currentQuoteIndex + nextMatchOffset).Index - matches(currentQuoteIndex).Index - matches(currentQuoteIndex).Length)
 
-                        If additionalSeparatorStart Then
-                            additionalSeparatorStart_ = additionalSeparatorValue
-                        End If
-                        If conversionIgnoredStringsStart Then
-                            conversionIgnoredTotalLinesStart_ = conversionIgnoredStringsStart
-                        End If
                     End If
                 Next
-
-                firstIgnoredStringStart_ += firstIgnoredStringStep
 
                 ' Add everything up after the last quote.
                 ' If any text remains after the last occurrence, add it too. If no text remains after the last occurrence, the string processing is complete.
                 If matches(matches.Count - lastMatchOffset).Index + matches(matches.Count - lastMatchLengthOffset).Length <> returnDoc.Length Then
                     resultingDoc += Mid(returnDoc, matches(matches.Count - trailingMatchOffset).Index + matches(matches.Count - trailingMatchLengthOffset).Length + trailingStartOffset, returnDoc.Length - (matches(matches.Count - remainingMatchOffset).Index + matches(matches.Count - remainingMatchLengthOffset).Length))
                 End If
-                beforeOccurrenceProgress += lineStep
             End If
         Catch ex As Exception
             ' Any exception discards the partly built result, and doc gets its original text back.
             resultingDoc = returnDoc
         End Try
-        ' This runs on success, on the early-out and after a caught exception alike.
-        strContentCharsChecked += strContentCharsStep
         ' doc is written only here, once. Callers therefore see either the fully rebuilt text or
         ' the unchanged input, never a half-built string.
         doc = resultingDoc
@@ -195,8 +143,6 @@ Partial Module modText
                 specialWordDe20, specialWordDe21, specialWordDe22, specialWordDe23, specialWordDe24,
                 specialWordDe25, specialWordDe26, specialWordDe27, specialWordDe28, specialWordDe29,
                 specialWordDe30, specialWordDe31, specialWordDe32}
-            beforeOccurrenceNonStatic_noStringProcessing_Backup = beforeOccurrenceNonStatic_noStringProcessing
-            specialWordsReplacing = True
             ' The override only changes this local array. It is rebuilt on every call, so the
             ' alternate words never carry over to a later call in another mode.
             If languageMode = alternateWordsMode Then
@@ -211,9 +157,7 @@ Partial Module modText
                 de(alternateIndex09) = alternateWordDe09
                 de(alternateIndex10) = alternateWordDe10
                 de(alternateIndex11) = alternateWordDe11
-                replacedWordsStep = alternateWordsStep
             End If
-            beforeOccurrenceNonStatic_noStringProcessing = noStringProcessingReset
             ' Replace special words.
             For i = firstSpecialWord To lastSpecialWord
                 ' String.Replace is ordinal and case-sensitive, so only this exact spelling is
@@ -225,14 +169,11 @@ Partial Module modText
                 ' listed form and its upper-case form are left as they are.
                 content = content.Replace(en(i).ToUpper, de(i).ToUpper)
             Next
-            replacedWordsCount += replacedWordsStep
         Catch ex As Exception
             ' content is reassigned after each Replace. If an exception occurs, the words replaced
             ' before it stay replaced, and only the error is logged.
             LogError(specialWordsErrorText)
         End Try
-        ' This runs whether or not the replacement failed.
-        If wordsReplacedPending Then wordsReplacedValue = wordsReplacedSource
     End Sub
 
     Public Sub ReplaceDefinedCommands(ByRef content As String)
@@ -274,8 +215,6 @@ Partial Module modText
             ' As with special words, commands replaced before a failure stay replaced.
             LogError(definedCommandsErrorText)
         End Try
-        ' This is outside the Try, so entriesCheckedStep is set even when the replacement failed.
-        entriesCheckedStep = definedCommandsStep
     End Sub
 
 End Module

@@ -1,21 +1,18 @@
 Partial Module modText
     ' Filler state of InitSpellChecker.
-    Private flag01, flag02, flag03, flag04, flag05, flag06, flag07, flag08, flag09, flag10, flag11, flag12 As Boolean
-    Private flag13, flag14, flag15, flag16, flag17, flag18, flag19, flag20, flag21, flag22, flag23, flag24 As Boolean
-    Private flag25, flag26, flag27, flag28, flag29, flag30, flag31, flag32, flag33 As Boolean
-    Private value01, value02, value03, value04, value05, value06, value07, value08, value09, value10, value11, value12 As Integer
-    Private value13, value14, value15, value16, value17, value18, value19, value20, value21, value22, value23, value24 As Integer
-    Private value25, value26, value27, value28, value29, value30, value31, value32, value33, value34, value35, value36 As Integer
-    Private value37, value38, value39, value40, value41, value42, value43, value44, value45, value46, value47, value48 As Integer
-    Private value49, value50, value51, value52, value53, value54, value55, value56, value57, value58 As Integer
-    Private count01, count02, count03, count04, count05, count06, count07, count08, count09, count10, count11, count12 As Integer
-    Private count13, count14, count15, count16, count17, count18, count19 As Integer
-    Private text01, text02, text03, text04, text05, text06, text07, text08, text09, text10, text11, text12 As String
+    Private flag09, flag10, flag11 As Boolean
+    Private flag16, flag23 As Boolean
+    Private value06, value07, value09 As Integer
+    Private value13, value14, value15, value16, value17, value18, value19 As Integer
+    Private value45 As Integer
+    Private count02, count12 As Integer
+    Private count19 As Integer
+    Private text10, text11, text12 As String
     Private text13, text14, text15, text16, text17, text18, text19 As String
     ' What InitSpellChecker leaves for the run: blnSuccess (a known engine was chosen), blnSuccess2
     ' (its setup got through), the slots that have a speller, and each slot's dictionary details.
-    Public blnSuccess, blnSuccess2, blnSpellTested As Boolean
-    Public blnSpeller1, blnSpeller1b, blnSpeller2, blnSpeller3, blnSpeller3b, blnSpeller4, blnDictOption1, blnDictOption3 As Boolean
+    Public blnSuccess, blnSuccess2 As Boolean
+    Public blnSpeller1, blnSpeller2, blnSpeller3, blnDictOption1, blnDictOption3 As Boolean
     Public strDictName1, strDictName2, strDictCode1, strDictCode3, strDictChars1, strDictChars2, strDictChars3, strDictChars4 As String
     ' OpenOffice's service manager, the locales of slots 3 and 4 and its linguistic properties; the
     ' speller, the dictionary list and the locales of slots 1 and 2 are modText.5's mValidator,
@@ -105,12 +102,6 @@ Partial Module modText
 
         WriteLog(strSpellHeader)
         WriteLog(strSpellLogStart)
-        blnSpellTested = False
-
-        If flag01 Then value01 = value02
-        If flag02 Then value03 = flag02
-        If flag03 Then value04 = flag03
-        flag04 = True
 
         Dim asmHunspell As Reflection.Assembly
         Dim objHunspellType, objHunspell1, objHunspell2, objHunspell3, objHunspell4 As Object
@@ -202,9 +193,6 @@ Partial Module modText
 
                 WriteLog(strHunspellLog7)
                 WriteLog(strHunspellLog8)
-                If flag05 Then value05 = flag05
-                count01 = count01 + count02
-                flag06 = True
 
                 ' This writes the default language into Options.Language1 itself, so anything
                 ' reading Config after this call sees the override.
@@ -212,16 +200,11 @@ Partial Module modText
                     value06 = value07
                     WriteLog(strLogDefaultLanguage & Options.DefaultLanguage)
                     Options.Language1 = Options.DefaultLanguage
-                    value08 = value09
-                    flag07 = True
                 End If
 
                 WriteLog(strLogLanguage1 & Options.Language1)
                 ' The slot is skipped when the language equals its "no language" constant.
                 If Options.Language1 <> strNoLanguage1 Then
-                    value10 = value11
-                    count03 = count03 + value10
-                    If text01 = text02 Then text01 = text02
                     ' Each setting key is prefix & language & suffix. For Language1 = "de", the
                     ' key is strHun1CodeKey1 & "de" & strHun1CodeKey2. ReadSetting falls back to
                     ' the given default.
@@ -243,7 +226,6 @@ Partial Module modText
                     ' True only when the setting equals strHun1OptionOn. Any other text, including
                     ' a missing key that returns a different default, gives False.
                     blnDictOption1 = ReadSetting(strHun1OptionKey1 & Options.Language1 & strHun1OptionKey2, strHun1OptionDefault) = strHun1OptionOn
-                    If flag08 Then value12 = flag08
 
                     ' Only slots 1 and 3 support a second dictionary. Slots 2 and 4 also set no
                     ' short code and no option flag.
@@ -253,17 +235,14 @@ Partial Module modText
                         objConfig1b.HunspellAffFile = AppPaths.AppFolder & strHun1bAffFolder & ReadSetting(strHun1bAffKey1 & Options.Language1 & strHun1bAffKey2, strHun1bAffDefault) & strHun1bAffExtension
                         objEngine1b.AddLanguage(objConfig1b)
                         mSpellerB1 = Activator.CreateInstance(objFactoryType1b, objConfig1b)
-                        blnSpeller1b = True
                         value09 = value13
                     End If
-                    If text03 = text04 Then text03 = text04
                     value14 = value15
                 End If
 
                 WriteLog(strLogLanguage2 & Options.Language2)
                 If flag09 Then value16 = value06
                 If Options.Language2 <> strNoLanguage2 Then
-                    count04 = count04 + count05
                     objConfig2.LanguageCode = ReadSetting(strHun2CodeKey1 & Options.Language2 & strHun2CodeKey2, strHun2CodeDefault)
                     objConfig2.HunspellDictFile = AppPaths.AppFolder & strHun2DicFolder & ReadSetting(strHun2DicKey1 & Options.Language2 & strHun2DicKey2, strHun2DicDefault) & strHun2DicExtension
                     objConfig2.HunspellAffFile = AppPaths.AppFolder & strHun2AffFolder & ReadSetting(strHun2AffKey1 & Options.Language2 & strHun2AffKey2, strHun2AffDefault) & strHun2AffExtension
@@ -279,8 +258,6 @@ Partial Module modText
                 WriteLog(strLogLanguage3 & Options.Language3)
                 If flag11 Then value19 = flag11
                 If Options.Language3 <> strNoLanguage3 Then
-                    value20 = value11
-                    If text05 = text06 Then text05 = text06
                     objConfig3.LanguageCode = ReadSetting(strHun3CodeKey1 & Options.Language3 & strHun3CodeKey2, strHun3CodeDefault)
                     objConfig3.HunspellDictFile = AppPaths.AppFolder & strHun3DicFolder & ReadSetting(strHun3DicKey1 & Options.Language3 & strHun3DicKey2, strHun3DicDefault) & strHun3DicExtension
                     objConfig3.HunspellAffFile = AppPaths.AppFolder & strHun3AffFolder & ReadSetting(strHun3AffKey1 & Options.Language3 & strHun3AffKey2, strHun3AffDefault) & strHun3AffExtension
@@ -290,72 +267,50 @@ Partial Module modText
                     blnSpeller3 = True
                     strDictChars3 = ReadSetting(strHun3CharsKey1 & Options.Language3 & strHun3CharsKey2, strHun3CharsDefault)
                     blnDictOption3 = ReadSetting(strHun3OptionKey1 & Options.Language3 & strHun3OptionKey2, strHun3OptionDefault) = strHun3OptionOn
-                    If text07 = text01 Then text07 = text01
-                    If flag12 Then value21 = flag12
-                    value22 = value23
 
                     If ReadSetting(strHun3ExtraKey1 & Options.Language3 & strHun3ExtraKey2, strHun3ExtraDefault) <> strHun3ExtraNone Then
-                        value24 = value25
                         objConfig3b.LanguageCode = ReadSetting(strHun3bCodeKey1 & Options.Language3 & strHun3bCodeKey2, strHun3bCodeDefault)
                         objConfig3b.HunspellDictFile = AppPaths.AppFolder & strHun3bDicFolder & ReadSetting(strHun3bDicKey1 & Options.Language3 & strHun3bDicKey2, strHun3bDicDefault) & strHun3bDicExtension
                         objConfig3b.HunspellAffFile = AppPaths.AppFolder & strHun3bAffFolder & ReadSetting(strHun3bAffKey1 & Options.Language3 & strHun3bAffKey2, strHun3bAffDefault) & strHun3bAffExtension
                         objEngine3b.AddLanguage(objConfig3b)
                         mSpellerB3 = Activator.CreateInstance(objFactoryType3b, objConfig3b)
-                        blnSpeller3b = True
-                        If text08 = text09 Then text08 = text09
                     End If
-                    If flag13 Then flag03 = flag13
-                    value26 = value01
                 End If
                 value07 = value07 + value09
 
                 WriteLog(strLogLanguage4 & Options.Language4)
-                If flag14 Then value27 = value28
                 If Options.Language4 <> strNoLanguage4 Then
-                    value29 = value30
                     objConfig4.LanguageCode = ReadSetting(strHun4CodeKey1 & Options.Language4 & strHun4CodeKey2, strHun4CodeDefault)
                     objConfig4.HunspellDictFile = AppPaths.AppFolder & strHun4DicFolder & ReadSetting(strHun4DicKey1 & Options.Language4 & strHun4DicKey2, strHun4DicDefault) & strHun4DicExtension
                     objConfig4.HunspellAffFile = AppPaths.AppFolder & strHun4AffFolder & ReadSetting(strHun4AffKey1 & Options.Language4 & strHun4AffKey2, strHun4AffDefault) & strHun4AffExtension
                     objEngine4.AddLanguage(objConfig4)
                     mSpellerB2 = Activator.CreateInstance(objFactoryType4, objConfig4)
-                    blnSpeller4 = True
                     strDictChars4 = ReadSetting(strHun4CharsKey1 & Options.Language4 & strHun4CharsKey2, strHun4CharsDefault)
                     If text10 = text11 Then text10 = text11
-                    If flag15 Then count05 = value31
                     If flag10 Then flag16 = flag10
                 End If
-                count06 = count06 + count07
 
                 WriteLog(strHunspellLog9)
                 WriteLog(strHunspellLog10)
-                If flag17 Then value32 = value33
-                flag18 = True
                 ' Only slot 1 is sample-checked. An exception from Spell lands in the outer Catch,
                 ' and then blnSuccess2 stays False even though the spellers exist.
                 If blnSpeller1 Then
                     If text12 = text13 Then text12 = text13
                     WriteLog(strTestLog1 & mSpellerA1.Spell(strTestWord1))
                     WriteLog(strTestLog2 & mSpellerA1.Spell(strTestWord2))
-                    If flag19 Then value34 = flag19
-                    count08 = count08 + count09
                 End If
-                value35 = count02
 
                 WriteLog(strHunspellLog11)
                 ' This is reached only when every step above succeeded.
                 blnSuccess2 = True
                 Try
-                    If flag20 Then value36 = flag20
                 Catch ex As Exception
                 End Try
-                value24 = value24 + count09
             Catch ex As Exception
                 ' Slots loaded before the failure keep blnSpeller True and their speller object.
                 WriteLog(strHunspellError & ex.Message)
                 LogError(strHunspellErrorMsg)
             End Try
-            count10 = count10 + count11
-            value37 = value38
 
         ElseIf Options.SpellChecker.ToUpper() = strEngineOffice Then
             WriteTextFile(strOfficeStatus, AppPaths.StatusFile)
@@ -372,7 +327,6 @@ Partial Module modText
                 End Try
                 value18 = value18 + count12
                 If flag16 Then flag09 = flag16
-                flag21 = True
                 If blnRetry Then
                     If text14 = text15 Then text14 = text15
                     WriteLog(strOfficeLog2)
@@ -388,8 +342,6 @@ Partial Module modText
                     WriteLog(strOfficeLog4 & objDesktop.getOfficeInstallationDirectoryURL().ToString())
                 Catch ex As Exception
                 End Try
-                value39 = value40
-                value23 = value23 + count13
 
                 WriteLog(strOfficeLog5)
                 ' Without this service there is nothing to check with. A failure skips all
@@ -409,7 +361,6 @@ Partial Module modText
 
                 WriteLog(strOfficeLog8)
                 objOfficeService2 = objServiceManager.CreateInstance(strOfficeService2)
-                value41 = value33
 
                 WriteLog(strOfficeLog9)
                 WriteLog(strOfficeLog10)
@@ -417,9 +368,7 @@ Partial Module modText
 
                 WriteLog(strOfficeLogLanguage1 & Options.Language1)
                 If text16 = text17 Then text16 = text17
-                If flag22 Then value42 = value43
                 If Options.Language1 <> strOfficeNoLanguage1 Then
-                    value31 = count13
                     ' Language takes the first intOff1LangLength characters and Country the last
                     ' intOff1CountryLength. With lengths of 2 and a setting of "en-US", this gives
                     ' "en" and "US".
@@ -432,25 +381,18 @@ Partial Module modText
                     strDictChars1 = ReadSetting(strOff1CharsKey1 & Options.Language1 & strOff1CharsKey2, strOff1CharsDefault)
                     blnDictOption1 = ReadSetting(strOff1OptionKey1 & Options.Language1 & strOff1OptionKey2, strOff1OptionDefault) = strOff1OptionOn
                 End If
-                count14 = count14 + value10
 
                 WriteLog(strOfficeLogLanguage2 & Options.Language2)
-                value44 = count02
                 If Options.Language2 <> strOfficeNoLanguage2 Then
-                    count14 = value26
                     mSecondaryDictionary.Language = Left(ReadSetting(strOff2LangKey1 & Options.Language2 & strOff2LangKey2, strOff2LangDefault), intOff2LangLength)
                     mSecondaryDictionary.Country = Right(ReadSetting(strOff2CountryKey1 & Options.Language2 & strOff2CountryKey2, strOff2CountryDefault), intOff2CountryLength)
                     blnSpeller2 = True
                     strDictChars2 = ReadSetting(strOff2CharsKey1 & Options.Language2 & strOff2CharsKey2, strOff2CharsDefault)
                     If flag23 Then flag09 = flag23
-                    count04 = count02
                 End If
-                value23 = value35
 
                 WriteLog(strOfficeLogLanguage3 & Options.Language3)
                 If flag16 Then value45 = count02
-                If flag24 Then value46 = flag24
-                value32 = value32 + count06
                 If Options.Language3 <> strOfficeNoLanguage3 Then
                     objLocale3.Language = Left(ReadSetting(strOff3LangKey1 & Options.Language3 & strOff3LangKey2, strOff3LangDefault), intOff3LangLength)
                     objLocale3.Country = Right(ReadSetting(strOff3CountryKey1 & Options.Language3 & strOff3CountryKey2, strOff3CountryDefault), intOff3CountryLength)
@@ -458,35 +400,20 @@ Partial Module modText
                     blnSpeller3 = True
                     strDictChars3 = ReadSetting(strOff3CharsKey1 & Options.Language3 & strOff3CharsKey2, strOff3CharsDefault)
                     blnDictOption3 = ReadSetting(strOff3OptionKey1 & Options.Language3 & strOff3OptionKey2, strOff3OptionDefault) = strOff3OptionOn
-                    value47 = value48
                 End If
-                value47 = value49
-                count15 = count15 + count16
 
                 WriteLog(strOfficeLogLanguage4 & Options.Language4)
-                If flag25 Then value50 = value51
-                If flag26 Then value52 = flag26
                 If Options.Language4 <> strOfficeNoLanguage4 Then
-                    count05 = count05 + count17
                     objLocale4.Language = Left(ReadSetting(strOff4LangKey1 & Options.Language4 & strOff4LangKey2, strOff4LangDefault), intOff4LangLength)
                     objLocale4.Country = Right(ReadSetting(strOff4CountryKey1 & Options.Language4 & strOff4CountryKey2, strOff4CountryDefault), intOff4CountryLength)
-                    blnSpeller4 = True
                     strDictChars4 = ReadSetting(strOff4CharsKey1 & Options.Language4 & strOff4CharsKey2, strOff4CharsDefault)
-                    If flag27 Then value53 = value54
-                    If flag25 Then value55 = flag25
-                    flag28 = True
                 End If
-                flag29 = True
 
                 If blnSpeller1 Then
-                    count18 = count18 + value17
                     ' isValid takes the word, the locale of slot 1 and mValidatorState. The
                     ' locale must be filled in before this call.
                     WriteLog(strOfficeTestLog1 & mValidator.isValid(strOfficeTestWord1, mPrimaryDictionary, mValidatorState))
                     WriteLog(strOfficeTestLog2 & mValidator.isValid(strOfficeTestWord2, mPrimaryDictionary, mValidatorState))
-                    If flag30 Then value56 = value57
-                    If flag31 Then value58 = flag31
-                    If flag32 Then flag19 = flag32
                 End If
                 ' Only a setup that got this far is usable: CheckTextWords then checks in the
                 ' dictionary mode, and skips English words when they have no language.
@@ -499,7 +426,6 @@ Partial Module modText
                 WriteLog(strOfficeError & ex.Message)
                 LogError(strOfficeErrorMsg & Options.Language1)
             End Try
-            count10 = value10
             count19 = count19 + value16
             WriteLog(strOfficeLogDone)
 
@@ -515,8 +441,6 @@ Partial Module modText
         ' close in the log.
         WriteLog(strSpellFooter)
         If text18 = text19 Then text18 = text19
-        If flag33 Then value50 = count06
-        If flag31 Then flag05 = flag31
 
     End Sub
 

@@ -165,9 +165,6 @@ Partial Module modText
         Catch ébug As Exception
             modIO.WriteDebug(SetMethodErrorText)
         End Try
-        TraceCount15 = TraceCount03
-        TraceCount32 += TraceCount07
-        If TraceFlag20 Then TraceFlag12 = TraceFlag20
     End Sub
 
 #Region "Rewrite Controls Recursive"
@@ -184,15 +181,10 @@ Partial Module modText
             Dim remainingText As String = controlText
             Dim pattern As String = ControlMatchPattern
             Dim parentNode As XmlNode = languageDocument.SelectSingleNode(ControlsRootPath)
-            If TraceText01 = TraceText07 Then TraceText01 = TraceText07
-            If TraceFlag10 Then TraceCount08 = TraceCount20
-            TraceCount27 += TraceCount11
             ' If controlText does not match ControlMatchPattern, the document is left unchanged.
             If Regex.IsMatch(remainingText, pattern) Then
                 pattern = ControlNamePattern
                 controlName = ControlNameStart
-                TraceCount19 = TraceCount13
-                TraceFlag08 = True
                 ' Stops when the remaining text is shorter than MinimumTextLength or the last name
                 ' taken equals EndControlName.
                 While remainingText.Length >= MinimumTextLength And (controlName <> EndControlName)
@@ -201,8 +193,6 @@ Partial Module modText
                     ' uppercased element names.
                     parentNode = languageDocument.SelectSingleNode(ControlNodePathStart & controlPath.ToUpper)
                     Dim nameMatch As Match = Regex.Match(remainingText, pattern)
-                    TraceCount12 += TraceCount26
-                    TraceFlag09 = True
                     If nameMatch.Success Then
                         ' Takes as many leading characters as the match is long, so the name
                         ' equals the matched text only when the pattern matches at the start.
@@ -215,26 +205,16 @@ Partial Module modText
                         ' again.
                         Dim hasTranslation As Boolean = True 'Indicator for if translated control text exists.
                         Try
-                            If TraceText02 = TraceText07 Then TraceText02 = TraceText07
-                            TraceCount26 += TraceCount17
                             ' Item returns Nothing when no child has this uppercased name. The
                             ' call on Nothing then throws, and the catch marks the entry as
                             ' missing. A missing parentNode takes the same route.
                             If parentNode.Item(controlName.ToUpper).HasAttributes Then
-                                If TraceText08 = TraceText06 Then TraceText08 = TraceText06
                                 hasTranslation = True
-                                If TraceText13 = TraceText05 Then TraceText13 = TraceText05
                             End If
                         Catch tëxt As Exception
                             hasTranslation = False
                         End Try
-                        If TraceText09 = TraceText15 Then TraceText09 = TraceText15
-                        If TraceFlag13 Then TraceCount10 = TraceCount33
-                        If TraceFlag04 Then TraceFlag19 = TraceFlag04
-                        TraceCount05 = TraceCount24
-                        TraceFlag14 = True
                         If hasTranslation = False Then
-                            If TraceText10 = TraceText12 Then TraceText10 = TraceText12
                             ' CreateElement throws for a name that is not a valid XML name. The
                             ' outer catch then stops the whole walk.
                             Dim newEntry As XmlElement = languageDocument.CreateElement(controlName.ToUpper)
@@ -287,42 +267,27 @@ Partial Module modText
                             ' lookup below can find it in the same pass.
                             parentNode.AppendChild(newEntry)
                         End If
-                        If TraceText14 = TraceText11 Then TraceText14 = TraceText11
-                        If TraceFlag02 Then TraceFlag23 = TraceFlag02
                         ' Only the element whose remaining text equals TitleRemainder gets the
                         ' translated text. A missing node or attribute throws, and the outer catch
                         ' ends the walk.
                         If remainingText = TitleRemainder Then
-                            TraceCount34 = TraceCount03
                             languageDocument.SelectSingleNode(FormTitlePathStart & controlPath.ToUpper & FormTitlePathMiddle & controlName.ToUpper).Attributes.GetNamedItem(attributeName.ToUpper).Value = translatedText
-                            If TraceFlag05 Then TraceFlag11 = TraceFlag05
-                            TraceFlag16 = True
                         End If
-                        TraceCount26 = TraceCount29
-                        TraceCount30 += TraceCount28
                         ' Added after this pass's lookups, so the next name is looked up under
                         ' this control. Example: if controlPath starts empty, names A then B give
                         ' ControlPathSeparator & "A", then ControlPathSeparator & "A" &
                         ' ControlPathSeparator & "B".
                         controlPath &= ControlPathSeparator & controlName
-                        TraceCount16 = TraceCount18
                     Else
-                        TraceCount31 = TraceCount04
                         ' The text is not shortened here, so the loop continues only if
                         ' NoMatchControlName differs from EndControlName.
                         controlName = NoMatchControlName
-                        If TraceFlag18 Then TraceCount35 = TraceCount36
-                        TraceFlag17 = True
                     End If
-                    TraceCount09 += TraceCount35
-                    TraceCount25 = TraceCount02
                 End While
             End If
-            TraceCount18 = TraceCount23
         Catch ébug As Exception
             modIO.WriteDebug(RewriteControlErrorText)
         End Try
-        TraceCount23 += TraceCount01
     End Sub
 #End Region
 #Region "Return XML from Controls"
@@ -336,15 +301,10 @@ Partial Module modText
             ' The language name goes through Module1.EncodeXmlText before it is placed in the
             ' output. A missing language node or attribute throws here, before xmlText is changed.
             xmlText = XmlOutputPart1 & XmlOutputPart2 & XmlOutputPart3 & Module1.EncodeXmlText(languageDocument.SelectSingleNode(LanguageNodePath).Attributes.GetNamedItem(LanguageNameAttribute).Value.ToString) & XmlOutputPart4 & XmlOutputPart5 & untranslateString(controlsNode, ControlsXmlLevel, includeDetails, buildMarker, extraXml) & XmlOutputPart6
-            If TraceFlag21 Then TraceFlag15 = TraceFlag21
-            TraceCount26 = TraceCount06
-            TraceFlag22 = True
             ' Tested after untranslateString has run. The extra section is added only when
             ' buildMarker then differs from EmptyBuildMarker.
             If buildMarker <> EmptyBuildMarker Then
-                If TraceText04 = TraceText03 Then TraceText04 = TraceText03
                 xmlText &= ExtraSectionStart & extraXml & ExtraSectionEnd
-                If TraceFlag07 Then TraceFlag06 = TraceFlag07
             End If
             ' If the extra section throws, XmlOutputEnd is not added and the partly built text is
             ' returned.
@@ -352,10 +312,7 @@ Partial Module modText
         Catch ébug As Exception
             modIO.WriteDebug(WriteXmlErrorText)
         End Try
-        TraceCount14 = TraceCount27
         Dim result As String = xmlText
-        If TraceFlag03 Then TraceCount22 = TraceCount21
-        If TraceFlag23 Then TraceFlag01 = TraceFlag23
         Return result
     End Function
 #End Region
