@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
     ' Noise state: flags and counters that only take part in filler statements (state10 and up
-    ' that these routines share with Module1.10.vb are declared there).
+    ' that these routines share with Module1.EntryDefinitions.vb are declared there).
     Private state08, state09 As Boolean
     Private state03, state04, state06, state131, state132 As Integer
 
@@ -20,7 +20,7 @@ Partial Module Module1
     Private Const MergeTotalStart As Integer = 0, MergeTotalIncrement As Integer = 1, CountIncrement As Integer = 1
     ' A semicolon between merged sources keeps each frequency line on one line.
     Private Const SourceSeparatorCode As Integer = 59
-    ' A cleared entry keeps an empty source (ClearedSource, Module1.10.vb), so it absorbs nothing,
+    ' A cleared entry keeps an empty source (ClearedSource, Module1.EntryDefinitions.vb), so it absorbs nothing,
     ' and a count below LowestWrittenCount, so it is not written.
     Private Const ClearedValue As String = "", ClearedSources As String = "", ClearedCount As Integer = 0
     Private Const MergedSource As String = ClearedSource

@@ -15,7 +15,7 @@ Partial Module modText
     Public blnSpeller1, blnSpeller2, blnSpeller3, blnDictOption1, blnDictOption3 As Boolean
     Public strDictName1, strDictName2, strDictCode1, strDictCode3, strDictChars1, strDictChars2, strDictChars3, strDictChars4 As String
     ' OpenOffice's service manager, the locales of slots 3 and 4 and its linguistic properties; the
-    ' speller, the dictionary list and the locales of slots 1 and 2 are modText.5's mValidator,
+    ' speller, the dictionary list and the locales of slots 1 and 2 are modText.CheckTextWords.vb's mValidator,
     ' mDictionary, mPrimaryDictionary and mSecondaryDictionary.
     Public objServiceManager, objLocale3, objLocale4, objOfficeService2 As Object
     ' Options.SpellChecker's values, upper case.

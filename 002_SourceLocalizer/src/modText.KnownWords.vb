@@ -68,7 +68,7 @@ Partial Module modText
     Private Const KeyRow63 As Integer = 31, KeyCol63 As Integer = 0, KeyText63 As String = "ю", KeyRow64 As Integer = 31, KeyCol64 As Integer = 1, KeyText64 As String = "б дж"
     Private Const KeyRow65 As Integer = 32, KeyCol65 As Integer = 0, KeyText65 As String = "ё", KeyRow66 As Integer = 32, KeyCol66 As Integer = 1, KeyText66 As String = ""
 
-    ''' <summary>Asks the Office speller of the primary language (modText.5's) whether it knows a word.</summary>
+    ''' <summary>Asks the Office speller of the primary language (modText.CheckTextWords.vb's) whether it knows a word.</summary>
     Public Class clKnownWords
         ''' <summary>True when the speller knows the word in the primary or the secondary language; False when neither does or both fail.</summary>
         Public Function IsKnownWord(ByVal word As String) As Boolean

@@ -1,2 +1,0 @@
-Partial Module Module1
-End Module
