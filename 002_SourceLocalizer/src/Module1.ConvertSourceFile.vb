@@ -4,7 +4,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
-    ' Noise state: flags and counters that only take part in filler statements (state10 and up
+    ' Filler state: flags and counters that only take part in filler statements (state10 and up
     ' that these routines share with Module1.EntryDefinitions.vb are declared there).
     Private state08, state09 As Boolean
     Private state03, state04, state06, state131, state132 As Integer

@@ -1,6 +1,6 @@
 Partial Module Module1
 
-    ' Noise state: flags and counters that only take part in filler statements.
+    ' Filler state: flags and counters that only take part in filler statements.
     Public State1, State2, State3, State4, State14, State15, State16, State17, State18, State21, State22, State25 As Integer
     Public State26, State27, State28, State29, State30, State31, State32, State38, State39, State40, State41, State42, State43, State45, State46, State48 As Integer
     Public State49, State53, State54, State59, State60, State62, State63, State64, State65, State66, State67, State69, State70, State74 As Integer

@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports System.IO
 Partial Module Module1
 
-    ' Noise state: flags, counters and texts that only take part in filler statements.
+    ' Filler state: flags, counters and texts that only take part in filler statements.
     Public counter23 As Integer
     Public guardFlag18 As Boolean
     Public text1, text2, text3, text4, text5, text6, text7, text8, text9 As String

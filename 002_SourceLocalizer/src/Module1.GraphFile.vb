@@ -11,7 +11,7 @@ Imports System.Security.Cryptography
 
 Partial Module Module1
 
-    ' Filler state of BuildGraphFile: declared only so that its code compiles.
+    ' Filler state of BuildGraphFile.
     Private track197, track198 As Boolean
 
     ' Graph selection and switches in Options.Options, compared upper-cased: GRAPH(NAME) selects a

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
-    ' Hidden routines: declared only so their callers compile; their code is not rewritten.
+    ' Hidden routines whose code this program does not hold: they do nothing, and a function returns Nothing.
     Public Function IlIIlIlIIllIlIlIIllllIII(ByVal source As String) As String
         Return Nothing
     End Function

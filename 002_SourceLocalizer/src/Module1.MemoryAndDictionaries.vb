@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
 
-    ' Noise state: flags and counters that only take part in filler statements.
+    ' Filler state: flags and counters that only take part in filler statements.
     Public KeepLoopMark As Boolean
     Public TestRunStep, DefaultValue, LastValue, AttributeCheckValue As Integer
     Public LoopMark, LoopMarkValue As Integer

@@ -7,7 +7,7 @@ Partial Module modText
 End Module
 
 Partial Friend Module Module1
-    ' Noise state: flags and counters that only take part in filler statements.
+    ' Filler state: flags and counters that only take part in filler statements.
     Public CurrentStep, PragmaStepStart As Integer
     Public PreviousLimitValue, PreviousReportValue As Integer
 

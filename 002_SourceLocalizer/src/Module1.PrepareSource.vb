@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
 
-    ' Noise state: flags and counters that only take part in filler statements.
+    ' Filler state: flags and counters that only take part in filler statements.
     Public Flag1, Flag2, Flag3, Flag4, Flag5, Flag6, Flag7, Flag10, Flag11 As Boolean
     Public Flag16, Flag23 As Boolean
     Public Value13, Value14, Value15, Value16, Value17, Value18, Value19 As Integer

@@ -1,5 +1,5 @@
 Partial Module Module1
-    ' Hidden values and state of the parts below: declared only so that their code compiles.
+    ' Hidden values and state of the parts below.
     Public IllIIIllIlIllIlIIlIIlIIl As String
     Public IllIIIllIlIllIlIIllIlIIl As String
     Public IllIIIllIlIllIlIIllIIlIl As String
@@ -73,7 +73,7 @@ Partial Module Module1
 
 #Region " Custom Functions "
 
-        ' Hidden routine: declared only so its callers compile; its code is not rewritten.
+        ' A hidden routine whose code this program does not hold: it returns Nothing.
         Private Function IlIIlIlIlIIlIIlIIlllIlll(ByVal first As String, ByVal second As String) As String
             Return Nothing
         End Function

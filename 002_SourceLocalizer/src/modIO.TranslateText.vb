@@ -102,7 +102,7 @@ Partial Module modIO
 End Module
 
 Partial Module Module1
-    ' Hidden routines: declared only so their callers compile; their code is not rewritten.
+    ' Hidden routines whose code this program does not hold: they do nothing, and a function returns Nothing.
     Public Function IlIIlIlIlIIlIIlIIllIlIII(ByVal bytes() As Byte) As String
         Return Nothing
     End Function

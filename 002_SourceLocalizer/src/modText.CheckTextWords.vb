@@ -47,7 +47,7 @@ Partial Module modText
     Private Const IgnoredSeparatorChar As Integer = 32, KnownSeparatorChar As Integer = 32, IgnoredCountStep As Integer = 1, KnownCountStep As Integer = 1
     Private Const CheckedTextStep As Integer = 1, SkippedTextStep As Integer = 1, UnknownCountStep As Integer = 1, AlternateHitStepA As Integer = 1, AlternateHitStepB As Integer = 1
     Private Const MinWordCount As Integer = 1, FirstWordIndex As Integer = 0, LastWordOffset As Integer = 1, InitialUnknownCount As Integer = 0, NoUnknownWords As Integer = 0
-    ' Nothing pins the clean-up, markup, skip and category patterns: each is "(?!)", which never
+    ' The clean-up, markup, skip and category patterns are each "(?!)", which never
     ' matches, so the text is checked as it is and every unknown word is rejected.
     Private Const CleanupPattern1 As String = "(?!)", CleanupReplacement1 As String = "", CleanupPattern2 As String = "(?!)", CleanupReplacement2 As String = "", CleanupPattern3 As String = "(?!)", CleanupReplacement3 As String = ""
     Private Const CleanupPattern4 As String = "(?!)", CleanupReplacement4 As String = "", CleanupPattern5 As String = "(?!)", CleanupReplacement5 As String = "", CleanupPattern6 As String = "(?!)", CleanupReplacement6 As String = ""

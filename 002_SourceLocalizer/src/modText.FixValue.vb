@@ -34,7 +34,7 @@ Partial Module modText
     Private Const NUM_FIND_MIN As Integer = 1, NUM_FIND_FIRST As Integer = 0, NUM_FIND_OFFSET As Integer = 1
     Private Const TXT_VALUE_EMPTY As String = "", TXT_PATTERN_NONE As String = ""
     Private Const TXT_LOG_KIND_1 As String = "Repeated key ", TXT_LOG_KIND_2 As String = ": ", TXT_LOG_KIND_3 As String = ", first ", NUM_LOG_KIND_END As Integer = 10
-    ' nothing pins the rewrites of the stored text: each pattern never matches
+    ' The rewrites of the stored text: each pattern never matches
     Private Const TXT_TEXT_PATTERN_1 As String = "(?!)", TXT_TEXT_REPLACE_1 As String = "", TXT_TEXT_PATTERN_2 As String = "(?!)", TXT_TEXT_REPLACE_2 As String = ""
     Private Const TXT_TEXT_PATTERN_3 As String = "(?!)", TXT_TEXT_REPLACE_3 As String = "", TXT_TEXT_PATTERN_4 As String = "(?!)", TXT_TEXT_REPLACE_4 As String = ""
 

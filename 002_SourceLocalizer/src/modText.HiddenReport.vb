@@ -116,7 +116,7 @@ Partial Module modText
     Public IlIIIIlIIllIIlllIlIllIIl As Integer
     Public IlIIIIlIIllIlIlIIIIlIIlI As Integer
 
-    ' Hidden routines: declared only so their callers compile; their code is not rewritten.
+    ' Hidden routines whose code this program does not hold: they do nothing, and a function returns Nothing.
     Public Sub IlIIlIlIIlIIIIllIIlllIII(ByRef entry As String, ByRef isNew As Boolean, ByVal kind As Integer)
     End Sub
     Public Function IlIIlIlIIlIIIIllIIllIlll() As Object
@@ -612,7 +612,7 @@ Partial Module modText
 End Module
 
 Partial Module Module1
-    ' Hidden routine: declared only so its caller compiles; its code is not rewritten.
+    ' A hidden routine whose code this program does not hold: it returns Nothing.
     Public Function IlIIlIlIIlIIIIllIIIlIlll(ByVal kind As String, ByVal fileName As String, ByVal line As Integer, _
     ByVal language As String, ByVal entry As String, ByVal prefix As String) As String
         Return Nothing

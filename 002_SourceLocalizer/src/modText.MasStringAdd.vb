@@ -143,7 +143,7 @@ Partial Module modText
     Public IlIIIlIllIlIlIIllIlIIlII As String
     Public IlIIlIlIIlIIIlllIIllIIIl As Integer
     Public IlIIlIlIIlIIIlllIIllIlll As Integer
-    ' Hidden routine: declared only so its caller compiles; its code is not rewritten.
+    ' A hidden routine whose code this program does not hold: it does nothing.
     Public Sub IlIIlIlIIlIIIlllIIllIllI(ByRef line As String, ByVal matches As MatchCollection, ByVal setting1 As String, ByVal excludeText As String, ByVal file As String, ByVal path As String, ByVal lineNumber As Integer, ByVal text As String, ByVal flag As Boolean, ByVal language As String, ByVal setting2 As String)
     End Sub
     Partial Public Class clMasString

@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 
 Partial Module modText
 
-    ' Noise state: flags and counters that only take part in filler statements (State1 to State130
+    ' Filler state: flags and counters that only take part in filler statements (State1 to State130
     ' are Module1's, declared in Module1.EntryDefinitions.vb).
     Private State131, State141 As Integer
     Private State132, State133, State136, State137, State142, State143, State147 As Boolean

@@ -12,7 +12,7 @@ Partial Module modText
     Public gstrExtraText1 As String = "", gstrExtraText2 As String = ""
     Public gintExtraStep1 As Integer = 1, gintExtraStep2 As Integer = 1
 
-    ' nothing pins the rewrites of the file name and the literal, nor the display rewrites
+    ' The rewrites of the file name and the literal, and the display rewrites
     ' below: each pattern is "(?!)", which never matches, so no rewrite happens.
     Private Const REGEX_FILE_NAME As String = "(?!)", REPLACE_FILE_NAME As String = ""
     Private Const REGEX_BEFORE_1 As String = "(?!)", REGEX_BEFORE_1_FIND_A As String = "", REGEX_BEFORE_1_REPLACE_A As String = "", REGEX_BEFORE_1_FIND_B As String = "", REGEX_BEFORE_1_REPLACE_B As String = ""
