@@ -1,5 +1,4 @@
 Partial Module Module1
-    ' Filler state of ProcessSection: set and compared only, read by nothing else.
     ' ProcessSection's constants. Key names, label modes and the index path are upper case: the
     ' code compares them with upper-cased text. Counters start at 0 and step by 1, so keys(i) and
     ' values(i) pair up at the same zero-based slot.
