@@ -5,12 +5,11 @@ Partial Module Module1
 
     ' Filler state: flags and counters that only take part in filler statements.
     Public KeepLoopMark As Boolean
-    Public TestRunStep, DefaultValue, LastValue, AttributeCheckValue As Integer
+    Public TestRunStep, DefaultValue, LastValue As Integer
     Public LoopMark, LoopMarkValue As Integer
     ' The memory test's merge counter step, and LoadEntryTokens's step back through its slots.
     Public MergeStep As Integer = 1
-    Public ItemAddCount, ItemAddStep As Integer
-    Public MatchCheckValue, LineStep As Integer
+    Public LineStep As Integer
 
     ' LogMemoryUsage: collection counts of generations 0, 1 and 2, before and after.
     Private Const MemoryLogPrefix As String = "Memory"
@@ -222,7 +221,6 @@ Partial Module Module1
             Catch ex As Exception
                 'We didn't find the value so bAttFound remains false
             End Try
-            Dim checkValue = AttributeCheckValue
             If bAttFound = False Then
                 'Didn't find the atrribute so lets put it in with the value passed to us
                 newAttribute = xmlDoc.CreateAttribute(attributeName)
@@ -307,8 +305,6 @@ Partial Module Module1
     End Sub
 
     Public Sub AddItem(ByVal item As LocalizationEntry)
-        Dim addCheck = ItemAddCount
-
         ' In VB, And binds tighter than Or. So each limit passes when it is off, or when the count
         ' plus its offset is within the limit. Both must pass, or the item is silently dropped.
         If (Not Options.LimitItems Or Options.LimitItems And colItems.Count + OptionsItemOffset <= Options.MaxItems) And (Not modSecurity.LicenseDetails.IsLimited Or modSecurity.LicenseDetails.IsLimited And colItems.Count + LicenseItemOffset <= modSecurity.LicenseDetails.ItemLimit) Then
@@ -322,7 +318,6 @@ Partial Module Module1
                 Next
             End If
             ItemNames(colItems.Count - LastNameOffset) = CStr(colItems(colItems.Count - LastItemOffset).IlIIlIlIIllIlIIIlIlIlIIl)
-            ItemAddCount = ItemAddCount + ItemAddStep
         End If
     End Sub
 
@@ -337,7 +332,6 @@ Partial Module Module1
             ' Arrays shorter than MinLineCount are not searched, and the start value is returned.
             If codeLines.Length >= MinLineCount Then
                 For lineIndex = FirstLineIndex To codeLines.Length - LineIndexOffset
-                    Dim matchCheck = MatchCheckValue
                     If Regex.IsMatch(codeLines(lineIndex), pattern, RegexOptions.IgnoreCase) Then
                         matchCount = matchCount + MatchIncrement
                     End If

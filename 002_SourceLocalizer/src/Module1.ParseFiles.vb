@@ -267,7 +267,7 @@ Partial Module Module1
 
                     If m.Success Then
                         If depth >= DeclDepthMin Then
-                            declLine = CStr(DeclPrefix & controlStack(RootIndex).TYPE & DeclTypeSep & controlStack(depth).name & DeclNameSep & DeclPart1 & DeclPart2 & DeclPart3 & m.Groups(GroupControlType).ToString() & DeclEnd)
+                            declLine = DeclPrefix & controlStack(RootIndex).TYPE & DeclTypeSep & controlStack(depth).name & DeclNameSep & DeclPart1 & DeclPart2 & DeclPart3 & m.Groups(GroupControlType).ToString() & DeclEnd
                             controlLines.Add(declLine)
                         Else
                             controlLines.Add(FormDeclLine)
@@ -336,7 +336,7 @@ Partial Module Module1
                         If captionMatch.Success Then
                             value = CaptionNameStart
                             For j As Integer = CaptionLevelStart To depth
-                                value = CStr(value & controlStack(j).name & CaptionNameSep)
+                                value = value & controlStack(j).name & CaptionNameSep
                             Next
                             s = captionMatch.Groups(GroupCaptionIndent).Value + CaptionAssign + modText.Localizer.FixValue(CaptionArg1, relativePath, targetName, value + captionMatch.Groups(GroupCaptionName).Value, captionMatch.Groups(GroupCaptionValue).Value, CaptionArg2, fileName + LineNumberSep + o.ToString(), CaptionArg3, CaptionArg4)
                         End If
@@ -408,7 +408,7 @@ Partial Module Module1
                             ' Frame1 and Label1 give Form1, sep, Frame1, sep, Label1, with nothing
                             ' trailing.
                             For k As Integer = ResLevelStart To depth
-                                resName = CStr(resName & controlStack(k).name)
+                                resName = resName & controlStack(k).name
                                 If k < depth Then
                                     resName += ResNameSep
                                 End If
@@ -568,14 +568,14 @@ Partial Module Module1
                                 ' the root control. Text collected here, each piece followed by
                                 ' TextLineSep, becomes the Text value written when the block ends.
                                 If depth >= KeyDepthMin Then
-                                    comment = CStr(controlStack(depth).TYPE & CommentTypeSep & keyName)
-                                    keyName = CStr(controlStack(depth).name & KeyNameSep & keyName)
+                                    comment = controlStack(depth).TYPE & CommentTypeSep & keyName
+                                    keyName = controlStack(depth).name & KeyNameSep & keyName
                                 End If
                                 If depth >= RootDepthMin Then
                                     If depth = RootDepth Then
                                         comment = CommentRootA + CommentRootB + keyName
                                     End If
-                                    keyName = CStr(controlStack(RootIndexKey).name & RootKeySep & keyName)
+                                    keyName = controlStack(RootIndexKey).name & RootKeySep & keyName
                                     If depth >= TextDepthMin Then
                                         textInfo = CType(controlStack(depth), ControlInfo)
                                         textInfo.Text = textInfo.Text + s + TextLineSep
@@ -618,9 +618,9 @@ Partial Module Module1
                                     resKey = prefixText
                                     resKey = Regex.Replace(resKey, PatResKeyClean, ReplResKeyClean)
                                     If depth >= ResKeyDepthMin Then
-                                        resKey = CStr(controlStack(depth).name & ResKeySep & resKey)
+                                        resKey = controlStack(depth).name & ResKeySep & resKey
                                     End If
-                                    resKey = CStr(ResKeyPrefix & controlStack(RootIndexRes).TYPE & ResKeyTypeSep & resKey)
+                                    resKey = ResKeyPrefix & controlStack(RootIndexRes).TYPE & ResKeyTypeSep & resKey
                                     ' Form property lines get their own entry. Other lines are
                                     ' numbered within the current section only when exactly
                                     ' SectionLineDelta section lines have passed since the last

@@ -9,7 +9,6 @@ End Module
 Partial Friend Module Module1
     ' Filler state: flags and counters that only take part in filler statements.
     Public CurrentStep, PragmaStepStart As Integer
-    Public PreviousLimitValue, PreviousReportValue As Integer
 
     ' RemovePragmas: date "yyyy-MM-dd", time "HH:mm:ss", stamp "yyyy-MM-dd HH:mm" (its seconds part has length 0).
     Private Const YearPad As String = "0000", MonthPad As String = "00", DayPad As String = "00", HourPad As String = "00", MinutePad As String = "00", SecondPad As String = "00"
@@ -109,11 +108,9 @@ Partial Friend Module Module1
                 ' The MaxWorkingSet check sits inside this branch, so it is only made once the
                 ' warning threshold is reached.
                 If AppInfo.CurrentWorkingSet >= MemoryWarningThreshold Then
-                    Dim LimitSnapshot = PreviousLimitValue
                     If Not (Options.MaxWorkingSet = NoMemoryLimit) And AppInfo.CurrentWorkingSet > Options.MaxWorkingSet Then
                         WriteDebug(MemoryLimitMessage1 & AppInfo.CurrentWorkingSet.ToString & MemoryLimitMessage2 & Options.MaxWorkingSet.ToString & MemoryLimitMessage3)
                     End If
-                    Dim ReportSnapshot = PreviousReportValue
                     ' A report is written on the first call, or when growth over BaseWorkingSet is
                     ' at least the last reported size.
                     If (AppInfo.CurrentWorkingSet - AppInfo.BaseWorkingSet) >= AppInfo.LastReportedWorkingSet Or AppInfo.LastReportedWorkingSet = NotReported Then

@@ -423,7 +423,6 @@ Partial Module Module1
         Dim o As Boolean
         Dim s As Boolean = False
         Dim t As Match = Regex.Match(text, token2MatchPattern)
-        Dim ignored As Integer = junkNumber4
         If t.Success Then
             token2Head = Left(t.Value, t.Value.Length - token2TrimLength)
             token2Tail = Regex.Replace(text, token2ReplacePattern, token2Replacement)
