@@ -130,7 +130,7 @@ Partial Module Module1
     Private Function SectionPatterns(ByVal names As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String) As String
         Dim patterns As New List(Of String)
         For i As Integer = 0 To keyCount - 1
-            If names.ToUpper.Contains(LitCB8E & keys(i).ToUpper & LitCB5D) Then patterns.Add("(?:" & values(i) & ")")
+            If names.ToUpper.Contains(MatchedNameOpening & keys(i).ToUpper & MatchedNameClosing) Then patterns.Add("(?:" & values(i) & ")")
         Next
         Return String.Join("|", patterns)
     End Function
@@ -234,7 +234,7 @@ Partial Module Module1
 
     ''' <summary>A text file (INI): the section's TEXT patterns find its texts, quoted with its QUOTE key or not.</summary>
     Private Sub ProcessTextFile(ByVal path As String, ByVal keyCount As Integer, ByVal keys() As String, ByVal values() As String, ByVal label As String, ByVal fileEncoding As System.Text.Encoding, ByVal linkName As String, ByVal title As String)
-        ScanFile(path, SectionPatterns(LitCB8E & "TEXT" & LitCB5D, keyCount, keys, values), SectionValue(LitCCB7, keyCount, keys, values), SectionValue(LitCCBD, keyCount, keys, values), fileEncoding, SectionValue("COMMENT", keyCount, keys, values))
+        ScanFile(path, SectionPatterns(MatchedNameOpening & "TEXT" & MatchedNameClosing, keyCount, keys, values), SectionValue(QuoteKey, keyCount, keys, values), SectionValue(EscapedQuoteKey, keyCount, keys, values), fileEncoding, SectionValue("COMMENT", keyCount, keys, values))
         TextLineCount = ScanLineCount : TextCodeCount = ScanCodeCount
         TextExtractedCount = modText.PartCount : TextFoundCount = modText.PartFoundCount : TextMatchedCount = modText.PartMatchedCount
         TextReportA = modText.PartMatchedCount : TextReportB = modText.PartWordCount : TextReportC = modText.PartCharCount
