@@ -51,151 +51,151 @@ Partial Module modText
     Public IlIIIIlIIllIlIIIIlIlIlII As Boolean
     Public IlIIIIlIIllIlIIIIlIlIlIl As Boolean
     Public IlIIIIlIIllIlIlIlIIIIlll As Boolean
-    Public IlIIIlIlIIIlIIIlIIIllIII As String
-    Public IlIIIlIlIIIlIIIlIIlIlIII As Integer
-    Public IlIIIlIlIIIlIIIlIIllIIlI As String
-    Public IlIIIlIlIIIlIIIlIIlllIlI As String
-    Public IlIIIlIlIIIlIIIlIlIIIIIl As String
-    Public IlIIIlIlIIIlIIIlIlIIIIlI As String
-    Public IlIIIlIlIIIlIIIlIlIlIlIl As String
-    Public IlIIIlIlIIIlIIIlIlIllIIl As Integer
-    Public IlIIIlIlIIIlIIIlIllIIlIl As String
-    Public IlIIIlIlIIIlIIIlIlllIIll As String
-    Public IlIIIlIlIIIlIIIlIllllIlI As Integer
-    Public IlIIIlIlIIIlIIIllIIIIlll As Integer
-    Public IlIIIlIlIIIlIIIllIIlIlll As Integer
-    Public IlIIIlIlIIIlIIIllIlIIlIl As String
-    Public IlIIIlIlIIIlIIIllIlIlIIl As String
-    Public IlIIIlIlIIIlIIllIIIlIIlI As String
-    Public IlIIIlIlIIIlIIllIIIlIllI As Integer
-    Public IlIIIlIlIIIlIIllIIlIIIll As Integer
-    Public IlIIIlIlIIIlIIllIIlIIlIl As Integer
-    Public IlIIIlIlIIIlIIllIIllIIIl As Integer
-    Public IlIIIlIlIIIlIIllIIllIllI As String
-    Public IlIIIlIlIIIlIIllIlIIIIll As String
-    Public IlIIIlIlIIIlIIllIlIIIlll As String
-    Public IlIIIlIlIIIlIIllIlIlIlIl As Integer
-    Public IlIIIlIlIIIlIIllIlIllIIl As String
-    Public IlIIIlIlIIIlIIllIllIIIll As String
-    Public IlIIIlIlIIIlIIllIllIlIlI As String
-    Public IlIIIlIlIIIlIIllIllllIII As String
-    Public IlIIIlIlIIIlIIlllIIIlIIl As Integer
-    Public IlIIIlIlIIIlIIlllIIlIIlI As String
-    Public IlIIIlIlIIIlIIlllIIllIIl As Integer
-    Public IlIIIlIlIIIlIIlllIlIIIll As Integer
-    Public IlIIIlIlIIIlIlIIIIIlIIll As Integer
-    Public IlIIIlIlIIIlIlIIIIlIIIIl As String
-    Public IlIIIlIlIIIlIlIIIIlIIllI As Integer
-    Public IlIIIlIlIIIlIlIIIIllIIlI As String
-    Public IlIIIlIlIIIlIlIIIIllIlIl As Integer
-    Public IlIIIlIlIIIlIlIIIlIIlIII As Integer
-    Public IlIIIlIlIIIlIlIIIlIIlIIl As String
-    Public IlIIIlIlIIIlIlIIIlIIlIlI As Integer
-    Public IlIIIlIlIIIlIlIIIlIllIIl As Integer
-    Public IlIIIlIlIIIlIlIIIlIllIlI As Integer
-    Public IlIIIlIlIIIlIlIIIllIIIlI As Integer
-    Public IlIIIlIlIIIlIlIIIllIIIll As Integer
-    Public IlIIIlIlIIIlIlIIIlllIllI As Integer
-    Public IlIIIlIlIIIlIlIIlIIIIIIl As Integer
-    Public IlIIIlIlIIIlIlIIlIIIIIll As Integer
-    Public IlIIIlIlIIIlIlIIlIIIlIII As Integer
-    Public IlIIIlIlIIIlIlIIlIIlIlII As String
-    Public IlIIIlIlIIIlIlIIlIlIIlIl As Integer
-    Public IlIIIlIlIIIlIlIIlIlIIllI As Integer
-    Public IlIIIlIlIIIlIllIIIIlIIIl As Integer
-    Public IlIIIlIlIIIlIllIIIIlIIlI As String
-    Public IlIIIlIlIIIlIllIIIIlIIll As String
-    Public IlIIIlIlIIIlIllIIIIllIIl As Integer
-    Public IlIIIlIlIIIlIllIIIlIIIIl As Integer
-    Public IlIIIlIlIIIlIllIIIlIIllI As Integer
-    Public IlIIIlIlIIIlIllIIIllIllI As Integer
-    Public IlIIIlIlIIIlIllIIlIIIIll As String
-    Public IlIIIlIlIIIlIllIIlIIlIII As String
-    Public IlIIIlIlIIIlIllIIlIlIlII As String
-    Public IlIIIlIlIIIlIllIIlIllIlI As String
-    Public IlIIIlIlIIIlIllIIllIIIlI As String
-    Public IlIIIlIlIIIlIllIIllIlIII As String
-    Public IlIIIlIlIIIlIllIIlllIIlI As String
-    Public IlIIIlIlIIIlIllIIlllIlII As String
-    Public IlIIIlIlIIIlIllIIllllIlI As String
-    Public IlIIIlIlIIIlIllIlIIIIlIl As String
-    Public IlIIIlIlIIIlIllIlIIlIIIl As String
-    Public IlIIIlIlIIIlIllIlIlIIlIl As String
-    Public IlIIIlIlIIIlIlllIIIlIIIl As String
-    Public IlIIIlIlIIIlIlllIIlIIlll As Integer
-    Public IlIIIlIlIIIlIlllIIllIlIl As String
-    Public IlIIIlIlIIIlIlllIIlllIIl As String
-    Public IlIIIlIlIIIlIlllIlIIIIlI As Integer
-    Public IlIIIlIlIIIlIlllIlIlIIlI As Integer
-    Public IlIIIlIlIIIlIlllIllIIIll As String
-    Public IlIIIlIlIIIlIlllIlllIIlI As String
-    Public IlIIIlIlIIIlIlllIlllIllI As String
-    Public IlIIIlIlIIIlIllllIIIIIlI As Integer
-    Public IlIIIlIlIIIlIllllIIIlIIl As Integer
-    Public IlIIIlIlIIIlIllllIIIlIlI As String
-    Public IlIIIlIlIIIlIllllIIlIIIl As Integer
-    Public IlIIIlIlIIIlIllllIIlIIlI As Integer
-    Public IlIIIlIlIIIlIllllIlIlIIl As Integer
-    Public IlIIIlIlIIIllIIIIlIIIlII As String
-    Public IlIIIlIlIIIllIIIIllIIIll As String
-    Public IlIIIlIlIIIllIIIIllIIlIl As String
-    Public IlIIIlIlIIIllIIIIllIIllI As String
-    Public IlIIIlIlIIIllIIIIllIlIIl As Integer
-    Public IlIIIlIlIIIllIIIlIIlIlII As String
-    Public IlIIIlIlIIIllIIlIIIlIIlI As String
-    Public IlIIIlIlIIIllIIlIIIllIlI As String
-    Public IlIIIlIlIIIllIIlIIlIIlII As String
-    Public IlIIIlIlIIIllIIlIIllIIll As String
-    Public IlIIIlIlIIIllIIlIIllIlIl As String
-    Public IlIIIlIlIIIllIIlIIllIllI As String
-    Public IlIIIlIlIIIllIIlIIlllIIl As String
-    Public IlIIIlIlIIIllIIlIlIIIIlI As String
-    Public IlIIIlIlIIIllIIlIlIIIllI As String
-    Public IlIIIlIlIIIllIIlIlIIIlll As String
-    Public IlIIIlIlIIIllIIlIlIIlIII As String
-    Public IlIIIlIlIIIllIIlIlIlIIll As String
-    Public IlIIIlIlIIIllIIlIlIlIlIl As Integer
-    Public IlIIIlIlIIIllIIlIllIIlII As String
-    Public IlIIIlIlIIIllIIlIllIIlIl As String
-    Public IlIIIlIlIIIllIIlIllIIlll As String
-    Public IlIIIlIlIIIllIIlIllllIII As Integer
-    Public IlIIIlIlIIIllIIlIllllIlI As String
-    Public IlIIIlIlIIIllIIllIIIIIIl As Integer
-    Public IlIIIlIlIIIllIIllIIlIIlI As Integer
-    Public IlIIIlIlIIIllIIllIIlIlII As Integer
-    Public IlIIIlIlIIIllIIllIIlIllI As Integer
-    Public IlIIIlIlIIIllIIllIIllIlI As Integer
-    Public IlIIIlIlIIIllIIllIlIIlIl As Integer
-    Public IlIIIlIlIIIllIIllIlIlIlI As String
-    Public IlIIIlIlIIIllIlIIIIlIlIl As Integer
-    Public IlIIIlIlIIIllIlIIIIlIllI As String
-    Public IlIIIlIlIIIllIlIIIlIIllI As String
-    Public IlIIIlIlIIIllIlIIIllIIll As String
-    Public IlIIIlIlIIIllIlIIIlllIIl As String
-    Public IlIIIlIlIIIllIlIIlIIIlll As String
-    Public IlIIIlIlIIIllIlIIlIlIIll As String
-    Public IlIIIlIlIIIllIlIIlIlIlIl As String
-    Public IlIIIlIlIIIllIlIIllIIlIl As String
-    Public IlIIIlIlIIIllIlIIllIIllI As String
-    Public IlIIIlIlIIIllIlIIlllIIIl As String
-    Public IlIIIlIlIIIllIlIlIIIIlll As String
-    Public IlIIIlIlIIIllIlIlIIlIIlI As String
-    Public IlIIIlIlIIIllIlIlIIlIlll As Integer
-    Public IlIIIlIlIIIllIlIlIIllIIl As Integer
-    Public IlIIIlIlIIIllIlIlIlIlIIl As String
-    Public IlIIIlIlIIIllIlIlIlIlIlI As String
-    Public IlIIIlIlIIllIIlIIIlIIlII As Integer
-    Public IlIIIlIlIIllIIlIIlIllIII As Integer
+    Public LayoutStackedSuggestionPrefix As String
+    Public LayoutMinimumCentringGap As Integer
+    Public LayoutStackedSuggestionSourceAttribute As String
+    Public LayoutStackedSuggestionTargetAttribute As String
+    Public LayoutStackedNoteTargetAttribute As String
+    Public LayoutStackedNoteSourceAttribute As String
+    Public LayoutCentringPartnerKind As String
+    Public LayoutCentringPassLastIndexOffset As Integer
+    Public LayoutStackedNote As String
+    Public LayoutStackedSuggestionSeparator As String
+    Public LayoutStackedSuggestionGapAdjustment As Integer
+    Public LayoutCentringPassFirstIndex As Integer
+    Public LayoutTargetStackedGap As Integer
+    Public LayoutCentringCheckKind As String
+    Public LayoutStackedSuggestionSuffix As String
+    Public LayoutVerticalMarginSuggestionSuffix As String
+    Public LayoutVerticalMarginSuggestionDigits As Integer
+    Public LayoutMaximumStackedGap As Integer
+    Public LayoutTargetStackedLeftDifference As Integer
+    Public LayoutVerticalMarginSuggestionDivisor As Integer
+    Public LayoutVerticalMarginSuggestionPrefix As String
+    Public LayoutVerticalMarginNoteSourceAttribute As String
+    Public LayoutVerticalMarginNote As String
+    Public LayoutMaximumStackedLeftDifference As Integer
+    Public LayoutStackedExcludedKind As String
+    Public LayoutVerticalMarginSuggestionTargetAttribute As String
+    Public LayoutVerticalMarginSuggestionSourceAttribute As String
+    Public LayoutStackedCheckKind As String
+    Public LayoutStackedPassLastIndexOffset As Integer
+    Public LayoutVerticalMarginNoteTargetAttribute As String
+    Public LayoutMinimumVerticalCheckHeight As Integer
+    Public LayoutStackedPassFirstIndex As Integer
+    Public LayoutFullWidthChildLeft As Integer
+    Public LayoutHorizontalMarginNoteTargetAttribute As String
+    Public LayoutMaximumRightMargin As Integer
+    Public LayoutFullWidthChildNamePattern As String
+    Public LayoutFullWidthPassLastIndexOffset As Integer
+    Public LayoutSkippedTotalWidth As Integer
+    Public LayoutModeFallback As String
+    Public LayoutSkippedTotalHeight As Integer
+    Public LayoutMarginPassLastIndexOffset As Integer
+    Public LayoutMaximumLeftMargin As Integer
+    Public LayoutFullWidthPassFirstIndex As Integer
+    Public LayoutVerticalOffsetInitialValue As Integer
+    Public LayoutFullWidthChildTop As Integer
+    Public LayoutFourthMeasureInitialValue As Integer
+    Public LayoutThirdMeasureInitialValue As Integer
+    Public LayoutMarginPassFirstIndex As Integer
+    Public LayoutParentModeAttribute As String
+    Public LayoutSecondMeasureInitialValue As Integer
+    Public LayoutFirstMeasureInitialValue As Integer
+    Public LayoutHorizontalBalanceTolerance As Integer
+    Public LayoutHorizontalBalanceNoteTargetAttribute As String
+    Public LayoutHorizontalMarginSuggestionSuffix As String
+    Public LayoutHorizontalMarginSuggestionDigits As Integer
+    Public LayoutMaximumBottomMargin As Integer
+    Public LayoutMaximumTopMargin As Integer
+    Public LayoutHorizontalMarginSuggestionDivisor As Integer
+    Public LayoutHorizontalMarginNote As String
+    Public LayoutHorizontalMarginSuggestionTargetAttribute As String
+    Public LayoutHorizontalBalanceSuggestionSuffix As String
+    Public LayoutModeWithoutVerticalCheck As String
+    Public LayoutHorizontalMarginSuggestionPrefix As String
+    Public LayoutHorizontalMarginSuggestionSourceAttribute As String
+    Public LayoutHorizontalBalanceSuggestionTargetAttribute As String
+    Public LayoutHorizontalBalanceNoteSourceAttribute As String
+    Public LayoutHorizontalBalanceNote As String
+    Public LayoutHorizontalBalanceSuggestionPrefix As String
+    Public LayoutHorizontalMarginNoteSourceAttribute As String
+    Public LayoutHorizontalBalanceSuggestionSourceAttribute As String
+    Public LayoutCentringSuggestionTargetAttribute As String
+    Public LayoutMinimumSpacingDistance As Integer
+    Public LayoutCentringNote As String
+    Public LayoutCentringNoteSourceAttribute As String
+    Public LayoutMaximumCentringHeightDifference As Integer
+    Public LayoutSpacingPassLastIndexOffset As Integer
+    Public LayoutCentringNoteTargetAttribute As String
+    Public LayoutCentringSuggestionPrefix As String
+    Public LayoutCentringSuggestionSourceAttribute As String
+    Public LayoutSpacingPassFirstIndex As Integer
+    Public LayoutCentringSuggestionDigits As Integer
+    Public LayoutCentringSuggestionSuffix As String
+    Public LayoutMaximumCentringGap As Integer
+    Public LayoutCentringTopTolerance As Integer
+    Public LayoutCentringSuggestionDivisor As Integer
+    Public LayoutAlternateSpacingPartnerNameAttribute As String
+    Public LayoutAlternateSpacingReferenceSuffix As String
+    Public LayoutReviewErrorMessage As String
+    Public LayoutAlternateSpacingDistancePrefix As String
+    Public LayoutAlternateSpacingPartnerNameLength As Integer
+    Public LayoutAlternateSpacingReferencePrefix As String
+    Public LayoutChildKindAttribute As String
+    Public LayoutChildHeightAttribute As String
+    Public LayoutModeInitialValue As String
+    Public LayoutChildTopAttribute As String
+    Public LayoutChildWidthAttribute As String
+    Public LayoutChildLeftAttribute As String
+    Public LayoutFourthFilterValue As String
+    Public LayoutSecondFilterValue As String
+    Public LayoutFirstFilterAttribute As String
+    Public LayoutFirstFilterValue As String
+    Public LayoutSecondFilterAttribute As String
+    Public LayoutParentHeightAttribute As String
+    Public LayoutTotalHeightFallback As Integer
+    Public LayoutThirdFilterAttribute As String
+    Public LayoutFourthFilterAttribute As String
+    Public LayoutThirdFilterValue As String
+    Public LayoutTotalWidthInitialValue As Integer
+    Public LayoutChildNameAttribute As String
+    Public LayoutTotalHeightInitialValue As Integer
+    Public LayoutReadPassLastIndexOffset As Integer
+    Public LayoutMaximumChildCount As Integer
+    Public LayoutChildArrayUpperBound As Integer
+    Public LayoutReadPassFirstIndex As Integer
+    Public LayoutTotalWidthFallback As Integer
+    Public LayoutParentWidthAttribute As String
+    Public LayoutSpacingPartnerNameLength As Integer
+    Public LayoutSpacingPartnerNameAttribute As String
+    Public LayoutAlternateSpacingReferenceSourceAttribute As String
+    Public LayoutSpacingReferencePrefix As String
+    Public LayoutSpacingReferenceSourceAttribute As String
+    Public LayoutSpacingNoteSourceAttribute As String
+    Public LayoutAlternateSpacingNote As String
+    Public LayoutAlternateSpacingReferenceTargetAttribute As String
+    Public LayoutSpacingReferenceTargetAttribute As String
+    Public LayoutSpacingNote As String
+    Public LayoutSpacingDistancePrefix As String
+    Public LayoutAlternateSpacingNoteSourceAttribute As String
+    Public LayoutSpacingNoteTargetAttribute As String
+    Public LayoutSpacingNoteFormThreshold As Integer
+    Public LayoutMaximumSpacingDistance As Integer
+    Public LayoutSpacingReferenceSuffix As String
+    Public LayoutAlternateSpacingNoteTargetAttribute As String
+    Public LayoutPairIndexInitialValue As Integer
+    Public LayoutChildIndexInitialValue As Integer
     ''' <summary>
     ''' Reads position, size, kind and name of each child of node, checks margins, alignment and
     ''' spacing against limits, and appends notes with suggested values to the child's
     ''' attributes.
     ''' </summary>
-    Public Sub IlIIlIlIIllIIlIllIIlIIll(ByVal node As System.Xml.XmlNode)
+    Public Sub ReviewControlLayout(ByVal node As System.Xml.XmlNode)
         Try
             ' These starting values are overwritten when the For loops assign i and j.
-            Dim i As Integer = IlIIIlIlIIllIIlIIlIllIII
-            Dim j As Integer = IlIIIlIlIIllIIlIIIlIIlII
+            Dim i As Integer = LayoutChildIndexInitialValue
+            Dim j As Integer = LayoutPairIndexInitialValue
             IlIIIIlIIIIlIlllIIIlIlIl = True
             ' Nodes without children are left untouched.
             If node.HasChildNodes = True Then
@@ -207,11 +207,11 @@ Partial Module modText
                     IlIIIIlIIllIIllIIllllIII = IlIIIIlIIllIIllllIlIIlII
                 End If
                 ' Nodes with more children than the limit are skipped without notes.
-                If node.ChildNodes.Count <= IlIIIlIlIIIllIIllIIlIlII Then
+                If node.ChildNodes.Count <= LayoutMaximumChildCount Then
                     If IlIIIIlIIlIIlIIIIIllIIlI = IlIIIIlIIlIIIllllIlIIlll Then
                         IlIIIIlIIlIIlIIIIIllIIlI = IlIIIIlIIlIIIllllIlIIlll
                     End If
-                    Dim upperBound As Integer = IlIIIlIlIIIllIIllIIlIllI
+                    Dim upperBound As Integer = LayoutChildArrayUpperBound
                     'Get total node count
                     Dim nodeCount As Integer = node.ChildNodes.Count
                     ' VB array bounds are inclusive, so each array holds upperBound + 1
@@ -229,7 +229,7 @@ Partial Module modText
 
                     ' included is reset so children that fail the filter stay out of every
                     ' later pass.
-                    For i = IlIIIlIlIIIllIIllIIllIlI To nodeCount - IlIIIlIlIIIllIIllIIlIIlI
+                    For i = LayoutReadPassFirstIndex To nodeCount - LayoutReadPassLastIndexOffset
                         included(i) = False
                         If IlIIIIlIIllIlIIIIIllIllI Then
                             IlIIIIlIIllIlIIIIlllIlII = IlIIIIlIIllIlIIIIIllIllI
@@ -237,16 +237,16 @@ Partial Module modText
                         IlIIIIlIIllIlIlIlIIIIIll = IlIIIIlIIllIlIlIlIIIIIll + IlIIIIlIIllIIllIlIIllIII
                         IlIIIIlIIIIlIlllIlllIllI = True
                         'Get reading
-                        If node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIlIIIllI).Value <> IlIIIlIlIIIllIIlIlIIIlll And node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIlIIlIII).Value <> IlIIIlIlIIIllIIlIlIIIIlI And node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIllIIlII).Value <> IlIIIlIlIIIllIIlIllIIlll And node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIllIIlIl).Value <> IlIIIlIlIIIllIIlIIlllIIl Then
+                        If node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutFirstFilterAttribute).Value <> LayoutFirstFilterValue And node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutSecondFilterAttribute).Value <> LayoutSecondFilterValue And node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutThirdFilterAttribute).Value <> LayoutThirdFilterValue And node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutFourthFilterAttribute).Value <> LayoutFourthFilterValue Then
                             IlIIIIlIIllIIIlllIIIIllI = IlIIIIlIIllIIIlllIIIIllI + IlIIIIlIIllIIllllIIlIIIl
                             ' Non-numeric text makes Convert.ToInt32 throw, which ends the
                             ' review.
-                            lefts(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIIllIllI).Value)
-                            tops(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIIllIIll).Value)
-                            widths(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIIllIlIl).Value)
-                            heights(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIIIllIlI).Value)
-                            kinds(i) = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIIIlIIlI).Value
-                            names(i) = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIIlIllllIlI).Value
+                            lefts(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutChildLeftAttribute).Value)
+                            tops(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutChildTopAttribute).Value)
+                            widths(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutChildWidthAttribute).Value)
+                            heights(i) = Convert.ToInt32(node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutChildHeightAttribute).Value)
+                            kinds(i) = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutChildKindAttribute).Value
+                            names(i) = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutChildNameAttribute).Value
                             included(i) = True
                             If IlIIIIlIIllIIIlIIlIIlIIl Then
                                 IlIIIIlIIllIIllIIIlIIllI = IlIIIIlIIllIlIlIIlIIlIIl
@@ -257,25 +257,25 @@ Partial Module modText
 
                     ' A missing or non-numeric width on the parent falls back to the Catch
                     ' value instead of ending the review.
-                    totalWidth = IlIIIlIlIIIllIIlIllllIII
+                    totalWidth = LayoutTotalWidthInitialValue
                     Try
-                        totalWidth = Convert.ToInt32(node.Attributes.GetNamedItem(IlIIIlIlIIIllIIllIlIlIlI).Value)
+                        totalWidth = Convert.ToInt32(node.Attributes.GetNamedItem(LayoutParentWidthAttribute).Value)
                     Catch ex As Exception
-                        totalWidth = IlIIIlIlIIIllIIllIlIIlIl
+                        totalWidth = LayoutTotalWidthFallback
                     End Try
-                    totalHeight = IlIIIlIlIIIllIIllIIIIIIl
+                    totalHeight = LayoutTotalHeightInitialValue
                     Try
-                        totalHeight = Convert.ToInt32(node.Attributes.GetNamedItem(IlIIIlIlIIIllIIlIlIlIIll).Value)
+                        totalHeight = Convert.ToInt32(node.Attributes.GetNamedItem(LayoutParentHeightAttribute).Value)
                     Catch ex As Exception
-                        totalHeight = IlIIIlIlIIIllIIlIlIlIlIl
+                        totalHeight = LayoutTotalHeightFallback
                     End Try
                     IlIIIIlIIllIIlllIIIllIIl = IlIIIIlIIllIIlllIIIllIIl + IlIIIIlIIllIIIllIllIIlIl
                     ' A missing mode attribute falls back to the Catch value.
-                    mode = IlIIIlIlIIIllIIlIIlIIlII
+                    mode = LayoutModeInitialValue
                     Try
-                        mode = node.Attributes.GetNamedItem(IlIIIlIlIIIlIlIIlIIlIlII).Value.ToString
+                        mode = node.Attributes.GetNamedItem(LayoutParentModeAttribute).Value.ToString
                     Catch ex As Exception
-                        mode = IlIIIlIlIIIlIlIIIlIIlIIl
+                        mode = LayoutModeFallback
                     End Try
                     IlIIIIlIIllIIllIlIIllIII = IlIIIIlIIllIIllIlIIllIII + IlIIIIlIIlIIIIlIIIIllIlI
                     If IlIIIIlIIllIIIlIIlIIIIll Then
@@ -290,14 +290,14 @@ Partial Module modText
 
                     ' The positional checks need both totals to differ from the given values.
                     ' Otherwise children are read but nothing is annotated.
-                    If Not (totalHeight = IlIIIlIlIIIlIlIIIlIIlIlI) And Not (totalWidth = IlIIIlIlIIIlIlIIIlIIlIII) Then
+                    If Not (totalHeight = LayoutSkippedTotalHeight) And Not (totalWidth = LayoutSkippedTotalWidth) Then
                         ' offset becomes the height of a full-width child found by the next
                         ' loop, and vertical margins are then measured below it. If several
                         ' children match, the last in document order wins.
-                        Dim offset As Integer = IlIIIlIlIIIlIlIIIllIIIll
+                        Dim offset As Integer = LayoutVerticalOffsetInitialValue
                         IlIIIIlIIllIlIIlIlllIIll = IlIIIIlIIllIlIIlIlllIIll + IlIIIIlIIlIIIIlIIllllIIl
                         Dim first, second, third, fourth As Integer
-                        For i = IlIIIlIlIIIlIlIIIllIIIlI To nodeCount - IlIIIlIlIIIlIlIIIIllIlIl
+                        For i = LayoutFullWidthPassFirstIndex To nodeCount - LayoutFullWidthPassLastIndexOffset
                             If IlIIIIlIIllIIIlIIlIIlIlI Then
                                 IlIIIIlIIllIIIIlIlllIIlI = IlIIIIlIIllIlIlIIIllIIIl
                             End If
@@ -313,7 +313,7 @@ Partial Module modText
                                     IlIIIIlIIllIlIIIIIIllIIl = IlIIIIlIIllIIIlIIllIlIlI
                                 End If
                                 ' The name match ignores case.
-                                If System.Text.RegularExpressions.Regex.IsMatch(names(i), IlIIIlIlIIIlIlIIIIllIIlI, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                                If System.Text.RegularExpressions.Regex.IsMatch(names(i), LayoutFullWidthChildNamePattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                                     If IlIIIIlIIlIIIlIlIlIIIlII = IlIIIIlIIlIIlIIIIllllIII Then
                                         IlIIIIlIIlIIIlIlIlIIIlII = IlIIIIlIIlIIlIIIIllllIII
                                     End If
@@ -324,7 +324,7 @@ Partial Module modText
                                     IlIIIIlIIllIIlllIlllIIll = IlIIIIlIIllIIlllIIlllIII
                                     ' Only a child at the given position that spans the full
                                     ' width sets offset.
-                                    If lefts(i) = IlIIIlIlIIIlIlIIIIIlIIll And tops(i) = IlIIIlIlIIIlIlIIIlllIllI And widths(i) = totalWidth Then
+                                    If lefts(i) = LayoutFullWidthChildLeft And tops(i) = LayoutFullWidthChildTop And widths(i) = totalWidth Then
                                         offset = heights(i)
                                     End If
                                     IlIIIIlIIlIIIIlIIllllIlI = IlIIIIlIIlIIIIlIIllllIlI + IlIIIIlIIllIIllIlIIllIII
@@ -332,11 +332,11 @@ Partial Module modText
                             End If
                         Next i
 
-                        first = IlIIIlIlIIIlIlIIlIlIIllI
-                        second = IlIIIlIlIIIlIlIIlIlIIlIl
-                        third = IlIIIlIlIIIlIlIIlIIIIIll
-                        fourth = IlIIIlIlIIIlIlIIlIIIIIIl
-                        For i = IlIIIlIlIIIlIlIIlIIIlIII To nodeCount - IlIIIlIlIIIlIlIIIlIllIIl
+                        first = LayoutFirstMeasureInitialValue
+                        second = LayoutSecondMeasureInitialValue
+                        third = LayoutThirdMeasureInitialValue
+                        fourth = LayoutFourthMeasureInitialValue
+                        For i = LayoutMarginPassFirstIndex To nodeCount - LayoutMarginPassLastIndexOffset
                             If IlIIIIlIIllIlIIIIlIllIlI Then
                                 IlIIIIlIIllIlIIllIlIlIlI = IlIIIIlIIllIlIIIIlIllIlI
                             End If
@@ -351,17 +351,17 @@ Partial Module modText
                                 ' Equal margins are never flagged. The ElseIf is tried only
                                 ' when this test fails, so an element gets at most one
                                 ' horizontal note.
-                                If first <= IlIIIlIlIIIlIlIIIlIllIlI And second <= IlIIIlIlIIIlIlIIIIlIIllI And Not (first = second) Then
+                                If first <= LayoutMaximumLeftMargin And second <= LayoutMaximumRightMargin And Not (first = second) Then
                                     IlIIIIlIIllIlIIlIllIIllI = IlIIIIlIIllIlIIlIllIIllI + IlIIIIlIIlIIIIlIIIIlIIll
                                     ' Notes are appended with &, so running the review again
                                     ' on the same document adds them a second time. The target
                                     ' attribute must already exist, or the assignment throws.
-                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIlIIIIlIIIIl).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIlIIlIIIl).Value & IlIIIlIlIIIlIllIIlIIIIll
-                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIIlIIlIII).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIIllIlIII).Value & IlIIIlIlIIIlIllIIllIIIlI & Math.Round((first - second) / IlIIIlIlIIIlIllIIIllIllI, IlIIIlIlIIIlIllIIIIllIIl).ToString & IlIIIlIlIIIlIllIIIIlIIll
+                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalMarginNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalMarginNoteSourceAttribute).Value & LayoutHorizontalMarginNote
+                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalMarginSuggestionTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalMarginSuggestionSourceAttribute).Value & LayoutHorizontalMarginSuggestionPrefix & Math.Round((first - second) / LayoutHorizontalMarginSuggestionDivisor, LayoutHorizontalMarginSuggestionDigits).ToString & LayoutHorizontalMarginSuggestionSuffix
                                     IlIIIIlIIllIIlIIlIIIIIll = IlIIIIlIIllIIlIIlIIIIIll + IlIIIIlIIllIIIllIllIIIll
-                                ElseIf Math.Abs(first - second) <= IlIIIlIlIIIlIllIIIIlIIIl And Not (first = second) Then
-                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIIIIlIIlI).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIIlllIlII).Value & IlIIIlIlIIIlIllIIllllIlI
-                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIIlllIIlI).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIllIlIlIIlIl).Value & IlIIIlIlIIIlIllIlIIIIlIl & (first - second).ToString & IlIIIlIlIIIlIllIIlIlIlII
+                                ElseIf Math.Abs(first - second) <= LayoutHorizontalBalanceTolerance And Not (first = second) Then
+                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalBalanceNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalBalanceNoteSourceAttribute).Value & LayoutHorizontalBalanceNote
+                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalBalanceSuggestionTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutHorizontalBalanceSuggestionSourceAttribute).Value & LayoutHorizontalBalanceSuggestionPrefix & (first - second).ToString & LayoutHorizontalBalanceSuggestionSuffix
                                     If IlIIIIlIIlIIIllllIIIlIII = IlIIIIlIIlIIIllIlIlIIlll Then
                                         IlIIIIlIIlIIIllllIIIlIII = IlIIIIlIIlIIIllIlIlIIlll
                                     End If
@@ -386,14 +386,14 @@ Partial Module modText
                                 ' ToUpper on both sides makes the mode comparison
                                 ' case-insensitive. The vertical check is skipped in that mode
                                 ' and for elements shorter than the minimum height.
-                                If mode.ToUpper <> IlIIIlIlIIIlIllIIlIllIlI.ToUpper And first <= IlIIIlIlIIIlIllIIIlIIllI And second <= IlIIIlIlIIIlIllIIIlIIIIl And Not (first = second) And third >= IlIIIlIlIIIlIIlllIIllIIl Then
+                                If mode.ToUpper <> LayoutModeWithoutVerticalCheck.ToUpper And first <= LayoutMaximumTopMargin And second <= LayoutMaximumBottomMargin And Not (first = second) And third >= LayoutMinimumVerticalCheckHeight Then
                                     IlIIIIlIIllIlIlIIlllIlII = IlIIIIlIIllIIllllIIlIIIl
-                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIlllIIlIIlI).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIllIlIIIIll).Value & IlIIIlIlIIIlIIllIlIIIlll
+                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutVerticalMarginNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutVerticalMarginNoteSourceAttribute).Value & LayoutVerticalMarginNote
                                     ' Only (fourth - third) is divided before it is subtracted
                                     ' from first. With first 20, fourth 370 and third 20, the
                                     ' value is 20 minus 350 divided by the constant, then
                                     ' rounded.
-                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIllIllIIIll).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIllIllIlIlI).Value & IlIIIlIlIIIlIIllIIllIllI & Math.Round(first - (fourth - third) / IlIIIlIlIIIlIIllIIllIIIl, IlIIIlIlIIIlIIllIIIlIllI).ToString & IlIIIlIlIIIlIIllIIIlIIlI
+                                    node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutVerticalMarginSuggestionTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutVerticalMarginSuggestionSourceAttribute).Value & LayoutVerticalMarginSuggestionPrefix & Math.Round(first - (fourth - third) / LayoutVerticalMarginSuggestionDivisor, LayoutVerticalMarginSuggestionDigits).ToString & LayoutVerticalMarginSuggestionSuffix
                                     If IlIIIIlIIlIIlIIIlIIIlIlI = IlIIIIlIIlIIlIlIlIIllIIl Then
                                         IlIIIIlIIlIIlIIIlIIIlIlI = IlIIIIlIIlIIlIlIlIIllIIl
                                     End If
@@ -406,13 +406,13 @@ Partial Module modText
                                 IlIIIIlIIlIIIlIlIIIlIIlI = IlIIIIlIIlIIIlIlIIIlIIlI + IlIIIIlIIllIIIllIllIIlIl
                                 IlIIIIlIIIIlIlIIIllIIlll = True
 
-                                If kinds(i) = IlIIIlIlIIIlIIllIllllIII Then
+                                If kinds(i) = LayoutStackedCheckKind Then
                                     IlIIIIlIIIIlIlIIIIllIIll = True
                                     ' This loop and the two later inner loops pass over the
                                     ' children skipped during reading (included(j) False).
-                                    For j = IlIIIlIlIIIlIIlllIlIIIll To nodeCount - IlIIIlIlIIIlIIlllIIIlIIl
+                                    For j = LayoutStackedPassFirstIndex To nodeCount - LayoutStackedPassLastIndexOffset
                                         IlIIIIlIIIIlIllIlIIIIlll = True
-                                        If included(j) And kinds(j) <> IlIIIlIlIIIlIIllIlIllIIl Then
+                                        If included(j) And kinds(j) <> LayoutStackedExcludedKind Then
                                             IlIIIIlIIllIIllIIIlIIllI = IlIIIIlIIllIIllIIIlIIllI + IlIIIIlIIllIIIllIlIIIlII
                                             If IlIIIIlIIlIIIIIlIllIlIIl = IlIIIIlIIlIIlIIIIIlIIlll Then
                                                 IlIIIIlIIlIIIIIlIllIlIIl = IlIIIIlIIlIIlIIIIIlIIlll
@@ -426,9 +426,9 @@ Partial Module modText
                                             IlIIIIlIIIIlIllIIIllIlll = True
                                             ' Because of Or, a pair is flagged unless both
                                             ' offsets hit their exact targets.
-                                            If Math.Abs(first) <= IlIIIlIlIIIlIIllIlIlIlIl And Math.Abs(second) <= IlIIIlIlIIIlIIllIIlIIIll And (Not (first = IlIIIlIlIIIlIIllIIlIIlIl) Or Not (second = IlIIIlIlIIIlIIIllIIlIlll)) Then
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIIlIlIIIIIl).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIIlIlIIIIlI).Value & IlIIIlIlIIIlIIIlIllIIlIl
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIIlIIlllIlI).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIIIlIIllIIlI).Value & IlIIIlIlIIIlIIIlIIIllIII & first.ToString & IlIIIlIlIIIlIIIlIlllIIll & (second - IlIIIlIlIIIlIIIlIllllIlI).ToString & IlIIIlIlIIIlIIIllIlIlIIl
+                                            If Math.Abs(first) <= LayoutMaximumStackedLeftDifference And Math.Abs(second) <= LayoutMaximumStackedGap And (Not (first = LayoutTargetStackedLeftDifference) Or Not (second = LayoutTargetStackedGap)) Then
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutStackedNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutStackedNoteSourceAttribute).Value & LayoutStackedNote
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutStackedSuggestionTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutStackedSuggestionSourceAttribute).Value & LayoutStackedSuggestionPrefix & first.ToString & LayoutStackedSuggestionSeparator & (second - LayoutStackedSuggestionGapAdjustment).ToString & LayoutStackedSuggestionSuffix
                                                 If IlIIIIlIIllIIIlIIllIlIIl Then
                                                     IlIIIIlIIllIIlllIIlllIII = IlIIIIlIIllIIlIIIIlllIII
                                                 End If
@@ -451,10 +451,10 @@ Partial Module modText
                                     IlIIIIlIIllIIIllIIlllIIl = IlIIIIlIIllIIlIIIIlIIIIl
                                 End If
 
-                                If kinds(i) = IlIIIlIlIIIlIIIllIlIIlIl Then
+                                If kinds(i) = LayoutCentringCheckKind Then
                                     IlIIIIlIIIIlIIIlIllIIIIl = True
-                                    For j = IlIIIlIlIIIlIIIllIIIIlll To nodeCount - IlIIIlIlIIIlIIIlIlIllIIl
-                                        If included(j) And kinds(j) = IlIIIlIlIIIlIIIlIlIlIlIl Then
+                                    For j = LayoutCentringPassFirstIndex To nodeCount - LayoutCentringPassLastIndexOffset
+                                        If included(j) And kinds(j) = LayoutCentringPartnerKind Then
                                             If IlIIIIlIIlIIIlllIIlIIlll = IlIIIIlIIlIIIlllIIlIlIlI Then
                                                 IlIIIIlIIlIIIlllIIlIIlll = IlIIIIlIIlIIIlllIIlIlIlI
                                             End If
@@ -472,13 +472,13 @@ Partial Module modText
                                             ' top 100 with height 30 and i at top 100 with
                                             ' height 20 give third 0 and fourth 10, which is not
                                             ' centred.
-                                            If first >= IlIIIlIlIIIlIIIlIIlIlIII And first <= IlIIIlIlIIIlIllllIIlIIIl And second >= 0 - IlIIIlIlIIIlIllllIIlIIlI And second <= heights(i) And Math.Abs(heights(j) - heights(i)) <= IlIIIlIlIIIlIlllIlIIIIlI And Not (third = fourth) Then
+                                            If first >= LayoutMinimumCentringGap And first <= LayoutMaximumCentringGap And second >= 0 - LayoutCentringTopTolerance And second <= heights(i) And Math.Abs(heights(j) - heights(i)) <= LayoutMaximumCentringHeightDifference And Not (third = fourth) Then
                                                 IlIIIIlIIllIlIIlIIlllIII = IlIIIIlIIllIlIIlIIlllIII + IlIIIIlIIllIIllllIIIIIlI
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIlllIllIIIll).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIlllIIlllIIl).Value & IlIIIlIlIIIlIlllIIllIlIl
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutCentringNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutCentringNoteSourceAttribute).Value & LayoutCentringNote
                                                 ' The suggestion is j's top plus the scaled height
                                                 ' difference, minus i's top. With the numbers above
                                                 ' it is 100 + 10 / constant - 100, rounded.
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIlllIIIlIIIl).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIlIlllIlllIllI).Value & IlIIIlIlIIIlIlllIlllIIlI & Math.Round(tops(j) + (heights(j) - heights(i)) / IlIIIlIlIIIlIllllIlIlIIl - tops(i), IlIIIlIlIIIlIllllIIIlIIl).ToString & IlIIIlIlIIIlIllllIIIlIlI
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutCentringSuggestionTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutCentringSuggestionSourceAttribute).Value & LayoutCentringSuggestionPrefix & Math.Round(tops(j) + (heights(j) - heights(i)) / LayoutCentringSuggestionDivisor - tops(i), LayoutCentringSuggestionDigits).ToString & LayoutCentringSuggestionSuffix
                                                 IlIIIIlIIIIlIIIlIIIllIIl = True
                                             End If
                                             If IlIIIIlIIllIIIlIIllIlIlI Then
@@ -504,7 +504,7 @@ Partial Module modText
                                 ' whether an element is paired with itself. Each matching pair
                                 ' is visited from both sides, so both children get a note,
                                 ' with third of opposite sign.
-                                For j = IlIIIlIlIIIlIllllIIIIIlI To nodeCount - IlIIIlIlIIIlIlllIlIlIIlI
+                                For j = LayoutSpacingPassFirstIndex To nodeCount - LayoutSpacingPassLastIndexOffset
                                     If IlIIIIlIIllIIIlIIIllIlll Then
                                         IlIIIIlIIllIIlIIIlllIIll = IlIIIIlIIllIIIllIlIlIIll
                                     End If
@@ -523,19 +523,19 @@ Partial Module modText
                                         ' The pair must have equal heights and a vertical
                                         ' distance within range. fourth, the horizontal
                                         ' offset, then picks which note form is written.
-                                        If Math.Abs(third) >= IlIIIlIlIIIlIlllIIlIIlll And Math.Abs(third) <= IlIIIlIlIIIllIlIlIIllIIl And first = second Then
+                                        If Math.Abs(third) >= LayoutMinimumSpacingDistance And Math.Abs(third) <= LayoutMaximumSpacingDistance And first = second Then
                                             IlIIIIlIIllIlIlIlIIIIIll = IlIIIIlIIllIlIlIlIIIIIll + IlIIIIlIIllIIllIIlIIIlII
                                             IlIIIIlIIllIlIlIIlIIlIIl = IlIIIIlIIllIlIIlIIlIIllI
                                             IlIIIIlIIIIlIIllIllIIIIl = True
-                                            If fourth >= IlIIIlIlIIIllIlIlIIlIlll Then
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIlIIlIIlI).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIIlIIIlll).Value & IlIIIlIlIIIllIlIIllIIllI
+                                            If fourth >= LayoutSpacingNoteFormThreshold Then
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutSpacingNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutSpacingNoteSourceAttribute).Value & LayoutSpacingNote
                                                 ' Left returns the whole string when it is shorter
                                                 ' than the requested length.
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIIllIIlIl).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIIIlllIIl).Value & IlIIIlIlIIIllIlIIIllIIll & Left(node.ChildNodes.Item(j).Attributes.GetNamedItem(IlIIIlIlIIIllIlIIIIlIllI).Value, IlIIIlIlIIIllIlIIIIlIlIl) & IlIIIlIlIIIllIlIIlllIIIl & third.ToString & IlIIIlIlIIIllIlIlIlIlIIl
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutSpacingReferenceTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutSpacingReferenceSourceAttribute).Value & LayoutSpacingReferencePrefix & Left(node.ChildNodes.Item(j).Attributes.GetNamedItem(LayoutSpacingPartnerNameAttribute).Value, LayoutSpacingPartnerNameLength) & LayoutSpacingDistancePrefix & third.ToString & LayoutSpacingReferenceSuffix
                                             Else
                                                 IlIIIIlIIllIIlIIlIIlIlII = IlIIIIlIIllIIlIIlIIlIlII + IlIIIIlIIlIIIIlIIIlllIII
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIlIlIlIlI).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIlIIIIlll).Value & IlIIIlIlIIIllIlIIlIlIIll
-                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIIlIlIlIl).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(IlIIIlIlIIIllIlIIIlIIllI).Value & IlIIIlIlIIIllIIIlIIlIlII & Left(node.ChildNodes.Item(j).Attributes.GetNamedItem(IlIIIlIlIIIllIIIIlIIIlII).Value, IlIIIlIlIIIllIIIIllIlIIl) & IlIIIlIlIIIllIIIIllIIllI & third.ToString & IlIIIlIlIIIllIIIIllIIIll
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutAlternateSpacingNoteTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutAlternateSpacingNoteSourceAttribute).Value & LayoutAlternateSpacingNote
+                                                node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutAlternateSpacingReferenceTargetAttribute).Value = node.ChildNodes.Item(i).Attributes.GetNamedItem(LayoutAlternateSpacingReferenceSourceAttribute).Value & LayoutAlternateSpacingReferencePrefix & Left(node.ChildNodes.Item(j).Attributes.GetNamedItem(LayoutAlternateSpacingPartnerNameAttribute).Value, LayoutAlternateSpacingPartnerNameLength) & LayoutAlternateSpacingDistancePrefix & third.ToString & LayoutAlternateSpacingReferenceSuffix
                                                 IlIIIIlIIIIlIlllIllIlIII = True
                                             End If
                                             If IlIIIIlIIllIlIIIIlIllIlI Then
@@ -574,7 +574,7 @@ Partial Module modText
             ' Any exception in the body ends the review of this node here. Notes already
             ' appended to earlier children stay in the document, so a failure can leave a node
             ' only partly annotated.
-            Module1.IlIIlIlIIlIIIIllIllIlIIl(IlIIIlIlIIIllIIIIllIIlIl)
+            Module1.IlIIlIlIIlIIIIllIllIlIIl(LayoutReviewErrorMessage)
         End Try
         IlIIIIlIIlIIIIlIIIlIIIlI = IlIIIIlIIlIIIIlIIIlIIIlI + IlIIIIlIIllIIIlllIIlIlll
         If IlIIIIlIIllIlIIIlIIlIlII Then
