@@ -131,9 +131,9 @@ Partial Module Module1
                             ' patterns here.
                             detectmodematch = System.Text.RegularExpressions.Regex.Matches(line, BackupMatchPattern)
 
-                            modText.IlIIlIlIIlIIIlllIIllIllI(line, detectmodematch, discmode, backup_regexsearch, filename, element, sloccount, filename, bup, testreplacement.ToLower, 0)
-                            addtext = addtext + modText.IlIIlIlIIlIIIlllIIllIIIl
-                            lineadd = lineadd + modText.IlIIlIlIIlIIIlllIIllIlll
+                            modText.ApplyReplaceMatches(line, detectmodematch, discmode, backup_regexsearch, filename, element, sloccount, filename, bup, testreplacement.ToLower, 0)
+                            addtext = addtext + modText.LastReplaceCount
+                            lineadd = lineadd + modText.LastFoundCount
                             swrite.WriteLine(line)
 
                         End While

@@ -77,7 +77,7 @@ Partial Module Module1
 
             ' The builder is shared between calls, so it is cut back before anything is
             ' written. If the graph is not selected, only this cut-back content is returned.
-            IlIIlIlIIlIIIllIIlllIIll.Length = startLength
+            CollectedText.Length = startLength
             WriteStatus(msgBuilding & graphName)
 
             ' Options are matched case-insensitively by upper-casing both sides. The name must
@@ -98,27 +98,27 @@ Partial Module Module1
                 graphPath = System.Text.RegularExpressions.Regex.Replace(graphPath, pathPattern, pathReplacement)
                 ' The entry lines and builder are reset again, so nothing from an earlier
                 ' graph ends up in this file.
-                IlIIlIlIIlIIIllIlIIIlIlI.Clear() : IlIIlIlIIlIIIllIIlllIIll.Length = clearLength
+                IlIIlIlIIlIIIllIlIIIlIlI.Clear() : CollectedText.Length = clearLength
 
-                IlIIlIlIIlIIIllIIlllIIll.Append(header1 & Chr(headerEnd1))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header2 & Chr(headerEnd2))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header3 & Chr(headerEnd3))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header4 & Chr(headerEnd4))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header5 & Chr(headerEnd5))
+                CollectedText.Append(header1 & Chr(headerEnd1))
+                CollectedText.Append(header2 & Chr(headerEnd2))
+                CollectedText.Append(header3 & Chr(headerEnd3))
+                CollectedText.Append(header4 & Chr(headerEnd4))
+                CollectedText.Append(header5 & Chr(headerEnd5))
 
-                IlIIlIlIIlIIIllIIlllIIll.Append(header6a & paths.RootFolder & header6b & Options.Prefix & header6c & graphName & header6d & Options.Prefix & header6e & graphName & header6f & Chr(headerEnd6))
+                CollectedText.Append(header6a & paths.RootFolder & header6b & Options.Prefix & header6c & graphName & header6d & Options.Prefix & header6e & graphName & header6f & Chr(headerEnd6))
 
-                IlIIlIlIIlIIIllIIlllIIll.Append(header7a & Options.Prefix & header7b & graphName & header7c & Chr(headerEnd7))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header8 & Chr(headerEnd8))
+                CollectedText.Append(header7a & Options.Prefix & header7b & graphName & header7c & Chr(headerEnd7))
+                CollectedText.Append(header8 & Chr(headerEnd8))
 
-                IlIIlIlIIlIIIllIIlllIIll.Append(header9a & paths.RootFolder & header9b & Options.Prefix & header9c & graphName & header9d & Options.Prefix & header9e & graphName & header9f & Chr(headerEnd9))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header10a & Options.Prefix & header10b & graphName & header10c & Chr(headerEnd10))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header11 & Chr(headerEnd11))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header12 & Chr(headerEnd12))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header13 & Chr(headerEnd13))
+                CollectedText.Append(header9a & paths.RootFolder & header9b & Options.Prefix & header9c & graphName & header9d & Options.Prefix & header9e & graphName & header9f & Chr(headerEnd9))
+                CollectedText.Append(header10a & Options.Prefix & header10b & graphName & header10c & Chr(headerEnd10))
+                CollectedText.Append(header11 & Chr(headerEnd11))
+                CollectedText.Append(header12 & Chr(headerEnd12))
+                CollectedText.Append(header13 & Chr(headerEnd13))
 
-                IlIIlIlIIlIIIllIIlllIIll.Append(header14a & Options.Suffix & header14b & Chr(headerEnd14))
-                IlIIlIlIIlIIIllIIlllIIll.Append(header15a & Options.Suffix & header15b & Chr(headerEnd15))
+                CollectedText.Append(header14a & Options.Suffix & header14b & Chr(headerEnd14))
+                CollectedText.Append(header15a & Options.Suffix & header15b & Chr(headerEnd15))
 
                 Dim namedEntries As Boolean = False
 
@@ -195,16 +195,16 @@ Partial Module Module1
 
                 ' A list header line is added only when there are at least minElements
                 ' elements. Sorting moves it to its place among the other lines.
-                If IlIIlIlIIlIIIllIlIlIIlIl.Count >= minElements Then
+                If StoredEntries.Count >= minElements Then
                     line = listHeader1 & listHeader2 & listHeader3 & listHeader4 & listHeader5
                     IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(listHeaderEnd))
-                    For index = firstElement To IlIIlIlIIlIIIllIlIlIIlIl.Count - lastElementOffset
+                    For index = firstElement To StoredEntries.Count - lastElementOffset
                         ' The line limit is checked before each element, not within it. One
                         ' element can add many lines and push the count past MaxLines, which
                         ' is why the count is checked again after the loop. Once the limit is
                         ' passed, every remaining element is skipped and tooMany is set.
                         If IlIIlIlIIlIIIllIlIIIlIlI.Count <= Options.MaxLines Then
-                            element = IlIIlIlIIlIIIllIlIlIIlIl(index)
+                            element = StoredEntries(index)
 
                             ' VB gives Not a higher precedence than And, and And a higher one
                             ' than Or, so this reads as includeAll Or (Not includeAll And
@@ -398,9 +398,9 @@ Partial Module Module1
                         ' always written.
                         If index = firstLineIndex Then
 
-                            IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
+                            CollectedText.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
                         ElseIf IlIIlIlIIlIIIllIlIIIlIlI(index) <> IlIIlIlIIlIIIllIlIIIlIlI(index - previousLineOffset) Then
-                            IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
+                            CollectedText.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
 
                         End If
                     Next
@@ -423,22 +423,22 @@ Partial Module Module1
                         summary = summary & rateLabel & Math.Round(System.Convert.ToInt32(Options.FrameRate) / rateDivisor).ToString() & introLabel & introTotal.ToString() & loopLabel & loopTotal.ToString() & outroLabel & outroTotal.ToString() & totalLabel & (introTotal + loopTotal + outroTotal).ToString() & totalTail & rateLabelB & Math.Round(System.Convert.ToInt32(Options.FrameRate) / rateDivisorB).ToString() & summaryTail
                     End If
 
-                    IlIIlIlIIlIIIllIIlllIIll.Append(footer1a & Options.FrameRate & footer1b & Chr(footerEnd1))
-                    IlIIlIlIIlIIIllIIlllIIll.Append(footer2 & Chr(footerEnd2))
-                    IlIIlIlIIlIIIllIIlllIIll.Append(footer3a & summary & footer3b & Chr(footerEnd3))
+                    CollectedText.Append(footer1a & Options.FrameRate & footer1b & Chr(footerEnd1))
+                    CollectedText.Append(footer2 & Chr(footerEnd2))
+                    CollectedText.Append(footer3a & summary & footer3b & Chr(footerEnd3))
 
                 End If
 
                 ' The closing line is written for every selected graph, including one that hit
                 ' the line limit.
-                IlIIlIlIIlIIIllIIlllIIll.Append(closing & Chr(closingEnd))
+                CollectedText.Append(closing & Chr(closingEnd))
             Else
                 WriteStatus(msgNotSelected)
             End If
 
             WriteStatus(msgFinished)
 
-            Return IlIIlIlIIlIIIllIIlllIIll.ToString()
+            Return CollectedText.ToString()
 
         End Function
 

@@ -328,11 +328,11 @@ Partial Module Module1
                                 ' Unlike the other rules, replace patterns match case-sensitively.
                                 Dim colMatches As MatchCollection = Regex.Matches(sLine, arrPatterns(i))
                                 If colMatches.Count >= IllIIlIIIIIlIIllIlllIIlI Then
-                                    modText.IlIIlIlIIlIIIlllIIllIllI(sLine, colMatches, IllIIlIIIIIlIIlllIlIIIll, sExcludeText, sFile, sPath, iLine, sText, True, sLanguage.ToLower, IllIIlIIIIIlIIlllIIIIIll)
+                                    modText.ApplyReplaceMatches(sLine, colMatches, IllIIlIIIIIlIIlllIlIIIll, sExcludeText, sFile, sPath, iLine, sText, True, sLanguage.ToLower, IllIIlIIIIIlIIlllIIIIIll)
                                     ' The helper exposes counts for one call only, so they are
                                     ' added to the running totals right after each call.
-                                    iReplaceTotal = iReplaceTotal + modText.IlIIlIlIIlIIIlllIIllIIIl
-                                    iFoundTotal = iFoundTotal + modText.IlIIlIlIIlIIIlllIIllIlll
+                                    iReplaceTotal = iReplaceTotal + modText.LastReplaceCount
+                                    iFoundTotal = iFoundTotal + modText.LastFoundCount
                                 End If
                             End If
                         Next

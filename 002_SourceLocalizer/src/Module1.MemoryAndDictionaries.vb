@@ -272,7 +272,7 @@ Partial Module Module1
                     LoopMark = LoopMarkValue
                     ' Collects main words missing from the secondary dictionary, except
                     ' SkipMainWord.
-                    If modText.colMainDictionary.GetItem(wordIndex) <> SkipMainWord And modText.colSecondaryDictionary.IlIIlIlIIlIIIlIIIIlIIIlI(modText.colMainDictionary.GetItem(wordIndex)) = False Then
+                    If modText.colMainDictionary.GetItem(wordIndex) <> SkipMainWord And modText.colSecondaryDictionary.ContainsWord(modText.colMainDictionary.GetItem(wordIndex)) = False Then
                         modText.colMainWordList.Add(modText.colMainDictionary.GetItem(wordIndex))
                     End If
                 Next
@@ -281,7 +281,7 @@ Partial Module Module1
                 For wordIndex = SecondaryLoopStart To secondaryCount - SecondaryLoopOffset
                     ' Collects secondary words missing from the main dictionary, except
                     ' SkipSecondaryWord.
-                    If modText.colSecondaryDictionary.GetItem(wordIndex) <> SkipSecondaryWord And modText.colMainDictionary.IlIIlIlIIlIIIlIIIIlIIIlI(modText.colSecondaryDictionary.GetItem(wordIndex)) = False Then
+                    If modText.colSecondaryDictionary.GetItem(wordIndex) <> SkipSecondaryWord And modText.colMainDictionary.ContainsWord(modText.colSecondaryDictionary.GetItem(wordIndex)) = False Then
                         modText.colSecondaryWordList.Add(modText.colSecondaryDictionary.GetItem(wordIndex))
                     End If
                 Next

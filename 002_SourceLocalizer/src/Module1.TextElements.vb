@@ -263,8 +263,8 @@ Partial Module Module1
         ''' <summary>
         ''' File elements, kept in the order add accepted them.
         ''' </summary>
-        Private IlIIlIlIIlIIIllIlIlIIlIl As List(Of clGraphFilesElement)
-        Private IlIIlIlIIlIIIllIIlllIIll As System.Text.StringBuilder
+        Private StoredEntries As List(Of clGraphFilesElement)
+        Private CollectedText As System.Text.StringBuilder
         Private IlIIlIlIIlIIIllIlIIIlIlI As List(Of String)
 
 #End Region
@@ -272,10 +272,10 @@ Partial Module Module1
 #Region " Constructors / Destructors "
 
         Public Sub New()
-            IlIIlIlIIlIIIllIlIlIIlIl = New List(Of clGraphFilesElement)
-            IlIIlIlIIlIIIllIIlllIIll = New Text.StringBuilder
+            StoredEntries = New List(Of clGraphFilesElement)
+            CollectedText = New Text.StringBuilder
             IlIIlIlIIlIIIllIlIIIlIlI = New List(Of String)
-            IlIIlIlIIlIIIllIlIlIIlIl.Clear()
+            StoredEntries.Clear()
 
         End Sub
 
@@ -333,7 +333,7 @@ Partial Module Module1
             ' The element is stored only while this flag is True. Otherwise the call keeps none of
             ' the counts it was given.
             If modSecurity.LicenseDetails.IlIIlIlIlIIllIlIlIlIIlIl Then
-                IlIIlIlIIlIIIllIlIlIIlIl.Add(element)
+                StoredEntries.Add(element)
             End If
 
             ' This clears only the local variable. The list still holds the element it added.

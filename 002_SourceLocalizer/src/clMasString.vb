@@ -122,110 +122,110 @@ Partial Module modText
     Public IlIIIIlIIllIlIlIIllIlIIl As Integer
     Public IlIIIIlIIllIlIlIlIIIIIll As Integer
     Public IlIIIIlIIllIlIlIlIlIIlIl As Integer
-    Public IlIIIlIlIIIllIIIIIIlIIIl As String
-    Public IlIIIlIlIIIllIIIIIIlIlll As String
-    Public IlIIIlIlIIIllIIIIIIllIlI As String
-    Public IlIIIlIlIIIllIIIIIlllIII As String
-    Public IlIIIlIlIIIllIIIIlllIIIl As Integer
-    Public IlIIIlIlIIIllIIIlIlIIllI As String
-    Public IlIIIlIlIlllIlIlIIIlIlII As Integer
-    Public IlIIIlIlIlllIlIlIIllIIlI As Integer
-    Public IlIIIlIlIlllIlIlIIlllIlI As Integer
-    Public IlIIIlIlIlllIlIlIlIIlIII As Integer
-    Public IlIIIlIlIlllIlIlIlIIlIlI As String
+    Public DefaultElementPlaces As String
+    Public DefaultElementTag As String
+    Public DefaultElementSvLinks As String
+    Public DefaultElementValue As String
+    Public DefaultElementCount As Integer
+    Public DefaultElementLink As String
+    Public InitialEntrySlot As Integer
+    Public InitialUsedCount As Integer
+    Public InitialHoldingCopyUpperBound As Integer
+    Public TagPlacesReportLineEndCode As Integer
+    Public TagPlacesReportCountSeparator As String
     Public IlIIIlIlIlllIlIlIlIlIlIl As Integer
     Public IlIIIlIlIlllIlIlIlIlIllI As Integer
-    Public IlIIIlIlIlllIlIlIllIIIlI As Integer
-    Public IlIIIlIlIlllIlIlIllIIllI As Integer
-    Public IlIIIlIlIlllIlIlIlllIIIl As Integer
-    Public IlIIIlIlIlllIlIlIlllIlII As String
-    Public IlIIIlIlIlllIlIlIlllIlIl As String
-    Public IlIIIlIlIlllIlIllIIIlIIl As Integer
-    Public IlIIIlIlIlllIlIllIIIlIlI As Integer
-    Public IlIIIlIlIlllIlIllIIlIIlI As String
-    Public IlIIIlIlIlllIlIllIIlIlIl As String
-    Public IlIIIlIlIlllIlIllIlIlIlI As Integer
-    Public IlIIIlIlIlllIlllIIIlIllI As Integer
-    Public IlIIIlIlIlllIlllIIlIIlII As String
-    Public IlIIIlIlIlllIlllIIlllIlI As Integer
-    Public IlIIIlIlIlllIlllIlIIlIlI As Integer
-    Public IlIIIlIlIlllIlllIlIlIIll As Integer
-    Public IlIIIlIlIlllIlllIllIlIlI As Integer
-    Public IlIIIlIlIlllIlllIllllIIl As Integer
-    Public IlIIIlIlIlllIllllIIIIIIl As Integer
-    Public IlIIIlIlIlllIllllIlIIIIl As Integer
-    Public IlIIIlIlIlllIllllIlIlIIl As Integer
-    Public IlIIIlIlIllllIIIIIIlIIIl As Integer
-    Public IlIIIlIlIllllIIIIIlIIlIl As String
-    Public IlIIIlIlIllllIIIIIlIlIII As String
-    Public IlIIIlIlIllllIIIIIllIlll As String
-    Public IlIIIlIlIllllIIIIlIIIIIl As String
-    Public IlIIIlIlIllllIIIIlIllIII As String
-    Public IlIIIlIlIllllIIIIlIllIIl As String
-    Public IlIIIlIlIllllIIIIllIIlII As String
-    Public IlIIIlIlIllllIIIIllIlIII As String
-    Public IlIIIlIlIllllIIIIlllIIlI As Integer
-    Public IlIIIlIlIllllIIIIlllIllI As Integer
-    Public IlIIIlIlIllllIIIlIIIIIIl As Integer
-    Public IlIIIlIlIllllIIIlIIIIllI As Integer
-    Public IlIIIlIlIllllIIIlIIlIlIl As Integer
-    Public IlIIIlIlIllllIIIlIIllIlI As Integer
-    Public IlIIIlIlIllllIIIlIlIIlIl As Integer
-    Public IlIIIlIlIllllIlIIIIlIlIl As Integer
-    Public IlIIIlIlIllllIlIIIlIIlII As Integer
-    Public IlIIIlIlIllllIlIIIlIIlIl As Integer
-    Public IlIIIlIlIllllIlIIIlIIllI As Integer
-    Public IlIIIlIlIllllIlIIIlIIlll As Integer
-    Public IlIIIlIlIllllIlIIIllIlIl As String
-    Public IlIIIlIlIllllIlIIIllIllI As Integer
-    Public IlIIIlIlIllllIlIIlIIIlII As Integer
-    Public IlIIIlIlIllllIlIIlIllIlI As String
-    Public IlIIIlIlIllllIlIIllIIIll As Integer
-    Public IlIIIlIlIllllIlIIllIIlII As Integer
-    Public IlIIIlIlIllllIlIIlllIlIl As String
-    Public IlIIIlIlIllllIlIlIIIIIlI As String
-    Public IlIIIlIlIllllIlIlIIIIllI As Integer
-    Public IlIIIlIlIllllIlIlIIlIlII As String
-    Public IlIIIlIlIllllIlIlIlIIlII As Integer
-    Public IlIIIlIlIllllIlIlIlIlIlI As Integer
+    Public InitialHitCountsUpperBound As Integer
+    Public InitialEntriesUpperBound As Integer
+    Public InitialHoldingSlot As Integer
+    Public InitialEntryValue As String
+    Public InitialHoldingValue As String
+    Public InitialHitCountValue As Integer
+    Public InitialBufferLength As Integer
+    Public TagPlacesReportPlacesReplacement As String
+    Public TagPlacesReportPlacesPattern As String
+    Public InitialHitCountSlot As Integer
+    Public TaggedCountLastOffset As Integer
+    Public KeptValuePattern As String
+    Public TaggedCountFirstIndex As Integer
+    Public TaggedCountStart As Integer
+    Public RemoveUnmatchedStep As Integer
+    Public TaggedCountMinElements As Integer
+    Public TaggedCountStep As Integer
+    Public RemoveUnmatchedFirstIndex As Integer
+    Public RemoveUnmatchedLastOffset As Integer
+    Public RemoveUnmatchedMinElements As Integer
+    Public TagCountReportLineEndCode As Integer
+    Public TagPlacesReportValueSeparator As String
+    Public TagPlacesReportAnyTag As String
+    Public TagCountReportSeparator As String
+    Public TagCountReportSkipPattern As String
+    Public TagPlacesReportOtherSkipPattern As String
+    Public TagPlacesReportSkipPattern As String
+    Public TagCountReportOtherSkipPattern As String
+    Public TagCountReportAnyTag As String
+    Public TagPlacesReportMinElements As Integer
+    Public TagPlacesReportInitialLength As Integer
+    Public TagPlacesReportStep As Integer
+    Public TagPlacesReportLastOffset As Integer
+    Public TagCountReportStep As Integer
+    Public TagCountReportLastOffset As Integer
+    Public TagPlacesReportFirstIndex As Integer
+    Public FullReportFirstTagPrefix As Integer
+    Public FullReportPlaceLineEndCode As Integer
+    Public TagCountReportFirstIndex As Integer
+    Public TagCountReportInitialLength As Integer
+    Public TagCountReportMinElements As Integer
+    Public FullReportFirstTagPattern As String
+    Public FullReportLastOffset As Integer
+    Public FullReportInitialLength As Integer
+    Public FullReportPlaceLinePrefix As String
+    Public FullReportFirstIndex As Integer
+    Public FullReportMinElements As Integer
+    Public FullReportSecondTagPattern As String
+    Public FullReportPlaceLinePattern As String
+    Public FullReportValueEndCode As Integer
+    Public KeptValueOtherPattern As String
+    Public FullReportSecondTagPrefix As Integer
+    Public FullReportOtherTagPrefix As Integer
 Partial Public Class clMasUniqueString
 
     ''' <summary>
     ''' Number of elements currently held, after any removals made by the filter step.
     ''' </summary>
-    Public Function IlIIlIlIlIIlIIlIIlIIIIll() As Integer
-        IlIIlIlIlIIlIIlIIlIIIIll = lstStrings.Count
+    Public Function ElementCount() As Integer
+        ElementCount = lstStrings.Count
     End Function
     '-------------------------------------------------------------------------------------
-    ' procedure : IlIIlIlIlIIlIIlIIlIIIIlI
+    ' procedure : CountElementsWithTag
     ' description : conta gli elementi il cui tag contiene la stringa indicata
     ' ------------------------------------------------------------------------------------
-    Public Function IlIIlIlIlIIlIIlIIlIIIIlI(ByVal tagText As String) As Integer
+    Public Function CountElementsWithTag(ByVal tagText As String) As Integer
         '-------------
         ' conta tutti
         '-------------
         Dim i As Integer
         ' The count starts from a constant. Each matching element then adds a fixed step to it.
-        Dim iCont As Integer = IlIIIlIlIlllIlllIlIIlIlI
+        Dim iCont As Integer = TaggedCountStart
 
         If IlIIIIlIIlIIIIIlIlllIIIl = IlIIIIlIIlIIIIlllIlIlIII Then IlIIIIlIIlIIIIIlIlllIIIl = IlIIIIlIIlIIIIlllIlIlIII
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
         IlIIIIlIIllIIIllIlIlIIIl += IlIIIIlIIlIIIlIlIlIllIII
-        If lstStrings.Count >= IlIIIlIlIlllIlllIllIlIlI Then
+        If lstStrings.Count >= TaggedCountMinElements Then
             IlIIIIlIIllIIIlllIIIlIIl = IlIIIIlIIlIIIIlIIllllIIl
             IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIlIIIIlIlIIIIlII
             IlIIIIlIIllIIlIIIlIIIIll = IlIIIIlIIlIIIIlIIIIllIlI
             ' VB evaluates For bounds once, on entry, so the list must not change size inside this
             ' loop.
-            For i = IlIIIlIlIlllIlllIIlllIlI To lstStrings.Count - IlIIIlIlIlllIlllIIIlIllI
+            For i = TaggedCountFirstIndex To lstStrings.Count - TaggedCountLastOffset
                 IlIIIIlIIIIlIIllIlIIIlII = True
                 ' ToUpper on both sides makes the match case-insensitive. An empty tagText matches
                 ' every element because Contains of an empty string is True. A Nothing tag or
                 ' tagText throws NullReferenceException.
                 If lstStrings(i).tag.ToUpper.Contains(tagText.ToUpper) Then
-                    iCont = iCont + IlIIIlIlIlllIlllIllllIIl
+                    iCont = iCont + TaggedCountStep
                     IlIIIIlIIllIIllIlIIIIIIl += IlIIIIlIIllIIlllIllllIIl
                 End If
                 IlIIIIlIIllIlIlIIIllIlIl += IlIIIIlIIlIIIIlIIIIlIIll
@@ -241,25 +241,25 @@ Partial Public Class clMasUniqueString
     ''' Filters the list in place and keeps only elements whose value matches at least one of the
     ''' two patterns.
     ''' </summary>
-    Public Sub IlIIlIlIIlIIIlllIIIllIIl()
+    Public Sub RemoveUnmatchedElements()
         '----------------------------------
         ' elimina stringe summary o simili
         '----------------------------------
         Dim count As Integer
         IlIIIIlIIllIlIlIIIllIlIl += IlIIIIlIIllIIlllIlllIIll
-        If lstStrings.Count >= IlIIIlIlIlllIllllIlIlIIl Then
+        If lstStrings.Count >= RemoveUnmatchedMinElements Then
             IlIIIIlIIllIIlllIllIIlll = IlIIIIlIIllIlIlIlIlIIlIl
             IlIIIIlIIllIIllIIlIlIlIl += IlIIIIlIIlIIIlIllIIIIllI
             '--------------------------
             ' legge tutti gli elementi 
             '--------------------------
-            For count = lstStrings.Count - IlIIIlIlIlllIllllIlIIIIl To IlIIIlIlIlllIllllIIIIIIl Step -IlIIIlIlIlllIlllIlIlIIll
+            For count = lstStrings.Count - RemoveUnmatchedLastOffset To RemoveUnmatchedFirstIndex Step -RemoveUnmatchedStep
                 If IlIIIIlIIllIlIlIIIIlIllI Then IlIIIIlIIllIIlllIllIIlIl = IlIIIIlIIllIlIlIIIIlIllI
                 IlIIIIlIIllIIllIlIlIlIlI += IlIIIIlIIllIIllIIIlllIII
                 ' An element is kept if its value matches either pattern and removed otherwise. Or
                 ' evaluates both IsMatch calls, and a Nothing value makes Regex.IsMatch throw
                 ' ArgumentNullException.
-                If Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIlllIlllIIlIIlII) Or Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIlIlIIlIlII) Then
+                If Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, KeptValuePattern) Or Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, KeptValueOtherPattern) Then
                     IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIlIIIlIlIllIIIll
                 Else
                     ' Removes in place, so Count shrinks while the loop runs. This is only sound
@@ -279,44 +279,44 @@ Partial Public Class clMasUniqueString
     ''' Builds the full report: one prefixed line per element followed by the lines produced for its
     ''' second field. It returns an empty string when the Count guard fails.
     ''' </summary>
-    Public Function IlIIlIlIlIIlIIlIIIIlIlll() As String
+    Public Function BuildFullReport() As String
         '-------------------------------------
         ' mostra i risultati 
         '-------------------------------------
         Dim ss As New System.Text.StringBuilder
         Dim count As Integer
 
-        ss.Length = IlIIIlIlIllllIlIIlIIIlII
+        ss.Length = FullReportInitialLength
         If IlIIIIlIIlIIIIlIIlIlIlIl Then IlIIIIlIIllIIlIIlIIllIlI = IlIIIIlIIllIIllllIlIIIIl
         If IlIIIIlIIllIlIIIlIIlIlII Then IlIIIIlIIllIlIlIIIlIIIll = IlIIIIlIIllIlIIIlIIlIlII
         IlIIIIlIIllIIlIIIIlllIIl += IlIIIIlIIllIIlllIllIIlll
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
-        If lstStrings.Count >= IlIIIlIlIllllIlIIllIIlII Then
+        If lstStrings.Count >= FullReportMinElements Then
             ' Runs before Count is read for the loop bound, so any change it makes to the list is
             ' seen by the loop.
-            IlIIlIlIIlIIIlllIIIllIIl()
+            RemoveUnmatchedElements()
             IlIIIIlIIllIlIlIIllIlIIl += IlIIIIlIIllIIllIIlIlIlIl
             IlIIIIlIIllIIIllIllIIIll = IlIIIIlIIllIIIIlIIllIIlI
             ' The upper bound is fixed when the loop starts, after the call above has run. A
             ' change to the list made inside the loop would not move it.
-            For count = IlIIIlIlIllllIlIIllIIIll To lstStrings.Count - IlIIIlIlIllllIlIIIllIllI
+            For count = FullReportFirstIndex To lstStrings.Count - FullReportLastOffset
                 If IlIIIIlIIllIIIIlIIllIIll Then IlIIIIlIIllIlIIIlIIlIlIl = IlIIIIlIIllIIIIlIIllIIll
                 '------------------
                 ' solo se tag uguale
                 '------------------
-                If Text.RegularExpressions.Regex.IsMatch(lstStrings(count).tag, IlIIIlIlIllllIlIIIllIlIl) Then
+                If Text.RegularExpressions.Regex.IsMatch(lstStrings(count).tag, FullReportFirstTagPattern) Then
                     '--------------
                     ' append dati
                     '--------------
                     IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIlIIIlIllIIIIllI
                     If IlIIIIlIIlIIlIlIIIllIIIl = IlIIIIlIIlIIlIIIIIlllIII Then IlIIIIlIIlIIlIlIIIllIIIl = IlIIIIlIIlIIlIIIIIlllIII
-                    ss.Append(IlIIIlIlIllllIlIIIIlIlIl)
-                ElseIf Text.RegularExpressions.Regex.IsMatch(lstStrings(count).tag, IlIIIlIlIllllIlIIlllIlIl) Then
+                    ss.Append(FullReportFirstTagPrefix)
+                ElseIf Text.RegularExpressions.Regex.IsMatch(lstStrings(count).tag, FullReportSecondTagPattern) Then
                     ' altri errori 
                     IlIIIIlIIllIlIIllIIIIllI += IlIIIIlIIllIIIllIllIIIll
-                    ss.Append(IlIIIlIlIllllIlIlIlIIlII)
+                    ss.Append(FullReportSecondTagPrefix)
                     IlIIIIlIIllIIlIIIlIllIlI += IlIIIIlIIlIIIlIllIlIlIIl
                 Else
                     ' errori 
@@ -324,21 +324,21 @@ Partial Public Class clMasUniqueString
                     ' senza tag multipli li considera
                     '--------------------------------
                     IlIIIIlIIllIIIIllIIlIlll += IlIIIIlIIllIIllIlIIIIIIl
-                    ss.Append(IlIIIlIlIllllIlIlIlIlIlI)
+                    ss.Append(FullReportOtherTagPrefix)
                     If IlIIIIlIIllIIIIllIlIIIlI Then IlIIIIlIIllIIlllIIlllIII = IlIIIIlIIllIIlIIlIIlIlIl
                     If IlIIIIlIIllIIIlllIIllIIl Then IlIIIIlIIllIIlllIIIlIllI = IlIIIIlIIllIIIlllIIllIIl
                     IlIIIIlIIllIIIllIlIlIIll = IlIIIIlIIllIIlllIllllIIl
                 End If
-                ss.Append(lstStrings(count).value & Chr(IlIIIlIlIllllIlIlIIIIllI))
-                Dim num As String = lstStrings(count).IlIIlIlIIlIIIlllIIllIlIl
+                ss.Append(lstStrings(count).value & Chr(FullReportValueEndCode))
+                Dim num As String = lstStrings(count).placeList
                 ' Repeats for as long as the call returns True for num. Only that call can end the
                 ' loop.
                 Do While Module1.GetNextLine(num)
                     IlIIIIlIIllIlIIllIlIIlII += IlIIIIlIIllIlIIllIlIIlII
                     ' The match ignores case. Only matching values are written, each with its
                     ' prefix and a closing character.
-                    If Text.RegularExpressions.Regex.IsMatch(Module1.strCurrentLine, IlIIIlIlIllllIlIlIIIIIlI, Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-                        ss.Append(IlIIIlIlIllllIlIIlIllIlI & Module1.strCurrentLine & Chr(IlIIIlIlIllllIlIIIlIIlII))
+                    If Text.RegularExpressions.Regex.IsMatch(Module1.strCurrentLine, FullReportPlaceLinePattern, Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                        ss.Append(FullReportPlaceLinePrefix & Module1.strCurrentLine & Chr(FullReportPlaceLineEndCode))
                         If IlIIIIlIIllIIlIlIIllIlII Then IlIIIIlIIllIlIlIIllIIlIl = IlIIIIlIIllIIlIlIIllIlII
                         IlIIIIlIIIIlIllIlIIIIlII = True
                     End If
@@ -356,46 +356,46 @@ Partial Public Class clMasUniqueString
         Return ss.ToString
     End Function
     '-------------------------------------------------------------------------------------
-    ' procedure : IlIIlIlIlIIlIIlIIIIllIlI
+    ' procedure : BuildTagCountReport
     ' description : mostra i tag 
     ' ------------------------------------------------------------------------------------
-    Public Function IlIIlIlIlIIlIIlIIIIllIlI(ByVal tagFilter As String, ByVal skipMatches As Boolean) As String
+    Public Function BuildTagCountReport(ByVal tagFilter As String, ByVal skipMatches As Boolean) As String
         '-------------------------------------
         ' mostra i risultati 
         '-------------------------------------
         Dim ss As New System.Text.StringBuilder
         Dim count As Integer
 
-        ss.Length = IlIIIlIlIllllIlIIIlIIllI
+        ss.Length = TagCountReportInitialLength
         If IlIIIIlIIlIIlIlIlIlIIIlI = IlIIIIlIIlIIIIllIllIIIll Then IlIIIIlIIlIIlIlIlIlIIIlI = IlIIIIlIIlIIIIllIllIIIll
         IlIIIIlIIlIIIIlIIlIIlIII += IlIIIIlIIllIlIlIlIlIIlIl
         IlIIIIlIIllIIlIIIIlIIIIl = IlIIIIlIIllIIllIIIIllIII
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
-        If lstStrings.Count >= IlIIIlIlIllllIlIIIlIIlll Then
+        If lstStrings.Count >= TagCountReportMinElements Then
             IlIIIIlIIllIIIIlIlllIIll = IlIIIIlIIllIlIlIlIIIIIll
             ' Both calls complete before the loop reads Count, so the loop walks the list as they
             ' leave it.
-            IlIIlIlIIlIIIlllIIIllIIl()
+            RemoveUnmatchedElements()
             SortByCount()
-            For count = IlIIIlIlIllllIlIIIlIIlIl To lstStrings.Count - IlIIIlIlIllllIIIlIIllIlI Step IlIIIlIlIllllIIIlIIlIlIl
+            For count = TagCountReportFirstIndex To lstStrings.Count - TagCountReportLastOffset Step TagCountReportStep
                 If IlIIIIlIIlIIIIlIIIIllIIl Then IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIllIIllIIlIlIlIl
                 ' And binds tighter than Or, so this reads (skipMatches And Not a And Not b) Or
                 ' Not skipMatches. And, Or and Not do not short-circuit, so both IsMatch calls run
                 ' even when skipMatches is False, and a Nothing value raises ArgumentNullException
                 ' either way.
-                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIlIIIIIl) And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIllIIlII) Or Not skipMatches Then
+                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, TagCountReportSkipPattern) And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, TagCountReportOtherSkipPattern) Or Not skipMatches Then
                     If IlIIIIlIIlIIlIIIIIllIIlI = IlIIIIlIIlIIlIlIIIIllIII Then IlIIIIlIIlIIlIIIIIllIIlI = IlIIIIlIIlIIlIlIIIIllIII
                     '--------------
                     ' solo quelle che contengono questo tag
                     '--------------
-                    If tagFilter = IlIIIlIlIllllIIIIllIlIII Or lstStrings(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
+                    If tagFilter = TagCountReportAnyTag Or lstStrings(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
                         IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIllIIIIlIIlllIII
                         '--------------
                         ' append dati
                         '--------------
-                        ss.Append(lstStrings(count).value & IlIIIlIlIllllIIIIIllIlll & lstStrings(count).count.ToString() & Chr(IlIIIlIlIllllIIIIIIlIIIl))
+                        ss.Append(lstStrings(count).value & TagCountReportSeparator & lstStrings(count).count.ToString() & Chr(TagCountReportLineEndCode))
                         If IlIIIIlIIllIIllllIlIIlII Then IlIIIIlIIllIlIIlIIIlIlIl = IlIIIIlIIllIIllllIlIIlII
                     End If
                 End If
@@ -410,18 +410,18 @@ Partial Public Class clMasUniqueString
         Return ss.ToString
     End Function
     '-------------------------------------------------------------------------------------
-    ' procedure : IlIIlIlIlIIlIIlIIIIllIII
+    ' procedure : BuildTagPlacesReport
     ' description : mostra i tag 
     ' ------------------------------------------------------------------------------------
     ' modifiche : 23/03/2011 aggiunto stringa che viene gia sostituita
-    Public Function IlIIlIlIlIIlIIlIIIIllIII(ByVal tagFilter As String, ByVal skipMatches As Boolean) As String
+    Public Function BuildTagPlacesReport(ByVal tagFilter As String, ByVal skipMatches As Boolean) As String
         '-------------------------------------
         ' mostra i risultati 
         '-------------------------------------
         Dim ss As New System.Text.StringBuilder
         Dim count As Integer
 
-        ss.Length = IlIIIlIlIllllIIIIlllIllI
+        ss.Length = TagPlacesReportInitialLength
         If IlIIIIlIIlIIlIlIIIlIIlIl = IlIIIIlIIlIIIlIllIIlIlll Then IlIIIIlIIlIIlIlIIIlIIlIl = IlIIIIlIIlIIIlIllIIlIlll
         IlIIIIlIIllIlIlIlIIIIIll += IlIIIIlIIlIIIIlIIIlllIII
         IlIIIIlIIlIIIlIlIIIllIIl = IlIIIIlIIllIlIIlIIllIIlI
@@ -429,27 +429,27 @@ Partial Public Class clMasUniqueString
         '--------------------------
         ' legge tutti gli elementi 
         '--------------------------
-        If lstStrings.Count >= IlIIIlIlIllllIIIIlllIIlI Then
+        If lstStrings.Count >= TagPlacesReportMinElements Then
             If IlIIIIlIIlIIlIlIIlIllIIl = IlIIIIlIIlIIIlllIlIlIIIl Then IlIIIIlIIlIIlIlIIlIllIIl = IlIIIIlIIlIIIlllIlIlIIIl
             ' Both calls complete before the loop bound is taken, as in the tag report.
-            IlIIlIlIIlIIIlllIIIllIIl()
+            RemoveUnmatchedElements()
             SortByCount()
             IlIIIIlIIllIlIIlIlIIlIlI += IlIIIIlIIllIIIIlIlllIIlI
-            For count = IlIIIlIlIllllIIIlIlIIlIl To lstStrings.Count - IlIIIlIlIllllIIIlIIIIllI Step IlIIIlIlIllllIIIlIIIIIIl
+            For count = TagPlacesReportFirstIndex To lstStrings.Count - TagPlacesReportLastOffset Step TagPlacesReportStep
                 If IlIIIIlIIlIIIIllIllIIlIl = IlIIIIlIIlIIIllIlIlIIlll Then IlIIIIlIIlIIIIllIllIIlIl = IlIIIIlIIlIIIllIlIlIIlll
                 ' Same test as in the tag report: with skipMatches False every element passes.
                 ' Both IsMatch calls still run, so a Nothing value throws here too.
-                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIlIllIIl) And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, IlIIIlIlIllllIIIIlIllIII) Or Not skipMatches Then
+                If skipMatches And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, TagPlacesReportSkipPattern) And Not Text.RegularExpressions.Regex.IsMatch(lstStrings(count).value, TagPlacesReportOtherSkipPattern) Or Not skipMatches Then
                     IlIIIIlIIllIIIllIIllIlIl = IlIIIIlIIllIlIIlIIllIIlI
                     ' solo quelle che contengono questo tag
-                    If tagFilter = IlIIIlIlIllllIIIIIlIlIII Or lstStrings(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
+                    If tagFilter = TagPlacesReportAnyTag Or lstStrings(count).tag.ToUpper.Contains(tagFilter.ToUpper) Then
                         '--------------
                         ' append dati
                         '-------------
                         IlIIIIlIIlIIIIlIIIIlIIll += IlIIIIlIIllIIIllIIllIllI
                         ' The second field passes through Regex.Replace before it is written
                         ' between value and count. If that field is Nothing, Replace throws.
-                        ss.Append(lstStrings(count).value & IlIIIlIlIllllIIIIIlIIlIl & Text.RegularExpressions.Regex.Replace(lstStrings(count).IlIIlIlIIlIIIlllIIllIlIl, IlIIIlIlIlllIlIllIIlIlIl, IlIIIlIlIlllIlIllIIlIIlI) & IlIIIlIlIlllIlIlIlIIlIlI & lstStrings(count).count.ToString() & Chr(IlIIIlIlIlllIlIlIlIIlIII))
+                        ss.Append(lstStrings(count).value & TagPlacesReportValueSeparator & Text.RegularExpressions.Regex.Replace(lstStrings(count).placeList, TagPlacesReportPlacesPattern, TagPlacesReportPlacesReplacement) & TagPlacesReportCountSeparator & lstStrings(count).count.ToString() & Chr(TagPlacesReportLineEndCode))
                         If IlIIIIlIIllIIlIIlIlIIlll Then IlIIIIlIIllIlIIllIIIlIII = IlIIIIlIIllIIlIIIlIIIIll
                         If IlIIIIlIIllIlIIIIlllIIlI Then IlIIIIlIIllIlIlIIIlIIIll = IlIIIIlIIllIlIIIIlllIIlI
                         IlIIIIlIIllIIIIllIIlIlll = IlIIIIlIIllIIllIlIIllIII
@@ -479,19 +479,19 @@ Partial Public Class clMasUniqueString
     Private Class clMasElementText
 
         Public value As String
-        Public IlIIlIlIIlIIIlllIIllIlIl As String
+        Public placeList As String
         Public tag As String
-        Public IlIIlIlIIlIIlIlIIIllIIlI As String
+        Public svLinks As String
         Public count As Integer
-        Public IlIIlIlIIlIIIlllIIlIlIII As String
+        Public assignedLink As String
 
         Public Sub New()
-            value = IlIIIlIlIIIllIIIIIlllIII
-            IlIIlIlIIlIIIlllIIllIlIl = IlIIIlIlIIIllIIIIIIlIIIl
-            tag = IlIIIlIlIIIllIIIIIIlIlll
-            IlIIlIlIIlIIlIlIIIllIIlI = IlIIIlIlIIIllIIIIIIllIlI
-            count = IlIIIlIlIIIllIIIIlllIIIl
-            IlIIlIlIIlIIIlllIIlIlIII = IlIIIlIlIIIllIIIlIlIIllI
+            value = DefaultElementValue
+            placeList = DefaultElementPlaces
+            tag = DefaultElementTag
+            svLinks = DefaultElementSvLinks
+            count = DefaultElementCount
+            assignedLink = DefaultElementLink
             If IlIIIIlIIlIIIIlllIIIIlll = IlIIIIlIIlIIlIIIlIIIlIlI Then IlIIIIlIIlIIIIlllIIIIlll = IlIIIIlIIlIIlIIIlIIIlIlI
         End Sub
     End Class
@@ -502,21 +502,21 @@ Partial Public Class clMasString
     ''' A VB array declared with (n) has n + 1 elements, indexes 0 to n, so each upper bound here is
     ''' the constant itself.
     ''' </summary>
-    Private IlIIlIlIIlIIIllIlIlIIlIl(IlIIIlIlIlllIlIlIllIIllI) As String
-    Private IlIIlIlIIlIIIllIlIlIIIlI(IlIIIlIlIlllIlIlIllIIIlI) As Integer
-    Private IlIIlIlIIlIIIllIlIIIIlII(IlIIIlIlIlllIlIlIIlllIlI) As String
-    Private IlIIlIlIIlIIIllIIlllIIll As New System.Text.StringBuilder
+    Private StoredEntries(InitialEntriesUpperBound) As String
+    Private HitCounts(InitialHitCountsUpperBound) As Integer
+    Private HoldingCopy(InitialHoldingCopyUpperBound) As String
+    Private CollectedText As New System.Text.StringBuilder
 
     ''' <summary>
     ''' Sets the counters, the first array slots and the builder length from constants before any
     ''' use.
     ''' </summary>
     Public Sub New()
-        IlIIlIlIIlIIIllIlIIIIllI = IlIIIlIlIlllIlIlIIllIIlI
-        IlIIlIlIIlIIIllIlIlIIlIl(IlIIIlIlIlllIlIlIIIlIlII) = IlIIIlIlIlllIlIlIlllIlII
-        IlIIlIlIIlIIIllIlIIIIlII(IlIIIlIlIlllIlIlIlllIIIl) = IlIIIlIlIlllIlIlIlllIlIl
-        IlIIlIlIIlIIIllIlIlIIIlI(IlIIIlIlIlllIlIllIlIlIlI) = IlIIIlIlIlllIlIllIIIlIIl
-        IlIIlIlIIlIIIllIIlllIIll.Length = IlIIIlIlIlllIlIllIIIlIlI
+        IlIIlIlIIlIIIllIlIIIIllI = InitialUsedCount
+        StoredEntries(InitialEntrySlot) = InitialEntryValue
+        HoldingCopy(InitialHoldingSlot) = InitialHoldingValue
+        HitCounts(InitialHitCountSlot) = InitialHitCountValue
+        CollectedText.Length = InitialBufferLength
         IlIIlIlIlIIllIlIIlIlIIlI = IlIIIlIlIlllIlIlIlIlIllI
         IlIIlIlIlIIllIlIIIlIlIIl = IlIIIlIlIlllIlIlIlIlIlIl
         If IlIIIIlIIllIIIlIlIIllIIl Then IlIIIIlIIllIIIllIIllIllI = IlIIIIlIIllIIlIIlIlIIlIl

@@ -61,90 +61,90 @@ Partial Module modText
     Public IlIIIIlIIllIlIlIIlllIlII As Integer
     Public IlIIIIlIIllIlIlIIlllIlIl As Boolean
     Public IlIIIIlIIllIlIlIlIIllIII As Boolean
-    Public IlIIIlIlIlllIIlIIIIlIIIl As Integer
-    Public IlIIIlIlIlllIIlIIIlIIIlI As String
-    Public IlIIIlIlIlllIIlIIIlIIllI As Integer
-    Public IlIIIlIlIlllIIlIIIlIlIlI As String
-    Public IlIIIlIlIlllIIlIIIllIlIl As Integer
-    Public IlIIIlIlIlllIIlIIIlllIIl As Integer
+    Public WordFormAffixedMinIndex As Integer
+    Public WordRewrite2Replacement As String
+    Public WordRewrite1MinIndex As Integer
+    Public WordRewrite2Pattern As String
+    Public WordFormSuffixedMinIndex As Integer
+    Public WordFormPrefixedMinIndex As Integer
     Public IlIIIlIlIlllIIlIIlIIIIll As String
     Public IlIIIlIlIlllIIlIIlIIIlll As Integer
     Public IlIIIlIlIlllIIlIIlIIlIIl As Integer
-    Public IlIIIlIlIlllIIlIIlIlIlII As String
-    Public IlIIIlIlIlllIIlIIlIlIlIl As String
-    Public IlIIIlIlIlllIIlIIllIIIll As Integer
-    Public IlIIIlIlIlllIIlIIllIIllI As Integer
-    Public IlIIIlIlIlllIIlIIllIlIII As Integer
-    Public IlIIIlIlIlllIIlIIllIlIIl As Integer
-    Public IlIIIlIlIlllIIlIIlllIIlI As Integer
-    Public IlIIIlIlIlllIIlIIlllIllI As Integer
-    Public IlIIIlIlIlllIIlIlIIIIIIl As Integer
-    Public IlIIIlIlIlllIIlIlIIlIlII As Integer
-    Public IlIIIlIlIlllIIlIlIlIIlIl As Integer
-    Public IlIIIlIlIlllIlIlIIlIIlll As Integer
-    Public IlIIIlIllIlIIIllIIIllIlI As Integer
-    Public IlIIIlIllIlIIIllIIllIIlI As Integer
-    Public IlIIIlIllIlIIIllIIlllIIl As Integer
-    Public IlIIIlIllIlIIIllIlIIIlII As Integer
-    Public IlIIIlIllIlIIIllIlIIIlIl As Integer
-    Public IlIIIlIllIlIIIllIllIlIII As Integer
-    Public IlIIIlIllIlIIIllIlllIIlI As Integer
-    Public IlIIIlIllIlIIIllIlllIllI As Integer
-    Public IlIIIlIllIlIIIlllIIlIllI As Integer
-    Public IlIIIlIllIlIIlIIIIIlIIIl As String
-    Public IlIIIlIllIlIIlIIIIlIlIII As Integer
-    Public IlIIIlIllIlIIlIIIIllIIIl As String
-    Public IlIIIlIllIlIIlIIIlIIIIll As Integer
-    Public IlIIIlIllIlIIlIIIlIIIlIl As String
-    Public IlIIIlIllIlIIlIIIlIlIlIl As Integer
-    Public IlIIIlIllIlIIlIIIlIlIllI As Integer
-    Public IlIIIlIllIlIIlIIIlIlIlll As Integer
-    Public IlIIIlIllIlIIlIIIlIllIIl As Integer
-    Public IlIIIlIllIlIIlIIIllIIIlI As Integer
-    Public IlIIIlIllIlIIlIIIllIIlIl As String
-    Public IlIIIlIllIlIIlIIIlllIIlI As Integer
-    Public IlIIIlIllIlIIlIIIlllIlII As Integer
-    Public IlIIIlIllIlIIlIIIllllIlI As Integer
-    Public IlIIIlIllIlIIlIIlIIIIIll As Integer
-    Public IlIIIlIllIlIIlIIlIIIIlII As Integer
-    Public IlIIIlIllIlIIlIIlIIllIlI As String
-    Public IlIIIlIllIlIIlIIlIlIIIll As Integer
-    Public IlIIIlIllIlIIllIIIIlIIIl As Integer
-    Public IlIIIlIllIlIIllIIIIlIlIl As Integer
-    Public IlIIIlIllIlIIllIIIlIIIll As Integer
-    Public IlIIIlIllIlIIllIIIllIIlI As Integer
-    Public IlIIIlIllIlIIllIIIllIllI As Integer
-    Public IlIIIlIllIlIIllIIlIIlIlI As Integer
-    Public IlIIIlIllIlIIllIIlIlIlIl As Integer
-    Public IlIIIlIllIlIIllIIllIIIll As Integer
-    Public IlIIIlIllIlIIllIIlllIlIl As Integer
-    Public IlIIIlIllIlIIllIlIIIIIlI As Integer
-    Public IlIIIlIllIlIIllIlIIIIlII As Integer
-    Public IlIIIlIllIlIIllIlIIIlIIl As Integer
-    Public IlIIIlIllIlIIllIlIIlIllI As Integer
-    Public IlIIIlIllIlIIllIlIIllIlI As Integer
-    Public IlIIIlIllIlIIllIlIlIIllI As Integer
-    Public IlIIIlIllIlIlIIlIIIlIIll As String
-    Public IlIIIlIllIlIlIIlIIlIlIII As String
-    Public IlIIIlIllIlIlIIlIIllIlII As String
-    Public IlIIIlIllIlIlIIlIIlllIII As Integer
-    Public IlIIIlIllIlIlIIlIlIIlIIl As String
-    Public IlIIIlIllIlIlIIlIlIIlIlI As String
-    Public IlIIIlIllIlIlIIlIlIlIIlI As Integer
-    Public IlIIIlIllIlIlIIlIlIllIII As String
-    Public IlIIIlIllIlIlIIlIlIllIlI As String
-    Public IlIIIlIllIlIlIIlIllIIlll As String
-    Public IlIIIlIllIlIlIIlIllIlIIl As Integer
-    Public IlIIIlIllIlIlIIlIlllIIll As String
-    Public IlIIIlIllIlIlIIlIllllIII As Integer
-    Public IlIIIlIllIlIlIIllIIIlIlI As Integer
-    Public IlIIIlIllIlIlIIllIIlIlIl As Integer
-    Public IlIIIlIllIlIlIIllIlIIIlI As String
-    Public IlIIIlIllIlIlIIllIlIIlII As String
-    Public IlIIlIlIIlIIIlllIIllIIIl As Integer
-    Public IlIIlIlIIlIIIlllIIllIlll As Integer
+    Public WordRewrite1Pattern As String
+    Public WordRewrite1Replacement As String
+    Public HitFoundMinIndex As Integer
+    Public HitCountStep As Integer
+    Public WordFormPlainMinIndex As Integer
+    Public HitRecordMinIndex As Integer
+    Public WordFormLowerPrefixedMinIndex As Integer
+    Public WordFormLowerMinIndex As Integer
+    Public WordFormLowerAffixedMinIndex As Integer
+    Public ContainsWordMinIndex As Integer
+    Public WordFormLowerSuffixedMinIndex As Integer
+    Public SortResetCountMinLength As Integer
+    Public CountMatchingFirstIndex As Integer
+    Public CountMatchingMinCount As Integer
+    Public CountMatchingStart As Integer
+    Public BlankWordsInOtherSkipMarker As Integer
+    Public BlankWordsInOtherBlankValue As Integer
+    Public CountMatchingLogMessage As Integer
+    Public CountMatchingStep As Integer
+    Public CountMatchingLastOffset As Integer
+    Public BlankWordsInOtherLastOffset As Integer
+    Public LowerWordRewrite5Replacement As String
+    Public GrowthHitCountResetValue As Integer
+    Public LowerWordRewrite5Pattern As String
+    Public LowerWordRewrite3MinIndex As Integer
+    Public LowerWordRewrite4Pattern As String
+    Public GrowthRestoreOffset As Integer
+    Public GrowthRefillLastOffset As Integer
+    Public GrowthFillerValue As Integer
+    Public GrowthRefillFirstIndex As Integer
+    Public LowerWordRewrite4MinIndex As Integer
+    Public LowerWordRewrite4Replacement As String
+    Public GrowthCopyFirstIndex As Integer
+    Public LowerWordRewrite5MinIndex As Integer
+    Public GrowthHeadroom As Integer
+    Public GrowthMaxExtra As Integer
+    Public GrowthMinExtra As Integer
+    Public LowerWordRewrite3Replacement As String
+    Public GrowthCopyLastOffset As Integer
+    Public BlankDuplicatesLastOffset As Integer
+    Public BlankDuplicatesNeighbourRoom As Integer
+    Public BlankWordsInOtherFirstIndex As Integer
+    Public BlankDuplicatesFirstIndex As Integer
+    Public BlankDuplicatesMinCount As Integer
+    Public AddStoreOffset As Integer
+    Public BlankWordsInOtherMinCount As Integer
+    Public BlankDuplicatesLogMessage As Integer
+    Public BlankDuplicatesSkipMarker As Integer
+    Public BlankWordsInOtherMinOtherCount As Integer
+    Public BlankWordsInOtherLogMessage As Integer
+    Public BlankDuplicatesBlankValue As Integer
+    Public HoldingCopyBoundOffset As Integer
+    Public AddCountStep As Integer
+    Public BlankDuplicatesNeighbourOffset As Integer
+    Public WordRewrite5Pattern As String
+    Public LowerWordRewrite3Pattern As String
+    Public WordRewrite4Replacement As String
+    Public WordRewrite4MinIndex As Integer
+    Public WordRewrite3Pattern As String
+    Public WordRewrite3Replacement As String
+    Public LowerWordRewrite2MinIndex As Integer
+    Public LowerWordRewrite2Replacement As String
+    Public LowerWordRewrite2Pattern As String
+    Public WordRewrite4Pattern As String
+    Public WordRewrite3MinIndex As Integer
+    Public WordRewrite5Replacement As String
+    Public WordRewrite5MinIndex As Integer
+    Public LowerWordRewrite1MinIndex As Integer
+    Public WordRewrite2MinIndex As Integer
+    Public LowerWordRewrite1Replacement As String
+    Public LowerWordRewrite1Pattern As String
+    Public LastReplaceCount As Integer
+    Public LastFoundCount As Integer
     ' A hidden routine whose code this program does not hold: it does nothing.
-    Public Sub IlIIlIlIIlIIIlllIIllIllI(ByRef line As String, ByVal matches As MatchCollection, ByVal setting1 As String, ByVal excludeText As String, ByVal file As String, ByVal path As String, ByVal lineNumber As Integer, ByVal text As String, ByVal flag As Boolean, ByVal language As String, ByVal setting2 As String)
+    Public Sub ApplyReplaceMatches(ByRef line As String, ByVal matches As MatchCollection, ByVal setting1 As String, ByVal excludeText As String, ByVal file As String, ByVal path As String, ByVal lineNumber As Integer, ByVal text As String, ByVal flag As Boolean, ByVal language As String, ByVal setting2 As String)
     End Sub
     Partial Public Class clMasString
         ''' <summary>
@@ -155,15 +155,15 @@ Partial Module modText
         Private IlIIlIlIlIIllIlIIIlIlIIl As Integer
 
         Public Sub Sort()
-            Array.Sort(IlIIlIlIIlIIIllIlIlIIlIl, IlIIlIlIIlIIIllIlIlIIIlI)
+            Array.Sort(StoredEntries, HitCounts)
             modText.IlIIIIlIIllIIIllIIlIIIlI = modText.IlIIIIlIIllIlIlIIlIIlIIl
             modText.IlIIIIlIIIIlIllIIlIIIIll = True
             ' Once the array reaches the threshold, the count is set to the full array length, so
             ' any filler slots are counted as well.
-            If IlIIlIlIIlIIIllIlIlIIlIl.Length >= modText.IlIIIlIlIlllIlIlIIlIIlll Then
+            If StoredEntries.Length >= modText.SortResetCountMinLength Then
                 modText.IlIIIIlIIlIIIIlIIllllIlI = modText.IlIIIIlIIllIIllIlIlIlIlI
                 modText.IlIIIIlIIllIIIllIllIIlIl += modText.IlIIIIlIIlIIIlIllIIIIllI
-                IlIIlIlIIlIIIllIlIIIIllI = IlIIlIlIIlIIIllIlIlIIlIl.Length
+                IlIIlIlIIlIIIllIlIIIIllI = StoredEntries.Length
                 If modText.IlIIIIlIIllIlIIIIIIllIIl Then
                     modText.IlIIIIlIIllIIlllIllIIlll = modText.IlIIIIlIIlIIIIlIIIlIIlll
                 End If
@@ -176,25 +176,25 @@ Partial Module modText
         ''' Returns a boxed Boolean typed as Object, so callers such as the other-list filter wrap
         ''' it in CBool.
         ''' </summary>
-        Public Function IlIIlIlIIlIIIlIIIIlIIIlI(ByVal word As String) As Object
+        Public Function ContainsWord(ByVal word As String) As Object
             modText.IlIIIIlIIlIIIIlIIIlIIlll += modText.IlIIIIlIIlIIIlIllIlIlIIl
-            Return Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, word) >= modText.IlIIIlIlIlllIIlIlIIlIlII
+            Return Array.BinarySearch(StoredEntries, word) >= modText.ContainsWordMinIndex
         End Function
 
         ''' <summary>
         ''' Returns the raw Array.BinarySearch result: the index when found, otherwise a negative
         ''' value, the bitwise complement of the insertion point.
         ''' </summary>
-        Public Function IlIIlIlIlIIlIIlIIllIIllI(ByVal word As String) As Object
-            Return Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, word)
+        Public Function FindWordIndex(ByVal word As String) As Object
+            Return Array.BinarySearch(StoredEntries, word)
         End Function
 
         ''' <summary>
         ''' Lookup that also counts the hit. Only the binary search decides the result; the regex
         ''' test below only moves counters.
         ''' </summary>
-        Public Function IlIIlIlIIlIIIllIlIIllIIl(ByVal word As String) As Object
-            Dim index As Integer = Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, word)
+        Public Function ContainsWordCountingHit(ByVal word As String) As Object
+            Dim index As Integer = Array.BinarySearch(StoredEntries, word)
             IlIIlIlIlIIllIlIIlIlIIlI += modText.IlIIIlIlIlllIIlIIlIIlIIl
             If Regex.IsMatch(word, modText.IlIIIlIlIlllIIlIIlIIIIll) Then
                 IlIIlIlIlIIllIlIIIlIlIIl += modText.IlIIIlIlIlllIIlIIlIIIlll
@@ -215,8 +215,8 @@ Partial Module modText
             modText.IlIIIIlIIllIIllIIllIIIll += modText.IlIIIIlIIlIIIIlIIIlllIII
             ' A found word gets its hit count raised at the same index, so this is valid only
             ' while both arrays stay in step.
-            If index >= modText.IlIIIlIlIlllIIlIIllIlIIl Then
-                IlIIlIlIIlIIIllIlIlIIIlI(index) += modText.IlIIIlIlIlllIIlIIllIIllI
+            If index >= modText.HitRecordMinIndex Then
+                HitCounts(index) += modText.HitCountStep
                 If modText.IlIIIIlIIlIIlIIIlIIIIIIl = modText.IlIIIIlIIlIIIllIIlIlIlll Then
                     modText.IlIIIIlIIlIIlIIIlIIIIIIl = modText.IlIIIIlIIlIIIllIIlIlIlll
                 End If
@@ -226,7 +226,7 @@ Partial Module modText
             End If
             modText.IlIIIIlIIllIIIllIIllIllI = modText.IlIIIIlIIlIIIIlIIIIlIIll
             modText.IlIIIIlIIllIIllIlIIllIII += modText.IlIIIIlIIlIIIIlIlIIIIlII
-            Return index >= modText.IlIIIlIlIlllIIlIIllIIIll
+            Return index >= modText.HitFoundMinIndex
         End Function
 
         ''' <summary>
@@ -236,25 +236,25 @@ Partial Module modText
         ''' every call even after an early match. Lower-case variants can only match entries that
         ''' are stored in lower case.
         ''' </summary>
-        Public Function IlIIlIlIIlIIIllIlIIlIlII(ByVal prefix As String, ByVal word As String, ByVal suffix As String) As Boolean
-            Return Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, word) >= modText.IlIIIlIlIlllIIlIIllIlIII _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, prefix + word) >= modText.IlIIIlIlIlllIIlIIIlllIIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, word + suffix) >= modText.IlIIIlIlIlllIIlIIIllIlIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, prefix + word + suffix) >= modText.IlIIIlIlIlllIIlIIIIlIIIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, word.ToLower) >= modText.IlIIIlIlIlllIIlIIlllIllI _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, (prefix + word).ToLower) >= modText.IlIIIlIlIlllIIlIIlllIIlI _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, (word + suffix).ToLower) >= modText.IlIIIlIlIlllIIlIlIlIIlIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, (prefix + word + suffix).ToLower) >= modText.IlIIIlIlIlllIIlIlIIIIIIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word, modText.IlIIIlIlIlllIIlIIlIlIlII, modText.IlIIIlIlIlllIIlIIlIlIlIl)) >= modText.IlIIIlIlIlllIIlIIIlIIllI _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word, modText.IlIIIlIlIlllIIlIIIlIlIlI, modText.IlIIIlIlIlllIIlIIIlIIIlI)) >= modText.IlIIIlIllIlIlIIllIIlIlIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word, modText.IlIIIlIllIlIlIIlIlIIlIIl, modText.IlIIIlIllIlIlIIlIlIIlIlI)) >= modText.IlIIIlIllIlIlIIlIllIlIIl _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word, modText.IlIIIlIllIlIlIIlIllIIlll, modText.IlIIIlIllIlIlIIlIIllIlII)) >= modText.IlIIIlIllIlIlIIlIIlllIII _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word, modText.IlIIIlIllIlIlIIlIIIlIIll, modText.IlIIIlIllIlIlIIlIlllIIll)) >= modText.IlIIIlIllIlIlIIlIllllIII _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word.ToLower, modText.IlIIIlIllIlIlIIllIlIIlII, modText.IlIIIlIllIlIlIIllIlIIIlI)) >= modText.IlIIIlIllIlIlIIllIIIlIlI _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word.ToLower, modText.IlIIIlIllIlIlIIlIlIllIlI, modText.IlIIIlIllIlIlIIlIlIllIII)) >= modText.IlIIIlIllIlIlIIlIlIlIIlI _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word.ToLower, modText.IlIIIlIllIlIlIIlIIlIlIII, modText.IlIIIlIllIlIIlIIlIIllIlI)) >= modText.IlIIIlIllIlIIlIIIlIIIIll _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word.ToLower, modText.IlIIIlIllIlIIlIIIlIIIlIl, modText.IlIIIlIllIlIIlIIIllIIlIl)) >= modText.IlIIIlIllIlIIlIIIllIIIlI _
-            Or Array.BinarySearch(IlIIlIlIIlIIIllIlIlIIlIl, Regex.Replace(word.ToLower, modText.IlIIIlIllIlIIlIIIIllIIIl, modText.IlIIIlIllIlIIlIIIIIlIIIl)) >= modText.IlIIIlIllIlIIlIIIlllIlII
+        Public Function ContainsWordForm(ByVal prefix As String, ByVal word As String, ByVal suffix As String) As Boolean
+            Return Array.BinarySearch(StoredEntries, word) >= modText.WordFormPlainMinIndex _
+            Or Array.BinarySearch(StoredEntries, prefix + word) >= modText.WordFormPrefixedMinIndex _
+            Or Array.BinarySearch(StoredEntries, word + suffix) >= modText.WordFormSuffixedMinIndex _
+            Or Array.BinarySearch(StoredEntries, prefix + word + suffix) >= modText.WordFormAffixedMinIndex _
+            Or Array.BinarySearch(StoredEntries, word.ToLower) >= modText.WordFormLowerMinIndex _
+            Or Array.BinarySearch(StoredEntries, (prefix + word).ToLower) >= modText.WordFormLowerPrefixedMinIndex _
+            Or Array.BinarySearch(StoredEntries, (word + suffix).ToLower) >= modText.WordFormLowerSuffixedMinIndex _
+            Or Array.BinarySearch(StoredEntries, (prefix + word + suffix).ToLower) >= modText.WordFormLowerAffixedMinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word, modText.WordRewrite1Pattern, modText.WordRewrite1Replacement)) >= modText.WordRewrite1MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word, modText.WordRewrite2Pattern, modText.WordRewrite2Replacement)) >= modText.WordRewrite2MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word, modText.WordRewrite3Pattern, modText.WordRewrite3Replacement)) >= modText.WordRewrite3MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word, modText.WordRewrite4Pattern, modText.WordRewrite4Replacement)) >= modText.WordRewrite4MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word, modText.WordRewrite5Pattern, modText.WordRewrite5Replacement)) >= modText.WordRewrite5MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word.ToLower, modText.LowerWordRewrite1Pattern, modText.LowerWordRewrite1Replacement)) >= modText.LowerWordRewrite1MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word.ToLower, modText.LowerWordRewrite2Pattern, modText.LowerWordRewrite2Replacement)) >= modText.LowerWordRewrite2MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word.ToLower, modText.LowerWordRewrite3Pattern, modText.LowerWordRewrite3Replacement)) >= modText.LowerWordRewrite3MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word.ToLower, modText.LowerWordRewrite4Pattern, modText.LowerWordRewrite4Replacement)) >= modText.LowerWordRewrite4MinIndex _
+            Or Array.BinarySearch(StoredEntries, Regex.Replace(word.ToLower, modText.LowerWordRewrite5Pattern, modText.LowerWordRewrite5Replacement)) >= modText.LowerWordRewrite5MinIndex
         End Function
 
         Public Sub Add(ByVal word As String)
@@ -263,81 +263,81 @@ Partial Module modText
             End If
             modText.IlIIIIlIIllIIllllIlIIIIl += modText.IlIIIIlIIllIlIlIlIIIIIll
             ' Grows before the store, so the write at the end of Add never passes the array bound.
-            If IlIIlIlIIlIIIllIlIIIIllI + modText.IlIIIlIllIlIIlIIIllllIlI >= IlIIlIlIIlIIIllIlIlIIlIl.Length Then
+            If IlIIlIlIIlIIIllIlIIIIllI + modText.GrowthHeadroom >= StoredEntries.Length Then
                 modText.IlIIIIlIIllIIIlllIIIlIIl = modText.IlIIIIlIIllIlIlIIlllIlII
-                For i As Integer = modText.IlIIIlIllIlIIlIIIlllIIlI To IlIIlIlIIlIIIllIlIlIIlIl.Length - modText.IlIIIlIllIlIIlIIlIlIIIll
-                    IlIIlIlIIlIIIllIlIIIIlII(i) = IlIIlIlIIlIIIllIlIlIIlIl(i)
+                For i As Integer = modText.GrowthCopyFirstIndex To StoredEntries.Length - modText.GrowthCopyLastOffset
+                    HoldingCopy(i) = StoredEntries(i)
                 Next
                 ' The extra size is the current length clamped between two bounds, added to the
                 ' length again. ReDim takes an upper bound, so the new length is one more than the
                 ' old length plus growth. For example, with 100 slots and a clamp that yields 100,
                 ' growth is 200 and the array becomes 301 slots.
-                Dim growth As Integer = IlIIlIlIIlIIIllIlIlIIlIl.Length + Math.Min(Math.Max(modText.IlIIIlIllIlIIlIIlIIIIlII, IlIIlIlIIlIIIllIlIlIIlIl.Length), modText.IlIIIlIllIlIIlIIlIIIIIll)
-                ReDim IlIIlIlIIlIIIllIlIlIIlIl(IlIIlIlIIlIIIllIlIlIIlIl.Length + growth)
+                Dim growth As Integer = StoredEntries.Length + Math.Min(Math.Max(modText.GrowthMinExtra, StoredEntries.Length), modText.GrowthMaxExtra)
+                ReDim StoredEntries(StoredEntries.Length + growth)
                 ' The count array keeps its counts; the loop below resets only the slots past the
                 ' used count.
-                ReDim Preserve IlIIlIlIIlIIIllIlIlIIIlI(IlIIlIlIIlIIIllIlIlIIIlI.Length + growth)
+                ReDim Preserve HitCounts(HitCounts.Length + growth)
                 ' Every slot first gets the filler value. Only the positions below the used count
                 ' then get their old word back from the holding copy.
-                For i As Integer = modText.IlIIIlIllIlIIlIIIlIllIIl To IlIIlIlIIlIIIllIlIlIIlIl.Length - modText.IlIIIlIllIlIIlIIIlIlIllI
-                    IlIIlIlIIlIIIllIlIlIIlIl(i) = modText.IlIIIlIllIlIIlIIIlIlIlll
+                For i As Integer = modText.GrowthRefillFirstIndex To StoredEntries.Length - modText.GrowthRefillLastOffset
+                    StoredEntries(i) = modText.GrowthFillerValue
                     If modText.IlIIIIlIIllIIlIlIIlIIlll Then
                         modText.IlIIIIlIIllIIIllIlIIlIlI = modText.IlIIIIlIIllIIlIlIIlIIlll
                     End If
                     modText.IlIIIIlIIlIIIIlIIlIIlIII = modText.IlIIIIlIIllIIllllIlIIIIl
-                    If i <= IlIIlIlIIlIIIllIlIIIIllI - modText.IlIIIlIllIlIIlIIIlIlIlIl Then
+                    If i <= IlIIlIlIIlIIIllIlIIIIllI - modText.GrowthRestoreOffset Then
                         modText.IlIIIIlIIllIIIIlIlllIIll += modText.IlIIIIlIIllIIIllIlIIIlII
-                        IlIIlIlIIlIIIllIlIlIIlIl(i) = IlIIlIlIIlIIIllIlIIIIlII(i)
+                        StoredEntries(i) = HoldingCopy(i)
                         If modText.IlIIIIlIIlIIIlIlIlIIIlII = modText.IlIIIIlIIlIIIIIlIlllIIIl Then
                             modText.IlIIIIlIIlIIIlIlIlIIIlII = modText.IlIIIIlIIlIIIIIlIlllIIIl
                         End If
                     Else
-                        IlIIlIlIIlIIIllIlIlIIIlI(i) = modText.IlIIIlIllIlIIlIIIIlIlIII
+                        HitCounts(i) = modText.GrowthHitCountResetValue
                     End If
                 Next
                 ' The holding copy is resized to follow the new word array, so the next growth has
                 ' room to copy into it.
-                ReDim IlIIlIlIIlIIIllIlIIIIlII(IlIIlIlIIlIIIllIlIlIIlIl.Length - modText.IlIIIlIllIlIIllIlIIlIllI)
+                ReDim HoldingCopy(StoredEntries.Length - modText.HoldingCopyBoundOffset)
                 modText.IlIIIIlIIllIlIIlIlllIIll += modText.IlIIIIlIIllIIlIIlIlIIlIl
                 modText.IlIIIIlIIIIlIIIlIIllIIll = True
             End If
             modText.IlIIIIlIIllIlIIlIIlllIII += modText.IlIIIIlIIllIIllllIlIIllI
             ' The count goes up before the store, and the store index is worked out from the new
             ' count.
-            IlIIlIlIIlIIIllIlIIIIllI += modText.IlIIIlIllIlIIllIlIIllIlI
-            IlIIlIlIIlIIIllIlIlIIlIl(IlIIlIlIIlIIIllIlIIIIllI - modText.IlIIIlIllIlIIllIIlIIlIlI) = word
+            IlIIlIlIIlIIIllIlIIIIllI += modText.AddCountStep
+            StoredEntries(IlIIlIlIIlIIIllIlIIIIllI - modText.AddStoreOffset) = word
         End Sub
 
         ''' <summary>
         ''' Blanks duplicates. It sorts first so that equal words sit next to each other.
         ''' </summary>
-        Public Sub IlIIlIlIIlIIIlllIlIlIllI()
-            LogError(modText.IlIIIlIllIlIIllIIllIIIll)
+        Public Sub BlankDuplicates()
+            LogError(modText.BlankDuplicatesLogMessage)
             Sort()
             If modText.IlIIIIlIIllIIIIlIIllIIll Then
                 modText.IlIIIIlIIlIIIIlIIIIllIIl = modText.IlIIIIlIIllIIIIlIIllIIll
             End If
             modText.IlIIIIlIIllIIlIIlIIlIlIl = modText.IlIIIIlIIllIIlllIlIIlIlI
-            If IlIIlIlIIlIIIllIlIIIIllI >= modText.IlIIIlIllIlIIllIIIllIllI Then
+            If IlIIlIlIIlIIIllIlIIIIllI >= modText.BlankDuplicatesMinCount Then
                 modText.IlIIIIlIIlIIIIlIIIlllIIl = modText.IlIIIIlIIllIIIlllIIIIllI
                 ' The upper bound leaves room for the neighbour read at i plus the offset, so the
                 ' comparison stays inside the array.
-                For i As Integer = modText.IlIIIlIllIlIIllIIIllIIlI To IlIIlIlIIlIIIllIlIIIIllI - modText.IlIIIlIllIlIIllIIIIlIIIl - modText.IlIIIlIllIlIIllIIIIlIlIl
+                For i As Integer = modText.BlankDuplicatesFirstIndex To IlIIlIlIIlIIIllIlIIIIllI - modText.BlankDuplicatesLastOffset - modText.BlankDuplicatesNeighbourRoom
                     If modText.IlIIIIlIIllIIIIlIIIlIIll Then
                         modText.IlIIIIlIIllIlIIIIlIIlIIl = modText.IlIIIIlIIllIIIIlIIIlIIll
                     End If
                     modText.IlIIIIlIIllIIIllIIlllIIl += modText.IlIIIIlIIlIIIIlIIlIIIlll
                     ' Slots already holding the marker are skipped, so blanked or filler entries
                     ' are not compared.
-                    If IlIIlIlIIlIIIllIlIlIIlIl(i) <> modText.IlIIIlIllIlIIllIIlllIlIl Then
+                    If StoredEntries(i) <> modText.BlankDuplicatesSkipMarker Then
                         modText.IlIIIIlIIlIIIIlIIIlllIII += modText.IlIIIIlIIllIIIllIllIIIll
                         If modText.IlIIIIlIIlIIIllIIllllIII = modText.IlIIIIlIIlIIlIlIlIIlIlIl Then
                             modText.IlIIIIlIIlIIIllIIllllIII = modText.IlIIIIlIIlIIlIlIlIIlIlIl
                         End If
-                        If IlIIlIlIIlIIIllIlIlIIlIl(i) = IlIIlIlIIlIIIllIlIlIIlIl(i + modText.IlIIIlIllIlIIllIlIlIIllI) Then
+                        If StoredEntries(i) = StoredEntries(i + modText.BlankDuplicatesNeighbourOffset) Then
                             ' The earlier copy of a duplicate pair is replaced and the later one
                             ' is kept. In a run of three, the first two are blanked.
-                            IlIIlIlIIlIIIllIlIlIIlIl(i) = modText.IlIIIlIllIlIIllIlIIIlIIl
+                            StoredEntries(i) = modText.BlankDuplicatesBlankValue
                             If modText.IlIIIIlIIllIlIIlIlIlIIll Then
                                 modText.IlIIIIlIIlIIIlIllIIIIlll = modText.IlIIIIlIIllIIllllIIIIIlI
                             End If
@@ -366,20 +366,20 @@ Partial Module modText
         ''' here. The other list's lookup is a binary search, so it must already be sorted by its
         ''' owner or matches are missed. ByRef is not needed, since the other list is only read.
         ''' </summary>
-        Public Sub IlIIlIlIlIIllIIIIlllIIIl(ByRef other As clMasString)
-            LogError(modText.IlIIIlIllIlIIllIlIIIIlII)
+        Public Sub BlankWordsInOther(ByRef other As clMasString)
+            LogError(modText.BlankWordsInOtherLogMessage)
             Sort()
             If modText.IlIIIIlIIlIIIIlIIllIlIlI Then
                 modText.IlIIIIlIIlIIIIlIIIIllIIl = modText.IlIIIIlIIlIIIIlIIllIlIlI
             End If
             modText.IlIIIIlIIlIIIIlIIIlIIIlI = modText.IlIIIIlIIlIIIIlIIllllIlI
-            If other.GetCount() >= modText.IlIIIlIllIlIIllIlIIIIIlI Then
+            If other.GetCount() >= modText.BlankWordsInOtherMinOtherCount Then
                 modText.IlIIIIlIIllIlIIlIIlIIllI = modText.IlIIIIlIIllIlIIlIIlllIII
                 modText.IlIIIIlIIIIlIlIIIlllIlII = True
-                If IlIIlIlIIlIIIllIlIIIIllI >= modText.IlIIIlIllIlIIllIIlIlIlIl Then
+                If IlIIlIlIIlIIIllIlIIIIllI >= modText.BlankWordsInOtherMinCount Then
                     modText.IlIIIIlIIllIIIllIllIIIll += modText.IlIIIIlIIllIIlllIllIIlll
-                    For i As Integer = modText.IlIIIlIllIlIIllIIIlIIIll To IlIIlIlIIlIIIllIlIIIIllI - modText.IlIIIlIllIlIIIlllIIlIllI
-                        If IlIIlIlIIlIIIllIlIlIIlIl(i) <> modText.IlIIIlIllIlIIIllIlIIIlII Then
+                    For i As Integer = modText.BlankWordsInOtherFirstIndex To IlIIlIlIIlIIIllIlIIIIllI - modText.BlankWordsInOtherLastOffset
+                        If StoredEntries(i) <> modText.BlankWordsInOtherSkipMarker Then
                             If modText.IlIIIIlIIllIIIIlIIllIIll Then
                                 modText.IlIIIIlIIlIIIIlIlIIIIlII = modText.IlIIIIlIIlIIIIlIIllllIlI
                             End If
@@ -392,9 +392,9 @@ Partial Module modText
                             ' Uses the other list's counting-free lookup, so its hit counts stay
                             ' the same. Blanked entries remain in place until a later sort moves
                             ' them together.
-                            If CBool(other.IlIIlIlIIlIIIlIIIIlIIIlI(IlIIlIlIIlIIIllIlIlIIlIl(i))) Then
+                            If CBool(other.ContainsWord(StoredEntries(i))) Then
                                 modText.IlIIIIlIIlIIIIlIlIIIIlII += modText.IlIIIIlIIllIIllIlIlIlIlI
-                                IlIIlIlIIlIIIllIlIlIIlIl(i) = modText.IlIIIlIllIlIIIllIlIIIlIl
+                                StoredEntries(i) = modText.BlankWordsInOtherBlankValue
                                 modText.IlIIIIlIIIIlIIllIIIlIllI = True
                             End If
                             modText.IlIIIIlIIllIIllIIIIllIII += modText.IlIIIIlIIllIlIIlIlllIIll
@@ -430,20 +430,20 @@ Partial Module modText
         ''' pattern, not literal text, so the caller must escape special characters. An invalid
         ''' pattern makes Regex.IsMatch throw ArgumentException.
         ''' </summary>
-        Public Function IlIIlIlIlIIlIIlIIlIIIlll(ByVal pattern As String) As Integer
-            LogError(modText.IlIIIlIllIlIIIllIllIlIII)
-            Dim matchCount As Integer = modText.IlIIIlIllIlIIIllIIlllIIl
+        Public Function CountMatchingEntries(ByVal pattern As String) As Integer
+            LogError(modText.CountMatchingLogMessage)
+            Dim matchCount As Integer = modText.CountMatchingStart
             modText.IlIIIIlIIllIIlllIlllIIll = modText.IlIIIIlIIllIIIIlIIlllIII
             ' For a list below the threshold the loop is skipped and the starting value is
             ' returned.
-            If IlIIlIlIIlIIIllIlIIIIllI >= modText.IlIIIlIllIlIIIllIIllIIlI Then
+            If IlIIlIlIIlIIIllIlIIIIllI >= modText.CountMatchingMinCount Then
                 modText.IlIIIIlIIlIIIlIlIllIIIll += modText.IlIIIIlIIllIIllIlIIllIII
                 modText.IlIIIIlIIllIIIIlIIllIIlI += modText.IlIIIIlIIlIIIIlIIIlIIlll
-                For i As Integer = modText.IlIIIlIllIlIIIllIIIllIlI To IlIIlIlIIlIIIllIlIIIIllI - modText.IlIIIlIllIlIIIllIlllIllI
+                For i As Integer = modText.CountMatchingFirstIndex To IlIIlIlIIlIIIllIlIIIIllI - modText.CountMatchingLastOffset
                     ' Scans every slot up to the used count, so blanked or filler entries are
                     ' tested as well and can add to the total if the pattern matches them.
-                    If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(i), pattern, RegexOptions.IgnoreCase) Then
-                        matchCount += modText.IlIIIlIllIlIIIllIlllIIlI
+                    If Regex.IsMatch(StoredEntries(i), pattern, RegexOptions.IgnoreCase) Then
+                        matchCount += modText.CountMatchingStep
                         If modText.IlIIIIlIIlIIIllllIIlIIIl = modText.IlIIIIlIIlIIIllllIlIIlll Then
                             modText.IlIIIIlIIlIIIllllIIlIIIl = modText.IlIIIIlIIlIIIllllIlIIlll
                         End If

@@ -92,9 +92,9 @@ Partial Module modText
                                 padText7 = padText8
                             End If
 
-                            swap = IlIIlIlIIlIIIllIlIlIIlIl(first)
-                            IlIIlIlIIlIIIllIlIlIIlIl(first) = IlIIlIlIIlIIIllIlIlIIlIl(second)
-                            IlIIlIlIIlIIIllIlIlIIlIl(second) = swap
+                            swap = StoredEntries(first)
+                            StoredEntries(first) = StoredEntries(second)
+                            StoredEntries(second) = swap
 
                             If padFlag3 Then
                                 padFlag4 = padFlag3
@@ -142,7 +142,7 @@ Partial Module modText
         Public Function GetItem(index As Integer) As String
             padFlag7 = True
 
-            Return IlIIlIlIIlIIIllIlIlIIlIl(index)
+            Return StoredEntries(index)
         End Function
 
         ' GetText: entries 0 To count - 1, empty ones skipped, joined one a line (line feed).
@@ -215,7 +215,7 @@ Partial Module modText
 
                     ' Skipped entries do not advance the counter, so they add neither text nor
                     ' a separator.
-                    If IlIIlIlIIlIIIllIlIlIIlIl(i) <> SkipText Then
+                    If StoredEntries(i) <> SkipText Then
 
                         If padText13 = padText14 Then
                             padText13 = padText14
@@ -262,13 +262,13 @@ Partial Module modText
                                 padText17 = padText18
                             End If
 
-                            result.Append(IlIIlIlIIlIIIllIlIlIIlIl(i))
+                            result.Append(StoredEntries(i))
 
                             padNumber1 += padNumber26
 
                         ElseIf mode.ToUpper() = ModeRegex.ToUpper() Then
 
-                            result.Append(System.Text.RegularExpressions.Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(i), RegexPattern, RegexReplacement))
+                            result.Append(System.Text.RegularExpressions.Regex.Replace(StoredEntries(i), RegexPattern, RegexReplacement))
 
                         ElseIf mode.ToUpper() = ModeBase64.ToUpper() Then
 
@@ -280,7 +280,7 @@ Partial Module modText
 
                             ' Every 3 UTF-8 bytes become 4 characters. For example, "abc"
                             ' encodes to "YWJj".
-                            result.Append(System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(IlIIlIlIIlIIIllIlIlIIlIl(i))))
+                            result.Append(System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(StoredEntries(i))))
 
                             padNumber29 += padNumber30
 
@@ -290,9 +290,9 @@ Partial Module modText
 
                             ' The Base64 part encodes the original entry, not the replaced
                             ' text.
-                            result.Append(System.Text.RegularExpressions.Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(i), BothPattern, BothReplacement) &
+                            result.Append(System.Text.RegularExpressions.Regex.Replace(StoredEntries(i), BothPattern, BothReplacement) &
                                           BothSeparator &
-                                          System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(IlIIlIlIIlIIIllIlIlIIlIl(i))))
+                                          System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(StoredEntries(i))))
 
                         End If
 

@@ -93,7 +93,7 @@ Partial Module modText
 
             Try
                 ' Append current line
-                IlIIlIlIIlIIIllIIlllIIll.Append(LineHeadText & lineText & LineTailText & Chr(LineEndCode1) & Chr(LineEndCode2))
+                CollectedText.Append(LineHeadText & lineText & LineTailText & Chr(LineEndCode1) & Chr(LineEndCode2))
 
                 If State1 = State2 Then State1 = State2
                 If State3 Then State4 = State3
@@ -125,7 +125,7 @@ Partial Module modText
                             If State18 Then State19 = State18
                             State20 = True
 
-                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle1Skip Then
+                            If StoredEntries(s) <> Toggle1Skip Then
 
                                 State21 = State22
                                 toggle1Count += Toggle1Step
@@ -140,7 +140,7 @@ Partial Module modText
                         ' The total goes both into the returned summary and, wrapped in
                         ' control characters, into the shared buffer.
                         result.Append(Toggle1ResultHead & toggle1Count.ToString() & Toggle1ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle1OpenCode) & Toggle1BufferHead & toggle1Count.ToString() & Chr(Toggle1CloseCode))
+                        CollectedText.Append(Chr(Toggle1OpenCode) & Toggle1BufferHead & toggle1Count.ToString() & Chr(Toggle1CloseCode))
 
                         If State32 = State33 Then State32 = State33
                         If State34 Then State35 = State21
@@ -159,18 +159,18 @@ Partial Module modText
                             If State45 Then State46 = State45
                             State47 += State12
 
-                            If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle2Pattern) Then
+                            If Regex.IsMatch(StoredEntries(s), Toggle2Pattern) Then
                                 State48 = State49
                                 toggle2Count += Toggle2Step
 
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle2LineCode))
+                                CollectedText.Append(StoredEntries(s) & Chr(Toggle2LineCode))
                                 State53 += State54
                             End If
                         Next
 
                         State55 = State56
                         result.Append(Toggle2ResultHead & toggle2Count.ToString() & Toggle2ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle2OpenCode) & Toggle2BufferHead & toggle2Count.ToString() & Chr(Toggle2CloseCode))
+                        CollectedText.Append(Chr(Toggle2OpenCode) & Toggle2BufferHead & toggle2Count.ToString() & Chr(Toggle2CloseCode))
                         State12 = State59
                     End If
                     State60 += State48
@@ -187,16 +187,16 @@ Partial Module modText
                             ' A line counts here only if it matches Toggle3Pattern and its
                             ' normalized form also passes CheckText. The stored line, not the
                             ' normalized one, is appended.
-                            If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle3Pattern) Then
+                            If Regex.IsMatch(StoredEntries(s), Toggle3Pattern) Then
                                 State67 = State68
 
                                 If State69 = State70 Then State69 = State70
                                 If State71 Then State72 = State71
                                 State49 = State14
 
-                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle3FindA, Toggle3ReplaceA), Toggle3FindB, Toggle3ReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(StoredEntries(s), Toggle3FindA, Toggle3ReplaceA), Toggle3FindB, Toggle3ReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     toggle3Count += Toggle3Step
-                                    IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle3LineCode))
+                                    CollectedText.Append(StoredEntries(s) & Chr(Toggle3LineCode))
 
                                     If State33 = State73 Then State33 = State73
                                     If State74 Then State75 = State74
@@ -206,7 +206,7 @@ Partial Module modText
                         Next
 
                         result.Append(Toggle3ResultHead & toggle3Count.ToString() & Toggle3ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle3OpenCode) & Toggle3BufferHead & toggle3Count.ToString() & Chr(Toggle3CloseCode))
+                        CollectedText.Append(Chr(Toggle3OpenCode) & Toggle3BufferHead & toggle3Count.ToString() & Chr(Toggle3CloseCode))
 
                         If State79 = State80 Then State79 = State80
                         State81 += State82
@@ -228,34 +228,34 @@ Partial Module modText
                             ' toggle4Count counts pattern matches. toggle4Matches adds a
                             ' separate step for each of the three CheckText tests, so one line
                             ' can raise it up to three times.
-                            If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4Pattern) Then
+                            If Regex.IsMatch(StoredEntries(s), Toggle4Pattern) Then
                                 State76 = State86
                                 toggle4Count += Toggle4Step
 
-                                IlIIlIlIIlIIIllIIlllIIll.Append(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FindA, Toggle4ReplaceA), Toggle4FindB, Toggle4ReplaceB) & Toggle4LineTail)
+                                CollectedText.Append(Regex.Replace(Regex.Replace(StoredEntries(s), Toggle4FindA, Toggle4ReplaceA), Toggle4FindB, Toggle4ReplaceB) & Toggle4LineTail)
 
-                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(StoredEntries(s), Toggle4CheckFindA, Toggle4CheckReplaceA), Toggle4CheckFindB, Toggle4CheckReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     State41 = State14
                                     toggle4Matches += Toggle4MatchStep
-                                    IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4MatchHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4MatchTail)
+                                    CollectedText.Append(Toggle4MatchHead & StoredEntries(s) & Toggle4MatchTail)
                                 End If
 
                                 State85 = State28
-                                IlIIlIlIIlIIIllIIlllIIll.Append(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4SecondFindA, Toggle4SecondReplaceA), Toggle4SecondFindB, Toggle4SecondReplaceB) & Toggle4SecondTail)
+                                CollectedText.Append(Regex.Replace(Regex.Replace(StoredEntries(s), Toggle4SecondFindA, Toggle4SecondReplaceA), Toggle4SecondFindB, Toggle4SecondReplaceB) & Toggle4SecondTail)
                                 If State88 Then State89 = State88
 
-                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4ThirdFindA, Toggle4ThirdReplaceA), Toggle4ThirdFindB, Toggle4ThirdReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(StoredEntries(s), Toggle4ThirdFindA, Toggle4ThirdReplaceA), Toggle4ThirdFindB, Toggle4ThirdReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     toggle4Matches += Toggle4ThirdStep
-                                    IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4ThirdHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4ThirdTail)
+                                    CollectedText.Append(Toggle4ThirdHead & StoredEntries(s) & Toggle4ThirdTail)
                                     If State90 = State91 Then State90 = State91
                                 End If
 
                                 If State94 = State95 Then State94 = State95
                                 State98 += State86
 
-                                If CheckTextWords(Regex.Replace(Regex.Replace(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
+                                If CheckTextWords(Regex.Replace(Regex.Replace(StoredEntries(s), Toggle4FourthFindA, Toggle4FourthReplaceA), Toggle4FourthFindB, Toggle4FourthReplaceB), CheckLocation, CheckSubLocation, True, CheckLanguage) = CheckPassed Then
                                     toggle4Matches += Toggle4FourthStep
-                                    IlIIlIlIIlIIIllIIlllIIll.Append(Toggle4FourthHead & IlIIlIlIIlIIIllIlIlIIlIl(s) & Toggle4FourthTail & Chr(Toggle4FourthCode))
+                                    CollectedText.Append(Toggle4FourthHead & StoredEntries(s) & Toggle4FourthTail & Chr(Toggle4FourthCode))
                                     If State99 Then State100 = State99
                                     State54 += State47
                                     State49 = State101
@@ -264,7 +264,7 @@ Partial Module modText
 
                                 ' Every line that matches Toggle4Pattern ends with
                                 ' Toggle4EndCode in the buffer, whichever checks passed.
-                                IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4EndCode))
+                                CollectedText.Append(Chr(Toggle4EndCode))
                                 If State46 Then State76 = State47
                                 If State103 Then State88 = State103
                                 State104 = State24
@@ -276,8 +276,8 @@ Partial Module modText
                         result.Append(Toggle4ResultHead & toggle4Count.ToString() & Toggle4ResultTail)
                         result.Append(Toggle4MatchResultHead & toggle4Matches.ToString() & Toggle4MatchResultTail)
 
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4OpenCode) & Toggle4BufferHead & toggle4Count.ToString() & Chr(Toggle4CloseCode))
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle4MatchOpenCode) & Toggle4MatchBufferHead & toggle4Matches.ToString() & Chr(Toggle4MatchCloseCode))
+                        CollectedText.Append(Chr(Toggle4OpenCode) & Toggle4BufferHead & toggle4Count.ToString() & Chr(Toggle4CloseCode))
+                        CollectedText.Append(Chr(Toggle4MatchOpenCode) & Toggle4MatchBufferHead & toggle4Matches.ToString() & Chr(Toggle4MatchCloseCode))
 
                     End If
 
@@ -290,17 +290,17 @@ Partial Module modText
                         For s = Toggle5First To IlIIlIlIIlIIIllIlIIIIllI - Toggle5LastOffset
 
                             If State113 Then State114 = State113
-                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle5Skip Then
+                            If StoredEntries(s) <> Toggle5Skip Then
                                 State40 = State115
 
                                 ' Integer addition is overflow-checked in Visual Basic. A
                                 ' large indent sum throws OverflowException, which the Catch
                                 ' only logs, so the total for this block is never written.
-                                toggle5Indent += IlIIlIlIIlIIIllIlIlIIIlI(s)
+                                toggle5Indent += HitCounts(s)
 
                                 ' Each kept line is appended with its own indent, and the
                                 ' block total is the sum of those indents.
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle5IndentOpenCode) & IlIIlIlIIlIIIllIlIlIIIlI(s).ToString() & Chr(Toggle5IndentCloseCode))
+                                CollectedText.Append(StoredEntries(s) & Chr(Toggle5IndentOpenCode) & HitCounts(s).ToString() & Chr(Toggle5IndentCloseCode))
                                 If State71 Then State116 = State71
                                 If State117 Then State118 = State117
                             End If
@@ -309,7 +309,7 @@ Partial Module modText
                         State119 += State44
 
                         result.Append(Toggle5ResultHead & toggle5Indent.ToString() & Toggle5ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle5OpenCode) & Toggle5BufferHead & toggle5Indent.ToString() & Chr(Toggle5CloseCode))
+                        CollectedText.Append(Chr(Toggle5OpenCode) & Toggle5BufferHead & toggle5Indent.ToString() & Chr(Toggle5CloseCode))
                         If State121 Then State44 = State122
 
                         State123 += State17
@@ -329,15 +329,15 @@ Partial Module modText
                             ' And does not short-circuit, so Indents(s) is read for every s,
                             ' including skipped lines. Indents must cover the whole loop
                             ' range.
-                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle6Skip And Not (IlIIlIlIIlIIIllIlIlIIIlI(s) = Toggle6SkipIndent) Then
-                                toggle6Indent += IlIIlIlIIlIIIllIlIlIIIlI(s)
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle6IndentOpenCode) & IlIIlIlIIlIIIllIlIlIIIlI(s).ToString() & Chr(Toggle6IndentCloseCode))
+                            If StoredEntries(s) <> Toggle6Skip And Not (HitCounts(s) = Toggle6SkipIndent) Then
+                                toggle6Indent += HitCounts(s)
+                                CollectedText.Append(StoredEntries(s) & Chr(Toggle6IndentOpenCode) & HitCounts(s).ToString() & Chr(Toggle6IndentCloseCode))
                             End If
                             State119 += State130
                         Next
 
                         result.Append(Toggle6ResultHead & toggle6Indent.ToString() & Toggle6ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle6OpenCode) & Toggle6BufferHead & toggle6Indent.ToString() & Chr(Toggle6CloseCode))
+                        CollectedText.Append(Chr(Toggle6OpenCode) & Toggle6BufferHead & toggle6Indent.ToString() & Chr(Toggle6CloseCode))
 
                         If State64 Then State30 = State40
                         State131 += State44
@@ -352,7 +352,7 @@ Partial Module modText
                         result.Append(Toggle7ResultText)
                         ' No lines are scanned here. Only StartPosition and EndPosition are
                         ' recorded.
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle7OpenCode) & Toggle7StartHead & StartPosition.ToString() & Chr(Toggle7MidCode) & Toggle7EndHead & EndPosition.ToString() & Chr(Toggle7CloseCode))
+                        CollectedText.Append(Chr(Toggle7OpenCode) & Toggle7StartHead & StartPosition.ToString() & Chr(Toggle7MidCode) & Toggle7EndHead & EndPosition.ToString() & Chr(Toggle7CloseCode))
                         If State64 Then State59 = State31
                         State124 = True
                     End If
@@ -386,20 +386,20 @@ Partial Module modText
 
                             ' And does not short-circuit, so Lines(s - Toggle8PreviousOffset)
                             ' is read even when Lines(s) equals Toggle8Skip.
-                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle8Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle8PreviousOffset) Then
+                            If StoredEntries(s) <> Toggle8Skip And StoredEntries(s) = StoredEntries(s - Toggle8PreviousOffset) Then
                                 toggle8Count += Toggle8Step
                                 ' lastText ends up holding the last repeated line in the
                                 ' range, not the first.
-                                lastText = IlIIlIlIIlIIIllIlIlIIlIl(s)
+                                lastText = StoredEntries(s)
 
-                                If Regex.IsMatch(IlIIlIlIIlIIIllIlIlIIlIl(s), Toggle8Pattern) Then
+                                If Regex.IsMatch(StoredEntries(s), Toggle8Pattern) Then
                                     toggle8Matches += Toggle8MatchStep
-                                    lastMatch = IlIIlIlIIlIIIllIlIlIIlIl(s)
+                                    lastMatch = StoredEntries(s)
                                     State17 = State143
                                 End If
 
                                 State37 += State136
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s) & Chr(Toggle8LineCode))
+                                CollectedText.Append(StoredEntries(s) & Chr(Toggle8LineCode))
                             End If
                         Next
 
@@ -408,7 +408,7 @@ Partial Module modText
                         ' Only the last repeated line and the last matching line are reported,
                         ' each after a regex rewrite. The counts cover every hit.
                         result.Append(Toggle8ResultHead & toggle8Count.ToString() & Toggle8ResultTextHead & Regex.Replace(lastText, Toggle8ResultFind, Toggle8ResultReplace) & Toggle8ResultMatchHead & toggle8Matches.ToString() & Toggle8ResultMatchTextHead & Regex.Replace(lastMatch, Toggle8ResultMatchFind, Toggle8ResultMatchReplace) & Toggle8ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle8OpenCode) & Toggle8BufferHead & toggle8Count.ToString() & Toggle8BufferTextHead & Regex.Replace(lastText, Toggle8BufferFind, Toggle8BufferReplace) & Toggle8BufferMatchHead & toggle8Matches.ToString() & Toggle8BufferMatchTextHead & Regex.Replace(lastMatch, Toggle8BufferMatchFind, Toggle8BufferMatchReplace) & Toggle8BufferTail & Chr(Toggle8CloseCode))
+                        CollectedText.Append(Chr(Toggle8OpenCode) & Toggle8BufferHead & toggle8Count.ToString() & Toggle8BufferTextHead & Regex.Replace(lastText, Toggle8BufferFind, Toggle8BufferReplace) & Toggle8BufferMatchHead & toggle8Matches.ToString() & Toggle8BufferMatchTextHead & Regex.Replace(lastMatch, Toggle8BufferMatchFind, Toggle8BufferMatchReplace) & Toggle8BufferTail & Chr(Toggle8CloseCode))
 
                         If State75 Then State46 = State75
                     End If
@@ -422,18 +422,18 @@ Partial Module modText
                         For s = Toggle9FirstBase + Toggle9FirstOffset To IlIIlIlIIlIIIllIlIIIIllI - Toggle9LastOffset
                             State13 += State30
 
-                            If IlIIlIlIIlIIIllIlIlIIlIl(s) <> Toggle9Skip And IlIIlIlIIlIIIllIlIlIIlIl(s) = IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9PreviousOffset) Then
+                            If StoredEntries(s) <> Toggle9Skip And StoredEntries(s) = StoredEntries(s - Toggle9PreviousOffset) Then
 
                                 ' The line written is taken from Toggle9LineOffset and the
                                 ' line cleared from Toggle9ClearOffset. Neither has to be the
                                 ' line just compared.
-                                IlIIlIlIIlIIIllIIlllIIll.Append(IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9LineOffset) & Chr(Toggle9LineCode))
+                                CollectedText.Append(StoredEntries(s - Toggle9LineOffset) & Chr(Toggle9LineCode))
                                 ' Lines is overwritten in place while the loop is still
                                 ' reading it, so a later comparison with Lines(s -
                                 ' Toggle9PreviousOffset) can see Toggle9ClearedText instead of
                                 ' the stored line. The cleared entries also stay in place for
                                 ' later calls.
-                                IlIIlIlIIlIIIllIlIlIIlIl(s - Toggle9ClearOffset) = Toggle9ClearedText
+                                StoredEntries(s - Toggle9ClearOffset) = Toggle9ClearedText
                                 toggle9Count += Toggle9Step
 
                                 If State142 Then State42 = State142
@@ -441,7 +441,7 @@ Partial Module modText
                         Next
 
                         result.Append(Toggle9ResultHead & toggle9Count.ToString() & Toggle9ResultTail)
-                        IlIIlIlIIlIIIllIIlllIIll.Append(Chr(Toggle9OpenCode) & Toggle9BufferHead & toggle9Count.ToString() & Chr(Toggle9CloseCode))
+                        CollectedText.Append(Chr(Toggle9OpenCode) & Toggle9BufferHead & toggle9Count.ToString() & Chr(Toggle9CloseCode))
                         ' Sort runs only after the Toggle9 total is written, so the entries
                         ' appended above follow the line order from before the sort.
                         Sort()
@@ -456,7 +456,7 @@ Partial Module modText
                 WriteDebug(TraceLeaveText)
                 ' The original input line is wrapped and appended last, after the leave trace.
                 ' It is skipped if any earlier step threw.
-                IlIIlIlIIlIIIllIIlllIIll.Append(Chr(SourceOpenCode) & SourceHead & lineText & SourceTail & Chr(SourceCloseCode))
+                CollectedText.Append(Chr(SourceOpenCode) & SourceHead & lineText & SourceTail & Chr(SourceCloseCode))
             Catch ex As Exception
                 ' Only the fixed ErrorText is logged, not the exception. Anything already
                 ' appended to result or Buffer stays there.

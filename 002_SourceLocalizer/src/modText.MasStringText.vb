@@ -3,7 +3,7 @@ Partial Module modText
 
     Partial Public Class clMasString
         Public Function GetTheString()
-            Return IlIIlIlIIlIIIllIIlllIIll.ToString()
+            Return CollectedText.ToString()
         End Function
     End Class
 

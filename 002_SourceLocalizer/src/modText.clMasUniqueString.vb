@@ -85,13 +85,13 @@ Partial Module modText
                         ' Positions from later occurrences are appended after the first one, each
                         ' preceded by Chr(nListLimit), so one entry holds every place the string
                         ' was seen.
-                        lstStrings(nIndex).IlIIlIlIIlIIIlllIIllIlIl += Chr(nListLimit) & _
+                        lstStrings(nIndex).placeList += Chr(nListLimit) & _
                             place
                         ' Tags are gathered the same way, each preceded by Chr(nRemLimit).
                         lstStrings(nIndex).tag += Chr(nRemLimit) & _
                             tag
                         ' Links are gathered the same way, each preceded by Chr(nSvLimit).
-                        lstStrings(nIndex).IlIIlIlIIlIIlIlIIIllIIlI += Chr(nSvLimit) & _
+                        lstStrings(nIndex).svLinks += Chr(nSvLimit) & _
                             sv
                         ' This count is what SortByCount ranks on; a new entry starts at
                         ' nStartCount.
@@ -104,9 +104,9 @@ Partial Module modText
             ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
             If bAddNew Then
                 Line.value = value
-                Line.IlIIlIlIIlIIIlllIIllIlIl = place
+                Line.placeList = place
                 Line.tag = tag
-                Line.IlIIlIlIIlIIlIlIIIllIIlI = sv
+                Line.svLinks = sv
                 Line.count = nStartCount
                 lstStrings.Add(Line)
             End If
@@ -133,7 +133,7 @@ Partial Module modText
                     ' присваиваем ссылку найденной строке
                     If lstStrings(nIndex).value = value Then
                         bAddNew = False
-                        lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII = link
+                        lstStrings(nIndex).assignedLink = link
                         lstStrings(nIndex).count += nSvGrowth
                     End If
                 Next
@@ -143,7 +143,7 @@ Partial Module modText
             ' добавляем только если строка не совпадает с уже имеющимися, иначе просто увеличиваем счётчик
             If bAddNew Then
                 Line.value = value
-                Line.IlIIlIlIIlIIIlllIIlIlIII = link
+                Line.assignedLink = link
                 ' A new entry made here has only value, link and count set.
                 Line.count = nSvStartCount
                 ' добавление новой записи в список
@@ -172,7 +172,7 @@ Partial Module modText
                     ' several entries, the link of the last matching one is returned.
                     If lstStrings(nIndex).value = value Then
                         ' определяем ссылку
-                        lResult = lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII
+                        lResult = lstStrings(nIndex).assignedLink
                     End If
                 Next
             End If
@@ -205,7 +205,7 @@ Partial Module modText
                         End If
                         ' Each item is the text, then sValueSeparator, then its link.
                         lResult &= lstStrings(nIndex).value & sValueSeparator & _
-                            lstStrings(nIndex).IlIIlIlIIlIIIlllIIlIlIII
+                            lstStrings(nIndex).assignedLink
                     End If
                 Next
             End If

@@ -11,7 +11,7 @@ Public Class ListsTests
         list.Add("beta", "b.pas:7", "form", "3")
         list.AddLink("gamma", "G1")
         list.AddLink("beta", "B1")
-        Assert.Equal(3, list.IlIIlIlIlIIlIIlIIlIIIIll())
+        Assert.Equal(3, list.ElementCount())
         Assert.Equal("B1", list.GetLink("beta"))
         Assert.Equal("G1", list.GetLink("gamma"))
         Assert.Equal("", list.GetLink("delta"))
