@@ -2,202 +2,202 @@ Imports System.Text.RegularExpressions
 
 Partial Module Module1
     ' Hidden routines whose code this program does not hold: they do nothing, and a function returns Nothing.
-    Public Function IlIIlIlIIllIlIlIIllllIII(ByVal source As String) As String
+    Public Function ToReportText(ByVal source As String) As String
         Return Nothing
     End Function
-    Public Function IlIIlIlIlIIlIIlIlIIIIlII(ByVal name As String) As System.Text.Encoding
+    Public Function EncodingFromName(ByVal name As String) As System.Text.Encoding
         Return Nothing
     End Function
-    Public Sub IlIIlIlIIlIIIIllIllIlIIl(ByVal message As String)
+    Public Sub LogProcessingError(ByVal message As String)
     End Sub
 
     Public Class clHiddenReport
-        Public IlIIlIlIIllIlIlIIIllIlIl As String
-        Public IlIIlIlIIllIIllllIIlIIIl As String
-        Public IlIIlIlIIllIIllllIIlIIll As String
-        Public IlIIlIlIIllIIIIlIIlIIlll As String
-        Public IlIIlIlIIllIIIIlIIlIlIlI As String
+        Public ExcludedTextLines As String
+        Public UnmatchedBlockLines As String
+        Public BlockTranslationEntries As String
+        Public WrittenFileList As String
+        Public WrittenFileReferences As String
     End Class
     Private Class clHiddenSettings
-        Public IlIIlIlIIlIIIlllIIlIlIlI As Boolean
-        Public IlIIlIlIlIIlIlIlIIlIlIII As String
-        Public IlIIlIlIlIIlIlIlIIlIIlIl As String
+        Public WriteRewrittenFile As Boolean
+        Public OutputSuffixFirstPart As String
+        Public OutputSuffixSecondPart As String
     End Class
-    Public IlIIlIlIIlIIIIlllIIlIIll As New clHiddenReport
-    Private IlIIlIlIIlIIIIlllIIlIlIl As New clHiddenSettings
+    Public IndexReport As New clHiddenReport
+    Private IndexWriteSettings As New clHiddenSettings
     Public IlIIlIlIIllIIlllIIlIIlll As New System.Text.StringBuilder
     Public IlIIlIlIIllIIlllIIlIIIll As New System.Text.StringBuilder
     Public IlIIlIlIIllIIlllIIlIlIII As New System.Text.StringBuilder
-    Public IlIIlIlIIllIIllIlIIIIIll As Integer
-    Public IlIIlIlIIllIIllIlIIIIIIl As Integer
-    Public IllIIlIIIIllIlIlIIlIIIIl As Integer
-    Public IllIIlIIIIllIIlIIIllIIll As Integer
-    Public IllIIlIIIIllIIlIIIllIlIl As Integer
-    Public IllIIlIIIIllIIlIIlllIllI As Integer
-    Public IllIIlIIIIllIIlIlIlIlIIl As Integer
-    Public IllIIlIIIIllIIlIlIlIIIll As Integer
-    Public IllIIlIIIIllIIlIlIlIlIlI As Integer
-    Public IllIIlIIIIllIIlIIlIllIII As Integer
-    Public IllIIlIIIIllIIlIIIlIIllI As Integer
-    Public IllIIlIIIIIllIIllIIlIlII As Integer
-    Public IllIIlIIIIIllIIlIlllIlII As Integer
-    Public IllIIlIIIIIllIIlIlllIlIl As Integer
-    Public IllIIlIIIIIllIIllIlIlIII As Integer
-    Public IllIIlIIIIIllIIllIIIIIlI As Integer
-    Public IllIIlIIIIIllIIlIIlIIlll As Integer
-    Public IllIIlIIIIIlIlIIIlIIIIlI As Integer
-    Public IllIIlIIIIIlIlIIIllIlIlI As Integer
-    Public IllIIlIIIIIlIIllIIllIIll As Integer
-    Public IllIIlIIIIIlIIllIIllIIIl As Integer
-    Public IllIIlIIIIIlIIllIIllIIlI As Integer
-    Public IllIIlIIIIIlIIllIlllIIlI As Integer
-    Public IllIIlIIIIIlIIIlIIlIIIll As Integer
-    Public IllIIlIIIIIlIllllIIllIII As Integer
-    Public IllIIlIIIIIlIlllIlIIIIIl As Integer
-    Public IllIIlIIIIIlIlllIlllIIIl As Integer
-    Public IllIIlIIIIIlIllllIIIIIll As Integer
-    Public IllIIlIIIIIllIlIlIlIIIll As Integer
-    Public IllIIlIIIIIllIlIlIlIIlll As Integer
-    Public IllIIlIIIIIllIlIlIlIlIII As Integer
-    Public IllIIlIIIIIllIlIlIIIIlll As Integer
-    Public IllIIlIIIIllIlIlIIlIIlIl As String
-    Public IllIIlIIIIllIIlIlIIllIIl As String
-    Public IllIIlIIIIllIIlIlIIlIIll As String
-    Public IllIIlIIIIllIIlIIlIIIlII As String
-    Public IllIIlIIIIllIIlIIlIIIIlI As String
-    Public IllIIlIIIIllIIlIIllIIIlI As String
-    Public IllIIlIIIIllIIlIIIlllIIl As String
-    Public IllIIlIIIIllIIlIIIIlIlIl As String
-    Public IllIIlIIIIllIIlIlIIIlIIl As String
-    Public IllIIlIIIIllIIlIlIIIlIlI As String
-    Public IllIIlIIIIllIIlIlIIIIIlI As String
-    Public IllIIlIIIIIllIIllIIllIlI As String
-    Public IllIIlIIIIIllIIllIIlIIlI As String
-    Public IllIIlIIIIIllIIlIlIIIlIl As String
-    Public IllIIlIIIIIllIIlIllIlIII As String
-    Public IllIIlIIIIIllIIlIIlllIlI As String
-    Public IllIIlIIIIIllIIllIIIlIIl As String
-    Public IllIIlIIIIIllIIllIIIIlII As String
-    Public IllIIlIIIIIllIIllIIIIllI As String
-    Public IllIIlIIIIIllIIlIlIlIIlI As String
-    Public IllIIlIIIIIlIlIIlIIlIlII As String
-    Public IllIIlIIIIIlIlIIIIllIllI As String
-    Public IllIIlIIIIIlIlIIIIllIIIl As String
-    Public IllIIlIIIIIlIlIIIIlllIlI As String
-    Public IllIIlIIIIIlIlIIIIIlIllI As String
-    Public IllIIlIIIIIlIlIIlIlIIlll As String
-    Public IllIIlIIIIIlIlIIlIIIlIIl As String
-    Public IllIIlIIIIIlIlIIlIIIIIIl As String
-    Public IllIIlIIIIIlIlIIIlIlIIIl As String
-    Public IllIIlIIIIIlIlIIIIlIIIIl As String
-    Public IllIIlIIIIIlIlIIIIlIIlIl As String
-    Public IllIIlIIIIIlIllIlIIllIII As String
-    Public IllIIlIIIIIlIllIIlIIIIIl As String
-    Public IllIIlIIIIIlIllIIllIIllI As String
-    Public IllIIlIIIIIlIllIIIlllIIl As String
-    Public IllIIlIIIIIlIllIIIllIIll As String
-    Public IllIIlIIIIIlIllIIIllIIIl As String
-    Public IllIIlIIIIIlIllIIIIlIIIl As String
-    Public IllIIlIIIIIlIllIIlllIllI As String
-    Public IllIIlIIIIIlIllIlIlIIllI As String
-    Public IllIIlIIIIIlIllIlIlIIIll As String
-    Public IllIIlIIIIIlIllIlIlIIIIl As String
-    Public IllIIlIIIIIlIllIlIIIIIIl As String
-    Public IllIIlIIIIIlIllIIlIlIllI As String
-    Public IllIIlIIIIIlIllIIlIlIIlI As String
-    Public IllIIlIIIIIlIllIIIlIlIII As String
-    Public IllIIlIIIIIlIllIIIlIIIlI As String
-    Public IllIIlIIIIIlIIlllIIlIIll As String
-    Public IllIIlIIIIIlIIllIlIIlIIl As String
-    Public IllIIlIIIIIlIIllIlIIIlII As String
-    Public IllIIlIIIIIlIIllIlIIIlll As String
-    Public IllIIlIIIIIlIIllIllIIIll As String
-    Public IllIIlIIIIIlIIllIllIIlll As String
-    Public IllIIlIIIIIlIIllIIllIlII As String
-    Public IllIIlIIIIIlIIllIIIlIlll As String
-    Public IllIIlIIIIIlIIllIlllIllI As String
+    Public IndexLineCount As Integer
+    Public IndexCodeCount As Integer
+    Public FileHeaderLeadingCharCode As Integer
+    Public InitialIndexLineCount As Integer
+    Public InitialIndexCodeCount As Integer
+    Public InitialRuleIndex As Integer
+    Public InitialReplaceTotal As Integer
+    Public InitialFoundTotal As Integer
+    Public InitialSourceLineNumber As Integer
+    Public MinimumRuleCount As Integer
+    Public SettingsRuleFirstIndex As Integer
+    Public SettingsRuleLastIndexOffset As Integer
+    Public MinimumLineCount As Integer
+    Public FirstSourceLineNumber As Integer
+    Public SourceLineIndexOffset As Integer
+    Public ExcludedLineStartCharCode As Integer
+    Public ExcludedLinePathCharCode As Integer
+    Public LineRuleFirstIndex As Integer
+    Public LineRuleLastIndexOffset As Integer
+    Public UnmatchedBlockLineOpeningCharCode As Integer
+    Public UnmatchedBlockLineClosingCharCode As Integer
+    Public UnmatchedBlockLineEndCharCode As Integer
+    Public MinimumReplaceMatchCount As Integer
+    Public MissingTranslationOpeningCharCode As Integer
+    Public MissingTranslationClosingCharCode As Integer
+    Public MissingTranslationEndCharCode As Integer
+    Public WrittenFileEndCharCode As Integer
+    Public SuffixedFileEndCharCode As Integer
+    Public FileReferenceEndCharCode As Integer
+    Public MinimumOutputLineCount As Integer
+    Public FirstOutputLineNumber As Integer
+    Public OutputLineIndexOffset As Integer
+    Public FileHeaderLabel As String
+    Public FileHeaderEnding As String
+    Public InitialBlockHints As String
+    Public InitialBlockTextList As String
+    Public InitialBlockTranslation As String
+    Public InitialBlockContext As String
+    Public InitialBlockNotes As String
+    Public InitialBlockPattern As String
+    Public InitialFilePath As String
+    Public DefaultRemovePattern As String
+    Public DefaultExcludePattern As String
+    Public EncodingRuleType As String
+    Public RemoveRuleType As String
+    Public ExcludeRuleType As String
+    Public InitialSourceLine As String
+    Public DefaultSourceLanguage As String
+    Public UnsetRemovePattern As String
+    Public RemovedTextReplacement As String
+    Public UnsetExcludePattern As String
+    Public ExcludedLinePathLabel As String
+    Public ExcludedLineNumberLabel As String
+    Public LanguageRuleType As String
+    Public LanguageTestedGroupName As String
+    Public LanguageGroupName As String
+    Public BlockRuleType As String
+    Public BlockMarkerReplacement As String
+    Public HintsMatchSuffix As String
+    Public BlockHintsPattern As String
+    Public HintItemOpening As String
+    Public HintFirstGroupName As String
+    Public HintItemSeparator As String
+    Public HintSecondGroupName As String
+    Public HintItemClosing As String
+    Public ContextMatchSuffix As String
+    Public BlockContextPattern As String
+    Public ContextGroupName As String
+    Public NotesMatchSuffix As String
+    Public BlockNotesPattern As String
+    Public NoteItemOpening As String
+    Public NoteFirstGroupName As String
+    Public NoteItemSeparator As String
+    Public NoteSecondGroupName As String
+    Public NoteItemClosing As String
+    Public TranslationMatchSuffix As String
+    Public BlockTranslationPattern As String
+    Public TranslationItemOpening As String
+    Public TranslationFirstGroupName As String
+    Public TranslationItemSeparator As String
+    Public TranslationSecondGroupName As String
+    Public TranslationItemClosing As String
+    Public UnmatchedBlockLinePattern As String
+    Public UnmatchedBlockLineLabel As String
+    Public UnmatchedBlockLineNumberLabel As String
+    Public UnmatchedBlockLineTextLabel As String
+    Public TextListSeparator As String
+    Public ReplaceRuleType As String
     Public IllIIlIIIIIlIIlllIlIIIll As String
     Public IllIIlIIIIIlIIlllIIIIIll As String
-    Public IllIIlIIIIIlIIlllIIIIIIl As String
-    Public IllIIlIIIIIlIIlllIIIlIlI As String
-    Public IllIIlIIIIIlIIlllIIIIIlI As String
-    Public IllIIlIIIIIlIIllIlIllIIl As String
-    Public IllIIlIIIIIlIIllIlIlIIlI As String
-    Public IllIIlIIIIIlIIllIIlIIlIl As String
-    Public IllIIlIIIIIlIIIllIIlIllI As String
-    Public IllIIlIIIIIlIIIlIlIIIllI As String
-    Public IllIIlIIIIIlIIIlIlIIlIlI As String
-    Public IllIIlIIIIIlIIIlIllIIlll As String
-    Public IllIIlIIIIIlIIIlIllIIIlI As String
-    Public IllIIlIIIIIlIIIlIIlllIII As String
-    Public IllIIlIIIIIlIIIlIIIlIIll As String
-    Public IllIIlIIIIIlIIIlIIIlIIIl As String
-    Public IllIIlIIIIIlIIIlIIIllIII As String
-    Public IllIIlIIIIIlIIIlIlllIlll As String
-    Public IllIIlIIIIIlIIIlIlllIIlI As String
-    Public IllIIlIIIIIlIIIllIlIIlll As String
-    Public IllIIlIIIIIlIIIllIIIIIIl As String
-    Public IllIIlIIIIIlIIIllIIIlIlI As String
-    Public IllIIlIIIIIlIIIlIlIlIIll As String
-    Public IllIIlIIIIIlIllllIIllIIl As String
-    Public IllIIlIIIIIlIlllIlIIlIlI As String
-    Public IllIIlIIIIIlIlllIllIIllI As String
-    Public IllIIlIIIIIlIlllIllIIIlI As String
-    Public IllIIlIIIIIlIlllIIlllIII As String
-    Public IllIIlIIIIIlIlllIIIlIllI As String
-    Public IllIIlIIIIIlIlllIIIllIlI As String
-    Public IllIIlIIIIIlIlllIIIlIlIl As String
-    Public IllIIlIIIIIlIlllIlllIlll As String
-    Public IllIIlIIIIIlIllllIlIIlll As String
-    Public IllIIlIIIIIlIllllIIIIlIl As String
-    Public IllIIlIIIIIlIlllIlIlIIIl As String
-    Public IllIIlIIIIIlIlllIIlIIIll As String
-    Public IllIIlIIIIIlIlllIIlIlIlI As String
-    Public IllIIlIIIIIllIlIlIIllIlI As String
-    Public IllIIlIIIIIllIlIIlIIIIll As String
-    Public IllIIlIIIIIllIlIIllIIlII As String
-    Public IllIIlIIIIIllIlIIllIlIlI As String
-    Public IllIIlIIIIIllIlIIIllIlII As String
-    Public IllIIlIIIIIllIlIIIlllIlI As String
-    Public IllIIlIIIIIllIlIIIIllIlI As String
-    Public IllIIlIIIIIllIlIIIIllIII As String
-    Public IllIIlIIIIIllIlIIllllIlI As String
-    Public IllIIlIIIIIllIlIlIIIlIII As String
-    Public IllIIlIIIIIllIlIIlIllIIl As String
+    Public UnsetBlockTranslation As String
+    Public BlockEntryOpening As String
+    Public UnsetBlockTextList As String
+    Public TextListOpening As String
+    Public TextListClosing As String
+    Public UnsetBlockHints As String
+    Public HintsBlockLineStart As String
+    Public HintsBlockOpening As String
+    Public HintsBlockClosing As String
+    Public UnsetBlockContext As String
+    Public ContextBlockLineStart As String
+    Public ContextBlockOpening As String
+    Public ContextBlockClosing As String
+    Public UnsetBlockNotes As String
+    Public NotesBlockLineStart As String
+    Public NotesBlockOpening As String
+    Public NotesBlockClosing As String
+    Public BlockEntryEnding As String
+    Public MissingTranslationLabel As String
+    Public MissingTranslationLineLabel As String
+    Public MissingTranslationTextLabel As String
+    Public MissingTranslationMessage As String
+    Public ClearedBlockTextList As String
+    Public ClearedBlockHints As String
+    Public ClearedBlockContext As String
+    Public ClearedBlockNotes As String
+    Public LineCountMismatchMessage As String
+    Public LineCountMismatchMessageEnd As String
+    Public WrittenFileLabel As String
+    Public EmptyOutputSuffix As String
+    Public SuffixedFileLabel As String
+    Public FileReferenceListStart As String
+    Public FileReferenceOpening As String
+    Public FileReferencePathPattern As String
+    Public FileReferencePathReplacement As String
+    Public FileReferenceMiddle As String
+    Public FileReferenceClosing As String
+    Public EmptyReferenceOutputSuffix As String
+    Public SuffixedReferenceOpening As String
+    Public SuffixedReferencePathPattern As String
+    Public SuffixedReferencePathReplacement As String
+    Public SuffixedReferenceMiddle As String
+    Public SuffixedReferenceClosing As String
+    Public FileReferenceEnding As String
+    Public IndexFileErrorMessage As String
+    Public IndexFileErrorLineLabel As String
 
-    Private Sub IlIIlIlIIllIIllIlIIIIllI(sFilePath As String, sText As String, sExcludeText As String, sFile As String, iStart As Integer, arrTypes As String(), arrPatterns As String())
+    Private Sub ProcessIndexFile(sFilePath As String, sText As String, sExcludeText As String, sFile As String, iRuleCount As Integer, arrTypes As String(), arrPatterns As String())
 
         ' Headers go to all three report buffers before any checks, so a file with too few rules
         ' still gets a header.
-        Dim sHeader As String = Chr(IllIIlIIIIllIlIlIIlIIIIl) & IllIIlIIIIllIlIlIIlIIlIl & IlIIlIlIIllIlIlIIllllIII(sFilePath) & IllIIlIIIIllIIlIlIIllIIl
+        Dim sHeader As String = Chr(FileHeaderLeadingCharCode) & FileHeaderLabel & ToReportText(sFilePath) & FileHeaderEnding
         IlIIlIlIIllIIlllIIlIIlll.Append(sHeader)
         IlIIlIlIIllIIlllIIlIIIll.Append(sHeader)
         IlIIlIlIIllIIlllIIlIlIII.Append(sHeader)
 
-        Dim sHints As String = IllIIlIIIIllIIlIlIIlIIll
-        Dim sTextList As String = IllIIlIIIIllIIlIIlIIIlII
-        Dim sTranslation As String = IllIIlIIIIllIIlIIlIIIIlI
-        Dim sContext As String = IllIIlIIIIllIIlIIllIIIlI
-        Dim sNotes As String = IllIIlIIIIllIIlIIIlllIIl
+        Dim sHints As String = InitialBlockHints
+        Dim sTextList As String = InitialBlockTextList
+        Dim sTranslation As String = InitialBlockTranslation
+        Dim sContext As String = InitialBlockContext
+        Dim sNotes As String = InitialBlockNotes
         ' Module totals are reset up front and set at the end even after a failure, so callers see
         ' the partial counts reached before the error.
-        IlIIlIlIIllIIllIlIIIIIll = IllIIlIIIIllIIlIIIllIIll
-        IlIIlIlIIllIIllIlIIIIIIl = IllIIlIIIIllIIlIIIllIlIl
+        IndexLineCount = InitialIndexLineCount
+        IndexCodeCount = InitialIndexCodeCount
         Dim bPending As Boolean = False
-        Dim sBlockPattern As String = IllIIlIIIIllIIlIIIIlIlIl
-        Dim i As Integer = IllIIlIIIIllIIlIIlllIllI
-        Dim iReplaceTotal As Integer = IllIIlIIIIllIIlIlIlIlIIl
-        Dim iFoundTotal As Integer = IllIIlIIIIllIIlIlIlIIIll
-        Dim iLine As Integer = IllIIlIIIIllIIlIlIlIlIlI
-        Dim sPath As String = IllIIlIIIIllIIlIlIIIlIIl
+        Dim sBlockPattern As String = InitialBlockPattern
+        Dim i As Integer = InitialRuleIndex
+        Dim iReplaceTotal As Integer = InitialReplaceTotal
+        Dim iFoundTotal As Integer = InitialFoundTotal
+        Dim iLine As Integer = InitialSourceLineNumber
+        Dim sPath As String = InitialFilePath
         ' Used for both reading and writing, so the copy keeps the source encoding. Falls back to
         ' the system default code page when no encoding rule exists.
         Dim oEncoding As System.Text.Encoding = System.Text.Encoding.Default
-        Dim sRemovePattern As String = IllIIlIIIIllIIlIlIIIlIlI
-        Dim sExcludePattern As String = IllIIlIIIIllIIlIlIIIIIlI
+        Dim sRemovePattern As String = DefaultRemovePattern
+        Dim sExcludePattern As String = DefaultExcludePattern
 
         Try
-            If iStart >= IllIIlIIIIllIIlIIlIllIII Then
+            If iRuleCount >= MinimumRuleCount Then
 
                 Dim sLine As String
                 Dim objReader As System.IO.StreamReader
@@ -206,22 +206,22 @@ Partial Module Module1
                 Dim sLanguage As String
 
                 ' Read the settings for this file
-                For i = IllIIlIIIIllIIlIIIlIIllI To iStart - IllIIlIIIIIllIIllIIlIlII
+                For i = SettingsRuleFirstIndex To iRuleCount - SettingsRuleLastIndexOffset
                     ' This constant is compared without ToUpper, so it must already be upper case
                     ' or no rule of this type will ever match. The same applies at 93 and 145.
-                    If arrTypes(i).ToUpper = IllIIlIIIIIllIIllIIllIlI Then
-                        oEncoding = IlIIlIlIlIIlIIlIlIIIIlII(arrPatterns(i))      ' Determine encoding of the file
+                    If arrTypes(i).ToUpper = EncodingRuleType Then
+                        oEncoding = EncodingFromName(arrPatterns(i))      ' Determine encoding of the file
                     End If
-                    If arrTypes(i).ToUpper = IllIIlIIIIIllIIllIIlIIlI.ToUpper Then
+                    If arrTypes(i).ToUpper = RemoveRuleType.ToUpper Then
                         sRemovePattern = arrPatterns(i)
                     End If
-                    If arrTypes(i).ToUpper = IllIIlIIIIIllIIlIlIIIlIl.ToUpper Then
+                    If arrTypes(i).ToUpper = ExcludeRuleType.ToUpper Then
                         sExcludePattern = arrPatterns(i)
                     End If
                 Next
 
                 sPath = sFilePath
-                sLine = IllIIlIIIIIllIIlIllIlIII
+                sLine = InitialSourceLine
                 ' The whole file is read and the reader closed before any writer is opened, so
                 ' output may target the same path as the input.
                 objReader = New System.IO.StreamReader(sPath, oEncoding)
@@ -237,41 +237,41 @@ Partial Module Module1
                 lstNewLines = New ArrayList()
                 lstNewLines.Clear()
 
-                sLanguage = IllIIlIIIIIllIIlIIlllIlI
+                sLanguage = DefaultSourceLanguage
 
-                If lstLines.Count >= IllIIlIIIIIllIIlIlllIlII Then
+                If lstLines.Count >= MinimumLineCount Then
 
-                    For iLine = IllIIlIIIIIllIIlIlllIlIl To lstLines.Count
-                        sLine = CStr(lstLines(iLine - IllIIlIIIIIllIIllIlIlIII))
+                    For iLine = FirstSourceLineNumber To lstLines.Count
+                        sLine = CStr(lstLines(iLine - SourceLineIndexOffset))
 
                         Dim sCheckLine As String = sLine
 
                         ' The remove pattern only cleans the copy used for the exclude test; the
                         ' report and output still use the untouched line.
-                        If sRemovePattern <> IllIIlIIIIIllIIllIIIlIIl Then
-                            sCheckLine = Regex.Replace(sLine, sRemovePattern, IllIIlIIIIIllIIllIIIIlII)
+                        If sRemovePattern <> UnsetRemovePattern Then
+                            sCheckLine = Regex.Replace(sLine, sRemovePattern, RemovedTextReplacement)
                         End If
 
-                        If sExcludePattern <> IllIIlIIIIIllIIllIIIIllI Then
+                        If sExcludePattern <> UnsetExcludePattern Then
                             ' Excluded text found in this line
                             If Regex.IsMatch(sCheckLine, sExcludePattern) Then
-                                IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIlIlIIIllIlIl = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIlIlIIIllIlIl & Chr(IllIIlIIIIIllIIllIIIIIlI) & sLine & IllIIlIIIIIllIIlIlIlIIlI & Chr(IllIIlIIIIIllIIlIIlIIlll) & sPath & IllIIlIIIIIlIlIIlIIlIlII & iLine
+                                IndexReport.ExcludedTextLines = IndexReport.ExcludedTextLines & Chr(ExcludedLineStartCharCode) & sLine & ExcludedLinePathLabel & Chr(ExcludedLinePathCharCode) & sPath & ExcludedLineNumberLabel & iLine
                             End If
                         End If
 
-                        For i = IllIIlIIIIIlIlIIIlIIIIlI To iStart - IllIIlIIIIIlIlIIIllIlIlI
+                        For i = LineRuleFirstIndex To iRuleCount - LineRuleLastIndexOffset
 
-                            If arrTypes(i).ToUpper = IllIIlIIIIIlIlIIIIllIllI Then
+                            If arrTypes(i).ToUpper = LanguageRuleType Then
                                 ' The language persists across lines until another line sets it,
                                 ' so each replacement uses the most recent language declaration
                                 ' above it.
                                 Dim regexLanguage As Match = Regex.Match(sLine, arrPatterns(i), RegexOptions.IgnoreCase)
-                                If regexLanguage.Groups.Item(IllIIlIIIIIlIlIIIIllIIIl).Success Then
-                                    sLanguage = regexLanguage.Groups.Item(IllIIlIIIIIlIlIIIIlllIlI).ToString
+                                If regexLanguage.Groups.Item(LanguageTestedGroupName).Success Then
+                                    sLanguage = regexLanguage.Groups.Item(LanguageGroupName).ToString
                                 End If
                             End If
 
-                            If arrTypes(i).ToUpper = IllIIlIIIIIlIlIIIIIlIllI.ToUpper Then
+                            If arrTypes(i).ToUpper = BlockRuleType.ToUpper Then
                                 Dim regexMatch As Match = Regex.Match(sLine, arrPatterns(i), RegexOptions.IgnoreCase)
                                 Dim sBlockText As String = sLine
 
@@ -283,31 +283,31 @@ Partial Module Module1
                                     ' The block marker is stripped before the hint, context, note
                                     ' and translation patterns are tried, so they see only the
                                     ' payload.
-                                    sBlockText = Regex.Replace(sBlockText, arrPatterns(i), IllIIlIIIIIlIlIIlIlIIlll, RegexOptions.IgnoreCase)
+                                    sBlockText = Regex.Replace(sBlockText, arrPatterns(i), BlockMarkerReplacement, RegexOptions.IgnoreCase)
 
-                                    regexMatch = Regex.Match(sBlockText & IllIIlIIIIIlIlIIlIIIlIIl, IllIIlIIIIIlIlIIlIIIIIIl, RegexOptions.IgnoreCase)
+                                    regexMatch = Regex.Match(sBlockText & HintsMatchSuffix, BlockHintsPattern, RegexOptions.IgnoreCase)
                                     If regexMatch.Success Then
                                         ' Hints and notes accumulate across the lines of a block,
                                         ' while context and translation keep only the last match.
-                                        sHints = sHints & IllIIlIIIIIlIlIIIlIlIIIl & IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIlIIIIlIIIIl).ToString.Trim) & IllIIlIIIIIlIlIIIIlIIlIl & IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIllIlIIllIII).ToString.Trim) & IllIIlIIIIIlIllIIlIIIIIl
+                                        sHints = sHints & HintItemOpening & ToReportText(regexMatch.Groups.Item(HintFirstGroupName).ToString.Trim) & HintItemSeparator & ToReportText(regexMatch.Groups.Item(HintSecondGroupName).ToString.Trim) & HintItemClosing
                                         bFound = True
                                     End If
 
-                                    regexMatch = Regex.Match(sBlockText & IllIIlIIIIIlIllIIllIIllI, IllIIlIIIIIlIllIIIlllIIl, RegexOptions.IgnoreCase)
+                                    regexMatch = Regex.Match(sBlockText & ContextMatchSuffix, BlockContextPattern, RegexOptions.IgnoreCase)
                                     If regexMatch.Success Then
-                                        sContext = IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIllIIIllIIll).ToString.Trim)
+                                        sContext = ToReportText(regexMatch.Groups.Item(ContextGroupName).ToString.Trim)
                                         bFound = True
                                     End If
 
-                                    regexMatch = Regex.Match(sBlockText & IllIIlIIIIIlIllIIIllIIIl, IllIIlIIIIIlIllIIIIlIIIl, RegexOptions.IgnoreCase)
+                                    regexMatch = Regex.Match(sBlockText & NotesMatchSuffix, BlockNotesPattern, RegexOptions.IgnoreCase)
                                     If regexMatch.Success Then
-                                        sNotes = sNotes & IllIIlIIIIIlIllIIlllIllI & IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIllIlIlIIllI).ToString.Trim) & IllIIlIIIIIlIllIlIlIIIll & IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIllIlIlIIIIl).ToString.Trim) & IllIIlIIIIIlIllIlIIIIIIl
+                                        sNotes = sNotes & NoteItemOpening & ToReportText(regexMatch.Groups.Item(NoteFirstGroupName).ToString.Trim) & NoteItemSeparator & ToReportText(regexMatch.Groups.Item(NoteSecondGroupName).ToString.Trim) & NoteItemClosing
                                         bFound = True
                                     End If
 
-                                    regexMatch = Regex.Match(sBlockText & IllIIlIIIIIlIllIIlIlIllI, IllIIlIIIIIlIllIIlIlIIlI, RegexOptions.IgnoreCase)
+                                    regexMatch = Regex.Match(sBlockText & TranslationMatchSuffix, BlockTranslationPattern, RegexOptions.IgnoreCase)
                                     If regexMatch.Success Then
-                                        sTranslation = IllIIlIIIIIlIllIIIlIlIII & IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIllIIIlIIIlI).ToString.Trim) & IllIIlIIIIIlIIlllIIlIIll & IlIIlIlIIllIlIlIIllllIII(regexMatch.Groups.Item(IllIIlIIIIIlIIllIlIIlIIl).ToString.Trim) & IllIIlIIIIIlIIllIlIIIlII
+                                        sTranslation = TranslationItemOpening & ToReportText(regexMatch.Groups.Item(TranslationFirstGroupName).ToString.Trim) & TranslationItemSeparator & ToReportText(regexMatch.Groups.Item(TranslationSecondGroupName).ToString.Trim) & TranslationItemClosing
                                         bFound = True
                                     End If
 
@@ -315,19 +315,19 @@ Partial Module Module1
                                         ' Block text that carries none of the known entries is
                                         ' either reported as a problem or collected as plain text
                                         ' for the translation entry.
-                                        If Regex.IsMatch(sBlockText, IllIIlIIIIIlIIllIlIIIlll) Then
-                                            IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIIl = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIIl & IllIIlIIIIIlIIllIllIIIll & sFilePath & IllIIlIIIIIlIIllIllIIlll & iLine.ToString & IllIIlIIIIIlIIllIIllIlII & Chr(IllIIlIIIIIlIIllIIllIIll) & sLine & Chr(IllIIlIIIIIlIIllIIllIIIl) & Chr(IllIIlIIIIIlIIllIIllIIlI)
+                                        If Regex.IsMatch(sBlockText, UnmatchedBlockLinePattern) Then
+                                            IndexReport.UnmatchedBlockLines = IndexReport.UnmatchedBlockLines & UnmatchedBlockLineLabel & sFilePath & UnmatchedBlockLineNumberLabel & iLine.ToString & UnmatchedBlockLineTextLabel & Chr(UnmatchedBlockLineOpeningCharCode) & sLine & Chr(UnmatchedBlockLineClosingCharCode) & Chr(UnmatchedBlockLineEndCharCode)
                                         Else
-                                            sTextList = sTextList & IlIIlIlIIllIlIlIIllllIII(sBlockText.Trim) & IllIIlIIIIIlIIllIIIlIlll
+                                            sTextList = sTextList & ToReportText(sBlockText.Trim) & TextListSeparator
                                         End If
                                     End If
                                 End If
                             End If
 
-                            If arrTypes(i).ToUpper = IllIIlIIIIIlIIllIlllIllI Then
+                            If arrTypes(i).ToUpper = ReplaceRuleType Then
                                 ' Unlike the other rules, replace patterns match case-sensitively.
                                 Dim colMatches As MatchCollection = Regex.Matches(sLine, arrPatterns(i))
-                                If colMatches.Count >= IllIIlIIIIIlIIllIlllIIlI Then
+                                If colMatches.Count >= MinimumReplaceMatchCount Then
                                     modText.ApplyReplaceMatches(sLine, colMatches, IllIIlIIIIIlIIlllIlIIIll, sExcludeText, sFile, sPath, iLine, sText, True, sLanguage.ToLower, IllIIlIIIIIlIIlllIIIIIll)
                                     ' The helper exposes counts for one call only, so they are
                                     ' added to the running totals right after each call.
@@ -342,36 +342,36 @@ Partial Module Module1
                         ' running to the end of the file is never flushed.
                         If bPending Then
                             If Not Regex.IsMatch(sLine, sBlockPattern, RegexOptions.IgnoreCase) Then
-                                If sTranslation <> IllIIlIIIIIlIIlllIIIIIIl Then
-                                    IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll & IllIIlIIIIIlIIlllIIIlIlI & sTranslation
-                                    If sTextList <> IllIIlIIIIIlIIlllIIIIIlI Then
-                                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll & IllIIlIIIIIlIIllIlIllIIl & sTextList & IllIIlIIIIIlIIllIlIlIIlI
+                                If sTranslation <> UnsetBlockTranslation Then
+                                    IndexReport.BlockTranslationEntries = IndexReport.BlockTranslationEntries & BlockEntryOpening & sTranslation
+                                    If sTextList <> UnsetBlockTextList Then
+                                        IndexReport.BlockTranslationEntries = IndexReport.BlockTranslationEntries & TextListOpening & sTextList & TextListClosing
                                     End If
-                                    If sHints <> IllIIlIIIIIlIIllIIlIIlIl Then
-                                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll & IllIIlIIIIIlIIIllIIlIllI & IllIIlIIIIIlIIIlIlIIIllI & sHints & IllIIlIIIIIlIIIlIlIIlIlI
+                                    If sHints <> UnsetBlockHints Then
+                                        IndexReport.BlockTranslationEntries = IndexReport.BlockTranslationEntries & HintsBlockLineStart & HintsBlockOpening & sHints & HintsBlockClosing
                                     End If
-                                    If sContext <> IllIIlIIIIIlIIIlIllIIlll Then
-                                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll & IllIIlIIIIIlIIIlIllIIIlI & IllIIlIIIIIlIIIlIIlllIII & sContext & IllIIlIIIIIlIIIlIIIlIIll
+                                    If sContext <> UnsetBlockContext Then
+                                        IndexReport.BlockTranslationEntries = IndexReport.BlockTranslationEntries & ContextBlockLineStart & ContextBlockOpening & sContext & ContextBlockClosing
                                     End If
-                                    If sNotes <> IllIIlIIIIIlIIIlIIIlIIIl Then
-                                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll & IllIIlIIIIIlIIIlIIIllIII & IllIIlIIIIIlIIIlIlllIlll & sNotes & IllIIlIIIIIlIIIlIlllIIlI
+                                    If sNotes <> UnsetBlockNotes Then
+                                        IndexReport.BlockTranslationEntries = IndexReport.BlockTranslationEntries & NotesBlockLineStart & NotesBlockOpening & sNotes & NotesBlockClosing
                                     End If
-                                    IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIll & IllIIlIIIIIlIIIllIlIIlll
+                                    IndexReport.BlockTranslationEntries = IndexReport.BlockTranslationEntries & BlockEntryEnding
                                 Else
                                     ' A block closed without any translation entry is reported to
                                     ' the same list as unrecognised block lines, with file and
                                     ' line number.
-                                    IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIIl = IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIllllIIlIIIl & IllIIlIIIIIlIIIllIIIIIIl & sFilePath & IllIIlIIIIIlIIIllIIIlIlI & iLine.ToString & IllIIlIIIIIlIIIlIlIlIIll & Chr(IllIIlIIIIIlIIIlIIlIIIll) & IllIIlIIIIIlIllllIIllIIl & Chr(IllIIlIIIIIlIllllIIllIII) & Chr(IllIIlIIIIIlIlllIlIIIIIl)
+                                    IndexReport.UnmatchedBlockLines = IndexReport.UnmatchedBlockLines & MissingTranslationLabel & sFilePath & MissingTranslationLineLabel & iLine.ToString & MissingTranslationTextLabel & Chr(MissingTranslationOpeningCharCode) & MissingTranslationMessage & Chr(MissingTranslationClosingCharCode) & Chr(MissingTranslationEndCharCode)
                                 End If
 
                                 ' Translation, hints, notes, context and text list are cleared so
                                 ' the next block starts empty.
                                 bPending = False
-                                sTranslation = IllIIlIIIIIlIIlllIIIIIIl
-                                sTextList = IllIIlIIIIIlIlllIlIIlIlI
-                                sHints = IllIIlIIIIIlIlllIllIIllI
-                                sContext = IllIIlIIIIIlIlllIllIIIlI
-                                sNotes = IllIIlIIIIIlIlllIIlllIII
+                                sTranslation = UnsetBlockTranslation
+                                sTextList = ClearedBlockTextList
+                                sHints = ClearedBlockHints
+                                sContext = ClearedBlockContext
+                                sNotes = ClearedBlockNotes
                             End If
                         End If
 
@@ -380,33 +380,33 @@ Partial Module Module1
                         lstNewLines.Add(sLine)
                     Next
 
-                    If IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIIlIIIlllIIlIlIlI Then
+                    If IndexWriteSettings.WriteRewrittenFile Then
 
                         ' A mismatch means lines were lost or added, so it is reported, but the
                         ' file is still written.
                         If lstLines.Count <> lstNewLines.Count Then
-                            IlIIlIlIIlIIIIllIllIlIIl(IllIIlIIIIIlIlllIIIlIllI & sFilePath & IllIIlIIIIIlIlllIIIllIlI)
+                            LogProcessingError(LineCountMismatchMessage & sFilePath & LineCountMismatchMessageEnd)
                         End If
 
                         ' Write out the new file
-                        Dim objWriter As New System.IO.StreamWriter(sPath & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIlIII & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIIlIl, False, oEncoding)
-                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIIIlIIlIIlll &= IllIIlIIIIIlIlllIIIlIlIl & sPath & Chr(IllIIlIIIIIlIlllIlllIIIl)
+                        Dim objWriter As New System.IO.StreamWriter(sPath & IndexWriteSettings.OutputSuffixFirstPart & IndexWriteSettings.OutputSuffixSecondPart, False, oEncoding)
+                        IndexReport.WrittenFileList &= WrittenFileLabel & sPath & Chr(WrittenFileEndCharCode)
 
-                        If IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIlIII & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIIlIl <> IllIIlIIIIIlIlllIlllIlll Then
-                            IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIIIlIIlIIlll &= IllIIlIIIIIlIllllIlIIlll & sPath & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIlIII & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIIlIl & Chr(IllIIlIIIIIlIllllIIIIIll)
+                        If IndexWriteSettings.OutputSuffixFirstPart & IndexWriteSettings.OutputSuffixSecondPart <> EmptyOutputSuffix Then
+                            IndexReport.WrittenFileList &= SuffixedFileLabel & sPath & IndexWriteSettings.OutputSuffixFirstPart & IndexWriteSettings.OutputSuffixSecondPart & Chr(SuffixedFileEndCharCode)
                         End If
 
-                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIIIlIIlIlIlI &= IllIIlIIIIIlIllllIIIIlIl & IllIIlIIIIIlIlllIlIlIIIl & Regex.Replace(sPath, IllIIlIIIIIlIlllIIlIIIll, IllIIlIIIIIlIlllIIlIlIlI) & IllIIlIIIIIllIlIlIIllIlI & IlIIlIlIIllIlIlIIllllIII(sPath) & IllIIlIIIIIllIlIIlIIIIll
+                        IndexReport.WrittenFileReferences &= FileReferenceListStart & FileReferenceOpening & Regex.Replace(sPath, FileReferencePathPattern, FileReferencePathReplacement) & FileReferenceMiddle & ToReportText(sPath) & FileReferenceClosing
 
-                        If IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIlIII & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIIlIl <> IllIIlIIIIIllIlIIllIIlII Then
-                            IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIIIlIIlIlIlI &= IllIIlIIIIIllIlIIllIlIlI & Regex.Replace(sPath & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIlIII & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIIlIl, IllIIlIIIIIllIlIIIllIlII, IllIIlIIIIIllIlIIIlllIlI) & IllIIlIIIIIllIlIIIIllIlI & IlIIlIlIIllIlIlIIllllIII(sPath & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIlIII & IlIIlIlIIlIIIIlllIIlIlIl.IlIIlIlIlIIlIlIlIIlIIlIl) & IllIIlIIIIIllIlIIIIllIII
+                        If IndexWriteSettings.OutputSuffixFirstPart & IndexWriteSettings.OutputSuffixSecondPart <> EmptyReferenceOutputSuffix Then
+                            IndexReport.WrittenFileReferences &= SuffixedReferenceOpening & Regex.Replace(sPath & IndexWriteSettings.OutputSuffixFirstPart & IndexWriteSettings.OutputSuffixSecondPart, SuffixedReferencePathPattern, SuffixedReferencePathReplacement) & SuffixedReferenceMiddle & ToReportText(sPath & IndexWriteSettings.OutputSuffixFirstPart & IndexWriteSettings.OutputSuffixSecondPart) & SuffixedReferenceClosing
                         End If
 
-                        IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIllIIIIlIIlIlIlI &= IllIIlIIIIIllIlIIllllIlI & Chr(IllIIlIIIIIllIlIlIlIIIll)
+                        IndexReport.WrittenFileReferences &= FileReferenceEnding & Chr(FileReferenceEndCharCode)
 
-                        If lstNewLines.Count >= IllIIlIIIIIllIlIlIlIIlll Then
-                            For iLine = IllIIlIIIIIllIlIlIlIlIII To lstNewLines.Count
-                                sLine = CStr(lstNewLines(iLine - IllIIlIIIIIllIlIlIIIIlll))
+                        If lstNewLines.Count >= MinimumOutputLineCount Then
+                            For iLine = FirstOutputLineNumber To lstNewLines.Count
+                                sLine = CStr(lstNewLines(iLine - OutputLineIndexOffset))
                                 If iLine = lstNewLines.Count Then
                                     ' The last line is written without a line break, so no extra
                                     ' empty line is appended.
@@ -427,11 +427,11 @@ Partial Module Module1
         Catch ex As Exception
             ' Any failure, including unreadable files or invalid patterns, is logged with the path
             ' and the line being processed. The rest of the file is not processed.
-            IlIIlIlIIlIIIIllIllIlIIl(IllIIlIIIIIllIlIlIIIlIII & sPath & IllIIlIIIIIllIlIIlIllIIl & iLine.ToString)
+            LogProcessingError(IndexFileErrorMessage & sPath & IndexFileErrorLineLabel & iLine.ToString)
         End Try
 
-        IlIIlIlIIllIIllIlIIIIIll = iReplaceTotal
-        IlIIlIlIIllIIllIlIIIIIIl = iFoundTotal
+        IndexLineCount = iReplaceTotal
+        IndexCodeCount = iFoundTotal
 
     End Sub
 

@@ -308,9 +308,9 @@ Partial Module Module1
                             If entry.file = IndexProcessorName Then
                                 ' All three processors that take both settings receive
                                 ' secondSetting before firstSetting.
-                                IlIIlIlIIllIIllIlIIIIllI(buffer, LitC8CD, secondSetting, firstSetting, keyCount, keys, values)
-                                lineTotal += IlIIlIlIIllIIllIlIIIIIll
-                                codeTotal += IlIIlIlIIllIIllIlIIIIIIl
+                                ProcessIndexFile(buffer, LitC8CD, secondSetting, firstSetting, keyCount, keys, values)
+                                lineTotal += IndexLineCount
+                                codeTotal += IndexCodeCount
                             ElseIf entry.file.ToUpper = TextProcessorName.ToUpper Then
                                 ProcessTextFile(buffer, keyCount, keys, values, label, fileEncoding, entry.name, projectName & TextTitleSeparator & sectionName)
                                 ' The counts and report values are module-level results of the

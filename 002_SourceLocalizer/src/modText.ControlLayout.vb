@@ -574,7 +574,7 @@ Partial Module modText
             ' Any exception in the body ends the review of this node here. Notes already
             ' appended to earlier children stay in the document, so a failure can leave a node
             ' only partly annotated.
-            Module1.IlIIlIlIIlIIIIllIllIlIIl(LayoutReviewErrorMessage)
+            Module1.LogProcessingError(LayoutReviewErrorMessage)
         End Try
         IlIIIIlIIlIIIIlIIIlIIIlI = IlIIIIlIIlIIIIlIIIlIIIlI + IlIIIIlIIllIIIlllIIlIlll
         If IlIIIIlIIllIlIIIlIIlIlII Then

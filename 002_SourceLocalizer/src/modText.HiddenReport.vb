@@ -2,56 +2,56 @@ Option Strict Off
 Imports System.Text
 
 Partial Module modText
-    Public IlIIIIlIIlIIIlIIIIIlIIIl As String
-    Public IlIIIIlIIlIIIlIIIIIlIlIl As String
-    Public IlIIIIlIIlIIIlIIIIlIIlIl As String
-    Public IlIIIIlIIlIIIlIIIIlIIlll As String
-    Public IlIIIIlIIlIIIlIIIIlllIII As String
-    Public IlIIIIlIIlIIIlIIIlIIIIlI As String
-    Public IlIIIIlIIlIIIlIIIlIIlIlI As String
-    Public IlIIIIlIIlIIIlIIIlIlIlII As String
-    Public IlIIIIlIIlIIIlIIIllIlIII As String
-    Public IlIIIIlIIlIIIlIIIlllIlIl As String
-    Public IlIIIIlIIlIIIlIIIllllIlI As String
-    Public IlIIIIlIIlIIIlIIlIIIIlII As String
-    Public IlIIIIlIIlIIIlIIlIIIIlIl As String
-    Public IlIIIIlIIlIIIlIIlIlIlIlI As String
-    Public IlIIIIlIIlIIIllIIIllIlIl As String
-    Public IlIIIIlIIlIIIllIIllIIlII As String
-    Public IlIIIIlIIlIIIllIIllIlIIl As String
-    Public IlIIIIlIIlIIIllIlIIlIIIl As String
-    Public IlIIIIlIIlIIIllIlIIlIIlI As String
-    Public IlIIIIlIIlIIlIIlIIIlIllI As String
-    Public IlIIIIlIIlIIlIIlIIIllIlI As String
-    Public IlIIIIlIIlIIlIIlIIlIlIlI As String
-    Public IlIIIIlIIlIIlIIlIIllIlII As String
-    Public IlIIIIlIIlIIlIIlIIllIllI As String
-    Public IlIIIIlIIlIIlIIlIlIIIlIl As String
-    Public IlIIIIlIIlIIlIIlIlIIlIIl As String
-    Public IlIIIIlIIlIIlIIlIlIllIIl As String
-    Public IlIIIIlIIlIIlIIlIlIllIlI As String
-    Public IlIIIIlIIlIIlIIlIllIIIll As String
-    Public IlIIIIlIIlIIlIIlIlllIlll As String
-    Public IlIIIIlIIlIIlIIlIllllIII As String
-    Public IlIIIIlIIlIIlIIlIllllIlI As String
-    Public IlIIIIlIIlIIlIIllIIIIllI As String
-    Public IlIIIIlIIlIIlIIllIlIIIlI As String
-    Public IlIIIIlIlIIlIIlIIIIlIlll As String
-    Public IlIIIIlIlIIlIIlIIIlIIIIl As String
-    Public IlIIIIlIlIIlIIlIIIlIIIlI As String
-    Public IlIIIIlIlIIlIIlIIIlllIlI As String
-    Public IlIIIIlIlIIlIIlIIlIIIllI As String
-    Public IlIIIIlIlIIlIIlIIlllIIll As String
-    Public IlIIIIlIlIIlIIlIlIIIIIlI As String
-    Public IlIIIIlIlIIlIIlIlIIIIlII As String
-    Public IlIIIIlIlIIlIIlIlIIIIlll As String
-    Public IlIIIIlIlIIlIIlIlIlIIIIl As String
-    Public IlIIIIlIlIIlIIlIlIlIIIll As String
-    Public IlIIIIlIlIIlIlIlIIlIIIll As String
-    Public IlIIIIlIlIIlIlIlIlIlIIll As String
-    Public IlIIIIlIlIIlIlIllIlIIlII As String
-    Public IlIIIIlIlIIlIlIllIlIlIII As String
-    Public IlIIIIlIIlIIIlIIIIIlIlll As Integer
+    Public FourthEntryMarkerSeed As String
+    Public FourthEntryMarkerLanguage As String
+    Public FirstCleanMarkerPatternEnd As String
+    Public FirstCleanMarkerPatternStart As String
+    Public FourthEntryMarkerPatternEnd As String
+    Public ThirdEntryMarkerTranslatedSeparator As String
+    Public ThirdEntryMarkerOriginalSeparator As String
+    Public FourthEntryMarkerTranslatedSeparator As String
+    Public FourthEntryMarkerPatternStart As String
+    Public FourthEntryMarkerListClosing As String
+    Public FourthEntryMarkerListOpening As String
+    Public FourthEntryMarkerOtherListClosing As String
+    Public FourthEntryMarkerOriginalSeparator As String
+    Public FourthEntryMarkerOtherListOpening As String
+    Public MarkerReplaceErrorMessage As String
+    Public ThirdCleanMarkerPatternEnd As String
+    Public ThirdCleanMarkerPatternStart As String
+    Public SecondCleanMarkerPatternStart As String
+    Public SecondCleanMarkerPatternEnd As String
+    Public SecondEntryMarkerOriginalSeparator As String
+    Public SecondEntryMarkerTranslatedSeparator As String
+    Public ThirdEntryMarkerOtherListClosing As String
+    Public SecondEntryMarkerBuildKind As String
+    Public SecondEntryMarkerLanguage As String
+    Public SecondEntryMarkerPatternEnd As String
+    Public SecondEntryMarkerPatternStart As String
+    Public ThirdEntryMarkerListClosing As String
+    Public ThirdEntryMarkerOtherListOpening As String
+    Public SecondEntryMarkerSeed As String
+    Public ThirdEntryMarkerPatternStart As String
+    Public ThirdEntryMarkerSeed As String
+    Public ThirdEntryMarkerPatternEnd As String
+    Public ThirdEntryMarkerListOpening As String
+    Public ThirdEntryMarkerLanguage As String
+    Public FirstEntryMarkerPatternEnd As String
+    Public FirstEntryMarkerOriginalSeparator As String
+    Public FirstEntryMarkerTranslatedSeparator As String
+    Public FirstEntryMarkerPatternStart As String
+    Public SecondTranslatedRewritePattern As String
+    Public FirstEntryMarkerSeed As String
+    Public FirstEntryMarkerOtherListClosing As String
+    Public FirstEntryMarkerListClosing As String
+    Public FirstEntryMarkerOtherListOpening As String
+    Public FirstEntryMarkerListOpening As String
+    Public FirstEntryMarkerLanguage As String
+    Public SecondOriginalRewritePattern As String
+    Public FirstTranslatedRewritePattern As String
+    Public MarkerSearchSeparator As String
+    Public FirstOriginalRewritePattern As String
+    Public FourthEntryMarkerKind As Integer
     Public IlIIIIlIIlIIIlIIIIlIlIIl As Integer
     Public IlIIIIlIIlIIIlIIIllIIlII As Integer
     Public IlIIIIlIIlIIIlIIlIIIIIIl As Integer
@@ -64,19 +64,19 @@ Partial Module modText
     Public IlIIIIlIIlIIlIIlIIllIlll As Integer
     Public IlIIIIlIIlIIlIIlIIlllIlI As Integer
     Public IlIIIIlIIlIIlIIlIlIlIIll As Integer
-    Public IlIIIIlIIlIIlIIlIllIlIlI As Integer
+    Public SecondEntryMarkerKind As Integer
     Public IlIIIIlIIlIIlIIllIIlIIIl As Integer
-    Public IlIIIIlIIlIIlIIllIlIlIIl As Integer
-    Public IlIIIIlIlIIlIIlIIIllIIll As Integer
-    Public IlIIIIlIlIIlIIlIIlIIIlIl As Integer
+    Public ThirdEntryMarkerKind As Integer
+    Public LastMarkerNumber As Integer
+    Public SecondTranslatedRewriteCharCode As Integer
     Public IlIIIIlIlIIlIIlIIlIllIII As Integer
     Public IlIIIIlIlIIlIIlIIllIIlII As Integer
-    Public IlIIIIlIlIIlIIlIIllIlIII As Integer
-    Public IlIIIIlIlIIlIIlIIlllIIIl As Integer
+    Public FirstMarkerNumber As Integer
+    Public FirstEntryMarkerKind As Integer
     Public IlIIIIlIlIIlIIlIlIIIIIll As Integer
-    Public IlIIIIlIlIIlIIlIlIIlIIll As Integer
-    Public IlIIIIlIlIIlIlIlIIlIIllI As Integer
-    Public IlIIIIlIlIIlIlIllIIIIlll As Integer
+    Public SecondOriginalRewriteCharCode As Integer
+    Public FirstTranslatedRewriteCharCode As Integer
+    Public FirstOriginalRewriteCharCode As Integer
     Public IlIIIIlIIIIlIIIllIIIIIlI As Boolean
     Public IlIIIIlIIIIlIIllIIlIIlII As Boolean
     Public IlIIIIlIIIIlIllIlIIlIIIl As Boolean
@@ -117,9 +117,9 @@ Partial Module modText
     Public IlIIIIlIIllIlIlIIIIlIIlI As Integer
 
     ' Hidden routines whose code this program does not hold: they do nothing, and a function returns Nothing.
-    Public Sub IlIIlIlIIlIIIIllIIlllIII(ByRef entry As String, ByRef isNew As Boolean, ByVal kind As Integer)
+    Public Sub GetMarkerEntry(ByRef entry As String, ByRef isNew As Boolean, ByVal kind As Integer)
     End Sub
-    Public Function IlIIlIlIIlIIIIllIIllIlll() As Object
+    Public Function GetCleanMarkerReplacement() As Object
         Return Nothing
     End Function
 
@@ -129,7 +129,7 @@ Partial Module modText
     ''' Both string arguments are ByRef, but they are assigned only once, at the end of the
     ''' method.
     ''' </summary>
-    Sub IlIIlIlIIlIIIIllIIIlIlIl(ByRef stOriginal As String, ByRef stTranslated As String, _
+    Sub ReplaceNumberedMarkers(ByRef stOriginal As String, ByRef stTranslated As String, _
     ByVal stLanguage As String, _
     ByVal stIdPrefix As String, _
     ByVal stFileName As String, _
@@ -143,21 +143,21 @@ Partial Module modText
         ' an earlier replacement has rewritten it in stOrig or stTrans. A marker found in
         ' either line triggers the same handling for both lines, even if it appears in only
         ' one of them.
-        Dim stSearch As String = stOrig & IlIIIIlIlIIlIlIllIlIIlII & stTrans
+        Dim stSearch As String = stOrig & MarkerSearchSeparator & stTrans
 
         Try
             ' These four fixed rewrites run on the working copies before any marker is
             ' handled, and all four are case-insensitive. The marker replacements below act on
             ' text that has already been rewritten here, while detection still uses the
             ' unchanged search text.
-            stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, IlIIIIlIlIIlIlIllIlIlIII, _
-                                                                  Chr(IlIIIIlIlIIlIlIllIIIIlll), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, IlIIIIlIlIIlIlIlIlIlIIll, _
-                                                                   Chr(IlIIIIlIlIIlIlIlIIlIIllI), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, IlIIIIlIlIIlIlIlIIlIIIll, _
-                                                                  Chr(IlIIIIlIlIIlIIlIlIIlIIll), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, IlIIIIlIlIIlIIlIIlIIIllI, _
-                                                                   Chr(IlIIIIlIlIIlIIlIIlIIIlIl), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, FirstOriginalRewritePattern, _
+                                                                  Chr(FirstOriginalRewriteCharCode), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, FirstTranslatedRewritePattern, _
+                                                                   Chr(FirstTranslatedRewriteCharCode), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, SecondOriginalRewritePattern, _
+                                                                  Chr(SecondOriginalRewriteCharCode), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, SecondTranslatedRewritePattern, _
+                                                                   Chr(SecondTranslatedRewriteCharCode), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             ' intFound starts at a fixed value and grows by a fixed step for each marker kind
             ' that matched, across all numbers.
             Dim intFound As Integer = IlIIIIlIlIIlIIlIIllIIlII
@@ -166,19 +166,19 @@ Partial Module modText
             ' fixed text, so for i = 12 the digits "12" sit between them. The kinds are
             ' processed in sequence, so a later pattern sees the working copies as the earlier
             ' kinds left them.
-            For i As Integer = IlIIIIlIlIIlIIlIIllIlIII To IlIIIIlIlIIlIIlIIIllIIll
-                Dim stPattern As String = IlIIIIlIlIIlIIlIIIlllIlI & i.ToString & IlIIIIlIlIIlIIlIIIIlIlll
+            For i As Integer = FirstMarkerNumber To LastMarkerNumber
+                Dim stPattern As String = FirstEntryMarkerPatternStart & i.ToString & FirstEntryMarkerPatternEnd
 
                 IlIIIIlIIllIlIlIIIIlIIlI += IlIIIIlIIlIIIIlIIIlIIIlI
 
                 ' Detection ignores case, and so do the replacements that follow.
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-                    Dim stEntry1 As String = IlIIIIlIlIIlIIlIIlllIIll
+                    Dim stEntry1 As String = FirstEntryMarkerSeed
                     Dim booNew1 As Boolean = True
                     ' booNew1 starts as True, so unless this call sets it to False the entry
                     ' counts as new and is added below. stEntry1 is seeded with a fixed text
                     ' before the call.
-                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry1, booNew1, IlIIIIlIlIIlIIlIIlllIIIl)
+                    Call GetMarkerEntry(stEntry1, booNew1, FirstEntryMarkerKind)
                     If IlIIIIlIIlIIIlIlIlIllIIl Then
                         IlIIIIlIIllIIIlIIllIlIIl = IlIIIIlIIlIIIlIlIlIllIIl
                     End If
@@ -190,7 +190,7 @@ Partial Module modText
                     ' becomes the id prefix, a fixed text and the entry. The original and
                     ' translated lines use separate fixed texts, so the two results can
                     ' differ.
-                    If stLanguage = IlIIIIlIlIIlIIlIlIlIIIll Then
+                    If stLanguage = FirstEntryMarkerLanguage Then
                         If booNew1 Then
                             IlIIIIlIIllIIIllIllllIIl = IlIIIIlIIlIIIIlIIllllIlI
                             If IlIIIIlIIlIIIllIIlllIIll = IlIIIIlIIlIIIIIllIIIIIll Then
@@ -199,8 +199,8 @@ Partial Module modText
                             ' Only new entries are added. The shared counter on the next line
                             ' is raised with each add in every branch, so keep each add and
                             ' its counter step together.
-                            clEntries.Add(IlIIIIlIlIIlIIlIlIlIIIIl & stEntry1 & IlIIIIlIlIIlIIlIlIIIIlII) 'increment new entry and add to the collection
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIlIIlIIlIlIIIIIll
+                            clEntries.Add(FirstEntryMarkerListOpening & stEntry1 & FirstEntryMarkerListClosing) 'increment new entry and add to the collection
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIlIIlIIlIlIIIIIll
                             If IlIIIIlIIllIIlIlIIllIlll Then
                                 IlIIIIlIIlIIIlIlIIIlIIlI = IlIIIIlIIllIIlIIlIlIIlIl
                             End If
@@ -228,15 +228,15 @@ Partial Module modText
                         End If
                         If booNew1 Then
                             IlIIIIlIIllIlIlIIIllIlIl += IlIIIIlIIllIlIIlIlllIIll
-                            clEntries.Add(IlIIIIlIlIIlIIlIlIIIIlll & stEntry1 & IlIIIIlIlIIlIIlIlIIIIIlI)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIlIIlIIlIIlIllIII
+                            clEntries.Add(FirstEntryMarkerOtherListOpening & stEntry1 & FirstEntryMarkerOtherListClosing)
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIlIIlIIlIIlIllIII
                             IlIIIIlIIllIIIIlIlIlIIll = IlIIIIlIIllIIllIlIIllIII
                         End If
                         ' The id prefix comes from the caller, and there is no check for an
                         ' empty prefix. With an empty prefix, the marker becomes the fixed
                         ' text followed by the entry.
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIIl & stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIlIIlIIlIIIlIIIlI & stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & FirstEntryMarkerOriginalSeparator & stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & FirstEntryMarkerTranslatedSeparator & stEntry1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         IlIIIIlIIllIIlIIIlIllIlI += IlIIIIlIIlIIIIlIIllllIIl
                     End If
 
@@ -254,7 +254,7 @@ Partial Module modText
 
                 IlIIIIlIIllIIlIIIIlllIIl += IlIIIIlIIllIlIIlIlIIlIlI
 
-                stPattern = IlIIIIlIIlIIlIIlIlIIlIIl & i.ToString & IlIIIIlIIlIIlIIlIlIIIlIl
+                stPattern = SecondEntryMarkerPatternStart & i.ToString & SecondEntryMarkerPatternEnd
                 If IlIIIIlIIlIIIIllIlIIlIII = IlIIIIlIIlIIlIlIIlIllIIl Then
                     IlIIIIlIIlIIIIllIlIIlIII = IlIIIIlIIlIIlIlIIlIllIIl
                 End If
@@ -272,15 +272,15 @@ Partial Module modText
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                     IlIIIIlIIllIIllIIllIlIlI += IlIIIIlIIllIIIllIIlIIIlI
 
-                    Dim stEntry2 As String = IlIIIIlIIlIIlIIlIllIIIll
+                    Dim stEntry2 As String = SecondEntryMarkerSeed
                     Dim booNew2 As Boolean = True
-                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry2, booNew2, IlIIIIlIIlIIlIIlIllIlIlI)
+                    Call GetMarkerEntry(stEntry2, booNew2, SecondEntryMarkerKind)
 
                     ' The full entry for this kind is built from the file name, line number,
                     ' language, entry and prefix before the language branch. It is added as is
                     ' in both branches, while the other kinds wrap stEntry in fixed texts when
                     ' adding.
-                    Dim stNewEntry As String = Module1.IlIIlIlIIlIIIIllIIIlIlll(IlIIIIlIIlIIlIIlIIllIlII, stFileName, intLine, stLanguage, stEntry2, stIdPrefix)
+                    Dim stNewEntry As String = Module1.BuildMarkerEntry(SecondEntryMarkerBuildKind, stFileName, intLine, stLanguage, stEntry2, stIdPrefix)
 
                     If IlIIIIlIIllIIIllIIlIIllI Then
                         IlIIIIlIIllIIlIIIlIIIlII = IlIIIIlIIllIIIllIIlIIllI
@@ -289,7 +289,7 @@ Partial Module modText
 
                     IlIIIIlIIIIlIIIllIIIIIlI = True
 
-                    If stLanguage = IlIIIIlIIlIIlIIlIIllIllI Then
+                    If stLanguage = SecondEntryMarkerLanguage Then
                         IlIIIIlIIllIIlllIllllIIl += IlIIIIlIIlIIIIlIlIIIIlII
 
                         If IlIIIIlIIlIIIIlIlIIllIII Then
@@ -311,7 +311,7 @@ Partial Module modText
                         If booNew2 Then
                             IlIIIIlIIllIIIlllIIIIllI = IlIIIIlIIllIIllIIllIlIlI
                             clEntries.Add(stNewEntry)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIIllIlll
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIIllIlll
                             If IlIIIIlIIllIlIIIlIlIIIlI Then
                                 IlIIIIlIIllIlIIIlIlIIIll = IlIIIIlIIllIlIIIlIlIIIlI
                             End If
@@ -330,7 +330,7 @@ Partial Module modText
 
                         If booNew2 Then
                             clEntries.Add(stNewEntry)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIIlllIlI
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIIlllIlI
                             If IlIIIIlIIlIIIIlllIlIlIII = IlIIIIlIIlIIIlllIlIIIIIl Then
                                 IlIIIIlIIlIIIIlllIlIlIII = IlIIIIlIIlIIIlllIlIIIIIl
                             End If
@@ -343,8 +343,8 @@ Partial Module modText
                         ' In the other-language case, the marker is replaced by the id prefix,
                         ' a fixed text and the entry. As above, the original and translated
                         ' lines get separate fixed texts.
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIlIllI & stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIlIIlIIIllIlI & stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & SecondEntryMarkerOriginalSeparator & stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & SecondEntryMarkerTranslatedSeparator & stEntry2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIlIIlIIlIIllI += IlIIIIlIIllIIlIIIIlllIIl
                     End If
@@ -363,7 +363,7 @@ Partial Module modText
                     IlIIIIlIIllIIIIlIlllIIll = IlIIIIlIIllIIIIlIIlIIlll
                 End If
 
-                stPattern = IlIIIIlIIlIIlIIlIlllIlll & i.ToString & IlIIIIlIIlIIlIIlIllllIlI
+                stPattern = ThirdEntryMarkerPatternStart & i.ToString & ThirdEntryMarkerPatternEnd
                 If IlIIIIlIIllIIlIlIIllIlll Then
                     IlIIIIlIIllIIlIlIlIllIII = IlIIIIlIIllIIlIlIIllIlll
                 End If
@@ -371,9 +371,9 @@ Partial Module modText
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                     ' stEntry3 is seeded with a fixed text, and booNew3 defaults to True, as
                     ' for the other entry kinds.
-                    Dim stEntry3 As String = IlIIIIlIIlIIlIIlIllllIII
+                    Dim stEntry3 As String = ThirdEntryMarkerSeed
                     Dim booNew3 As Boolean = True
-                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry3, booNew3, IlIIIIlIIlIIlIIllIlIlIIl)
+                    Call GetMarkerEntry(stEntry3, booNew3, ThirdEntryMarkerKind)
 
                     If IlIIIIlIIlIIIIIllIIIIIll = IlIIIIlIIlIIIIllIllIIIIl Then
                         IlIIIIlIIlIIIIIllIIIIIll = IlIIIIlIIlIIIIllIllIIIIl
@@ -382,7 +382,7 @@ Partial Module modText
                     IlIIIIlIIlIIIIlIIIIlIIll = IlIIIIlIIlIIIlIlIllIIIll
                     IlIIIIlIIIIlIlllIlllIIlI = True
 
-                    If stLanguage = IlIIIIlIIlIIlIIllIlIIIlI Then
+                    If stLanguage = ThirdEntryMarkerLanguage Then
                         If IlIIIIlIIllIlIIIIIIllIIl Then
                             IlIIIIlIIllIIlIlIIIlIlII = IlIIIIlIIllIlIIIIIIllIIl
                         End If
@@ -390,8 +390,8 @@ Partial Module modText
                         If booNew3 Then
                             ' The entry is wrapped in fixed texts on both sides. The
                             ' other-language branch uses a different pair of fixed texts.
-                            clEntries.Add(IlIIIIlIIlIIlIIllIIIIllI & stEntry3 & IlIIIIlIIlIIlIIlIlIllIIl)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIlIlIIll
+                            clEntries.Add(ThirdEntryMarkerListOpening & stEntry3 & ThirdEntryMarkerListClosing)
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIlIIlIlIlIIll
                         End If
 
                         stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -414,8 +414,8 @@ Partial Module modText
                         End If
 
                         If booNew3 Then
-                            clEntries.Add(IlIIIIlIIlIIlIIlIlIllIlI & stEntry3 & IlIIIIlIIlIIlIIlIIlIlIlI)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIIllIlI
+                            clEntries.Add(ThirdEntryMarkerOtherListOpening & stEntry3 & ThirdEntryMarkerOtherListClosing)
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIIllIlI
                             If IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIlIIIlII Then
                                 IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIlIIIlII
                             End If
@@ -423,8 +423,8 @@ Partial Module modText
 
                         IlIIIIlIIllIIlIIIIlllIII += IlIIIIlIIllIIIllIllllIIl
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIlIlI & stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIIIIlI & stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & ThirdEntryMarkerOriginalSeparator & stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & ThirdEntryMarkerTranslatedSeparator & stEntry3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIIIIlIlIIIlll += IlIIIIlIIllIIIlllIIIlIIl
                     End If
@@ -445,7 +445,7 @@ Partial Module modText
 
                 IlIIIIlIIllIIllIIIIllIII = IlIIIIlIIllIIIIlIlIlIIll
 
-                stPattern = IlIIIIlIIlIIIlIIIllIlIII & i.ToString & IlIIIIlIIlIIIlIIIIlllIII
+                stPattern = FourthEntryMarkerPatternStart & i.ToString & FourthEntryMarkerPatternEnd
                 If IlIIIIlIIllIlIIIIIIllIlI Then
                     IlIIIIlIIllIlIlIlIIllIII = IlIIIIlIIllIlIIIIIIllIlI
                 End If
@@ -462,15 +462,15 @@ Partial Module modText
 
                     ' stEntry4 is seeded with a fixed text, and booNew4 defaults to True, as
                     ' for the other entry kinds.
-                    Dim stEntry4 As String = IlIIIIlIIlIIIlIIIIIlIIIl
+                    Dim stEntry4 As String = FourthEntryMarkerSeed
                     Dim booNew4 As Boolean = True
-                    Call IlIIlIlIIlIIIIllIIlllIII(stEntry4, booNew4, IlIIIIlIIlIIIlIIIIIlIlll)
+                    Call GetMarkerEntry(stEntry4, booNew4, FourthEntryMarkerKind)
 
                     If IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIIllIIll Then
                         IlIIIIlIIlIIIllIlIlIIlll = IlIIIIlIIlIIIlllIIllIIll
                     End If
 
-                    If stLanguage = IlIIIIlIIlIIIlIIIIIlIlIl Then
+                    If stLanguage = FourthEntryMarkerLanguage Then
                         IlIIIIlIIllIIlllIlIlIIlI += IlIIIIlIIllIIIIlIlllIIlI
 
                         If IlIIIIlIIllIIlIlIlIllIII Then
@@ -487,8 +487,8 @@ Partial Module modText
                             If IlIIIIlIIlIIIllIlIlIlIIl = IlIIIIlIIlIIIllIlIIIIllI Then
                                 IlIIIIlIIlIIIllIlIlIlIIl = IlIIIIlIIlIIIllIlIIIIllI
                             End If
-                            clEntries.Add(IlIIIIlIIlIIIlIIIllllIlI & stEntry4 & IlIIIIlIIlIIIlIIIlllIlIl)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIlIIlII
+                            clEntries.Add(FourthEntryMarkerListOpening & stEntry4 & FourthEntryMarkerListClosing)
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIlIIlII
                             IlIIIIlIIllIIlIIIIlllIIl += IlIIIIlIIllIIIllIllIIIll
                         End If
 
@@ -502,8 +502,8 @@ Partial Module modText
                         If booNew4 Then
                             ' A new entry is added with its own pair of fixed texts, and the
                             ' shared counter is raised with it.
-                            clEntries.Add(IlIIIIlIIlIIIlIIlIlIlIlI & stEntry4 & IlIIIIlIIlIIIlIIlIIIIlII)
-                            Module1.IlIIlIlIIlIIIIlllIIlIIll.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIIIIIIl
+                            clEntries.Add(FourthEntryMarkerOtherListOpening & stEntry4 & FourthEntryMarkerOtherListClosing)
+                            Module1.IndexReport.IlIIlIlIIlIIIIIllIlIlIII += IlIIIIlIIlIIIlIIlIIIIIIl
                             If IlIIIIlIIlIIIIllIlIlIlll = IlIIIIlIIlIIIIIlIlIlIlIl Then
                                 IlIIIIlIIlIIIIllIlIlIlll = IlIIIIlIIlIIIIIlIlIlIlIl
                             End If
@@ -513,8 +513,8 @@ Partial Module modText
                             IlIIIIlIIllIIlIIlIlIIlIl = IlIIIIlIIllIIllllIlIIIIl
                         End If
 
-                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIlIIIIlIl & stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & IlIIIIlIIlIIIlIIIlIlIlII & stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stIdPrefix & FourthEntryMarkerOriginalSeparator & stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stIdPrefix & FourthEntryMarkerTranslatedSeparator & stEntry4, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
                         IlIIIIlIIllIlIlIIlllIlII = IlIIIIlIIllIIIIllIIlIlll
                     End If
@@ -529,7 +529,7 @@ Partial Module modText
                     End If
                 End If
 
-                stPattern = IlIIIIlIIlIIIlIIIIlIIlll & i.ToString & IlIIIIlIIlIIIlIIIIlIIlIl
+                stPattern = FirstCleanMarkerPatternStart & i.ToString & FirstCleanMarkerPatternEnd
 
                 If IlIIIIlIIlIIIllIlIIIIllI = IlIIIIlIIlIIIlllIlIIIlII Then
                     IlIIIIlIIlIIIllIlIIIIllI = IlIIIIlIIlIIIlllIlIIIlII
@@ -552,7 +552,7 @@ Partial Module modText
                     ' clEntries. On a match, this call runs once, and its single result
                     ' replaces every occurrence of that marker in both lines. Only the local
                     ' count records the match.
-                    Dim stClean1 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
+                    Dim stClean1 As String = CStr(GetCleanMarkerReplacement())
 
                     stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                     stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean1, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -561,10 +561,10 @@ Partial Module modText
                     IlIIIIlIIllIIIllIIlIIIlI = IlIIIIlIIllIIIIlIlIlIIll
                 End If
 
-                stPattern = IlIIIIlIIlIIIllIlIIlIIIl & i.ToString & IlIIIIlIIlIIIllIlIIlIIlI
+                stPattern = SecondCleanMarkerPatternStart & i.ToString & SecondCleanMarkerPatternEnd
 
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-                    Dim stClean2 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
+                    Dim stClean2 As String = CStr(GetCleanMarkerReplacement())
 
                     stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                     stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean2, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -583,11 +583,11 @@ Partial Module modText
                 IlIIIIlIIllIlIIlIIllIIlI = IlIIIIlIIllIIllllIIlIIIl
                 IlIIIIlIIllIlIlIIIIlIIlI += IlIIIIlIIllIIIIlIlIlIIll
 
-                stPattern = IlIIIIlIIlIIIllIIllIlIIl & i.ToString & IlIIIIlIIlIIIllIIllIIlII
+                stPattern = ThirdCleanMarkerPatternStart & i.ToString & ThirdCleanMarkerPatternEnd
                 IlIIIIlIIllIIIIlIIllIIlI = IlIIIIlIIlIIIIlIIllllIlI
 
                 If System.Text.RegularExpressions.Regex.IsMatch(stSearch, stPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-                    Dim stClean3 As String = CStr(IlIIlIlIIlIIIIllIIllIlll())
+                    Dim stClean3 As String = CStr(GetCleanMarkerReplacement())
 
                     stOrig = System.Text.RegularExpressions.Regex.Replace(stOrig, stPattern, stClean3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                     stTrans = System.Text.RegularExpressions.Regex.Replace(stTrans, stPattern, stClean3, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -599,7 +599,7 @@ Partial Module modText
         Catch ex As Exception
             ' Any exception ends the whole loop without rethrowing, so the remaining numbers
             ' and marker kinds are skipped. This report call is the only sign of the failure.
-            Module1.IlIIlIlIIlIIIIllIllIlIIl(IlIIIIlIIlIIIllIIIllIlIl)
+            Module1.LogProcessingError(MarkerReplaceErrorMessage)
         End Try
 
         ' This write-back sits after the Try block, so it also runs when the Catch fired. In
@@ -613,7 +613,7 @@ End Module
 
 Partial Module Module1
     ' A hidden routine whose code this program does not hold: it returns Nothing.
-    Public Function IlIIlIlIIlIIIIllIIIlIlll(ByVal kind As String, ByVal fileName As String, ByVal line As Integer, _
+    Public Function BuildMarkerEntry(ByVal kind As String, ByVal fileName As String, ByVal line As Integer, _
     ByVal language As String, ByVal entry As String, ByVal prefix As String) As String
         Return Nothing
     End Function
