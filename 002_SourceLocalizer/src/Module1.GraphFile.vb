@@ -98,7 +98,7 @@ Partial Module Module1
                 graphPath = System.Text.RegularExpressions.Regex.Replace(graphPath, pathPattern, pathReplacement)
                 ' The entry lines and builder are reset again, so nothing from an earlier
                 ' graph ends up in this file.
-                IlIIlIlIIlIIIllIlIIIlIlI.Clear() : CollectedText.Length = clearLength
+                GraphOutputLines.Clear() : CollectedText.Length = clearLength
 
                 CollectedText.Append(header1 & Chr(headerEnd1))
                 CollectedText.Append(header2 & Chr(headerEnd2))
@@ -197,13 +197,13 @@ Partial Module Module1
                 ' elements. Sorting moves it to its place among the other lines.
                 If StoredEntries.Count >= minElements Then
                     line = listHeader1 & listHeader2 & listHeader3 & listHeader4 & listHeader5
-                    IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(listHeaderEnd))
+                    GraphOutputLines.Add(line & Chr(listHeaderEnd))
                     For index = firstElement To StoredEntries.Count - lastElementOffset
                         ' The line limit is checked before each element, not within it. One
                         ' element can add many lines and push the count past MaxLines, which
                         ' is why the count is checked again after the loop. Once the limit is
                         ' passed, every remaining element is skipped and tooMany is set.
-                        If IlIIlIlIIlIIIllIlIIIlIlI.Count <= Options.MaxLines Then
+                        If GraphOutputLines.Count <= Options.MaxLines Then
                             element = StoredEntries(index)
 
                             ' VB gives Not a higher precedence than And, and And a higher one
@@ -224,13 +224,13 @@ Partial Module Module1
                                     ' The path then grows by one level at 224.
                                     For matchIndex As Integer = nextMatch To matches.Count - lastMatchOffset
                                         line = folderLine1 & folder & folderLine2 & matches(matchIndex).Value & folderLine3 & matches(matchIndex).Value & folderLine4
-                                        IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(folderLineEnd))
+                                        GraphOutputLines.Add(line & Chr(folderLineEnd))
                                         ' This line is built before folder is extended at 224,
                                         ' so it refers to the parent, not to the new child
                                         ' folder.
                                         line = linkLine1 & folder & linkLine2 & folder & linkLine3 & matches(matchIndex).Value & linkLine4
                                         folder = folder & folderSeparator & matches(matchIndex).Value
-                                        IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(linkLineEnd))
+                                        GraphOutputLines.Add(line & Chr(linkLineEnd))
                                     Next
                                 End If
 
@@ -281,9 +281,9 @@ Partial Module Module1
 
                                 ' Each listed element always adds an entry line and a source
                                 ' line, whether or not frame entries are on.
-                                IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(entryLineEnd))
+                                GraphOutputLines.Add(line & Chr(entryLineEnd))
                                 line = sourceLine1 & element.SourcePath & sourceLine2 & element.Id & sourceLine3 & altName & sourceLine4
-                                IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(sourceLineEnd))
+                                GraphOutputLines.Add(line & Chr(sourceLineEnd))
 
                                 If frameEntries Then
                                     ' Only the constant is upper-cased here; mode is compared
@@ -361,9 +361,9 @@ Partial Module Module1
                                         ElseIf skipOutroFrames And isOutro Then
                                             line = skippedOutroLine
                                         Else
-                                            IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(frameLineEnd))
+                                            GraphOutputLines.Add(line & Chr(frameLineEnd))
                                             line = frameSource1 & element.Id & frameSource2 & element.Id & frameSource3 & frame.ToString() & frameSource4 & altName & frameSource5
-                                            IlIIlIlIIlIIIllIlIIIlIlI.Add(line & Chr(frameSourceEnd))
+                                            GraphOutputLines.Add(line & Chr(frameSourceEnd))
                                         End If
                                     Next
                                 End If
@@ -376,13 +376,13 @@ Partial Module Module1
                 End If
                 ' This catches an overflow caused by the last element handled. The per-element
                 ' check above never sees that one.
-                If IlIIlIlIIlIIIllIlIIIlIlI.Count > Options.MaxLines Then tooMany = True
+                If GraphOutputLines.Count > Options.MaxLines Then tooMany = True
 
                 ' On overflow, all collected entry lines are replaced by one message line that
                 ' states the limit. The header, footer and closing are still written.
                 If tooMany = True Then
-                    IlIIlIlIIlIIIllIlIIIlIlI.Clear()
-                    IlIIlIlIIlIIIllIlIIIlIlI.Add(tooManyText1 & Options.MaxLines.ToString() & tooManyText2 & Chr(tooManyEnd))
+                    GraphOutputLines.Clear()
+                    GraphOutputLines.Add(tooManyText1 & Options.MaxLines.ToString() & tooManyText2 & Chr(tooManyEnd))
 
                 End If
 
@@ -390,17 +390,17 @@ Partial Module Module1
                 ' repeats by comparing each line with its neighbour. Folder and link lines
                 ' repeated for elements in the same folder are removed this way. The entry
                 ' lines come out in sorted order, not in the order they were added.
-                IlIIlIlIIlIIIllIlIIIlIlI.Sort()
+                GraphOutputLines.Sort()
 
-                If IlIIlIlIIlIIIllIlIIIlIlI.Count >= minOutputLines Then
-                    For index = firstLine To IlIIlIlIIlIIIllIlIIIlIlI.Count - lastLineOffset
+                If GraphOutputLines.Count >= minOutputLines Then
+                    For index = firstLine To GraphOutputLines.Count - lastLineOffset
                         ' The first line has no earlier neighbour to compare with, so it is
                         ' always written.
                         If index = firstLineIndex Then
 
-                            CollectedText.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
-                        ElseIf IlIIlIlIIlIIIllIlIIIlIlI(index) <> IlIIlIlIIlIIIllIlIIIlIlI(index - previousLineOffset) Then
-                            CollectedText.Append(IlIIlIlIIlIIIllIlIIIlIlI(index))
+                            CollectedText.Append(GraphOutputLines(index))
+                        ElseIf GraphOutputLines(index) <> GraphOutputLines(index - previousLineOffset) Then
+                            CollectedText.Append(GraphOutputLines(index))
 
                         End If
                     Next

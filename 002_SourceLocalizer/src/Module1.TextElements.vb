@@ -30,28 +30,28 @@ Partial Module Module1
     Public IllIIIllIlIllIIIIlllIlll As String
     Public IllIIIllIlIllIIIlIlIIllI As String
     Public IllIIIllIlIllIIIlIIIlIIl As Integer
-    Public IllIIIllIlIllIIIlIIIlIlI As String
-    Public IllIIIllIlIllIIIlIIIlIII As String
-    Public IllIIIllIlIllIIIIlIlIIIl As String
-    Public IllIIIllIlIllIIIIlIllIII As String
+    Public TextToSubstitute As String
+    Public SubstitutedText As String
+    Public DefaultTextElementName As String
+    Public DefaultTextElementValue As String
     Public IllIIIllIlIllIIIIIlIlIII As Integer
     Public IllIIIllIlIlIlIllIIllIlI As String
     Public IllIIIllIlIlIlIllIIlIlIl As String
     Public IllIIIllIlIlIlIlIlIIIIIl As String
-    Public IllIIIllIlIlIlIlIllIIllI As String
+    Public DefaultTextElementInfo As String
     Public IllIIIllIlIlIlIlIllIlIlI As String
-    Public IllIIIllIlIlIlIlIllllIlI As String
-    Public IllIIIllIlIlIlIllIlIIIIl As String
+    Public TextElementNamePrefix As String
+    Public TextElementValuePrefix As String
     Public IllIIIllIlIlIlIllIlIlIII As String
     Public IllIIIllIlIlIlIllIIIlIII As String
     Public IllIIIllIlIlIlIlIlIllIII As String
-    Public IllIIIllIlIlIlIlIIlIlIII As String
-    Public IllIIIllIlIlIIlIlIlIIlII As String
-    Public IllIIIllIlIlIIlIlIlIIIlI As String
-    Public IllIIIllIlIlIIlIlIIIIIlI As String
-    Public IllIIIllIlIlIIlIIlIlIlII As String
-    Public IllIIIllIlIlIIlIIlIlIlll As String
-    Public IllIIIllIlIlIIlIIlIllIII As String
+    Public TextElementInfoPrefix As String
+    Public FirstPathCleanupPattern As String
+    Public FirstPathCleanupReplacement As String
+    Public SecondPathCleanupPattern As String
+    Public SecondPathCleanupReplacement As String
+    Public GraphElementNamePattern As String
+    Public GraphElementNameReplacement As String
     Public IllIIIllIlIlIIlIIIlIIllI As String
     Public IllIIIllIlIlIIlIIIlIlIlI As String
     Public IllIIIllIlIlIIlIIIlIIIll As String
@@ -110,14 +110,14 @@ Partial Module Module1
         End Function
 
         ''' <summary>
-        ''' Returns text unchanged unless it equals IllIIIllIlIllIIIlIIIlIlI.
+        ''' Returns text unchanged unless it equals TextToSubstitute.
         ''' </summary>
-        Private Function IlIIlIlIlIIllIlIIIlIIIll(text As String) As String
+        Private Function SubstituteMatchedText(text As String) As String
 
-            ' Only an exact match under VB string "=" is swapped for IllIIIllIlIllIIIlIIIlIII. All
+            ' Only an exact match under VB string "=" is swapped for SubstitutedText. All
             ' other text is returned as passed in.
-            If text = IllIIIllIlIllIIIlIIIlIlI Then
-                text = IllIIIllIlIllIIIlIIIlIII
+            If text = TextToSubstitute Then
+                text = SubstitutedText
             End If
 
             Return text
@@ -194,13 +194,13 @@ Partial Module Module1
         ''' Every field starts from a module value, and every Boolean flag starts as False.
         ''' </summary>
         Public Sub New()
-            Name = IllIIIllIlIllIIIIlIlIIIl
-            Value = IllIIIllIlIllIIIIlIllIII
+            Name = DefaultTextElementName
+            Value = DefaultTextElementValue
             IlIIlIlIIlIIIllIIIlllIII = IllIIIllIlIllIIIIIlIlIII
             IlIIlIlIIlIIIIIlIIlIIIll = IllIIIllIlIlIlIllIIllIlI
             IlIIlIlIIlIIIIIlIIlIIlII = IllIIIllIlIlIlIllIIlIlIl
             IlIIlIlIIlIIIIIlIIlIIllI = IllIIIllIlIlIlIlIlIIIIIl
-            Info = IllIIIllIlIlIlIlIllIIllI
+            Info = DefaultTextElementInfo
             IlIIlIlIIlIIIllIIlIIlIIl = False
             IlIIlIlIIlIIIllIlIIllIII = False
             IlIIlIlIIlIIIlIIIIlIlIlI = False
@@ -217,13 +217,13 @@ Partial Module Module1
         ''' Puts module-level prefixes in front of Name, Value, Info and three other strings. There
         ''' is no check for an existing prefix, so a second call adds them again.
         ''' </summary>
-        Public Sub IlIIlIlIlIIllIlIIIlIlIlI()
-            Name = IllIIIllIlIlIlIlIllllIlI & Name
-            Value = IllIIIllIlIlIlIllIlIIIIl & Value
+        Public Sub AddPrefixes()
+            Name = TextElementNamePrefix & Name
+            Value = TextElementValuePrefix & Value
             IlIIlIlIIlIIIIIlIIlIIIll = IllIIIllIlIlIlIllIlIlIII & IlIIlIlIIlIIIIIlIIlIIIll
             IlIIlIlIIlIIIIIlIIlIIlII = IllIIIllIlIlIlIllIIIlIII & IlIIlIlIIlIIIIIlIIlIIlII
             IlIIlIlIIlIIIIIlIIlIIllI = IllIIIllIlIlIlIlIlIllIII & IlIIlIlIIlIIIIIlIIlIIllI
-            Info = IllIIIllIlIlIlIlIIlIlIII & Info
+            Info = TextElementInfoPrefix & Info
 
         End Sub
 
@@ -234,7 +234,7 @@ Partial Module Module1
         ''' IlIIlIlIIlIIIIIlIlIlIlII and IlIIlIlIIlIIlIlIlIlIlIIl keep this instance's values. A
         ''' Nothing source throws NullReferenceException at the first read.
         ''' </summary>
-        Public Sub IlIIlIlIlIIllIIIIlIIlIII(source As clTextElement)
+        Public Sub CopyFrom(source As clTextElement)
             Name = source.Name
             Value = source.Value
             IlIIlIlIIlIIIllIIIlllIII = source.IlIIlIlIIlIIIllIIIlllIII
@@ -265,7 +265,7 @@ Partial Module Module1
         ''' </summary>
         Private StoredEntries As List(Of clGraphFilesElement)
         Private CollectedText As System.Text.StringBuilder
-        Private IlIIlIlIIlIIIllIlIIIlIlI As List(Of String)
+        Private GraphOutputLines As List(Of String)
 
 #End Region
 
@@ -274,7 +274,7 @@ Partial Module Module1
         Public Sub New()
             StoredEntries = New List(Of clGraphFilesElement)
             CollectedText = New Text.StringBuilder
-            IlIIlIlIIlIIIllIlIIIlIlI = New List(Of String)
+            GraphOutputLines = New List(Of String)
             StoredEntries.Clear()
 
         End Sub
@@ -289,16 +289,16 @@ Partial Module Module1
         ''' </summary>
         Public Sub add(filePath As String, fileTitle As String, fileIndex As Integer, textCount As Integer, translatedCount As Integer, wordCount As Integer, charCount As Integer)
             filePath =
-                System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIlIlIIlIlIlIIlII, IllIIIllIlIlIIlIlIlIIIlI)
+                System.Text.RegularExpressions.Regex.Replace(filePath, FirstPathCleanupPattern, FirstPathCleanupReplacement)
             ' This runs on the output of the first replace, so swapping the two replaces can
             ' change the result.
             filePath =
-                System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIlIlIIlIlIIIIIlI, IllIIIllIlIlIIlIIlIlIlII)
+                System.Text.RegularExpressions.Regex.Replace(filePath, SecondPathCleanupPattern, SecondPathCleanupReplacement)
 
             Dim element As New clGraphFilesElement
             ' The name comes from the cleaned path, not from fileTitle.
             element.name =
-                System.Text.RegularExpressions.Regex.Replace(filePath, IllIIIllIlIlIIlIIlIlIlll, IllIIIllIlIlIIlIIlIllIII)
+                System.Text.RegularExpressions.Regex.Replace(filePath, GraphElementNamePattern, GraphElementNameReplacement)
             element.IlIIlIlIlIIlIIlIIIlIlIII = IllIIIllIlIlIIlIIIlIIllI & filePath
             ' This is a default. It is overwritten below only when the path matches
             ' IllIIIllIlIlIIlIIIlIlIlI.

@@ -2,45 +2,45 @@ Option Explicit On
 Imports System.Text.RegularExpressions
 
 Partial Module Module1
-    Private IlIIlIlIIlIIIlllIIIlIllI As String
-    Public IllIlIIllIIllIIIIlIlIlll As String
-    Public IllIlIIllIIlIIlIIIllIlII As String
-    Public IllIlIIllIIlIlIlIllIIIlI As String
-    Public IllIlIIllIIllIlIIIlllIlI As String
-    Public IllIlIIllIIlIIlIlIIllIIl As String
-    Public IllIlIIllIIlIlIlIlIlIlll As String
-    Public IllIlIIllIIllIlIIIIllIII As String
-    Public IllIlIIllIIlIlIllIlIIlll As String
-    Public IllIlIIllIIlIIlIIllIlIIl As String
-    Public IllIlIIllIIlIlIlIlllIlIl As String
-    Public IllIlIIllIIlIlIlIIlIIlll As String
-    Public IllIlIIllIIlIIlIIlIIlIIl As String
-    Public IllIlIIllIIlIIlIIIllIllI As String
-    Public IllIlIIllIIllIlIIllIIIlI As String
-    Public IllIlIIllIIlIlIlIllIlIII As String
-    Public IllIlIIllIIlIIlIlIlIIlII As String
-    Public IllIlIIllIIlIlIlIIIlIIll As String
-    Public IllIlIIllIIlIIlIlIIIIlII As String
-    Public IllIlIIllIIllIlIIIIlIllI As String
-    Public IllIlIIllIIlIIlIIlllIlII As String
-    Public IllIlIIllIIlIlIlIllIIlll As String
-    Public IllIlIIllIIlIIlIIllIlIlI As String
-    Public IllIlIIllIIlIlIlIIIlIlIl As String
-    Public IllIlIIllIIlIIlIIIIlIllI As String
-    Public IllIlIIllIIlIlIlIlIlIllI As String
-    Public IllIlIIllIIllIlIIIlllIII As String
-    Public IllIlIIllIIllIlIIllllIIl As String
+    Private DecodeFailureNotes As String
+    Public FifthSpecialLeadingText As String
+    Public UnmatchedEscapeRemainder As String
+    Public UnknownByteCodeNote As String
+    Public InitialDecodedText As String
+    Public InvalidShortCodeNote As String
+    Public InvalidShortCodeLogPrefix As String
+    Public InitialEscapeCode As String
+    Public ShortEscapePattern As String
+    Public UnmatchedEscapeLogPrefix As String
+    Public InvalidByteCodeNote As String
+    Public InvalidShortCodeLogSuffix As String
+    Public PlainEscapePattern As String
+    Public UnmatchedEscapeNotePrefix As String
+    Public InitialDecodeFailureNotes As String
+    Public UnknownByteCodeLogSuffix As String
+    Public DecodeExceptionLogSuffix As String
+    Public InvalidByteCodeLogPrefix As String
+    Public DecodeExceptionNote As String
+    Public ByteEscapePattern As String
+    Public DecodeExceptionLogPrefix As String
+    Public UnknownByteCodeLogPrefix As String
+    Public UnmatchedEscapeLogSuffix As String
+    Public InvalidByteCodeLogSuffix As String
+    Public UnmatchedEscapeNoteSuffix As String
+    Public InitialShortEscapeCharacter As String
+    Public PendingEscapePattern As String
+    Public InitialRemainderText As String
     Public IllIIIIlIllIlIIlIlIIIIll As Integer
-    Public IllIlIIllIIllIIIIllIlIII As Integer
-    Public IllIlIIllIIllIlIlIlIIlll As Integer
+    Public FirstSpecialCharacterCode As Integer
+    Public ByteEscapeStartGroupIndex As Integer
     Public IllIIIIlIllIIIllIlllIIlI As Integer
     Public IllIIIIllIIIIllIIlllIllI As Boolean
     Public IllIIIIlIllIlIIIlIlIlIlI As Integer
-    Public IllIlIIllIIllIIIIIllIlII As Integer
+    Public SecondSpecialByteCode As Integer
     Public IllIIIIlIlIIlIIIIlllIllI As String
     Public IllIIIIlIllIlIIIIIlIIIIl As Integer
     Public IllIIIIlIllIIIlIlIlIIlll As Boolean
-    Public IllIlIIllIIllIlIlIIIIllI As Integer
+    Public ByteEscapeLengthGroupIndex As Integer
     Public IllIIIIlIllIlIIllIlIlIlI As Integer
     Public IllIIIIlIllIIIlIlIIIlIII As Boolean
     Public IllIIIIlIllIlIIIIlIlIlII As Integer
@@ -48,8 +48,8 @@ Partial Module Module1
     Public IllIIIIlIllIIlIIIIlIlIlI As Integer
     Public IllIIIIllIIIIllIlIlIIIIl As Boolean
     Public IllIIIIlIllIIIIllIIIIlll As Integer
-    Public IllIlIIllIIllIIIIIIlIlII As Integer
-    Public IllIlIIllIIllIIIIlIlIlII As Integer
+    Public SecondSpecialCharacterCode As Integer
+    Public FifthSpecialCharacterCode As Integer
     Public IllIIIIlIlIIIIlIIIlIIlll As Integer
     Public IllIIIIlIllIlIIlIllIIllI As Integer
     Public IllIIIIlIllIIIIllIIlIIIl As Integer
@@ -59,9 +59,9 @@ Partial Module Module1
     Public IllIIIIlIllIIllIIllIIllI As Integer
     Public IllIIIIlIllIlIIIlIIlIlIl As Boolean
     Public IllIIIIlIlIIIIlIlIlIIlIl As Integer
-    Public IllIlIIllIIllIIIlIIlIllI As Integer
+    Public MappedRangeBaseCode As Integer
     Public IllIIIIlIllIlIlIIllllIlI As Integer
-    Public IllIlIIllIIlIlIllIIIlIII As Integer
+    Public ShortEscapeStartGroupIndex As Integer
     Public IllIIIIlIllIlIIlIIlIlIIl As Integer
     Public IllIIIIllIIIIllIlIIIIlll As Boolean
     Public IllIIIIlIlIIIlllIIIlIlll As String
@@ -82,30 +82,30 @@ Partial Module Module1
     Public IllIIIIlIllIIllIIIlIIlII As Integer
     Public IllIIIIlIllIlIIlIIlIIIIl As Integer
     Public IllIIIIlIllIlIIIlIIllIIl As Integer
-    Public IllIlIIllIIllIlIIlIlIllI As Integer
+    Public InitialCharacterCode As Integer
     Public IllIIIIlIllIlIIIIllIIllI As Integer
-    Public IllIlIIllIIllIIIlIIIIIll As Integer
+    Public FourthSpecialCharacterCode As Integer
     Public IllIIIIlIIlllIIlIIIlIlll As Boolean
     Public IllIIIIlIlIIIIIllIIIIIlI As String
     Public IllIIIIlIlIIlIIIIIIlIllI As String
     Public IllIIIIlIIlllIIlIlIlIIIl As Boolean
     Public IllIIIIllIIIIllIIIlllIIl As Boolean
     Public IllIIIIllIIIIllIlIlIIlII As Boolean
-    Public IllIlIIllIIlIlIllIlIIlIl As Integer
+    Public ShortEscapeCodeGroupIndex As Integer
     Public IllIIIIlIllIlIIIIlIIlIlI As Boolean
     Public IllIIIIlIlIIlIIIIlIllIIl As String
     Public IllIIIIlIllIlIlIIlIIlIlI As Integer
     Public IllIIIIlIllIIIllIIIlIlII As Boolean
-    Public IllIlIIllIIlIlIlIlIIlIIl As Integer
-    Public IllIlIIllIIllIlIIIlIIlll As Integer
-    Public IllIlIIllIIllIlIIlIllIII As Integer
+    Public SeventhSpecialByteCode As Integer
+    Public MappedRangeEnd As Integer
+    Public MappedRangeStart As Integer
     Public IllIIIIlIllIIIlIIIIllIIl As Boolean
     Public IllIIIIlIllIIllllIIlIIll As Integer
-    Public IllIlIIllIIlIlIllIIllIIl As Integer
+    Public SixthSpecialCharacterCode As Integer
     Public IllIIIIlIllIlIlIlIIIIIlI As Integer
     Public IllIIIIlIllIIIlllIIllIIl As Integer
     Public IllIIIIlIlIIIlllIlIIIIlI As String
-    Public IllIlIIllIIllIIIlIIIIIlI As Integer
+    Public FifthSpecialByteCode As Integer
     Public IllIIIIlIlIIlIIIlIIIIlII As String
     Public IllIIIIlIllIlIlIlIIllIlI As Integer
     Public IllIIIIlIIlllIIlIIIlIIIl As Boolean
@@ -117,31 +117,31 @@ Partial Module Module1
     Public IllIIIIllIIIIllIIlllIlll As Boolean
     Public IllIIIIlIllIIIllIIlIIIIl As Integer
     Public IllIIIIlIlIIlIlIlIlIlIIl As String
-    Public IllIlIIllIIlIlIlIlIIIlIl As Integer
+    Public SeventhSpecialCharacterCode As Integer
     Public IllIIIIlIllIIllIIllIIlII As Integer
-    Public IllIlIIllIIlIlIlIlIlIlII As Integer
+    Public ShortEscapeLengthGroupIndex As Integer
     Public IllIIIIllIIIIllIlIlIlIII As Boolean
     Public IllIIIIlIllIlIlIIlIlIIlI As Integer
     Public IllIIIIlIlIIIlIlIIllIIIl As String
     Public IllIIIIlIllIlIIlIIllIIlI As Integer
     Public IllIIIIlIllIIlIIIIIllIlI As Integer
     Public IllIIIIlIllIIIIlIlIlIIIl As Integer
-    Public IllIlIIllIIlIlIlIIllIlIl As Integer
-    Public IllIlIIllIIllIIIIllllIIl As Integer
-    Public IllIlIIllIIllIIIIlIIIIlI As Integer
+    Public OmittedCharacterCode As Integer
+    Public ThirdSpecialByteCode As Integer
+    Public FirstSpecialByteCode As Integer
     Public IllIIIIlIllIIllIlIIlIlll As Integer
     Public IllIIIIlIllIIlIIlIIIIlII As Integer
-    Public IllIlIIllIIllIIIIlllIIIl As Integer
-    Public IllIlIIllIIllIIIlIlIIIIl As Integer
+    Public ThirdSpecialCharacterCode As Integer
+    Public FourthSpecialByteCode As Integer
     Public IllIIIIlIlIIIllllIIIIlIl As String
     Public IllIIIIlIllIIlIIIlIIIIll As Integer
-    Public IllIlIIllIIlIIlIIlIIIIll As Integer
+    Public PlainEscapeGroupIndex As Integer
     Public IllIIIIllIIIIllIIlIlIllI As Boolean
     Public IllIIIIlIlIIIllllIlIIlIl As String
     Public IllIIIIlIllIIlllIlIIIllI As Integer
     Public IllIIIIlIllIIIIlIllIIlll As Integer
     Public IllIIIIlIllIIIlIIIlllIlI As Boolean
-    Public IllIlIIllIIllIlIIlllIIlI As Integer
+    Public ByteEscapeCodeGroupIndex As Integer
     Public IllIIIIlIllIIlIllIIlIlIl As Boolean
     Public IllIIIIlIllIlIlIIIlIIIlI As Boolean
     Public IllIIIIlIllIIlllIllllIlI As Boolean
@@ -153,13 +153,13 @@ Partial Module Module1
     Public IllIIIIlIllIIIlIIIIlIlIl As Boolean
     Public IllIIIIlIlIIIllllIlIIllI As String
     Public IllIIIIlIllIIIlllIIlIIll As Integer
-    Public IllIlIIllIIllIIIIlIIIllI As Integer
+    Public MappedRangeOrigin As Integer
     Public IllIIIIlIllIIlIlIllIlIIl As Boolean
     Public IllIIIIlIllIIllIIIIllIlI As Integer
     Public IllIIIIlIllIIllIIIllIIlI As Integer
     Public IllIIIIlIllIlIlIlIIIlIIl As Integer
     Public IllIIIIlIlIIIIIllIlIIlll As String
-    Public IllIlIIllIIllIIIIIlIIlll As Integer
+    Public SixthSpecialByteCode As Integer
     Public IllIIIIlIllIIllIIlllIIll As Boolean
     Public IllIIIIlIllIlIIlIllllIII As Integer
     Public IllIIIIlIllIIlIIIlIlIlll As Integer
@@ -169,12 +169,12 @@ Partial Module Module1
     ''' <summary>
     ''' Decodes every escape sequence in source and returns the decoded text, but only when all
     ''' of them decoded. If any one fails, source comes back unchanged and the reasons are
-    ''' collected in IlIIlIlIIlIIIlllIIIlIllI.
+    ''' collected in DecodeFailureNotes.
     ''' </summary>
-    Public Function IlIIlIlIIlIIIlllIIIlIlII(ByVal source As String) As String
+    Public Function DecodeEscapeSequences(ByVal source As String) As String
         ' The error note is reset on every call, so after a call it describes only that call's
         ' failures.
-        IlIIlIlIIlIIIlllIIIlIllI = IllIlIIllIIllIlIIllIIIlI
+        DecodeFailureNotes = InitialDecodeFailureNotes
         Dim output As String
         ' result starts as source, so every failure path returns the input unchanged unless
         ' something later replaces it.
@@ -185,18 +185,18 @@ Partial Module Module1
             Dim remaining As String = source
             ' decoded starts from this field's value rather than being declared empty here,
             ' and every decoded piece is appended after it.
-            Dim decoded As String = IllIlIIllIIllIlIIIlllIlI
+            Dim decoded As String = InitialDecodedText
             IllIIIIllIIIIllIIIlllIIl = True
             ' The loop ends only when remaining no longer matches this pattern. Each pass must
             ' make rest differ from remaining, or the same text is matched again on the next
             ' pass. Matching itself uses other patterns, tried in order until one succeeds.
-            While Regex.IsMatch(remaining, IllIlIIllIIllIlIIIlllIII)
+            While Regex.IsMatch(remaining, PendingEscapePattern)
                 ' This is the first of three attempts. The second and third run only if
                 ' handled is still False.
-                Dim found As Match = Regex.Match(remaining, IllIlIIllIIllIlIIIIlIllI)
+                Dim found As Match = Regex.Match(remaining, ByteEscapePattern)
                 Dim handled As Boolean = False
-                Dim code As String = IllIlIIllIIllIlIIIIllIII
-                Dim rest As String = IllIlIIllIIllIlIIllllIIl
+                Dim code As String = InitialEscapeCode
+                Dim rest As String = InitialRemainderText
 
                 If (IllIIIIlIllIIIlIIllIlIII) Then
                     IllIIIIlIllIIlIIlIIIIlII = IllIIIIlIllIIllIIIllIIlI
@@ -214,12 +214,12 @@ Partial Module Module1
                         IllIIIIlIlIIlIIIIlIllIIl = IllIIIIlIlIIIIlIIIllIIlI
                     End If
 
-                    code = found.Groups(IllIlIIllIIllIlIIlllIIlI).Value
+                    code = found.Groups(ByteEscapeCodeGroupIndex).Value
                     ' rest keeps the characters after Index + Length of the given groups. For
                     ' example, with remaining 20 long, Index 3 and Length 5, Right keeps the
                     ' last 12 characters. For a successful group the sum never exceeds the
                     ' length, so the count passed to Right is never negative.
-                    rest = Right(remaining, remaining.Length - (found.Groups(IllIlIIllIIllIlIlIlIIlll).Index + found.Groups(IllIlIIllIIllIlIlIIIIllI).Length))
+                    rest = Right(remaining, remaining.Length - (found.Groups(ByteEscapeStartGroupIndex).Index + found.Groups(ByteEscapeLengthGroupIndex).Length))
                     ' handled is set before the conversion is tried. A bad number is therefore
                     ' reported by the Catch below and does not fall through to the other two
                     ' patterns.
@@ -230,7 +230,7 @@ Partial Module Module1
                         ' outside 0 to 255. Larger codes never reach the comparisons below and
                         ' are reported as conversion failures instead.
                         Dim number As Byte = Convert.ToByte(code)
-                        Dim charCode As Integer = IllIlIIllIIllIlIIlIlIllI
+                        Dim charCode As Integer = InitialCharacterCode
                         IllIIIIlIllIIlllIlIIIllI += IllIIIIlIllIlIIlIllIIllI
                         IllIIIIlIllIlIlIlIIIIIlI = IllIIIIlIllIlIIlIIlIIIIl
                         IllIIIIllIIIIllIIIllIIll = True
@@ -238,47 +238,47 @@ Partial Module Module1
                         ' The range is mapped by offset: a number two above the range start
                         ' becomes a code two above the base value. And evaluates both
                         ' comparisons, which has no side effect here.
-                        If (number >= IllIlIIllIIllIlIIlIllIII And number <= IllIlIIllIIllIlIIIlIIlll) Then
+                        If (number >= MappedRangeStart And number <= MappedRangeEnd) Then
                             If (IllIIIIlIlIIIllllIlIIlIl = IllIIIIlIlIIlIIIIlIIlIIl) Then
                                 IllIIIIlIlIIIllllIlIIlIl = IllIIIIlIlIIlIIIIlIIlIIl
                             End If
-                            charCode = IllIlIIllIIllIIIlIIlIllI + number - IllIlIIllIIllIIIIlIIIllI
-                        ElseIf (number = IllIlIIllIIllIIIIlIIIIlI) Then
-                            charCode = IllIlIIllIIllIIIIllIlIII
+                            charCode = MappedRangeBaseCode + number - MappedRangeOrigin
+                        ElseIf (number = FirstSpecialByteCode) Then
+                            charCode = FirstSpecialCharacterCode
                             IllIIIIlIllIIIllIlllIIlI += IllIIIIlIllIIIllIlllIIlI
                             IllIIIIlIllIlIIllIlIlIlI = IllIIIIlIllIIIllIIlIIIIl
                             IllIIIIllIIIIllIIIIlIlII = True
-                        ElseIf (number = IllIlIIllIIllIIIIIllIlII) Then
-                            charCode = IllIlIIllIIllIIIIIIlIlII
-                        ElseIf (number = IllIlIIllIIllIIIIllllIIl) Then
-                            charCode = IllIlIIllIIllIIIIlllIIIl
+                        ElseIf (number = SecondSpecialByteCode) Then
+                            charCode = SecondSpecialCharacterCode
+                        ElseIf (number = ThirdSpecialByteCode) Then
+                            charCode = ThirdSpecialCharacterCode
                             IllIIIIlIllIIIIlIlIlIIIl += IllIIIIlIllIIllIIIIllIlI
-                        ElseIf (number = IllIlIIllIIllIIIlIlIIIIl) Then
+                        ElseIf (number = FourthSpecialByteCode) Then
                             IllIIIIlIllIlIIlIIlIlIIl = IllIIIIlIllIIlIIIIIllIlI
-                            charCode = IllIlIIllIIllIIIlIIIIIll
-                        ElseIf (number = IllIlIIllIIllIIIlIIIIIlI) Then
-                            charCode = IllIlIIllIIllIIIIlIlIlII
+                            charCode = FourthSpecialCharacterCode
+                        ElseIf (number = FifthSpecialByteCode) Then
+                            charCode = FifthSpecialCharacterCode
                             ' This branch appends extra text to decoded before its own
                             ' character, which is appended after the branch chain.
-                            decoded &= IllIlIIllIIllIIIIlIlIlll
-                        ElseIf (number = IllIlIIllIIllIIIIIlIIlll) Then
-                            charCode = IllIlIIllIIlIlIllIIllIIl
+                            decoded &= FifthSpecialLeadingText
+                        ElseIf (number = SixthSpecialByteCode) Then
+                            charCode = SixthSpecialCharacterCode
                             IllIIIIlIllIlIlIIllllIlI += IllIIIIlIllIIllllIlIIllI
                             IllIIIIlIllIIllIlIIlIlll = IllIIIIlIllIlIlIIllllIlI
                             IllIIIIllIIIIllIIIIlIlIl = True
-                        ElseIf (number = IllIlIIllIIlIlIlIlIIlIIl) Then
+                        ElseIf (number = SeventhSpecialByteCode) Then
                             If (IllIIIIlIlIIIIIllIIIIIlI = IllIIIIlIlIIlIIIlIIIIlII) Then
                                 IllIIIIlIlIIIIIllIIIIIlI = IllIIIIlIlIIlIIIlIIIIlII
                             End If
-                            charCode = IllIlIIllIIlIlIlIlIIIlIl
+                            charCode = SeventhSpecialCharacterCode
                             IllIIIIlIllIIllllIIIIllI = IllIIIIlIllIlIIIIllIIllI
                         Else
                             IllIIIIlIllIlIIIIlIlIlII = IllIIIIlIllIlIIIlIIllIIl
                             IllIIIIlIllIIllIIIIlIlIl += IllIIIIlIllIIIllIlllIIlI
                             ' The report text puts the number between two fixed strings.
-                            LogError(IllIlIIllIIlIlIlIllIIlll & number.ToString() & IllIlIIllIIlIlIlIllIlIII)
+                            LogError(UnknownByteCodeLogPrefix & number.ToString() & UnknownByteCodeLogSuffix)
                             hadError = True
-                            IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIlIlIllIIIlI & number.ToString()
+                            DecodeFailureNotes = DecodeFailureNotes & UnknownByteCodeNote & number.ToString()
                         End If
 
                         If (IllIIIIlIlIIIlIlIlIlIIlI = IllIIIIlIlIIIllllIlIIllI) Then
@@ -288,15 +288,15 @@ Partial Module Module1
                         ' A code equal to this value adds nothing to decoded. The Else branch
                         ' leaves charCode at its starting value from above, so whether that
                         ' path appends anything depends on those two fields.
-                        If (charCode <> IllIlIIllIIlIlIlIIllIlIl) Then
+                        If (charCode <> OmittedCharacterCode) Then
                             ' ChrW accepts values from -32768 through 65535 and throws outside
                             ' that range. That exception lands in the Catch below.
                             decoded &= ChrW(charCode)
                         End If
                     Catch ex As Exception
-                        LogError(IllIlIIllIIlIlIlIIIlIIll & code & IllIlIIllIIlIlIlIIIlIlIl)
+                        LogError(InvalidByteCodeLogPrefix & code & InvalidByteCodeLogSuffix)
                         hadError = True
-                        IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIlIlIlllIlIl & code
+                        DecodeFailureNotes = DecodeFailureNotes & InvalidByteCodeNote & code
                     End Try
 
                     IllIIIIlIllIlIIIIIIllIlI = IllIIIIlIllIIlIIIIIllIlI
@@ -318,7 +318,7 @@ Partial Module Module1
 
                     ' This is the second attempt, tried only when the first pattern found
                     ' nothing.
-                    found = Regex.Match(remaining, IllIlIIllIIlIlIllIlIIlll)
+                    found = Regex.Match(remaining, ShortEscapePattern)
 
                     If (IllIIIIlIllIIIlIIIIllIIl) Then
                         IllIIIIlIllIIIllIlIllIII = IllIIIIlIllIIIlllIIlIIll
@@ -333,21 +333,21 @@ Partial Module Module1
                     If (found.Success) Then
                         IllIIIIlIllIIllIIllIIllI += IllIIIIlIllIlIIlIllIIllI
                         handled = True
-                        code = found.Groups(IllIlIIllIIlIlIllIlIIlIl).Value
-                        rest = Right(remaining, remaining.Length - (found.Groups(IllIlIIllIIlIlIllIIIlIII).Index + found.Groups(IllIlIIllIIlIlIlIlIlIlII).Length))
+                        code = found.Groups(ShortEscapeCodeGroupIndex).Value
+                        rest = Right(remaining, remaining.Length - (found.Groups(ShortEscapeStartGroupIndex).Index + found.Groups(ShortEscapeLengthGroupIndex).Length))
 
                         Try
                             ' Convert.ToInt16 throws for values above 32767 or below -32768.
                             ' ChrW maps a negative Short by adding 65536, so -1 becomes
                             ' U+FFFF.
                             Dim value16 As Short = Convert.ToInt16(code)
-                            Dim character As String = IllIlIIllIIlIlIlIlIlIllI
+                            Dim character As String = InitialShortEscapeCharacter
                             character = ChrW(value16)
                             decoded &= character
                         Catch ex As Exception
-                            LogError(IllIlIIllIIlIlIlIlIlIlll & code & IllIlIIllIIlIlIlIIlIIlll)
+                            LogError(InvalidShortCodeLogPrefix & code & InvalidShortCodeLogSuffix)
                             hadError = True
-                            IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIIlIlIIllIIl & code
+                            DecodeFailureNotes = DecodeFailureNotes & InvalidShortCodeNote & code
                         End Try
 
                         IllIIIIlIllIlIIlIIllIIlI = IllIIIIlIllIIlllIIllIIll
@@ -387,7 +387,7 @@ Partial Module Module1
                     IllIIIIlIllIlIIIlIlIlIlI += IllIIIIlIllIlIIIIIlIIIlI
                     ' This is the third attempt. The captured group is appended as it stands,
                     ' with no conversion, so this path cannot fail.
-                    found = Regex.Match(remaining, IllIlIIllIIlIIlIIlIIlIIl)
+                    found = Regex.Match(remaining, PlainEscapePattern)
 
                     If (IllIIIIlIllIIIllIIIlIlII) Then
                         IllIIIIlIIlllIIlIIIlIIIl = IllIIIIlIllIIIllIIIlIlII
@@ -403,7 +403,7 @@ Partial Module Module1
                         End If
 
                         handled = True
-                        code = found.Groups(IllIlIIllIIlIIlIIlIIIIll).Value
+                        code = found.Groups(PlainEscapeGroupIndex).Value
                         ' Unlike the first two attempts, rest is cut by the whole match length
                         ' from the end. This leaves the right tail only when the match begins
                         ' at the first character of remaining.
@@ -440,12 +440,12 @@ Partial Module Module1
                 ' None of the three patterns matched. The whole remaining text is reported,
                 ' noted and replaced by a fixed value, and the call is marked as failed.
                 If (Not handled) Then
-                    LogError(IllIlIIllIIlIIlIIllIlIIl & remaining & IllIlIIllIIlIIlIIllIlIlI)
-                    rest = IllIlIIllIIlIIlIIIllIlII
+                    LogError(UnmatchedEscapeLogPrefix & remaining & UnmatchedEscapeLogSuffix)
+                    rest = UnmatchedEscapeRemainder
                     hadError = True
                     ' The note is appended to rather than replaced, so several failures in one
                     ' call all stay listed.
-                    IlIIlIlIIlIIIlllIIIlIllI = IlIIlIlIIlIIIlllIIIlIllI & IllIlIIllIIlIIlIIIllIllI & remaining & IllIlIIllIIlIIlIIIIlIllI
+                    DecodeFailureNotes = DecodeFailureNotes & UnmatchedEscapeNotePrefix & remaining & UnmatchedEscapeNoteSuffix
                     If (IllIIIIlIllIIIlIIllllIIl) Then
                         IllIIIIlIllIIIIllIIlIIIl = IllIIIIlIllIIllllIIlIIll
                     End If
@@ -473,8 +473,8 @@ Partial Module Module1
             End If
         Catch ex As Exception
             result = source
-            LogError(IllIlIIllIIlIIlIIlllIlII & result & IllIlIIllIIlIIlIlIlIIlII)
-            IlIIlIlIIlIIIlllIIIlIllI = IllIlIIllIIlIIlIlIIIIlII
+            LogError(DecodeExceptionLogPrefix & result & DecodeExceptionLogSuffix)
+            DecodeFailureNotes = DecodeExceptionNote
         End Try
 
         output = result

@@ -10,42 +10,42 @@ Partial Module modIO
 
 #Region "Declarations"
     Public IlIIlIlIlIIIlIlIlIIIlIlI As String
-    Public IlIIlIlIlIIIlIIIIIlllIIl As String
-    Public IlIIlIlIlIIIIlllIIlIlIII As String
-    Public IlIIlIlIlIIIIllllIIIIlII As String
+    Public FinalTranslationPattern As String
+    Public TranslationInputLogPrefix As String
+    Public InitialTranslationResult As String
     Public IlIIlIlIlIIIlIlIIllIIllI As String
-    Public IlIIlIlIlIIIlIIIIIllIIIl As String
-    Public IlIIlIlIlIIIlIlIIlllIlII As String
-    Public IlIIlIlIlIIIlIlIIIIlIIlI As String
-    Public IlIIlIlIlIIIlIIIIllIIlll As String
+    Public FinalTranslationReplacement As String
+    Public TranslationUrlAfterLanguage As String
+    Public TranslationUrlStart As String
+    Public FailedTranslationResult As String
     Public IlIIlIlIlIIIlIlIIlIIIIll As String
-    Public IlIIlIlIlIIIlIlIIlIlIlIl As String
+    Public TranslationResponsePattern As String
     Public IlIIlIlIlIIIlIlIIIllIllI As String
-    Public IlIIlIlIlIIIlIlIlIIIIlll As String
-    Public IlIIlIlIlIIIlIlIlIIIIlIl As String
-    Public IlIIlIlIlIIIlIlIIlllIlIl As String
-    Public IlIIlIlIlIIIlIlIIIlIlIII As String
-    Public IlIIlIlIlIIIIlllIIlIIlII As String
-    Public IlIIlIlIlIIIlIIIIlIIIIlI As String
+    Public InitialTranslationResponse As String
+    Public TranslationResponseLogPrefix As String
+    Public TranslationUrlAfterQuery As String
+    Public TranslationExtractReplacement As String
+    Public QueryCleanupPattern As String
+    Public RejectedResponseResult As String
 
-    Public IlIIlIlIlIIIlIlIlIIIlIIl As String
-    Public IlIIlIlIlIIIlIlIIIlIIIll As String
-    Public IlIIlIlIlIIIlIIIlIIllIlI As String
-    Public IlIIlIlIlIIIIlllIIlIIIIl As String
-    Public IlIIlIlIlIIIlIIIIlIIIllI As String
+    Public TranslationUrlEnd As String
+    Public TranslationExtractPattern As String
+    Public TranslationCleanupPattern As String
+    Public QueryCleanupReplacement As String
+    Public TranslationCleanupReplacement As String
     Public IlIIlIlIlIIIlIlIlIlIIlll As String
     Public IlIIlIlIlIIIlIlIIIllIlII As String
     Public IlIIlIlIlIIIlIlIIIllIIIl As String
     Public IlIIlIlIlIIIlIlIIIlllIII As String
-    Public IlIIlIlIlIIIIlllIlIlIlII As String
+    Public InitialTranslationQuery As String
 
     Public IlIIlIlIIlIllIIIIIllIIIl As Integer
     Public IlIIlIlIIIlIlIIllIlIIIIl As Integer
-    Public IlIIlIlIlIIIlIlIIIIlIlII As Integer
+    Public TranslationRequestLogLevel As Integer
     Public IlIIlIlIIlIlIllIIIIlIlII As String
     Public IlIIlIIIlIIlIlIIIlIlIIIl As Boolean
-    Public IlIIlIlIlIIIlIlIlIIllIlI As Integer
-    Public IlIIlIlIlIIIlIlIIlIlIlII As Integer
+    Public TranslationInputLogLevel As Integer
+    Public TranslationResponseLogLevel As Integer
     Public IlIIlIlIIlIllIIIlIlIIIIl As Integer
     Public IlIIlIlIIlIlIIIlIllIIlll As Integer
     Public IlIIlIlIIlIlIlllIIlIIllI As Boolean
@@ -62,40 +62,40 @@ Partial Module modIO
 #End Region
 
     ''' <summary>
-    ''' Returns IlIIlIlIlIIIlIIIIllIIlll if any step throws, and IlIIlIlIlIIIlIIIIlIIIIlI if the
+    ''' Returns FailedTranslationResult if any step throws, and RejectedResponseResult if the
     ''' reply fails the match at the check below. Every path, fallbacks included, then passes
     ''' through the replacement before the return.
     ''' </summary>
     Public Function TranslateText(text As String, language As String) As String
-        Dim result As String = IlIIlIlIlIIIIllllIIIIlII
+        Dim result As String = InitialTranslationResult
         Try
-            Dim query As String = IlIIlIlIlIIIIlllIlIlIlII
+            Dim query As String = InitialTranslationQuery
             ' The text is turned into UTF-8 bytes before going to Module1, so non-ASCII characters
             ' arrive as bytes rather than as UTF-16 chars.
-            query = Regex.Replace(Module1.IlIIlIlIlIIlIIlIIllIlIII(Encoding.UTF8.GetBytes(text)), IlIIlIlIlIIIIlllIIlIIlII, IlIIlIlIlIIIIlllIIlIIIIl)
-            Module1.IlIIlIlIIlIIIIllIlIIlIII(IlIIlIlIlIIIIlllIIlIlIII & text, IlIIlIlIlIIIlIlIlIIllIlI)
-            Module1.IlIIlIlIIlIIIIllIlIIlIII(IlIIlIlIlIIIlIlIIlIIIIll & IlIIlIlIlIIIlIlIIllIIllI & IlIIlIlIlIIIlIlIIIllIlII & query & IlIIlIlIlIIIlIlIIIllIllI & modText.IlIIlIlIIlIIIIIlIlIIIllI & IlIIlIlIlIIIlIlIIIllIIIl & modText.IlIIlIlIIlIIIIIlIllIIlII & IlIIlIlIlIIIlIlIIIlllIII, IlIIlIlIlIIIlIlIIIIlIlII)
+            query = Regex.Replace(Module1.EncodeBytesForQuery(Encoding.UTF8.GetBytes(text)), QueryCleanupPattern, QueryCleanupReplacement)
+            Module1.LogMessageAtLevel(TranslationInputLogPrefix & text, TranslationInputLogLevel)
+            Module1.LogMessageAtLevel(IlIIlIlIlIIIlIlIIlIIIIll & IlIIlIlIlIIIlIlIIllIIllI & IlIIlIlIlIIIlIlIIIllIlII & query & IlIIlIlIlIIIlIlIIIllIllI & modText.IlIIlIlIIlIIIIIlIlIIIllI & IlIIlIlIlIIIlIlIIIllIIIl & modText.IlIIlIlIIlIIIIIlIllIIlII & IlIIlIlIlIIIlIlIIIlllIII, TranslationRequestLogLevel)
             ' The request address is built around the same encoded text that went to Module1
             ' above. The language value is inserted as given.
-            query = IlIIlIlIlIIIlIlIIIIlIIlI & language & IlIIlIlIlIIIlIlIIlllIlII & query & IlIIlIlIlIIIlIlIIlllIlIl & modText.IlIIlIlIIlIIIIIlIlIIIllI & IlIIlIlIlIIIlIlIlIlIIlll & modText.IlIIlIlIIlIIIIIlIllIIlII & IlIIlIlIlIIIlIlIlIIIlIIl
+            query = TranslationUrlStart & language & TranslationUrlAfterLanguage & query & TranslationUrlAfterQuery & modText.IlIIlIlIIlIIIIIlIlIIIllI & IlIIlIlIlIIIlIlIlIlIIlll & modText.IlIIlIlIIlIIIIIlIllIIlII & TranslationUrlEnd
             Dim stream As Stream = WebRequest.Create(query).GetResponse().GetResponseStream()
-            Dim response As String = IlIIlIlIlIIIlIlIlIIIIlll
+            Dim response As String = InitialTranslationResponse
             Using reader As New StreamReader(stream)
                 response = reader.ReadToEnd()
             End Using
-            Module1.IlIIlIlIIlIIIIllIlIIlIII(IlIIlIlIlIIIlIlIlIIIIlIl & response, IlIIlIlIlIIIlIlIIlIlIlII)
+            Module1.LogMessageAtLevel(TranslationResponseLogPrefix & response, TranslationResponseLogLevel)
             ' A reply that fails this case-insensitive match is replaced by
-            ' IlIIlIlIlIIIlIIIIlIIIIlI and is not returned.
-            If Regex.IsMatch(response, IlIIlIlIlIIIlIlIIlIlIlIl, RegexOptions.IgnoreCase) Then
+            ' RejectedResponseResult and is not returned.
+            If Regex.IsMatch(response, TranslationResponsePattern, RegexOptions.IgnoreCase) Then
                 ' The inner replacement runs first, so the outer pattern sees its output.
-                result = Regex.Replace(Regex.Replace(response, IlIIlIlIlIIIlIlIIIlIIIll, IlIIlIlIlIIIlIlIIIlIlIII), IlIIlIlIlIIIlIIIlIIllIlI, IlIIlIlIlIIIlIIIIlIIIllI)
+                result = Regex.Replace(Regex.Replace(response, TranslationExtractPattern, TranslationExtractReplacement), TranslationCleanupPattern, TranslationCleanupReplacement)
             Else
-                result = IlIIlIlIlIIIlIIIIlIIIIlI
+                result = RejectedResponseResult
             End If
         Catch ex As Exception
-            result = IlIIlIlIlIIIlIIIIllIIlll
+            result = FailedTranslationResult
         End Try
-        result = Regex.Replace(result, IlIIlIlIlIIIlIIIIIlllIIl, IlIIlIlIlIIIlIIIIIllIIIl)
+        result = Regex.Replace(result, FinalTranslationPattern, FinalTranslationReplacement)
         Return result
     End Function
 
@@ -103,10 +103,10 @@ End Module
 
 Partial Module Module1
     ' Hidden routines whose code this program does not hold: they do nothing, and a function returns Nothing.
-    Public Function IlIIlIlIlIIlIIlIIllIlIII(ByVal bytes() As Byte) As String
+    Public Function EncodeBytesForQuery(ByVal bytes() As Byte) As String
         Return Nothing
     End Function
-    Public Sub IlIIlIlIIlIIIIllIlIIlIII(ByVal message As String, ByVal level As Integer)
+    Public Sub LogMessageAtLevel(ByVal message As String, ByVal level As Integer)
     End Sub
 End Module
 
