@@ -314,10 +314,10 @@ Partial Module Module1
             If ItemNames.Length <= colItems.Count Then
                 ReDim ItemNames(colItems.Count + NamesExtraSize)
                 For n As Integer = NamesCopyStart To colItems.Count - NamesCopyOffset
-                    ItemNames(n) = CStr(colItems(n).IlIIlIlIIllIlIIIlIlIlIIl)
+                    ItemNames(n) = CStr(colItems(n).EntryKey)
                 Next
             End If
-            ItemNames(colItems.Count - LastNameOffset) = CStr(colItems(colItems.Count - LastItemOffset).IlIIlIlIIllIlIIIlIlIlIIl)
+            ItemNames(colItems.Count - LastNameOffset) = CStr(colItems(colItems.Count - LastItemOffset).EntryKey)
         End If
     End Sub
 

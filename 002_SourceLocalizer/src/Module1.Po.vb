@@ -139,7 +139,7 @@ Partial Module Module1
                         entry.Context = fields(0)
                         entry.value = fields(1)
                         entry.NewTranslation = fields(2)
-                        entry.IlIIlIlIIllIlIIIlIlIlIIl = key
+                        entry.EntryKey = key
                         gStringEntries.Add(entry)
                         If gStringKeys.Length < gStringEntries.Count Then ReDim Preserve gStringKeys(gStringEntries.Count + 100)
                         gStringKeys(gStringEntries.Count - 1) = key

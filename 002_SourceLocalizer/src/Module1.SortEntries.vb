@@ -64,7 +64,7 @@ Partial Module Module1
                     ' ToUpper on both sides makes the field name match regardless of case. On a
                     ' mismatch the key slot stays Nothing and the warning repeats for every entry.
                     If sortField.ToUpper() = SortFieldFirst.ToUpper() Then
-                        v(o) = CStr(Entries(o).IlIIlIlIIllIlIIIlIlIlIIl)
+                        v(o) = CStr(Entries(o).EntryKey)
                     Else
                         AddWarning(MsgUnknownFieldFirst)
                     End If
@@ -80,7 +80,7 @@ Partial Module Module1
                     ' searched for under that value.
                     Dim x As String = EmptyKey
                     If sortField.ToUpper() = SortFieldSecond.ToUpper() Then
-                        x = CStr(Entries(o).IlIIlIlIIllIlIIIlIlIlIIl)
+                        x = CStr(Entries(o).EntryKey)
                     Else
                         AddWarning(MsgUnknownFieldSecond)
                     End If

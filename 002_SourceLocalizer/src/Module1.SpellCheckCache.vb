@@ -33,12 +33,12 @@ Partial Module Module1
 			Public sectionLen As Integer = graphInitSectionLen
 			Public IlIIlIlIlIIlIIlIIIlIlIII As String
 			Public IlIIlIlIlIIlIIlIIIlIIlIl As String
-			Public IlIIlIlIlIIllIIIIIllIlIl As Integer
-			Public IlIIlIlIlIIllIIIIllIlIlI As Integer
-			Public IlIIlIlIlIIlIlIlIlIlIIll As Integer
+			Public FileTextCount As Integer
+			Public FileTranslatedCount As Integer
+			Public GraphFileIndex As Integer
 			Public IlIIlIlIlIIlIlIlIIlIlIlI As String
-			Public IlIIlIlIlIIllIIIIIlllIII As Integer
-			Public IlIIlIlIlIIllIIIIllIIIll As Integer
+			Public FileWordCount As Integer
+			Public FileCharacterCount As Integer
 			Public Sub New()
 			End Sub
 		End Class

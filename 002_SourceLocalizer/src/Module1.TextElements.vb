@@ -312,9 +312,9 @@ Partial Module Module1
 
             End If
 
-            element.IlIIlIlIlIIllIIIIIllIlIl = textCount
-            element.IlIIlIlIlIIllIIIIllIlIlI = translatedCount
-            element.IlIIlIlIlIIlIlIlIlIlIIll = fileIndex
+            element.FileTextCount = textCount
+            element.FileTranslatedCount = translatedCount
+            element.GraphFileIndex = fileIndex
             ' This is a default. It is overwritten below only when the path matches
             ' IllIIIllIIlIlIIlIllIIIIl.
             element.IlIIlIlIlIIlIlIlIIlIlIlI = IllIIIllIIlIlIIlIllIIlII
@@ -327,8 +327,8 @@ Partial Module Module1
 
             End If
 
-            element.IlIIlIlIlIIllIIIIIlllIII = wordCount
-            element.IlIIlIlIlIIllIIIIllIIIll = charCount
+            element.FileWordCount = wordCount
+            element.FileCharacterCount = charCount
 
             ' The element is stored only while this flag is True. Otherwise the call keeps none of
             ' the counts it was given.

@@ -129,7 +129,7 @@ Public Structure LocalizationEntry
    Public Text17 As String
    Public Text18 As String
    Public Text19 As String
-   Public IlIIlIlIIllIlIIIlIlIlIIl As String
+   Public EntryKey As String
    Public CodeLine As String
    Public CodeLines As String
    Public Context As String

@@ -654,9 +654,9 @@ Partial Module modIO
                         ' With the file path in the key, identical text and context from two
                         ' different files are neither duplicates nor merge matches.
                         If Module1.Options.KeyIncludesFile Then
-                            udtEntry.IlIIlIlIIllIlIIIlIlIlIIl = MakeResourceKey(udtEntry.value, udtEntry.Context, strFilePath)
+                            udtEntry.EntryKey = MakeResourceKey(udtEntry.value, udtEntry.Context, strFilePath)
                         Else
-                            udtEntry.IlIIlIlIIllIlIIIlIlIlIIl = MakeResourceKey(udtEntry.value, udtEntry.Context, DEFAULT_KEY_FILE)
+                            udtEntry.EntryKey = MakeResourceKey(udtEntry.value, udtEntry.Context, DEFAULT_KEY_FILE)
                         End If
 
                         If strFileType = FILE_TYPE_STRINGS Or strFileType = FILE_TYPE_STRINGS_ALT Then
@@ -711,7 +711,7 @@ Partial Module modIO
                                 Dim bDuplicate As Boolean = False
                                 If Module1.gStringEntries.Count >= MIN_DUPLICATE_CHECK Then
                                     For j As Integer = FIRST_DUPLICATE_INDEX To Module1.gStringEntries.Count - LAST_DUPLICATE_OFFSET
-                                        If udtEntry.IlIIlIlIIllIlIIIlIlIlIIl = Module1.gStringKeys(j) Then
+                                        If udtEntry.EntryKey = Module1.gStringKeys(j) Then
                                             bDuplicate = True
                                         End If
                                     Next
@@ -743,10 +743,10 @@ Partial Module modIO
                                         If Module1.gStringKeys.Length <= Module1.gStringEntries.Count Then
                                             ReDim Module1.gStringKeys(Module1.gStringEntries.Count + KEYS_GROWTH)
                                             For k As Integer = FIRST_KEY_INDEX To Module1.gStringEntries.Count - LAST_KEY_OFFSET
-                                                Module1.gStringKeys(k) = CStr(Module1.gStringEntries(k).IlIIlIlIIllIlIIIlIlIlIIl)
+                                                Module1.gStringKeys(k) = CStr(Module1.gStringEntries(k).EntryKey)
                                             Next
                                         End If
-                                        Module1.gStringKeys(Module1.gStringEntries.Count - NEW_KEY_OFFSET) = CStr(Module1.gStringEntries(Module1.gStringEntries.Count - NEW_STRING_OFFSET).IlIIlIlIIllIlIIIlIlIlIIl)
+                                        Module1.gStringKeys(Module1.gStringEntries.Count - NEW_KEY_OFFSET) = CStr(Module1.gStringEntries(Module1.gStringEntries.Count - NEW_STRING_OFFSET).EntryKey)
                                     End If
                                 End If
                             End If
@@ -757,7 +757,7 @@ Partial Module modIO
                         '
                         Dim bMatchedOnce As Boolean = False
                         If strFileType = FILE_TYPE_MERGE Then
-                            Dim strKey As String = udtEntry.IlIIlIlIIllIlIIIlIlIlIIl
+                            Dim strKey As String = udtEntry.EntryKey
                             Dim lngMatches As Integer = INIT_MATCHES
                             If Module1.gStringEntries.Count >= MIN_MERGE_CHECK Then
                                 ' Every loaded entry with this key is updated, not just the first
@@ -802,10 +802,10 @@ Partial Module modIO
                                         If Module1.gStringKeys.Length <= Module1.gStringEntries.Count Then
                                             ReDim Module1.gStringKeys(Module1.gStringEntries.Count + MERGE_KEYS_GROWTH)
                                             For n As Integer = MERGE_FIRST_KEY_INDEX To Module1.gStringEntries.Count - MERGE_LAST_KEY_OFFSET
-                                                Module1.gStringKeys(n) = CStr(Module1.gStringEntries(n).IlIIlIlIIllIlIIIlIlIlIIl)
+                                                Module1.gStringKeys(n) = CStr(Module1.gStringEntries(n).EntryKey)
                                             Next
                                         End If
-                                        Module1.gStringKeys(Module1.gStringEntries.Count - MERGE_NEW_KEY_OFFSET) = CStr(Module1.gStringEntries(Module1.gStringEntries.Count - MERGE_NEW_STRING_OFFSET).IlIIlIlIIllIlIIIlIlIlIIl)
+                                        Module1.gStringKeys(Module1.gStringEntries.Count - MERGE_NEW_KEY_OFFSET) = CStr(Module1.gStringEntries(Module1.gStringEntries.Count - MERGE_NEW_STRING_OFFSET).EntryKey)
                                     End If
                                 Else
                                     strUnmatchedEntries = strUnmatchedEntries & UNMATCHED_PREFIX & udtEntry.value & Chr(UNMATCHED_SEPARATOR_CHAR) & UNMATCHED_TRANSLATION_PREFIX & strTranslation & Chr(UNMATCHED_FLAGS_SEPARATOR_CHAR) & UNMATCHED_FLAGS_PREFIX & Regex.Replace(strFlags, PAT_UNMATCHED_FLAGS, REP_UNMATCHED_FLAGS) & Chr(UNMATCHED_END_CHAR) & Chr(UNMATCHED_LINE_END_CHAR)

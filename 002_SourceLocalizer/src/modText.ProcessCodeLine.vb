@@ -278,7 +278,7 @@ Partial Module modText
             udtEntry.ProcedureNames = strProcedureName
             udtEntry.Context = strContext
             ' this key is what the repeat search compares against gStringKeys.
-            udtEntry.IlIIlIlIIllIlIIIlIlIlIIl = modIO.MakeResourceKey(udtEntry.value, strContext, KEY_OPTION)
+            udtEntry.EntryKey = modIO.MakeResourceKey(udtEntry.value, strContext, KEY_OPTION)
 
             Dim strOutputLine, strOutputLiteral, strTranslation, strSource, strContextText As String
 
@@ -305,7 +305,7 @@ Partial Module modText
                     ' look for an entry with the same key
                     If Module1.gStringEntries.Count >= INT_MIN_ENTRIES Then
                         intIndex = INT_FIRST_INDEX_INIT
-                        strKey = udtEntry.IlIIlIlIIllIlIIIlIlIlIIl
+                        strKey = udtEntry.EntryKey
                         ' gStringKeys runs parallel to gStringEntries, so the key at index i
                         ' belongs to entry i. The scan is linear in the number of entries and
                         ' does not stop at the first match.
@@ -418,12 +418,12 @@ Partial Module modText
                                 ReDim Module1.gStringKeys(Module1.gStringEntries.Count + INT_KEYS_EXTRA)
                                 Dim intKeyIndex As Integer
                                 For intKeyIndex = INT_KEYS_FIRST To Module1.gStringEntries.Count - INT_KEYS_LAST_OFFSET
-                                    Module1.gStringKeys(intKeyIndex) = CStr(Module1.gStringEntries(intKeyIndex).IlIIlIlIIllIlIIIlIlIlIIl)
+                                    Module1.gStringKeys(intKeyIndex) = CStr(Module1.gStringEntries(intKeyIndex).EntryKey)
                                 Next
                             End If
                             ' the new key is written at its entry's index in both cases,
                             ' keeping the two lists in step.
-                            Module1.gStringKeys(Module1.gStringEntries.Count - INT_NEW_KEY_OFFSET) = CStr(Module1.gStringEntries(Module1.gStringEntries.Count - INT_NEW_ENTRY_KEY_OFFSET).IlIIlIlIIllIlIIIlIlIlIIl)
+                            Module1.gStringKeys(Module1.gStringEntries.Count - INT_NEW_KEY_OFFSET) = CStr(Module1.gStringEntries(Module1.gStringEntries.Count - INT_NEW_ENTRY_KEY_OFFSET).EntryKey)
                         Else
                             ' over a limit the string is dropped, but the file name is still
                             ' recorded so the next string of this file adds no second section

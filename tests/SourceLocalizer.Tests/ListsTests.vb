@@ -49,7 +49,7 @@ Public Class ListsTests
         Module1.Options = New Module1.AppOptions With {.LimitItems = True, .MaxItems = 3}
         Module1.colItems.Clear()
         For i = 1 To 5
-            Module1.AddItem(New Module1.LocalizationEntry With {.value = "text " & i, .IlIIlIlIIllIlIIIlIlIlIIl = "key" & i})
+            Module1.AddItem(New Module1.LocalizationEntry With {.value = "text " & i, .EntryKey = "key" & i})
         Next
         Assert.Equal(3, Module1.colItems.Count)
         Assert.Equal("key3", Module1.ItemNames(2))
