@@ -71,7 +71,7 @@ Partial Module Module1
 
         ''' <summary>
         ''' Returns the full definition text for one graph. A graph that is not selected in
-        ''' Options gets only the builder content left after the reset at 24.
+        ''' Options gets only the builder content left after the cut-back below.
         ''' </summary>
         Function BuildGraphFile(graphName As String, graphPath As String) As String
 
@@ -221,11 +221,11 @@ Partial Module Module1
                                     ' The first match is the root folder. Each later match
                                     ' gets a folder line and a link line, both built from the
                                     ' parent path as it stands before this match is appended.
-                                    ' The path then grows by one level at 224.
+                                    ' The path then grows by one level at the end of each pass.
                                     For matchIndex As Integer = nextMatch To matches.Count - lastMatchOffset
                                         line = folderLine1 & folder & folderLine2 & matches(matchIndex).Value & folderLine3 & matches(matchIndex).Value & folderLine4
                                         GraphOutputLines.Add(line & Chr(folderLineEnd))
-                                        ' This line is built before folder is extended at 224,
+                                        ' This line is built before folder is extended below,
                                         ' so it refers to the parent, not to the new child
                                         ' folder.
                                         line = linkLine1 & folder & linkLine2 & folder & linkLine3 & matches(matchIndex).Value & linkLine4
@@ -287,8 +287,8 @@ Partial Module Module1
 
                                 If frameEntries Then
                                     ' Only the constant is upper-cased here; mode is compared
-                                    ' as it stands, unlike the case-insensitive checks at 246
-                                    ' and 264. If mode matches neither branch, introFrames and
+                                    ' as it stands, unlike the case-insensitive checks of modeCheckA
+                                    ' and modeCheckB. If mode matches neither branch, introFrames and
                                     ' loopFrames keep their initial values or whatever the
                                     ' previous element left in them.
                                     If mode = modeCheckC.ToUpper() Then
@@ -414,9 +414,8 @@ Partial Module Module1
 
                     ' If all three totals are still at their initial values, no frame counts
                     ' are added to the summary. That happens, for instance, when frame entries
-                    ' are off, because the totals are only added up at 338.
-                    If introTotal = noIntro And loopTotal = noLoop And outroTotal = noOutro Then
-                    Else
+                    ' are off, because the totals are only added up for frame entries.
+                    If Not (introTotal = noIntro And loopTotal = noLoop And outroTotal = noOutro) Then
                         ' VB's / operator returns a Double, so the rate is rounded. Math.Round
                         ' rounds halves to the even number by default, so 12.5 becomes 12.
                         ' Convert.ToInt32 throws if FrameRate cannot be read as an integer.

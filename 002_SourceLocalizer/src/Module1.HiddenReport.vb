@@ -208,7 +208,7 @@ Partial Module Module1
                 ' Read the settings for this file
                 For i = SettingsRuleFirstIndex To iRuleCount - SettingsRuleLastIndexOffset
                     ' This constant is compared without ToUpper, so it must already be upper case
-                    ' or no rule of this type will ever match. The same applies at 93 and 145.
+                    ' or no rule of this type will ever match. The same applies to the language and replace rules below.
                     If arrTypes(i).ToUpper = EncodingRuleType Then
                         oEncoding = EncodingFromName(arrPatterns(i))      ' Determine encoding of the file
                     End If

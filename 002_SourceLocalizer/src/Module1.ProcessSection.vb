@@ -94,8 +94,7 @@ Partial Module Module1
 
             ' When no line names this project and section, nothing below runs and nothing is
             ' written for the section.
-            If Not (found) Then
-            Else
+            If found Then
                 modIO.WriteLog(LogSectionLabel & sectionName & LogTitleOpening & sectionTitle & LogTitleClosing)
                 modIO.WriteLog(SectionHeadingUnderline)
                 modIO.WriteLog(SectionHeadingSpacer)

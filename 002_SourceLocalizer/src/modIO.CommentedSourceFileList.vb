@@ -150,8 +150,7 @@ Partial Module modIO
                     ' The match runs on the line after any mode rework, ignoring case. A matching
                     ' line skips all cleanup and is never added to the list or the text block.
                     FunctionNameMatch = System.Text.RegularExpressions.Regex.Match(Fileline, sfunctionPreserveLine, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                    If FunctionNameMatch.Success Then
-                    Else
+                    If Not FunctionNameMatch.Success Then
                         ' These replacements run in this order, and each works on the output of
                         ' the one before.
                         Fileline = System.Text.RegularExpressions.Regex.Replace(Fileline, sDoubleQuoteGood, sDoubleQuoteReplacementGood)

@@ -145,9 +145,7 @@ Partial Public Class clMasFormObjects
 
                             ' The check is case-insensitive. A failure clears Valid on the stored
                             ' entry, so later calls skip that value even without a pattern.
-                            If Regex.IsMatch(lstElements(lPos2).value, sPattern, RegexOptions.IgnoreCase) Then
-
-                            Else
+                            If Not Regex.IsMatch(lstElements(lPos2).value, sPattern, RegexOptions.IgnoreCase) Then
 
                                 lstElements(lPos2).Valid = False
 

@@ -91,11 +91,8 @@ Partial Module modText
                     processedStringParts += tmp
                     ' This snapshot is taken before ProcessStringPart runs. A part is counted as
                     ' changed only if its text differs afterwards.
-                    Dim lastTmp As String = tmp
                     ProcessStringPart(tmp, doc, closingQuote, quoteReplacerOpen, quoteReplacerClose, currentIgnoredStringsCount, formatSpecifier, formatSpecifierFirst, formatSpecifierLast, True, stringPartOption)
 
-                    If tmp <> lastTmp Then
-                    End If
                     line += lineStep
                     resultingDoc += tmp
                     If end_noStringProcessing Then line = lineBackup

@@ -303,9 +303,6 @@ Partial Module modText
                 WriteLog(strHunspellLog11)
                 ' This is reached only when every step above succeeded.
                 blnSuccess2 = True
-                Try
-                Catch ex As Exception
-                End Try
             Catch ex As Exception
                 ' Slots loaded before the failure keep blnSpeller True and their speller object.
                 WriteLog(strHunspellError & ex.Message)
