@@ -96,7 +96,6 @@ Partial Friend Module Module1
             WriteDebug(UpperCaseString1)
         End Try
 
-
     End Sub
 
     Public Sub WriteProgress(ExtendedData As String)
